@@ -1,0 +1,13 @@
+Namespace Dirty
+	''' <summary>
+	''' Dirty-tracking contract: MarkClean and MarkDirty, paired with the MarkedClean and
+	''' MarkedDirty events.
+	''' </summary>
+	Public Interface IDirtyBase
+		Event MarkedClean(sender As Object, e As EventArgs)
+		Event MarkedDirty(sender As Object, e As EventArgs)
+
+		Sub MarkClean()
+		Sub MarkDirty()
+	End Interface
+End Namespace

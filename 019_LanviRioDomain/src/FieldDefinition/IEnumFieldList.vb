@@ -1,0 +1,11 @@
+Namespace FieldDefinition
+	''' <summary>
+	''' Named enum list stored in its own database table, holding its key-and-text items.
+	''' </summary>
+	Public Interface IEnumFieldList
+		ReadOnly Property Id As Integer
+		ReadOnly Property Name As String
+		ReadOnly Property DatabaseTable As String
+		ReadOnly Property Items As IEnumerable(Of IEnumFieldItem)
+	End Interface
+End Namespace

@@ -1,0 +1,140 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class CntEnumItems
+    Inherits System.Windows.Forms.UserControl
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(CntEnumItems))
+        Me.TlbMain = New System.Windows.Forms.ToolStrip()
+        Me.TlbMainAdd = New System.Windows.Forms.ToolStripButton()
+        Me.TlbMainAddBulk = New System.Windows.Forms.ToolStripButton()
+        Me.TlbMainSep1 = New System.Windows.Forms.ToolStripSeparator()
+        Me.TlbMainEdit = New System.Windows.Forms.ToolStripButton()
+        Me.TlbMainSep3 = New System.Windows.Forms.ToolStripSeparator()
+        Me.TlbMainDelete = New System.Windows.Forms.ToolStripButton()
+        Me.LstMain = New System.Windows.Forms.ListView()
+        Me.ClnValue = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
+        Me.ClnKey = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
+        Me.ImgListScaled = New System.Windows.Forms.ImageList(Me.components)
+        Me.ImgList = New System.Windows.Forms.ImageList(Me.components)
+        Me.TlbMain.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'TlbMain
+        '
+        Me.TlbMain.ImageScalingSize = New System.Drawing.Size(20, 20)
+        Me.TlbMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TlbMainAdd, Me.TlbMainAddBulk, Me.TlbMainSep1, Me.TlbMainEdit, Me.TlbMainSep3, Me.TlbMainDelete})
+        resources.ApplyResources(Me.TlbMain, "TlbMain")
+        Me.TlbMain.Name = "TlbMain"
+        '
+        'TlbMainAdd
+        '
+        resources.ApplyResources(Me.TlbMainAdd, "TlbMainAdd")
+        Me.TlbMainAdd.Name = "TlbMainAdd"
+        '
+        'TlbMainAddBulk
+        '
+        resources.ApplyResources(Me.TlbMainAddBulk, "TlbMainAddBulk")
+        Me.TlbMainAddBulk.Name = "TlbMainAddBulk"
+        '
+        'TlbMainSep1
+        '
+        Me.TlbMainSep1.Name = "TlbMainSep1"
+        resources.ApplyResources(Me.TlbMainSep1, "TlbMainSep1")
+        '
+        'TlbMainEdit
+        '
+        Me.TlbMainEdit.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        resources.ApplyResources(Me.TlbMainEdit, "TlbMainEdit")
+        Me.TlbMainEdit.Name = "TlbMainEdit"
+        '
+        'TlbMainSep3
+        '
+        Me.TlbMainSep3.Name = "TlbMainSep3"
+        resources.ApplyResources(Me.TlbMainSep3, "TlbMainSep3")
+        '
+        'TlbMainDelete
+        '
+        Me.TlbMainDelete.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        resources.ApplyResources(Me.TlbMainDelete, "TlbMainDelete")
+        Me.TlbMainDelete.Name = "TlbMainDelete"
+        '
+        'LstMain
+        '
+        Me.LstMain.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ClnValue, Me.ClnKey})
+        resources.ApplyResources(Me.LstMain, "LstMain")
+        Me.LstMain.FullRowSelect = True
+        Me.LstMain.GridLines = True
+        Me.LstMain.HeaderStyle = System.Windows.Forms.ColumnHeaderStyle.Nonclickable
+        Me.LstMain.HideSelection = False
+        Me.LstMain.MultiSelect = False
+        Me.LstMain.Name = "LstMain"
+        Me.LstMain.SmallImageList = Me.ImgListScaled
+        Me.LstMain.UseCompatibleStateImageBehavior = False
+        Me.LstMain.View = System.Windows.Forms.View.Details
+        '
+        'ClnValue
+        '
+        resources.ApplyResources(Me.ClnValue, "ClnValue")
+        '
+        'ClnKey
+        '
+        resources.ApplyResources(Me.ClnKey, "ClnKey")
+        '
+        'ImgListScaled
+        '
+        Me.ImgListScaled.ImageStream = CType(resources.GetObject("ImgListScaled.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        Me.ImgListScaled.TransparentColor = System.Drawing.Color.Transparent
+        Me.ImgListScaled.Images.SetKeyName(0, "button.png")
+        '
+        'ImgList
+        '
+        Me.ImgList.ImageStream = CType(resources.GetObject("ImgList.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        Me.ImgList.TransparentColor = System.Drawing.Color.Transparent
+        Me.ImgList.Images.SetKeyName(0, "button.png")
+        '
+        'CntEnumItems
+        '
+        resources.ApplyResources(Me, "$this")
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.Controls.Add(Me.LstMain)
+        Me.Controls.Add(Me.TlbMain)
+        Me.Name = "CntEnumItems"
+        Me.TlbMain.ResumeLayout(False)
+        Me.TlbMain.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents TlbMain As System.Windows.Forms.ToolStrip
+    Friend WithEvents TlbMainAdd As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TlbMainAddBulk As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TlbMainSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TlbMainDelete As System.Windows.Forms.ToolStripButton
+    Friend WithEvents LstMain As System.Windows.Forms.ListView
+    Friend WithEvents ClnKey As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ImgList As System.Windows.Forms.ImageList
+    Friend WithEvents ClnValue As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ImgListScaled As System.Windows.Forms.ImageList
+    Friend WithEvents TlbMainEdit As ToolStripButton
+    Friend WithEvents TlbMainSep3 As ToolStripSeparator
+End Class

@@ -1,0 +1,60 @@
+Imports LanviRio.Domain.Definitions
+
+''' <summary>
+''' Editor for editing the <see cref="EnumFieldDefinition"/> class 
+''' </summary>
+Public Class EnumFieldDefinitionEditor
+    Inherits BaseEditor(Of EnumFieldDefinition)
+
+#Region "Databinding"
+
+    ''' <summary>
+    ''' Shows the default as a DisplayString, built from the stored key and the shared item
+    ''' list; the setter keeps only the key, and Nothing clears the default.
+    ''' </summary>
+    Private Property DefaultValueKeyEd As DisplayString
+        Get
+            ' A new wrapper is built on each read from s_availableEnumItems, which is Shared
+            ' and only assigned in the EnumListEd setter, so it holds the items of the last
+            ' list set.
+            Return New DisplayString(Item.DefaultValueKey, s_availableEnumItems)
+        End Get
+        Set(value As DisplayString)
+            If value IsNot Nothing Then
+                Item.DefaultValueKey = value.Key
+            Else
+                Item.DefaultValueKey = Nothing
+            End If
+        End Set
+    End Property
+
+    Private Property EnumListEd As String
+        Get
+            If Item.Enum Is Nothing Then Return Nothing
+            Return Item.Enum.Key
+        End Get
+        Set(value As String)
+            ' SetEnumList must run first so Item.Enum is the new list. The default then
+            ' becomes its first key, e.g. items A, B give A, and an empty list gives Nothing.
+            If value IsNot Nothing Then
+                Item.SetEnumList(value)
+                Item.DefaultValueKey = If(Item.Enum.Items.Any, Item.Enum.Items.First.Key, Nothing)
+                ' Refreshes the choices that DefaultValueKeyEd offers, so they match the new
+                ' list.
+                s_availableEnumItems = New EasyInitializedReadOnlyList(Of KeyValuePair(Of String, String))(Item.Enum.Items)
+            Else
+                ' Clearing the list also empties the choices and the default.
+                Item.SetEnumList(Nothing)
+                s_availableEnumItems = New EasyInitializedReadOnlyList(Of KeyValuePair(Of String, String))
+                Item.DefaultValueKey = Nothing
+            End If
+        End Set
+    End Property
+
+#End Region
+
+    ' A managable GUI clutch ;-) (it would be cleaner to inject the list to the editor
+    ' but that's an overkill for the project requirement)
+    Shared s_availableEnumItems As IEnumerable(Of KeyValuePair(Of String, String))
+
+End Class

@@ -1,0 +1,102 @@
+Imports System.Data.SQLite
+Imports System.Reflection.Emit
+Imports LanviRio.Common
+Imports LanviRio.Common.Helpers
+Imports LanviRio.Domain
+Imports LanviRio.Domain.Conditions
+Imports LanviRio.Domain.Conditions.Operators
+Imports LanviRio.Domain.Conditions.Properties
+Imports LanviRio.Domain.Dirty
+Imports LanviRio.Domain.Manifest
+
+Namespace Conditions
+
+    ''' <summary>
+    ''' Turns the current reader row into an operator object, choosing the operator kind from the id
+    ''' stored in column 10 and reading its values from the other columns.
+    ''' </summary>
+    Public Class StaticDbToOperator
+        Inherits BaseDbToOperator
+
+        ''' <summary>
+        ''' The operator id is always read from column 10, and each supported id maps to one builder
+        ''' below. For example, id 105 produces an IntegerFieldBetweenOperator, which reads two
+        ''' rows. Any other id is passed to AssertNotimplemented, and if that call returns, the
+        ''' caller receives Nothing.
+        ''' </summary>
+        Public Overrides Function GetOperator(ByVal dr As SQLiteDataReader) As IOperator
+            Dim opId = dr.GetInt32(10)
+            Select Case opId
+                Case 1
+                    Return GetOperator_StringFieldEqualsOperator(dr)
+                Case 3
+                    Return GetOperator_StringFieldIsNullOperator(dr)
+                Case 5
+                    Return GetOperator_StringFieldInOperator(dr)
+                Case 105
+                    Return GetOperator_IntegerFieldBetweenOperator(dr)
+                Case 301
+                    Return GetOperator_TagContainsOneOperator(dr)
+                Case Else
+                    AssertNotimplemented(opId)
+                    Return Nothing
+            End Select
+        End Function
+
+        Public Function GetOperator_StringFieldEqualsOperator(ByVal dr As SQLiteDataReader) As StringFieldEqualsOperator
+            Const IndexOfValue As Integer = 1
+
+            ' The value comes from column 1 of the current row.
+            Dim op As New StringFieldEqualsOperator
+            op.Value = GetStringValue(dr, IndexOfValue)
+            ' MarkClean is called only after every value has been assigned, so the clean mark
+            ' comes after all of the loading assignments.
+            op.MarkClean()
+            Return op
+        End Function
+
+        Public Function GetOperator_StringFieldInOperator(ByVal dr As SQLiteDataReader) As StringFieldInOperator
+            Const IndexOfValue As Integer = 1
+            Dim op As New StringFieldInOperator
+            ' Column 1 supplies the entries added to op.Values.
+            AppendStringListValue(dr, IndexOfValue, op.Values)
+            op.MarkClean()
+            Return op
+        End Function
+
+        Public Function GetOperator_StringFieldIsNullOperator(ByVal dr As SQLiteDataReader) As StringFieldIsNullOperator
+            ' This operator carries no value, so the reader is not consulted.
+            Dim op As New StringFieldIsNullOperator
+            op.MarkClean()
+            Return op
+        End Function
+
+        Public Function GetOperator_IntegerFieldBetweenOperator(ByVal dr As SQLiteDataReader) As IntegerFieldBetweenOperator
+            Const IndexOfLowerLimit As Integer = 1
+            Const IndexOfUpperLimit As Integer = 2
+
+            ' The lower limit is taken from column 1 of the current row.
+            Dim op As New IntegerFieldBetweenOperator With {
+                .ValueLowerLimit = GetIntegerValue(dr, IndexOfLowerLimit)
+            }
+            ' The upper limit lives on the following row, so the reader must be advanced before
+            ' column 2 is read. The caller's reader is left on that second row. Reading both
+            ' limits before advancing would take them from the same row.
+            AdvanceToNextRow(dr)
+            op.ValueUpperLimit = GetIntegerValue(dr, IndexOfUpperLimit)
+            op.MarkClean()
+            Return op
+        End Function
+
+        Public Function GetOperator_TagContainsOneOperator(ByVal dr As SQLiteDataReader) As TagContainsOneOperator
+            Const TagIdIndex As Integer = 1
+            Dim op As New TagContainsOneOperator
+            ' Tag ids are read from column 1 and appended to op.Tags.
+            AppendTagListValue(dr, TagIdIndex, op.Tags)
+            op.MarkClean()
+            Return op
+        End Function
+
+    End Class
+
+End Namespace

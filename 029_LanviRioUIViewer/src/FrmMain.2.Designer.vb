@@ -1,0 +1,49 @@
+Partial Class FrmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents StaMain As StatusStrip
+    Friend WithEvents MnuMain As MenuStrip
+    Friend WithEvents DocMain As WeifenLuo.WinFormsUI.Docking.DockPanel
+    Friend WithEvents MnuMainEntityLists As EntityListsToolStripMenuItem
+    Friend WithEvents MnuMainView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CntRequiresConditions As LanviRio.UI.Viewer.Controls.ConditionalEnableExtender
+    Friend WithEvents MnuMainFile As ToolStripMenuItem
+    Friend WithEvents MnuMainFileClose As ToolStripMenuItem
+    Friend WithEvents MnuMainFileOpenEditor As ToolStripMenuItem
+    Friend WithEvents MnuMainFileSep1 As ToolStripSeparator
+    Friend WithEvents MnuMainFileExit As ToolStripMenuItem
+    Friend WithEvents MnuMainFileSep2 As ToolStripSeparator
+    Friend WithEvents TlbMainViewSummaryPane As SummaryPaneSettingsToolStripMenuItem
+    Friend WithEvents TlbMainViewNavigationPane As NavigationPaneSettingsToolStripMenuItem
+    Friend WithEvents MnuMainFileOpen As ToolStripMenuItem
+    Friend WithEvents DocMainVS2005Theme As WeifenLuo.WinFormsUI.Docking.VS2005Theme
+    Friend WithEvents StaMainSpring As ToolStripStatusLabel
+    Friend WithEvents StaMainAppVersion As ToolStripStatusLabel
+    Friend WithEvents MnuMainHelp As ToolStripMenuItem
+    Friend WithEvents MnuMainHelpSep1 As ToolStripSeparator
+    Friend WithEvents MnuMainHelpSep2 As ToolStripSeparator
+    Friend WithEvents MnuMainHelpOpenAppDir As ToolStripMenuItem
+    Friend WithEvents MnuMainHelpOpenDataDir As ToolStripMenuItem
+    Friend WithEvents MnuMainHelpOpenAddressbookDir As ToolStripMenuItem
+    Friend WithEvents MnuMainHelpSep5 As ToolStripSeparator
+    Friend WithEvents MnuMainHelpAutoUpdate As ToolStripMenuItem
+    Friend WithEvents MnuMainHelpSep4 As ToolStripSeparator
+    Friend WithEvents MnuMainHelpAbout As ToolStripMenuItem
+    Friend WithEvents MnuMainHelpVisitWebsite As ToolStripMenuItem
+    Friend WithEvents MnuMainHelpVisitSupport As ToolStripMenuItem
+    Friend WithEvents MnuMainHelpGoToDoc As ToolStripMenuItem
+    Friend WithEvents MnuMainTools As ToolStripMenuItem
+    Friend WithEvents TlbMainToolsDatabaseSettings As ToolStripMenuItem
+    Friend WithEvents TlbMainToolsAppSettings As ToolStripMenuItem
+    Friend WithEvents MnuMainFileNew As ToolStripMenuItem
+    Friend WithEvents MnuMainFileSep3 As ToolStripSeparator
+    Friend WithEvents MnuMainDebug As ToolStripMenuItem
+    Friend WithEvents MnuMainDebugOpenDebugPanel As ToolStripMenuItem
+    Friend WithEvents MnuMainDebugSep1 As ToolStripSeparator
+    Friend WithEvents MnuMainDebugGC As ToolStripMenuItem
+    Friend WithEvents StaMainFontPercentage As ToolStripStatusLabel
+    Friend WithEvents TlbMainToolsSep1 As ToolStripSeparator
+    Friend WithEvents TlbMainToolsCreateShortcut As ToolStripMenuItem
+    Friend WithEvents MnuMainFileBackups As ToolStripMenuItem
+    Friend WithEvents MnuMainFileBackupsMake As ToolStripMenuItem
+End Class

@@ -1,0 +1,66 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class CntConfigureEnums
+    Inherits System.Windows.Forms.UserControl
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.CntEnumsTree = New LanviRio.UI.Editor.CntEnumsTree()
+        Me.CntDynamicEditor = New LanviRio.UI.Editor.CntDynamicEditor()
+        Me.SuspendLayout()
+        '
+        'CntEnumsTree
+        '
+        Me.CntEnumsTree.Dock = System.Windows.Forms.DockStyle.Left
+        Me.CntEnumsTree.DynamicEditor = Me.CntDynamicEditor
+        Me.CntEnumsTree.Location = New System.Drawing.Point(0, 0)
+        Me.CntEnumsTree.ManifestMutable = Nothing
+        Me.CntEnumsTree.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
+        Me.CntEnumsTree.Name = "CntEnumsTree"
+        Me.CntEnumsTree.Size = New System.Drawing.Size(371, 629)
+        Me.CntEnumsTree.TabIndex = 0
+        '
+        'CntDynamicEditor
+        '
+        Me.CntDynamicEditor.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.CntDynamicEditor.EditObject = Nothing
+        Me.CntDynamicEditor.Location = New System.Drawing.Point(371, 0)
+        Me.CntDynamicEditor.ManifestEditor = Nothing
+        Me.CntDynamicEditor.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
+        Me.CntDynamicEditor.Name = "CntDynamicEditor"
+        Me.CntDynamicEditor.Size = New System.Drawing.Size(528, 629)
+        Me.CntDynamicEditor.TabIndex = 1
+        '
+        'CntConfigureEnums
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 20.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.Controls.Add(Me.CntDynamicEditor)
+        Me.Controls.Add(Me.CntEnumsTree)
+        Me.Name = "CntConfigureEnums"
+        Me.Size = New System.Drawing.Size(899, 629)
+        Me.ResumeLayout(False)
+
+    End Sub
+
+    Friend WithEvents CntEnumsTree As LanviRio.UI.Editor.CntEnumsTree
+    Friend WithEvents CntDynamicEditor As LanviRio.UI.Editor.CntDynamicEditor
+
+End Class
