@@ -14,6 +14,38 @@ Public Class FormHelpHelper
         NA = 0
         Viewer = 1
         Editor = 2
+        ' Further names the forms pass: None and Default name no program, the Editor's forms and
+        ' property editors the Editor, every other form (the Viewer and its plug-ins) the Viewer.
+        None = NA
+        [Default] = NA
+        EditorApplication = Editor
+        Configuration = Editor
+        Domain = Editor
+        UiViewer = Viewer
+        DatabaseApplicationProViewer = Viewer
+        Main = Viewer
+        MainApplication = Viewer
+        ActualApp = Viewer
+        LanviRio = Viewer
+        ADMINISTRATION = Viewer
+        BookKeeper = Viewer
+        Csv_table_designer = Viewer
+        DesktopApp = Viewer
+        DpLabels = Viewer
+        EntityForm = Viewer
+        ExportCSV = Viewer
+        FrmReportBrowser = Viewer
+        Functione = Viewer
+        IMANAGE = Viewer
+        Import = Viewer
+        LabelEditorLabelSheetContainer = Viewer
+        LabelManagement = Viewer
+        Labeling = Viewer
+        LanviRioOrganizer = Viewer
+        Printing = Viewer
+        Smtp = Viewer
+        Template = Viewer
+        UiComponents = Viewer
     End Enum
 
     Private Const CONST_URL As String = "https://docs.vendor.example/help.php?app={0}&form={1}&lang={2}"

@@ -41,7 +41,7 @@ Namespace Helpers
         Public Shared Function ShowMessageboxShowPid() As System.Windows.Forms.DialogResult
             ' The PID0 resource is a format string whose placeholder receives the current process
             ' id.
-            Return MessageBox.Show(String.Format(My.Resources.LangResource.PID0, Environment.ProcessId), My.Resources.LangResource.Message, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Return MessageBox.Show(String.Format(My.Resources.LangResource.PID0, Process.GetCurrentProcess.Id), My.Resources.LangResource.Message, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Function
 
         Public Shared Sub ShowMessageboxVisitWebsite()

@@ -208,6 +208,23 @@ Public Structure RM_UNIQUE_PROCESS
     ''' FILETIME from System.Runtime.InteropServices.ComTypes stores the time as two 32-bit halves,
     ''' low and high, of a 100-nanosecond tick count.
     ''' </summary>
-    Public ProcessStartTime As FILETIME
+    Public ProcessStartTime As ComTypes.FILETIME
+End Structure
+
+''' <summary>
+''' One process or service that RmGetList reports as holding a registered resource.
+''' </summary>
+<StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Unicode)>
+Public Structure RM_PROCESS_INFO
+    Public Process As RM_UNIQUE_PROCESS
+    <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=256)>
+    Public strAppName As String
+    <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=64)>
+    Public strServiceShortName As String
+    Public ApplicationType As RM_APP_TYPE
+    Public AppStatus As UInteger
+    Public TSSessionId As UInteger
+    <MarshalAs(UnmanagedType.Bool)>
+    Public bRestartable As Boolean
 End Structure
 End Namespace
