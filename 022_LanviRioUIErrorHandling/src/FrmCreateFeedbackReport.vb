@@ -24,11 +24,10 @@ Friend Class FrmCreateFeedbackReport
         End If
 
         'Rückmeldung senden
-        Dim toSend As New HttpSend
         ' Name and e-mail are sent as typed, and only the comment is trimmed.
-        Dim result As Boolean = toSend.SendFeedbackByHttp(TxtName.Text, TxtEmail.Text, TxtExtra.Text.Trim)
+        Dim result As Boolean = Send(TxtName.Text, TxtEmail.Text, TxtExtra.Text.Trim)
         If result Then
-            MessageBox.Show(LangResource.ThankYouForSharingYourFeedback, LangResource.Message, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(ThankYouText, LangResource.Message, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
 
         ' This line is reached whether or not the send succeeded. A False result closes the dialog
@@ -37,4 +36,18 @@ Friend Class FrmCreateFeedbackReport
         Close()
 
     End Sub
+
+    ''' <summary>
+    ''' Sends what the user typed; FrmCreateErrorReport sends it with its error instead.
+    ''' </summary>
+    Protected Overridable Function Send(name As String, email As String, extra As String) As Boolean
+        Dim toSend As New HttpSend
+        Return toSend.SendFeedbackByHttp(name, email, extra)
+    End Function
+
+    Protected Overridable ReadOnly Property ThankYouText As String
+        Get
+            Return LangResource.ThankYouForSharingYourFeedback
+        End Get
+    End Property
 End Class
