@@ -11,7 +11,7 @@ Namespace Conditions
         ''' <summary>
         ''' New containers join their children with AND until ConditionsOperator is set.
         ''' </summary>
-        Private _conditionsOperator As ConditionsOperatorEnum = ConditionsOperatorEnum.OperatorAnd
+        Private _conditionsOperator As ConditionsOperatorEnum = ConditionsOperatorEnum.And
         ''' <summary>
         ''' Created inline and declared WithEvents so PropertyMarkedDirty receives changes to both
         ''' the collection and its items.
@@ -64,11 +64,11 @@ Namespace Conditions
         End Function
 
         Public Function DisplayOperator() As String
-            ' The value 0 gives AND, OperatorOr gives OR, and any other value gives an empty
+            ' The value 0 gives AND, Or gives OR, and any other value gives an empty
             ' string.
             If ConditionsOperator = 0 Then
                 Return "AND"
-            ElseIf ConditionsOperator = ConditionsOperatorEnum.OperatorOr Then
+            ElseIf ConditionsOperator = ConditionsOperatorEnum.Or Then
                 Return "OR"
             End If
             Return String.Empty

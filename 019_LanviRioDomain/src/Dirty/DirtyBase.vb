@@ -78,7 +78,7 @@ Namespace Dirty
 		''' Raises the <see cref="E:PropertyChanged" /> event.
 		''' </summary>
 		''' <param name="name">The name.</param>
-		Protected Sub OnPropertyChanged(ByVal name As String)
+		Protected Sub OnPropertyChanged(<System.Runtime.CompilerServices.CallerMemberName> Optional ByVal name As String = Nothing)
 			' A suppressed notification is dropped, not queued, so clearing the flag later does
 			' not replay it.
 			If SusspressOnPropertyChangedEvents = False Then

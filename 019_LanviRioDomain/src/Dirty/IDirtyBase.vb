@@ -1,9 +1,11 @@
 Namespace Dirty
 	''' <summary>
 	''' Dirty-tracking contract: MarkClean and MarkDirty, paired with the MarkedClean and
-	''' MarkedDirty events.
+	''' MarkedDirty events, plus the PropertyChanged notice that collections forward.
 	''' </summary>
 	Public Interface IDirtyBase
+		Inherits System.ComponentModel.INotifyPropertyChanged
+
 		Event MarkedClean(sender As Object, e As EventArgs)
 		Event MarkedDirty(sender As Object, e As EventArgs)
 

@@ -1,9 +1,15 @@
 Namespace Entity
 	''' <summary>
-	''' Entity storage operations: delete an entity by id, and test whether an id exists.
+	''' Storage of the manifest's dynamic entities: read one (by id or by a stale copy), read a
+	''' limited set (all or by filter), save, delete one or many, and test whether an entity or id
+	''' exists.
 	''' </summary>
 	Public Interface IEntityRepository
-		Sub Delete(id As Integer)
+		Inherits IEntitySingleIdRepository(Of DynamicEntityBase), IEntityDataSetRepository(Of DynamicEntityBase)
+
+		Overloads Function GetBy(ent As DynamicEntityBase) As DynamicEntityBase
+		Overloads Sub Delete(ents As IEnumerable(Of DynamicEntityBase))
+		Function Exists(ent As DynamicEntityBase) As Boolean
 		Function Exists(id As Integer) As Boolean
 	End Interface
 End Namespace

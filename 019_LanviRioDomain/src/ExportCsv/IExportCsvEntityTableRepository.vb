@@ -1,8 +1,10 @@
 Namespace ExportCsv
 	''' <summary>
-	''' Storage for CSV entity-table exports that deletes a stored entry by id.
+	''' Storage for CSV entity-table exports: all entries, and one by id to read, save or delete.
 	''' </summary>
 	Public Interface IExportCsvEntityTableRepository
-		Sub Delete(id As Integer)
+		Inherits IEntitySingleIdRepository(Of ExportCsvEntityTable)
+
+		Function GetAll() As IEntityCollection(Of ExportCsvEntityTable)
 	End Interface
 End Namespace

@@ -1,8 +1,10 @@
 Namespace ExportEmailApp
 	''' <summary>
-	''' Storage for email-app exports, whose entries are removed by their id.
+	''' Storage for email-app exports: all entries, and one by id to read, save or delete.
 	''' </summary>
 	Public Interface IExportEmailAppRepository
-		Sub Delete(id As Integer)
+		Inherits IEntitySingleIdRepository(Of ExportEmailApp)
+
+		Function GetAll() As IEntityCollection(Of ExportEmailApp)
 	End Interface
 End Namespace

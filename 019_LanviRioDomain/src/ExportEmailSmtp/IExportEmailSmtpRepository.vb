@@ -1,8 +1,10 @@
 Namespace ExportEmailSmtp
 	''' <summary>
-	''' Storage for SMTP email exports, whose entries are removed by integer id.
+	''' Storage for SMTP email exports: all entries, and one by id to read, save or delete.
 	''' </summary>
 	Public Interface IExportEmailSmtpRepository
-		Sub Delete(id As Integer)
+		Inherits IEntitySingleIdRepository(Of ExportEmailSmtp)
+
+		Function GetAll() As IEntityCollection(Of ExportEmailSmtp)
 	End Interface
 End Namespace

@@ -1,8 +1,10 @@
 Namespace ExportExcel
 	''' <summary>
-	''' Storage for Excel entity-table exports that deletes an entry by id.
+	''' Storage for Excel entity-table exports: all entries, and one by id to read, save or delete.
 	''' </summary>
 	Public Interface IExportExcelEntityTableRepository
-		Sub Delete(id As Integer)
+		Inherits IEntitySingleIdRepository(Of ExportExcelEntityTable)
+
+		Function GetAll() As IEntityCollection(Of ExportExcelEntityTable)
 	End Interface
 End Namespace

@@ -1,8 +1,10 @@
 Namespace ExportWordFieldMerge
 	''' <summary>
-	''' Storage for Word field-merge exports that deletes an entry by id.
+	''' Storage for Word field-merge exports: all entries, and one by id to read, save or delete.
 	''' </summary>
 	Public Interface IExportWordFieldMergeRepository
-		Sub Delete(id As Integer)
+		Inherits IEntitySingleIdRepository(Of ExportWordFieldMerge)
+
+		Function GetAll() As IEntityCollection(Of ExportWordFieldMerge)
 	End Interface
 End Namespace

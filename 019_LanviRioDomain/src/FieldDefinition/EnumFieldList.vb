@@ -62,7 +62,7 @@ Namespace FieldDefinition
             End Get
         End Property
 
-        Public Sub Validate(validationResult As ValidationResult)
+        Public Sub Validate(validationResult As ValidationResult) Implements IEnumFieldList.Validate
             Validate(Me, validationResult)
         End Sub
 

@@ -8,12 +8,17 @@ Namespace Manifest
 	''' <summary>
 	''' Manifest contracts. IManifestBase carries the identity, scheme versions, raw contents and
 	''' database connection, and is the form that migration providers receive. IManifest adds the
-	''' info block with the overwrite flag, entity limits, enum lists, the entity definition with
-	''' its entity and form types, main toolbar items, a shared object cache and a Reflection.Emit
-	''' ModuleBuilder.
+	''' info block (name, description, administrator, overwrite flag), entity limits, enum lists,
+	''' the entity definition with its entity and form types, main toolbar items, a shared object
+	''' cache, a Reflection.Emit ModuleBuilder and new records of the entity type.
 	''' </summary>
 	Public Interface IManifestInfo
+		ReadOnly Property Name As String
+		ReadOnly Property Description As String
+		ReadOnly Property Administrator As String
 		ReadOnly Property AllowDatabaseOverwrite As Boolean
+
+		Sub Validate(validationResult As ValidationResult)
 	End Interface
 
 	Public Interface IManifestBase
@@ -48,6 +53,11 @@ Namespace Manifest
 		ReadOnly Property DynamicObjectCache As Dictionary(Of String, Object)
 
 		ReadOnly Property ModuleBuilder As ModuleBuilder
+
+		''' <summary>
+		''' A new record of the entity type built at run time from the entity definition.
+		''' </summary>
+		Function GetNewEntity() As Entity.DynamicEntityBase
 
 		Sub Validate(validationresult As ValidationResult)
 	End Interface

@@ -44,15 +44,15 @@ Public Class ManifestInfo
 #End Region
 
 #Region "Properties"
-  Public Property Name() As String
+  Public Property Name() As String Implements IManifestInfo.Name
 
   ''' <summary>
   ''' A long string
   ''' </summary>
-  Public Property Description() As String
+  Public Property Description() As String Implements IManifestInfo.Description
 
 #Region "History"
-  Public Property Administrator() As String
+  Public Property Administrator() As String Implements IManifestInfo.Administrator
 #End Region
 
   <XsdRequiredAttribute("AllowDatabaseOverwrite", GetType(Boolean))> _
@@ -68,7 +68,7 @@ Public Class ManifestInfo
   ''' Forwards to the shared overload so the same checks can run against any IManifestInfo, not only
   ''' this class.
   ''' </summary>
-  Public Sub Validate(ByVal validationResult As ValidationResult)
+  Public Sub Validate(ByVal validationResult As ValidationResult) Implements IManifestInfo.Validate
     Validate(Me, validationResult)
   End Sub
 

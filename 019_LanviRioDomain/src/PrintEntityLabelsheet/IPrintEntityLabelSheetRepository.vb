@@ -1,8 +1,10 @@
 Namespace PrintEntityLabelsheet
 	''' <summary>
-	''' Label sheet print storage that deletes an entry by id.
+	''' Label sheet print storage: all entries, and one by id to read, save or delete.
 	''' </summary>
 	Public Interface IPrintEntityLabelSheetRepository
-		Sub Delete(id As Integer)
+		Inherits IEntitySingleIdRepository(Of PrintEntityLabelSheet)
+
+		Function GetAll() As IEntityCollection(Of PrintEntityLabelSheet)
 	End Interface
 End Namespace

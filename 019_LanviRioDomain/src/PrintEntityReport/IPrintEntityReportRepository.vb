@@ -1,8 +1,10 @@
 Namespace PrintEntityReport
 	''' <summary>
-	''' Report print storage that deletes an entry by id.
+	''' Report print storage: all entries, and one by id to read, save or delete.
 	''' </summary>
 	Public Interface IPrintEntityReportRepository
-		Sub Delete(id As Integer)
+		Inherits IEntitySingleIdRepository(Of PrintEntityReport)
+
+		Function GetAll() As IEntityCollection(Of PrintEntityReport)
 	End Interface
 End Namespace

@@ -1,8 +1,10 @@
 Namespace PrintEntitySummary
 	''' <summary>
-	''' Summary print storage that deletes an entry by id.
+	''' Summary print storage: all entries, and one by id to read, save or delete.
 	''' </summary>
 	Public Interface IPrintEntitySummaryRepository
-		Sub Delete(id As Integer)
+		Inherits IEntitySingleIdRepository(Of PrintEntitySummary)
+
+		Function GetAll() As IEntityCollection(Of PrintEntitySummary)
 	End Interface
 End Namespace

@@ -62,6 +62,13 @@ Public MustInherit Class BaseSummaryTab
   End Sub
 
   ''' <summary>
+  ''' Names the tab kind in lists.
+  ''' </summary>
+  Public Overridable Function ToDisplayString() As String Implements IBaseSummaryTab.ToDisplayString
+    Return Me.GetType.Name
+  End Function
+
+  ''' <summary>
   ''' Checks whether the given SummaryTab is valid (i.e. its id is not negative).
   ''' </summary>
   Public Shared Sub Validate(ByVal obj As IBaseSummaryTab, ByVal validationResult As ValidationResult)

@@ -52,11 +52,11 @@ Namespace Toolbar
 		End Sub
 
 		''' <summary>
-		''' Shadows hides the base class's shared Validate by name, which is why the base checks are
-		''' called with the type name qualified. The Id check runs first and the action check
+		''' The base checks are called with the type name qualified, so the call does not resolve
+		''' back to this more specific overload. The Id check runs first and the action check
 		''' second, so one broken item can add two failures.
 		''' </summary>
-		Public Shared Shadows Sub Validate(obj As IActionSelectionDirectToolbarItemDefinition, validationResult As ValidationResult)
+		Public Shared Overloads Sub Validate(obj As IActionSelectionDirectToolbarItemDefinition, validationResult As ValidationResult)
 			BaseToolbarItemDefinition.Validate(obj, validationResult)
 
 			' Nothing here means construction found no action with this ActionId.
@@ -95,7 +95,7 @@ Namespace Toolbar
 			Validate(Me, validationResult)
 		End Sub
 
-		Public Shared Shadows Sub Validate(obj As IActionSelectionDropdownToolbarItemDefinition,
+		Public Shared Overloads Sub Validate(obj As IActionSelectionDropdownToolbarItemDefinition,
 		                                   validationResult As ValidationResult)
 			BaseToolbarItemDefinition.Validate(obj, validationResult)
 
@@ -224,7 +224,7 @@ Namespace Toolbar
 			Validate(Me, validationResult)
 		End Sub
 
-		Public Shared Shadows Sub Validate(obj As IClipboardFilterDropdownToolbarItemDefinition,
+		Public Shared Overloads Sub Validate(obj As IClipboardFilterDropdownToolbarItemDefinition,
 		                                   validationResult As ValidationResult)
 			BaseToolbarItemDefinition.Validate(obj, validationResult)
 
@@ -258,7 +258,7 @@ Namespace Toolbar
 			Validate(Me, validationResult)
 		End Sub
 
-		Public Shared Shadows Sub Validate(obj As IClipboardSelectionDropdownToolbarItemDefinition,
+		Public Shared Overloads Sub Validate(obj As IClipboardSelectionDropdownToolbarItemDefinition,
 		                                   validationResult As ValidationResult)
 			BaseToolbarItemDefinition.Validate(obj, validationResult)
 
@@ -292,7 +292,7 @@ Namespace Toolbar
 			Validate(Me, validationResult)
 		End Sub
 
-		Public Shared Shadows Sub Validate(obj As IDeleteSelectionToolbarItemDefinition,
+		Public Shared Overloads Sub Validate(obj As IDeleteSelectionToolbarItemDefinition,
 		                                   validationResult As ValidationResult)
 			BaseToolbarItemDefinition.Validate(obj, validationResult)
 
@@ -338,7 +338,7 @@ Namespace Toolbar
 			Validate(Me, validationResult)
 		End Sub
 
-		Public Shared Shadows Sub Validate(obj As IExportFilterDirectToolbarItemDefinition,
+		Public Shared Overloads Sub Validate(obj As IExportFilterDirectToolbarItemDefinition,
 		                                   validationResult As ValidationResult)
 			BaseToolbarItemDefinition.Validate(obj, validationResult)
 			' Whitespace-only names fail as well as empty ones. Whether the named plugin exists is
@@ -386,7 +386,7 @@ Namespace Toolbar
 			Validate(Me, validationResult)
 		End Sub
 
-		Public Shared Shadows Sub Validate(obj As IExportFilterDropdownToolbarItemDefinition,
+		Public Shared Overloads Sub Validate(obj As IExportFilterDropdownToolbarItemDefinition,
 		                                   validationResult As ValidationResult)
 			BaseToolbarItemDefinition.Validate(obj, validationResult)
 
@@ -429,7 +429,7 @@ Namespace Toolbar
 			Validate(Me, validationResult)
 		End Sub
 
-		Public Shared Shadows Sub Validate(obj As IExportSelectionDirectToolbarItemDefinition,
+		Public Shared Overloads Sub Validate(obj As IExportSelectionDirectToolbarItemDefinition,
 		                                   validationResult As ValidationResult)
 			BaseToolbarItemDefinition.Validate(obj, validationResult)
 			' An empty or whitespace PluginName adds one failure, after any Id failure.
@@ -477,7 +477,7 @@ Namespace Toolbar
 			BaseToolbarItemDefinition.Validate(Me, validationResult)
 		End Sub
 
-		Public Shared Shadows Sub Validate(obj As IExportFilterDropdownToolbarItemDefinition,
+		Public Shared Overloads Sub Validate(obj As IExportFilterDropdownToolbarItemDefinition,
 		                                   validationResult As ValidationResult)
 			BaseToolbarItemDefinition.Validate(obj, validationResult)
 
@@ -506,7 +506,7 @@ Namespace Toolbar
 			Validate(Me, validationResult)
 		End Sub
 
-		Public Shared Shadows Sub Validate(obj As IFilterColumnsToolbarItemDefinition, validationResult As ValidationResult)
+		Public Shared Overloads Sub Validate(obj As IFilterColumnsToolbarItemDefinition, validationResult As ValidationResult)
 			BaseToolbarItemDefinition.Validate(obj, validationResult)
 		End Sub
 
@@ -534,7 +534,7 @@ Namespace Toolbar
 			BaseToolbarItemDefinition.Validate(Me, validationResult)
 		End Sub
 
-		Public Shared Shadows Sub Validate(obj As IExportFilterDropdownToolbarItemDefinition,
+		Public Shared Overloads Sub Validate(obj As IExportFilterDropdownToolbarItemDefinition,
 		                                   validationResult As ValidationResult)
 			BaseToolbarItemDefinition.Validate(obj, validationResult)
 
@@ -566,7 +566,7 @@ Namespace Toolbar
 			Validate(Me, validationResult)
 		End Sub
 
-		Public Shared Shadows Sub Validate(obj As INewEntityToolbarItemDefinition, validationResult As ValidationResult)
+		Public Shared Overloads Sub Validate(obj As INewEntityToolbarItemDefinition, validationResult As ValidationResult)
 			BaseToolbarItemDefinition.Validate(obj, validationResult)
 
 

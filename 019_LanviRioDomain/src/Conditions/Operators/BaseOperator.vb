@@ -1,4 +1,5 @@
 Imports System.ComponentModel
+Imports LanviRio.Domain.Dirty
 Imports LanviRio.Domain.My.Resources
 Imports LanviRio.Domain.Attributes
 Imports LanviRio.Domain.Conditions.Attributes

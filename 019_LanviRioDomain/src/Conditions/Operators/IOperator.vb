@@ -18,13 +18,13 @@ Namespace Conditions.Operators
 	''' Date components, each tagged with a LocDescription of its own name.
 	''' </summary>
 	Public Enum DatePart
-		<Attributes.LocDescription("Day")>
+		<Domain.Attributes.LocDescription("Day")>
 		[Day]
 
-		<Attributes.LocDescription("Month")>
+		<Domain.Attributes.LocDescription("Month")>
 		[Month]
 
-		<Attributes.LocDescription("Year")>
+		<Domain.Attributes.LocDescription("Year")>
 		[Year]
 	End Enum
 
@@ -32,13 +32,13 @@ Namespace Conditions.Operators
 	''' Time components, tagged with a LocDescription in the same way as DatePart.
 	''' </summary>
 	Public Enum TimePart
-		<Attributes.LocDescription("Hour")>
+		<Domain.Attributes.LocDescription("Hour")>
 		[Hour]
 
-		<Attributes.LocDescription("Minute")>
+		<Domain.Attributes.LocDescription("Minute")>
 		[Minute]
 
-		<Attributes.LocDescription("Second")>
+		<Domain.Attributes.LocDescription("Second")>
 		Second
 	End Enum
 End Namespace
