@@ -173,7 +173,7 @@ Namespace LanviRio.Common.Language.My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Database already exists choose a file location that does not exist yet.
+        '''  Looks up a localized string similar to Database already exists. Choose a file location that does not exist yet.
         '''</summary>
         Public Shared ReadOnly Property DatabaseAlreadyExistsChooseAFileLocationThatDoesNotExistYet() As String
             Get
@@ -236,7 +236,7 @@ Namespace LanviRio.Common.Language.My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Do you want to delete tabcontrol all underlying tabs will be deleted as well this action cannot be undone?.
+        '''  Looks up a localized string similar to Do you want to delete tabcontrol? All underlying tabs will be deleted as well. This action cannot be undone.
         '''</summary>
         Public Shared ReadOnly Property DoYouWantToDeleteTabcontrolAllUnderlyingTabsWillBeDeletedAsWellThisActionCannotBeUndone() As String
             Get
@@ -533,7 +533,7 @@ Namespace LanviRio.Common.Language.My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to No entities provided export will be aborted.
+        '''  Looks up a localized string similar to No entities provided. Export will be aborted.
         '''</summary>
         Public Shared ReadOnly Property NoEntitiesProvidedExportWillBeAborted() As String
             Get
@@ -956,7 +956,7 @@ Namespace LanviRio.Common.Language.My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Too many failures e-mail sending aborted.
+        '''  Looks up a localized string similar to Too many failures. E-mail sending aborted.
         '''</summary>
         Public Shared ReadOnly Property TooManyFailuresEmailSendingAborted() As String
             Get
@@ -1181,7 +1181,7 @@ Namespace LanviRio.Common.Language.My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to {0} too many validation errors occurred aborting validation.
+        '''  Looks up a localized string similar to {0} too many validation errors occurred. Aborting validation.
         '''</summary>
         Public Shared ReadOnly Property _0TooManyValidationErrorsOccuredAbortingValidation() As String
             Get
