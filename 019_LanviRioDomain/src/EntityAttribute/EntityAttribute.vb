@@ -1,10 +1,10 @@
 Namespace EntityAttribute
 
     ''' <summary>
-    ''' Marks a property with an entity name and a database table. AttributeUsage limits it to
-    ''' properties, and both values are fixed when the attribute is constructed.
+    ''' Marks an entity type with its entity name and database table; the DALs read the table name
+    ''' from the entity type. Both values are fixed when the attribute is constructed.
     ''' </summary>
-    <AttributeUsage(AttributeTargets.Property)>
+    <AttributeUsage(AttributeTargets.Class)>
     Public Class EntityAttribute
         Inherits Attribute
 
