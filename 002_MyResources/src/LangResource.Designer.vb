@@ -641,7 +641,7 @@ Namespace LanviRio.Common.Language.My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Property row height cannot be less than {0}.
+        '''  Looks up a localized string similar to Property RowHeight cannot be less than {0}.
         '''</summary>
         Public Shared ReadOnly Property PropertyRowHeightCannotBeLesThan0() As String
             Get

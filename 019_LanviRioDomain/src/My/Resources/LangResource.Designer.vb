@@ -101,7 +101,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Current date {0} {1}.
+        '''  Looks up a localized string similar to Current date {0} / {1}.
         '''</summary>
         Friend Shared ReadOnly Property CurrentDate01() As String
             Get
@@ -110,7 +110,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Current date minus {0} days.
+        '''  Looks up a localized string similar to Current date {0} days.
         '''</summary>
         Friend Shared ReadOnly Property CurrentDateMinus0Days() As String
             Get
@@ -119,7 +119,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Current date plus {0} days.
+        '''  Looks up a localized string similar to Current date +{0} days.
         '''</summary>
         Friend Shared ReadOnly Property CurrentDatePlus0Days() As String
             Get
@@ -128,7 +128,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Entity action {0} {1}.
+        '''  Looks up a localized string similar to Action &apos;{0}&apos; (Id {1}).
         '''</summary>
         Friend Shared ReadOnly Property EntityAction01() As String
             Get
@@ -137,7 +137,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Entity category {0} {1}.
+        '''  Looks up a localized string similar to Category &apos;{0}&apos; (Id {1}).
         '''</summary>
         Friend Shared ReadOnly Property EntityCategory01() As String
             Get
@@ -155,7 +155,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Entity field {0} {1}.
+        '''  Looks up a localized string similar to Field &apos;{0}&apos; (Id {1}).
         '''</summary>
         Friend Shared ReadOnly Property EntityField01() As String
             Get
@@ -191,7 +191,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Enumeration {0} {1}.
+        '''  Looks up a localized string similar to Enumeration &apos;{0}&apos; (Id {1}).
         '''</summary>
         Friend Shared ReadOnly Property Enumeration01() As String
             Get
@@ -209,7 +209,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Mainform toolbar item {0} {1}.
+        '''  Looks up a localized string similar to Toolbar item &apos;{0}&apos; (Id {1}).
         '''</summary>
         Friend Shared ReadOnly Property MainformToolbarItem01() As String
             Get
@@ -218,7 +218,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Minus {0} days.
+        '''  Looks up a localized string similar to {0} days.
         '''</summary>
         Friend Shared ReadOnly Property Minus0Days() As String
             Get
@@ -326,7 +326,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Plus {0} days.
+        '''  Looks up a localized string similar to +{0} days.
         '''</summary>
         Friend Shared ReadOnly Property Plus0Days() As String
             Get
@@ -668,7 +668,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Summary tab {0} {1}.
+        '''  Looks up a localized string similar to Summary tab &apos;{0}&apos; (Id {1}).
         '''</summary>
         Friend Shared ReadOnly Property Summarytab01() As String
             Get
@@ -677,7 +677,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Summarytabcontrol {0} {1}.
+        '''  Looks up a localized string similar to Summary tab control &apos;{0}&apos; (Id {1}).
         '''</summary>
         Friend Shared ReadOnly Property Summarytabcontrol01() As String
             Get
