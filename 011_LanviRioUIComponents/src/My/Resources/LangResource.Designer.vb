@@ -1,0 +1,409 @@
+'------------------------------------------------------------------------------
+' Strongly typed resource class for LanviRio.UI.Components.LangResource.resources (LangResource.resx beside this file).
+' <generated-by-resources-helper/>
+'------------------------------------------------------------------------------
+
+Option Strict On
+Option Explicit On
+
+Imports System
+
+Namespace My.Resources
+    
+    '''<summary>
+    '''  A strongly-typed resource class, for looking up localized strings, etc.
+    '''</summary>
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
+    Friend Class LangResource
+        
+        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        
+        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
+        
+        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
+        Friend Sub New()
+            MyBase.New
+        End Sub
+        
+        '''<summary>
+        '''  Returns the cached ResourceManager instance used by this class.
+        '''</summary>
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.UI.Components.LangResource", GetType(LangResource).Assembly)
+                    resourceMan = temp
+                End If
+                Return resourceMan
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Overrides the current thread's CurrentUICulture property for all
+        '''  resource lookups using this strongly typed resource class.
+        '''</summary>
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+            Get
+                Return resourceCulture
+            End Get
+            Set
+                resourceCulture = value
+            End Set
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to An error occurred during loading of filter {0}. Do you want to delete the broken filter?.
+        '''</summary>
+        Friend Shared ReadOnly Property AnErrorOccuredDuringLoadingOfFilter0DoYouWantToDeleteTheBrokenFilter() As String
+            Get
+                Return ResourceManager.GetString("AnErrorOccuredDuringLoadingOfFilter0DoYouWantToDeleteTheBrokenFilter", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Central database multi user.
+        '''</summary>
+        Friend Shared ReadOnly Property CentralDatabaseMultiUser() As String
+            Get
+                Return ResourceManager.GetString("CentralDatabaseMultiUser", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Create a centralized database on a network based Microsoft SQL server the database is stored on the network server the Microsoft SQL server must already be running and network accessable this database type is used in a multi user environment where multiple computers can access the database.
+        '''</summary>
+        Friend Shared ReadOnly Property CreateACentralizedDatabaseOnANetworkBasedMicrosoftSQLServerTheDatabaseIsStoredOnTheNetworkServerTheMicrosoftSQLServerMustAlreadyBeRunningAndNetworkAccessableThisDatabaseTypeIsUsedInAMultiUserEnvironmentWhereMultipleComputersCanAccessTheDatabase() As String
+            Get
+                Return ResourceManager.GetString("CreateACentralizedDatabaseOnANetworkBasedMicrosoftSQLServerTheDatabaseIsStoredOnTheNetworkServerTheMicrosoftSQLServerMustAlreadyBeRunningAndNetworkAccessableThisDatabaseTypeIsUsedInAMultiUserEnvironmentWhereMultipleComputersCanAccessTheDatabase", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Create a local database stored on this computer the database is a single file that can be moved to other computers via removable devices this database type is used in a single user environment the database technology used is SQLite.
+        '''</summary>
+        Friend Shared ReadOnly Property CreateALocalDatabaseStoredOnThisComputerTheDatabaseIsASingleFileThatCanBeMovedToOtherComputersViaRemovableDevicesThisDatabaseTypeIsUsedInASingleUserEnvironmentTheDatabaseTechnologyUsedIsSQLite() As String
+            Get
+                Return ResourceManager.GetString("CreateALocalDatabaseStoredOnThisComputerTheDatabaseIsASingleFileThatCanBeMovedToOtherComputersViaRemovableDevicesThisDatabaseTypeIsUsedInASingleUserEnvironmentTheDatabaseTechnologyUsedIsSQLite", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Database.
+        '''</summary>
+        Friend Shared ReadOnly Property Database() As String
+            Get
+                Return ResourceManager.GetString("Database", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Database connection info validation.
+        '''</summary>
+        Friend Shared ReadOnly Property DatabaseConnectionInfoValidation() As String
+            Get
+                Return ResourceManager.GetString("DatabaseConnectionInfoValidation", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Database connection test.
+        '''</summary>
+        Friend Shared ReadOnly Property DatabaseConnectionTest() As String
+            Get
+                Return ResourceManager.GetString("DatabaseConnectionTest", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Digital siganture subject is not valid.
+        '''</summary>
+        Friend Shared ReadOnly Property DigitalSigantureSubjectIsNotValid() As String
+            Get
+                Return ResourceManager.GetString("DigitalSigantureSubjectIsNotValid", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Digital signature is missing.
+        '''</summary>
+        Friend Shared ReadOnly Property DigitalSignatureIsMissing() As String
+            Get
+                Return ResourceManager.GetString("DigitalSignatureIsMissing", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Digital signature is self signed.
+        '''</summary>
+        Friend Shared ReadOnly Property DigitalSignatureIsSelfSigned() As String
+            Get
+                Return ResourceManager.GetString("DigitalSignatureIsSelfSigned", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Digital signature verification failed.
+        '''</summary>
+        Friend Shared ReadOnly Property DigitalSignatureVerificationFailed() As String
+            Get
+                Return ResourceManager.GetString("DigitalSignatureVerificationFailed", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Do you want to delete filter {0}?.
+        '''</summary>
+        Friend Shared ReadOnly Property DoYouWantToDeleteFilter0() As String
+            Get
+                Return ResourceManager.GetString("DoYouWantToDeleteFilter0", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Editor application.
+        '''</summary>
+        Friend Shared ReadOnly Property EditorApplication() As String
+            Get
+                Return ResourceManager.GetString("EditorApplication", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Enter name of new folder.
+        '''</summary>
+        Friend Shared ReadOnly Property EnterNameOfNewFolder() As String
+            Get
+                Return ResourceManager.GetString("EnterNameOfNewFolder", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Error during downloading update.
+        '''</summary>
+        Friend Shared ReadOnly Property ErrorDuringDownloadingUpdate() As String
+            Get
+                Return ResourceManager.GetString("ErrorDuringDownloadingUpdate", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Failure.
+        '''</summary>
+        Friend Shared ReadOnly Property Failure() As String
+            Get
+                Return ResourceManager.GetString("Failure", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Filter.
+        '''</summary>
+        Friend Shared ReadOnly Property Filter() As String
+            Get
+                Return ResourceManager.GetString("Filter", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Folder.
+        '''</summary>
+        Friend Shared ReadOnly Property Folder() As String
+            Get
+                Return ResourceManager.GetString("Folder", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Local database single user.
+        '''</summary>
+        Friend Shared ReadOnly Property LocalDatabaseSingleUser() As String
+            Get
+                Return ResourceManager.GetString("LocalDatabaseSingleUser", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Message.
+        '''</summary>
+        Friend Shared ReadOnly Property Message() As String
+            Get
+                Return ResourceManager.GetString("Message", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to My database without spaces.
+        '''</summary>
+        Friend Shared ReadOnly Property MyDatabaseWithoutSpaces() As String
+            Get
+                Return ResourceManager.GetString("MyDatabaseWithoutSpaces", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to NA.
+        '''</summary>
+        Friend Shared ReadOnly Property NA() As String
+            Get
+                Return ResourceManager.GetString("NA", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to New folder default name.
+        '''</summary>
+        Friend Shared ReadOnly Property NewFolderDefaultName() As String
+            Get
+                Return ResourceManager.GetString("NewFolderDefaultName", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to New folder title.
+        '''</summary>
+        Friend Shared ReadOnly Property NewFolderTitle() As String
+            Get
+                Return ResourceManager.GetString("NewFolderTitle", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to No {0} selected.
+        '''</summary>
+        Friend Shared ReadOnly Property No0Selected() As String
+            Get
+                Return ResourceManager.GetString("No0Selected", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to No actions defined.
+        '''</summary>
+        Friend Shared ReadOnly Property NoActionsDefined() As String
+            Get
+                Return ResourceManager.GetString("NoActionsDefined", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Open database.
+        '''</summary>
+        Friend Shared ReadOnly Property OpenDatabase() As String
+            Get
+                Return ResourceManager.GetString("OpenDatabase", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Printer.
+        '''</summary>
+        Friend Shared ReadOnly Property Printer() As String
+            Get
+                Return ResourceManager.GetString("Printer", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Printing result.
+        '''</summary>
+        Friend Shared ReadOnly Property PrintingResult() As String
+            Get
+                Return ResourceManager.GetString("PrintingResult", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Search queries.
+        '''</summary>
+        Friend Shared ReadOnly Property SearchQueries() As String
+            Get
+                Return ResourceManager.GetString("SearchQueries", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Search queries root.
+        '''</summary>
+        Friend Shared ReadOnly Property SearchQueriesRoot() As String
+            Get
+                Return ResourceManager.GetString("SearchQueriesRoot", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Select path for new database.
+        '''</summary>
+        Friend Shared ReadOnly Property SelectPathForNewDatabase() As String
+            Get
+                Return ResourceManager.GetString("SelectPathForNewDatabase", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Successful.
+        '''</summary>
+        Friend Shared ReadOnly Property Succesfull() As String
+            Get
+                Return ResourceManager.GetString("Succesfull", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Successfully established connection to the SQL server.
+        '''</summary>
+        Friend Shared ReadOnly Property SuccesfullyEstablishedConnectionToTheSQLServer() As String
+            Get
+                Return ResourceManager.GetString("SuccesfullyEstablishedConnectionToTheSQLServer", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Tags.
+        '''</summary>
+        Friend Shared ReadOnly Property Tags() As String
+            Get
+                Return ResourceManager.GetString("Tags", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to The entered value "{1}" was not a valid {0}.
+        '''</summary>
+        Friend Shared ReadOnly Property TheEnteredValue1WasNotAValid0() As String
+            Get
+                Return ResourceManager.GetString("TheEnteredValue1WasNotAValid0", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Update file is invalid visit our website to download the most recent version.
+        '''</summary>
+        Friend Shared ReadOnly Property UpdateFileIsInvalidVisitOurWebsiteToDownloadTheMostRecentVersion() As String
+            Get
+                Return ResourceManager.GetString("UpdateFileIsInvalidVisitOurWebsiteToDownloadTheMostRecentVersion", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Viewer application.
+        '''</summary>
+        Friend Shared ReadOnly Property ViewerApplication() As String
+            Get
+                Return ResourceManager.GetString("ViewerApplication", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Error.
+        '''</summary>
+        Friend Shared ReadOnly Property _Error() As String
+            Get
+                Return ResourceManager.GetString("Error", resourceCulture)
+            End Get
+        End Property
+    End Class
+End Namespace
