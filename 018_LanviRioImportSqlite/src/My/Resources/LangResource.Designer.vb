@@ -1,0 +1,103 @@
+'------------------------------------------------------------------------------
+' Strongly typed resource class for LanviRio.Import.Sqlite.LangResource.resources (LangResource.resx beside this file).
+' <generated-by-resources-helper/>
+'------------------------------------------------------------------------------
+
+Option Strict On
+Option Explicit On
+
+Imports System
+
+Namespace My.Resources
+    
+    '''<summary>
+    '''  A strongly-typed resource class, for looking up localized strings, etc.
+    '''</summary>
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
+    Friend Class LangResource
+        
+        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        
+        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
+        
+        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
+        Friend Sub New()
+            MyBase.New
+        End Sub
+        
+        '''<summary>
+        '''  Returns the cached ResourceManager instance used by this class.
+        '''</summary>
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.Import.Sqlite.LangResource", GetType(LangResource).Assembly)
+                    resourceMan = temp
+                End If
+                Return resourceMan
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Overrides the current thread's CurrentUICulture property for all
+        '''  resource lookups using this strongly typed resource class.
+        '''</summary>
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+            Get
+                Return resourceCulture
+            End Get
+            Set
+                resourceCulture = value
+            End Set
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Database.
+        '''</summary>
+        Friend Shared ReadOnly Property Database() As String
+            Get
+                Return ResourceManager.GetString("Database", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Import data from ASQ lite database.
+        '''</summary>
+        Friend Shared ReadOnly Property ImportDataFromASQLiteDatabase() As String
+            Get
+                Return ResourceManager.GetString("ImportDataFromASQLiteDatabase", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to No database tables found.
+        '''</summary>
+        Friend Shared ReadOnly Property NoDatabaseTablesFound() As String
+            Get
+                Return ResourceManager.GetString("NoDatabaseTablesFound", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to SQLite database import.
+        '''</summary>
+        Friend Shared ReadOnly Property SQLiteDatabaseImport() As String
+            Get
+                Return ResourceManager.GetString("SQLiteDatabaseImport", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to SQLite import error.
+        '''</summary>
+        Friend Shared ReadOnly Property SQLiteImportError() As String
+            Get
+                Return ResourceManager.GetString("SQLiteImportError", resourceCulture)
+            End Get
+        End Property
+    End Class
+End Namespace
