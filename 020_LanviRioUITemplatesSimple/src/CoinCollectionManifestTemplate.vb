@@ -73,7 +73,7 @@ Public Class CoinCollectionManifestTemplate
             entity = manifest.GetNewEntity
             ' Selects the enum item whose Value equals the predefined constant. The whole item,
             ' not just its value, is then stored in the country property.
-            Dim param As IEnumFieldItem = (From x In eflCountry.Items Where x.Value = CountryListPredifined.nl).Single
+            Dim param As IEnumFieldItem = (From x In eflCountry.Items Where x.Value = Global.My.Resources.CountryListPredifined.nl).Single
             ' Single throws if no field or more than one field maps to the column. If GetProperty
             ' finds no property with the field's name, it returns Nothing, and calling SetValue on
             ' it throws.
@@ -93,7 +93,7 @@ Public Class CoinCollectionManifestTemplate
 
             'entity 2
             entity = manifest.GetNewEntity
-            param = (From x In eflCountry.Items Where x.Value = CountryListPredifined.sk).Single
+            param = (From x In eflCountry.Items Where x.Value = Global.My.Resources.CountryListPredifined.sk).Single
             entity.GetType.GetProperty((From x In manifest.EntityDefinition.Fields Where x.DatabaseColumn = "country").Single.Name).SetValue(entity, param)
             entity.GetType.GetProperty((From x In manifest.EntityDefinition.Fields Where x.DatabaseColumn = "mintageyear").Single.Name).SetValue(entity, 2025)
             entity.GetType.GetProperty((From x In manifest.EntityDefinition.Fields Where x.DatabaseColumn = "facevalue").Single.Name).SetValue(entity, "2 euro")
@@ -108,7 +108,7 @@ Public Class CoinCollectionManifestTemplate
 
             'entity 3
             entity = manifest.GetNewEntity
-            param = (From x In eflCountry.Items Where x.Value = CountryListPredifined.es).Single
+            param = (From x In eflCountry.Items Where x.Value = Global.My.Resources.CountryListPredifined.es).Single
             entity.GetType.GetProperty((From x In manifest.EntityDefinition.Fields Where x.DatabaseColumn = "country").Single.Name).SetValue(entity, param)
             entity.GetType.GetProperty((From x In manifest.EntityDefinition.Fields Where x.DatabaseColumn = "mintageyear").Single.Name).SetValue(entity, 2024)
             entity.GetType.GetProperty((From x In manifest.EntityDefinition.Fields Where x.DatabaseColumn = "facevalue").Single.Name).SetValue(entity, "10 euro")

@@ -26,7 +26,7 @@ Public Class TlbOpenFilterColumns : Inherits ToolStripButton
     ' Initialize properties
     Me.Text = LangResource.Columns
     Me.ToolTipText = LangResource.EditFilterColumns
-    Me.Image = BitmapResource32x32.filter_edit
+    Me.Image = BitmapResource32x32.filter_edit_32x32
     Me.TextImageRelation = TextImageRelation.ImageAboveText
 
     ' Initialize dependencies
