@@ -61,7 +61,7 @@ Public Class DatabaseConnection
     ''' Adds only a failure rule, never a success rule. For example, a 270-character string
     ''' reports length 270 against the maximum of 255.
     ''' </summary>
-    Public Sub Validate(validationresult As ValidationResult)
+    Public Sub Validate(validationresult As ValidationResult) Implements Domain.IDatabaseConnection.Validate
         Dim length As Integer = Me.ConnectionString.Length
 
         If length > CONST_MAX_CONNECTIONSTRING_LENGTH Then

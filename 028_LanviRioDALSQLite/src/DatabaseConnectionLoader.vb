@@ -136,7 +136,7 @@ Public Class DatabaseConnectionLoader : Implements LanviRio.Domain.IDatabaseConn
     Private Sub DatabaseFolderWriteable(validationResult As ValidationResult)
         ' The helper returns Nothing on success, or the exception it hit, which is attached to
         ' the failed rule.
-        Dim ex As Exception = Helpers.FileSystemPermissionsHelper.FolderWriteable(Me.Path)
+        Dim ex As Exception = Common.Helpers.FileSystemPermissionsHelper.FolderWriteable(Me.Path)
         If (ex Is Nothing) Then
             validationResult.Rules.Add(New ValidationRuleSucces(LangResource.SQLite, LangResource.DatabaseFolderIsWriteable))
         Else
@@ -148,7 +148,7 @@ Public Class DatabaseConnectionLoader : Implements LanviRio.Domain.IDatabaseConn
 
         ' Passes when FileReadable returns Nothing; any other result is reported as the
         ' read-only failure, with no exception attached.
-        If (Helpers.FileSystemPermissionsHelper.FileReadable(Me.Path) Is Nothing) Then
+        If (Common.Helpers.FileSystemPermissionsHelper.FileReadable(Me.Path) Is Nothing) Then
             validationResult.Rules.Add(New ValidationRuleSucces(LangResource.SQLite, LangResource.DatabaseFileIsNotMarkedAsREADONLY))
         Else
             validationResult.Rules.Add(New ValidationRuleFailed(LangResource.SQLite, LangResource.DatabaseFileIsMarkedAsREADONLYCheckPermissions))
@@ -160,7 +160,7 @@ Public Class DatabaseConnectionLoader : Implements LanviRio.Domain.IDatabaseConn
 
         ' Nothing means writable. Otherwise the info carries the exception, this process's PID
         ' and the processes holding the file.
-        Dim result As FileWritableInfo = Helpers.FileSystemPermissionsHelper.FileWritable(Me.Path)
+        Dim result As FileWritableInfo = Common.Helpers.FileSystemPermissionsHelper.FileWritable(Me.Path)
 
         If result Is Nothing Then
             validationResult.Rules.Add(New ValidationRuleSucces(LangResource.SQLite, LangResource.DatabaseFileIsWriteable))
@@ -173,7 +173,7 @@ Public Class DatabaseConnectionLoader : Implements LanviRio.Domain.IDatabaseConn
             For Each l As RestartManager.RM_PROCESS_INFO In result.LockedBy
                 validationResult.Rules.Add(New ValidationRuleWarning(LangResource.SQLite, String.Format(LangResource.FileLockedBy0PID1, l.strAppName, l.Process.dwProcessId)))
             Next
-            If Helpers.PathHelper.IsNetworkPath(Me.PathFileInfo.DirectoryName) Then
+            If Common.Helpers.PathHelper.IsNetworkPath(Me.PathFileInfo.DirectoryName) Then
                 validationResult.Rules.Add(New ValidationRuleWarning(LangResource.SQLite, String.Format(LangResource.TheDatabaseYouTryToOpenIsStoredOnANETWORKLocation, result.CurrentPid)))
             End If
             validationResult.Rules.Add(New ValidationRuleWarning(LangResource.SQLite, String.Format(LangResource.TheDatabaseCanOnlyBeOpenedByOneUserAtAnyTime, result.CurrentPid)))

@@ -9,7 +9,7 @@ Public Class DatabaseModifier : Implements LanviRio.Domain.IDatabaseModifer
 
 #Region "Properties"
 
-    Public ReadOnly Property Manifest As IManifest
+    Public ReadOnly Property Manifest As IManifest Implements Domain.IDatabaseModifer.Manifest
 #End Region
 
 #Region "Constructor"

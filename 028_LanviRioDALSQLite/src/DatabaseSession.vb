@@ -12,7 +12,7 @@ Public Class DatabaseSession : Implements IDatabaseSession
 
 #Region "Members"
 
-    Public ReadOnly Property Manifest As IManifest
+    Public ReadOnly Property Manifest As IManifest Implements Domain.IDatabaseSession.Manifest
 
 
 #End Region
@@ -52,7 +52,7 @@ Public Class DatabaseSession : Implements IDatabaseSession
 
 
             ' The connection stays open and owned by the cache until CloseSession.
-            cnn.Open()
+            OpenWithBindFunctions(cnn)
         End If
 
         Manifest.DynamicObjectCache(CACHE_SQLITE_SESSION_CNN) = cnn

@@ -89,7 +89,7 @@ Namespace Conditions
 
                 ' Only the ASC enum value yields "ASC". Any other SortOrder value, including ones
                 ' added to the enum later, falls through to "DESC".
-                If filter.Columns.SortOrder = FilterColumns.SortOrderEnum.ASC Then
+                If filter.Columns.SortOrder = ComponentModel.ListSortDirection.Ascending Then
                     orderbyDirection = "ASC"
                 Else
                     orderbyDirection = "DESC"
@@ -132,9 +132,9 @@ Namespace Conditions
             ' throws before any of the group's text is added, although a parent call may already
             ' have written the opening parenthesis.
             Select Case cc.ConditionsOperator
-                Case ConditionContainer.ConditionsOperatorEnum.AND_
+                Case ConditionContainer.ConditionsOperatorEnum.And
                     expLogicOperator = " AND "
-                Case ConditionContainer.ConditionsOperatorEnum.OR_
+                Case ConditionContainer.ConditionsOperatorEnum.Or
                     expLogicOperator = " OR "
                 Case Else
                     Throw New Exception("Unknown condition operator")

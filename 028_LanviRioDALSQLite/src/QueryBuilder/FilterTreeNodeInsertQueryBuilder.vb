@@ -43,7 +43,7 @@ Public Class FilterTreeNodeInsertQueryBuilder
         r.MainCommand = insertCommand
 
         'insert the views when filter
-        If ent.Type = FilterTreeNodeType.Filter Then
+        If ent.Type = Domain.Filter.Filter.FilterType.Filter Then
 
             Dim filterQueryBuilder As New LanviRio.DAL.SQLite.QueryBuilder.EntityFilterUpdateQueryBuilder(Me.Manifest)
             ' The default column collection is fetched once, here, when the command is built, and

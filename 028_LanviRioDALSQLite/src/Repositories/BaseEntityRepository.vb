@@ -32,7 +32,7 @@ Namespace Repositories
             Dim returnEntities As IEntityCollection(Of T) = New EntityCollection(Of T)
             Using openedConnection As SQLiteConnection = SQLiteFactory.Instance.CreateConnection()
                 openedConnection.ConnectionString = Manifest.DatabaseConnection.ConnectionString
-                openedConnection.Open()
+                OpenWithBindFunctions(openedConnection)
 
                 Using databaseCommand
                     databaseCommand.Connection = openedConnection
@@ -66,7 +66,7 @@ Namespace Repositories
             Dim returnEntities As IEntityCollection(Of T) = New EntityCollection(Of T)
             Using openedConnection As SQLiteConnection = SQLiteFactory.Instance.CreateConnection()
                 openedConnection.ConnectionString = Manifest.DatabaseConnection.ConnectionString
-                openedConnection.Open()
+                OpenWithBindFunctions(openedConnection)
 
                 Using databaseCommand
                     databaseCommand.Connection = openedConnection
@@ -116,7 +116,7 @@ Namespace Repositories
 
             Using cnn As SQLiteConnection = SQLiteFactory.Instance.CreateConnection()
                 cnn.ConnectionString = Manifest.DatabaseConnection.ConnectionString
-                cnn.Open()
+                OpenWithBindFunctions(cnn)
 
                 ' A transaction disposed without a commit is rolled back, so an exception thrown
                 ' by any command before Commit undoes every earlier statement in the save.
@@ -143,7 +143,7 @@ Namespace Repositories
         Protected Sub ExecuteMultipleEntityQuery(ByVal databaseCommandsList As IEnumerable(Of MultipleSQLiteCommand))
             Using cnn As SQLiteConnection = SQLiteFactory.Instance.CreateConnection()
                 cnn.ConnectionString = Manifest.DatabaseConnection.ConnectionString
-                cnn.Open()
+                OpenWithBindFunctions(cnn)
 
                 Using tr As SQLiteTransaction = cnn.BeginTransaction
                     For Each databaseCommands As MultipleSQLiteCommand In databaseCommandsList
@@ -170,7 +170,7 @@ Namespace Repositories
 
             Using cnn As SQLiteConnection = SQLiteFactory.Instance.CreateConnection()
                 cnn.ConnectionString = Manifest.DatabaseConnection.ConnectionString
-                cnn.Open()
+                OpenWithBindFunctions(cnn)
                 Using tr As SQLiteTransaction = cnn.BeginTransaction
                     Me.SqliteExecuteCommandMultipleReturnId(cnn, tr, databaseCommands, converter)
                     Try
@@ -190,7 +190,7 @@ Namespace Repositories
         Protected Sub ExecuteMultipleDynamicEntityQuery(ByVal databaseCommandsList As IEnumerable(Of MultipleSQLiteCommand), ByVal converter As EntityResultToEntityConverter)
             Using cnn As SQLiteConnection = SQLiteFactory.Instance.CreateConnection()
                 cnn.ConnectionString = Manifest.DatabaseConnection.ConnectionString
-                cnn.Open()
+                OpenWithBindFunctions(cnn)
                 Using tr As SQLiteTransaction = cnn.BeginTransaction
                     For Each databaseCommands As MultipleSQLiteCommand In databaseCommandsList
                         Me.SqliteExecuteCommandMultipleReturnId(cnn, tr, databaseCommands, converter)

@@ -66,7 +66,7 @@ Namespace Repositories
         Protected Sub ExecuteDataReader(ByVal databaseCommand As SQLiteCommand, ByVal fillDelegate As FillDelegate)
             Using cnn As SQLiteConnection = SQLiteFactory.Instance.CreateConnection
                 cnn.ConnectionString = Manifest.DatabaseConnection.ConnectionString
-                cnn.Open()
+                OpenWithBindFunctions(cnn)
                 Using cmd As SQLiteCommand = databaseCommand
                     databaseCommand.Connection = cnn
                     Try
@@ -89,7 +89,7 @@ Namespace Repositories
         Protected Sub ExecuteNonQuery(ByVal databaseCommand As SQLiteCommand)
             Using cnn As SQLiteConnection = SQLiteFactory.Instance.CreateConnection
                 cnn.ConnectionString = Manifest.DatabaseConnection.ConnectionString
-                cnn.Open()
+                OpenWithBindFunctions(cnn)
 
                 Using tr As SQLiteTransaction = cnn.BeginTransaction
                     Using cmd As SQLiteCommand = databaseCommand
@@ -116,7 +116,7 @@ Namespace Repositories
         Protected Sub ExecuteMultipleNonQuery(ByVal databaseCommands As MultipleSQLiteCommand)
             Using cnn As SQLiteConnection = SQLiteFactory.Instance.CreateConnection
                 cnn.ConnectionString = Manifest.DatabaseConnection.ConnectionString
-                cnn.Open()
+                OpenWithBindFunctions(cnn)
 
                 Using tr As SQLiteTransaction = cnn.BeginTransaction
                     SqliteExecuteCommandMultiple(cnn, tr, databaseCommands)
@@ -138,7 +138,7 @@ Namespace Repositories
         Protected Sub ExecuteListNonQuery(ByVal databaseCommands As IEnumerable(Of SQLiteCommand))
             Using cnn As SQLiteConnection = SQLiteFactory.Instance.CreateConnection
                 cnn.ConnectionString = Manifest.DatabaseConnection.ConnectionString
-                cnn.Open()
+                OpenWithBindFunctions(cnn)
 
                 Using tr As SQLiteTransaction = cnn.BeginTransaction
                     SqliteExecuteCommandList(cnn, tr, databaseCommands)
@@ -162,7 +162,7 @@ Namespace Repositories
 
             Using cnn As SQLiteConnection = SQLiteFactory.Instance.CreateConnection
                 cnn.ConnectionString = Manifest.DatabaseConnection.ConnectionString
-                cnn.Open()
+                OpenWithBindFunctions(cnn)
                 Using cmd As SQLiteCommand = databaseCommand
                     databaseCommand.Connection = cnn
                     value = cmd.ExecuteScalar()
@@ -181,7 +181,7 @@ Namespace Repositories
 
             Using cnn As SQLiteConnection = SQLiteFactory.Instance.CreateConnection
                 cnn.ConnectionString = Manifest.DatabaseConnection.ConnectionString
-                cnn.Open()
+                OpenWithBindFunctions(cnn)
                 Using cmd As SQLiteCommand = databaseCommand
                     databaseCommand.Connection = cnn
                     Using dr As SQLiteDataReader = cmd.ExecuteReader
@@ -199,7 +199,7 @@ Namespace Repositories
             Dim violated As Boolean
             Using cnn As SQLiteConnection = SQLiteFactory.Instance.CreateConnection
                 cnn.ConnectionString = Manifest.DatabaseConnection.ConnectionString
-                cnn.Open()
+                OpenWithBindFunctions(cnn)
                 Using cmdTurnFKOff As SQLiteCommand = cmds.BeforeTransactionTurnOffFK
                     Try
                         cmdTurnFKOff.Connection = cnn
@@ -256,7 +256,7 @@ Namespace Repositories
         Protected Sub ExecuteActionQuery(ByVal action As Action(Of SQLiteConnection, SQLiteTransaction))
             Using cnn As SQLiteConnection = SQLiteFactory.Instance.CreateConnection
                 cnn.ConnectionString = Manifest.DatabaseConnection.ConnectionString
-                cnn.Open()
+                OpenWithBindFunctions(cnn)
 
                 Using tr As SQLiteTransaction = cnn.BeginTransaction
                     ' The commit happens only if the callback returns normally.

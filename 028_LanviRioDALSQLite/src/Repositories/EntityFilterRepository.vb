@@ -135,14 +135,14 @@ Namespace Repositories
         ''' Save startup filters as list
         ''' </summary>
         ''' <param name="filters">Entities to save</param>
-        Public Sub SaveStartupFiltersList(ByVal filters As IEnumerable(Of EntityFilter))
+        Public Sub SaveStartupFiltersList(ByVal filters As IEnumerable(Of EntityFilter)) Implements IEntityFilterRepository.SaveStartupFiltersList
             ' All generated commands run in one transaction, so the startup list is never left
             ' half written.
             Dim qbIns As New EntityFilterInsertQueryBuilder(Manifest)
             ExecuteListNonQuery(qbIns.GetInsertStartupFiltersQuery(filters))
         End Sub
 
-        Public Sub ClearStartupFiltersList()
+        Public Sub ClearStartupFiltersList() Implements IEntityFilterRepository.ClearStartupFiltersList
             ' Saves an empty collection, which leaves it to the insert query builder to clear the
             ' list.
             SaveStartupFiltersList(New EntityCollection(Of EntityFilter))
@@ -199,7 +199,7 @@ Namespace Repositories
             ''' container with this container as its parent.
             ''' </summary>
             Private Sub SaveActionConditionContainer(ByVal cnn As SQLiteConnection, ByVal tr As SQLiteTransaction, ByVal qb As EntityFilterUpdateQueryBuilder,
-                                                     ByVal ent As EntityFilter, ByVal cc As Conditions.ConditionContainer, ByVal ccParent As Conditions.ConditionContainer)
+                                                     ByVal ent As EntityFilter, ByVal cc As Domain.Conditions.ConditionContainer, ByVal ccParent As Domain.Conditions.ConditionContainer)
                 Using mCmd As MultipleSQLiteCommand = qb.GetConditionContainerUpdateQuery(ent, cc, ccParent)
                     Dim id As DatabaseId = SqliteExecuteCommandMultipleReturnId(cnn, tr, mCmd)
                     ' The id is set before the conditions and children are built, so their queries
@@ -216,7 +216,7 @@ Namespace Repositories
                 Next mCmd
 
                 ' Recursion depth equals the nesting depth of the condition tree.
-                For Each ccChild As Conditions.ConditionContainer In cc.ConditionContainers
+                For Each ccChild As Domain.Conditions.ConditionContainer In cc.ConditionContainers
                     SaveActionConditionContainer(cnn, tr, qb, ent, ccChild, cc)
                 Next
             End Sub

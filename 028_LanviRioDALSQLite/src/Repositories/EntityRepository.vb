@@ -53,7 +53,7 @@ Public Class EntityRepository
         While dr.Read()
             Dim tagRepo As New TagRepository(Manifest)
             Dim ent = convertor.ConvertToEntityBase(dr)
-            ent.TagsProvider = New Lazy(Of IEntityCollection(Of Tag.Tag))(Function() tagRepo.GetByEntity(ent))
+            ent.TagsProvider = New Lazy(Of IEntityCollection(Of Domain.Tag.Tag))(Function() tagRepo.GetByEntity(ent))
             ret.Add(ent)
         End While
         Return ret
@@ -85,7 +85,7 @@ Public Class EntityRepository
 
 #Region "Dynamic methods"
 
-    Public Function GetBy(ent As DynamicEntityBase) As DynamicEntityBase Implements IEntitySingleIdRepository(Of DynamicEntityBase).GetBy
+    Public Function GetBy(ent As DynamicEntityBase) As DynamicEntityBase Implements IEntityRepository.GetBy
         Return GetBy(ent.GetId)
     End Function
 

@@ -34,7 +34,7 @@ Public Class ExportCsvEntityTableRepository
     ''' Returns every stored settings record; the command is disposed once the result has been
     ''' returned.
     ''' </summary>
-    Public Function GetAll() As IEntityCollection(Of ExportCsvEntityTable) Implements IEntitySingleIdRepository(Of ExportCsvEntityTable).GetAll
+    Public Function GetAll() As IEntityCollection(Of ExportCsvEntityTable) Implements IExportCsvEntityTableRepository.GetAll
         Dim qb As New ExportCsvEntityTableSelectQueryBuilder(Manifest)
         Using sqlCmd As SQLiteCommand = qb.GetSelectQuery()
             Return ExecuteDataReader(sqlCmd)

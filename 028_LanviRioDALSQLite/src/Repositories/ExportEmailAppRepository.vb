@@ -34,7 +34,7 @@ Public Class ExportEmailAppRepository
     ''' Returns all e-mail export records, and the Using disposes the command after the result has
     ''' been produced.
     ''' </summary>
-    Public Function GetAll() As IEntityCollection(Of ExportEmailApp) Implements IEntitySingleIdRepository(Of ExportEmailApp).GetAll
+    Public Function GetAll() As IEntityCollection(Of ExportEmailApp) Implements IExportEmailAppRepository.GetAll
         Dim qb As New ExportEmailAppSelectQueryBuilder(Manifest)
         Using sqlCmd As SQLiteCommand = qb.GetSelectQuery()
             Return ExecuteDataReader(sqlCmd)

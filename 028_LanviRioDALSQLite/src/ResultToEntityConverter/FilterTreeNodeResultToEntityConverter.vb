@@ -20,7 +20,7 @@ Namespace ResultToEntityConverter
                 Case 1000
                     nodeType = Filter.FilterType.Directory
                 Case 2000
-                    nodeType = Filter.FilterType.Regular
+                    nodeType = Filter.FilterType.Filter
                 Case Else
                     Throw New NotImplementedException("Filter type not implemented")
             End Select
