@@ -44,14 +44,17 @@ Public Class ManifestInfo
 #End Region
 
 #Region "Properties"
+  <XsdOptionalAttribute("Name", GetType(String))> _
   Public Property Name() As String Implements IManifestInfo.Name
 
   ''' <summary>
   ''' A long string
   ''' </summary>
+  <XsdOptionalAttribute("Description", GetType(String))> _
   Public Property Description() As String Implements IManifestInfo.Description
 
 #Region "History"
+  <XsdOptionalAttribute("Administrator", GetType(String))> _
   Public Property Administrator() As String Implements IManifestInfo.Administrator
 #End Region
 
