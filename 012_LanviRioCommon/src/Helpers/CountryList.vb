@@ -3,21 +3,31 @@ Imports System.Globalization
 Namespace Helpers
 
     ''' <summary>
-    ''' The predefined country names (002's CountryListPredifined resource, one entry per ISO
-    ''' code) in the current UI language, sorted alphabetically for that language.
+    ''' The predefined countries (002's CountryListPredifined resource, one entry per lower-case
+    ''' ISO code) with their names in the current UI language; codes with no translation for that
+    ''' language keep the neutral (English) name.
     ''' </summary>
     Public Class CountryList
 
+        ''' <summary>
+        ''' The names alone, sorted alphabetically for the current UI language.
+        ''' </summary>
         Public Shared Function GetCountryListLocalized() As List(Of String)
-            Dim rm As Global.System.Resources.ResourceManager = Global.My.Resources.CountryListPredifined.ResourceManager
-            Dim culture As CultureInfo = CultureInfo.CurrentUICulture
-            ' Codes with no translation for the culture fall back to the neutral (English) name.
-            Dim names As New List(Of String)
-            For Each entry As DictionaryEntry In rm.GetResourceSet(CultureInfo.InvariantCulture, True, True)
-                names.Add(rm.GetString(CStr(entry.Key), culture))
-            Next
-            names.Sort(StringComparer.Create(culture, True))
+            Dim names As List(Of String) = GetCountryListLocalizedDictionary().Values.ToList()
+            names.Sort(StringComparer.Create(CultureInfo.CurrentUICulture, True))
             Return names
+        End Function
+
+        ''' <summary>
+        ''' ISO code to localized name, e.g. "nl" to "Netherlands".
+        ''' </summary>
+        Public Shared Function GetCountryListLocalizedDictionary() As IDictionary(Of String, String)
+            Dim rm As Global.System.Resources.ResourceManager = Global.My.Resources.CountryListPredifined.ResourceManager
+            Dim countries As New Dictionary(Of String, String)
+            For Each entry As DictionaryEntry In rm.GetResourceSet(CultureInfo.InvariantCulture, True, True)
+                countries.Add(CStr(entry.Key), rm.GetString(CStr(entry.Key), CultureInfo.CurrentUICulture))
+            Next
+            Return countries
         End Function
 
     End Class
