@@ -75,7 +75,7 @@ Public NotInheritable Class Factory
         Return New SQLite.DatabaseSession(manifest)
     End Function
 
-    Public Shared Function GetDatabaseValidationInstance(manifest As IManifest) As IValidatable
+    Public Shared Function GetDatabaseValidationInstance(manifest As IManifest) As IDatabaseValidation
         If IsMssql(manifest) Then Return New MSSQL.Validator.DatabaseValidator(manifest)
         Return New SQLite.Validator.DatabaseValidator(manifest)
     End Function

@@ -9,7 +9,7 @@ Namespace Validator
     ''' outcome as a success or failure rule into the shared ValidationResult passed to Validate.
     ''' </summary>
     Public Class DatabaseValidator
-        Implements IValidatable
+        Implements Domain.IDatabaseValidation
         Private _Manifest As IManifest
         ''' <summary>
         ''' Stays Nothing until Validate has run ReadConnectionInfo, and is left unchanged there if
