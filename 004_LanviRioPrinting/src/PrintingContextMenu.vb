@@ -33,7 +33,7 @@ Public Class PrintingContextMenu
 
     Public Sub New(manifest As IManifest)
         _Manifest = manifest
-        Font = Common.Helpers.FontSizePercentageHelper.AdjustFont(Font)
+        Font = Global.LanviRio.Common.Helpers.FontSizePercentageHelper.AdjustFont(Font)
 
         printFactory = New PrintFactory(manifest)
 

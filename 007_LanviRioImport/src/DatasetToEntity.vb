@@ -63,6 +63,47 @@ Public Class DatasetToEntity
 	End Function
 
 	''' <summary>
+	''' Writes every row of the table into the database, in row order: the mapped id column (if any)
+	''' picks the entity to update, otherwise a new entity is made; each other mapped column is
+	''' converted by GetValue and set on its field. ProgressChanged reports the percentage after
+	''' each row. The first row that fails stops the import with a failed rule in ValidationResult.
+	''' </summary>
+	Public Sub ImportIntoDatabase()
+		Me._ValidationResult = New ValidationResult
+		entRep = DAL.Factory.GetEntityRepositoryInstance(Manifest, Manifest.EntityType)
+		Dim properties As Dictionary(Of Integer, EntityPropertiesHelper.EntityPropertyInfo) = New EntityPropertiesHelper().GetFieldIdEntityPropertyInfoDict(Manifest.EntityType)
+		Dim idMapping = Mapping.Where(Function(m) TypeOf m.Key Is IdFieldDefinition)
+		Dim rowCount As Integer = DataTable.Rows.Count
+
+		For i As Integer = 0 To rowCount - 1
+			Dim rw As DataRow = DataTable.Rows(i)
+			Try
+				' An empty id cell gives Nothing, which GetExistingId turns into 0: a new entity.
+				Dim id As Integer = 0
+				If idMapping.Any() Then
+					Dim idField As IBaseFieldDefinition = idMapping.First().Key
+					id = GetExistingId(GetValue(idField.GetType(), idField, rw(idMapping.First().Value)))
+				End If
+				Dim ent As DynamicEntityBase = GetEntity(id)
+
+				For Each map As KeyValuePair(Of IBaseFieldDefinition, Integer) In Mapping
+					If TypeOf map.Key Is IdFieldDefinition Then Continue For
+					SetEntityValue(properties(map.Key.Id), ent, GetValue(map.Key.GetType(), map.Key, rw(map.Value)))
+				Next
+
+				entRep.Save(ent)
+			Catch ex As Exception
+				' Rows are reported as the validator does: the first data row is row 2.
+				ValidationResult.Rules.Add(New ValidationRuleFailed(Language.My.Resources.LangResource.Import, String.Format(Language.My.Resources.LangResource.UnableToImportRow0, i + 2), ex))
+				Exit Sub
+			End Try
+			RaiseEvent ProgressChanged(Me, New ProgressChangedDoubleEventArgs((i + 1) / rowCount * 100, Nothing))
+		Next
+
+		ValidationResult.Rules.Add(New ValidationRuleSucces(Language.My.Resources.LangResource.Import, String.Format(Language.My.Resources.LangResource.SuccesfullyImported0Entities, rowCount)))
+	End Sub
+
+	''' <summary>
 	''' Empty text or DBNull gives Nothing, except False for booleans and the field default for
 	''' enums. Because Or evaluates both sides, value must not be Nothing or ToString throws.
 	''' </summary>

@@ -6,7 +6,7 @@ Namespace Interfaces
 ''' </summary>
 ''' <remarks></remarks>
 Public Interface IImportDynamicEntities
-    Inherits Plugin.IPlugin
+    Inherits Plugin.IPlugin, IImportBase
 
 #Region "Methods"
     ''' <summary>
