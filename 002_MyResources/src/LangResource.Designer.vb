@@ -965,6 +965,15 @@ Namespace LanviRio.Common.Language.My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to {0} total, {1} selected.
+        '''</summary>
+        Public Shared ReadOnly Property Total0Selected1() As String
+            Get
+                Return ResourceManager.GetString("Total0Selected1", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to Unable to alter database structure.
         '''</summary>
         Public Shared ReadOnly Property UnableToAlterDatabaseStructure() As String
