@@ -70,7 +70,7 @@ Public Class DatabaseConnection
         End Get
     End Property
 
-    Public Sub Validate(validationresult As ValidationResult)
+    Public Sub Validate(validationresult As ValidationResult) Implements IDatabaseConnection.Validate
         Me.Info.Validate(validationresult)
     End Sub
 

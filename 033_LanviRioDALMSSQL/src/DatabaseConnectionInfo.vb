@@ -1,6 +1,6 @@
 Imports LanviRio.Common
 Imports LanviRio.Common.Helpers
-Imports LangResource = LanviRio.DAL.MSSQL.My.Resources.LangResource
+Imports LangResource = LanviRio.Common.Language.My.Resources.LangResource
 
 Public Class DatabaseConnectionInfo
 

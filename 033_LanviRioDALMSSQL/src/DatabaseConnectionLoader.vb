@@ -5,7 +5,7 @@ Imports System.Xml.Linq
 Imports LanviRio.Common
 Imports LanviRio.Common.Helpers
 Imports LanviRio.Domain
-Imports LangResource = LanviRio.DAL.MSSQL.My.Resources.LangResource
+Imports LangResource = LanviRio.Common.Language.My.Resources.LangResource
 
 Public Class DatabaseConnectionLoader
     Implements IDatabaseConnectionLoader
@@ -14,7 +14,7 @@ Public Class DatabaseConnectionLoader
         Me._Path = path
     End Sub
 
-    Public ReadOnly Property Path As String
+    Public ReadOnly Property Path As String Implements IDatabaseConnectionLoader.Path
 
     Public ReadOnly Property PathFileInfo As FileInfo = Nothing
 

@@ -1,7 +1,7 @@
 Imports LanviRio.Common
 Imports LanviRio.Domain
 Imports Microsoft.Data.SqlClient
-Imports LangResource = LanviRio.DAL.MSSQL.My.Resources.LangResource
+Imports LangResource = LanviRio.Common.Language.My.Resources.LangResource
 
 Public Class DatabaseConnectionTest
     Public Shared Sub TestConnection(databaseDonnection As IDatabaseConnection, validationResult As ValidationResult)

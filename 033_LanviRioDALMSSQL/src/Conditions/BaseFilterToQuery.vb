@@ -114,7 +114,7 @@ Public MustInherit Class BaseFilterToQuery
             ' sorts descending.
             Select Case filter.Columns.SortOrder
 
-                Case FilterSortOrderEnum.Ascending
+                Case ComponentModel.ListSortDirection.Ascending
 
                     o = "ASC"
 
@@ -367,7 +367,7 @@ Public MustInherit Class BaseFilterToQuery
 
         Select Case datePart
 
-            Case DatePart.DayOfMonth
+            Case DatePart.Day
                 Return "DAY({0})"
 
             Case DatePart.Month

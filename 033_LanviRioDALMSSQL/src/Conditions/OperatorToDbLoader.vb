@@ -39,7 +39,7 @@ Namespace Conditions
       Dim tb = mb.DefineType("DynamicOperatorToDb", TypeAttributes.Public, tOperatorToDb)
       Dim opTypeFunctions = AppendOperatorToDbFunctions(tb)
 
-      Dim parameterTypes = miGetOperatorSqlCommand.GetMethodParameters
+      Dim parameterTypes = MethodHelper.GetMethodParameters(miGetOperatorSqlCommand)
       ' Public and Virtual with the base signature, and tied to the abstract method by
       ' DefineMethodOverride below, so callers going through BaseOperatorToDb reach it.
       Dim mbGetOperatorSqlCommand = tb.DefineMethod("GetOperatorSqlCommand", MethodAttributes.Public Or MethodAttributes.Virtual, miGetOperatorSqlCommand.ReturnType, parameterTypes.ToArray)

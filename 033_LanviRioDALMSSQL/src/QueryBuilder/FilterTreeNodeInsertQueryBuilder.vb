@@ -50,7 +50,7 @@ Public Class FilterTreeNodeInsertQueryBuilder
         ' Only filter nodes get columns. The view commands cannot be built yet because they need
         ' the new row's Id, so a function is queued that receives newId once the insert has
         ' returned it.
-        If ent.Type = LanviRio.Domain.Filter.FilterType.Filter Then
+        If ent.Type = LanviRio.Domain.Filter.Filter.FilterType.Filter Then
             Dim entityFilterUpdateQueryBuilder As New EntityFilterUpdateQueryBuilder(Manifest)
             ' The default column collection is created now, when the command is built, and is
             ' captured by the lambda, not created again when the lambda runs.

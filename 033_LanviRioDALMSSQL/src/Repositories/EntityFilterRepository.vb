@@ -30,7 +30,7 @@ Public Class EntityFilterRepository
     ''' Converts every row of the reader into a filter with one converter, keeping the reader's row
     ''' order.
     ''' </summary>
-    Public Overrides Function Fill(dr As SqlDataReader) As IEntityCollection(Of EntityFilter) Implements IEntityFilterRepository.Fill
+    Public Overrides Function Fill(dr As SqlDataReader) As IEntityCollection(Of EntityFilter)
         Dim result As New EntityCollection(Of EntityFilter)
 
         Dim converter = New EntityFilterResultToEntityConverter(Manifest)

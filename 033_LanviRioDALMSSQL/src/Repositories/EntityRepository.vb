@@ -95,7 +95,7 @@ Namespace Repositories
             Return GetBy(ent.GetId)
         End Function
 
-        Public Function GetBy(id As Integer) As DynamicEntityBase Implements IReadRepository(Of DynamicEntityBase).GetBy
+        Public Function GetBy(id As Integer) As DynamicEntityBase Implements IEntityRepository.GetBy
             Dim qb = New EntitySelectQueryBuilder(Manifest, EntityType)
             Using cmd = qb.GetSelectQueryWhereId(id)
                 Return ExecuteDataReaderSingle(cmd)
@@ -106,14 +106,14 @@ Namespace Repositories
         ''' The limit goes to the query builder; ExecuteDataReaderExternalCount wraps the rows into
         ''' an EntityDataReaderResult rather than a bare collection.
         ''' </summary>
-        Public Function GetAll(limit As Integer) As EntityDataReaderResult(Of DynamicEntityBase) Implements IReadRepository(Of DynamicEntityBase).GetAll
+        Public Function GetAll(limit As Integer) As EntityDataReaderResult(Of DynamicEntityBase) Implements IEntityRepository.GetAll
             Dim qb = New EntitySelectQueryBuilder(Manifest, EntityType)
             Using cmd = qb.GetSelectQuery(limit)
                 Return ExecuteDataReaderExternalCount(cmd)
             End Using
         End Function
 
-        Public Function GetBy(filter As EntityFilter, limit As Integer) As EntityDataReaderResult(Of DynamicEntityBase) Implements IReadRepository(Of DynamicEntityBase).GetBy
+        Public Function GetBy(filter As EntityFilter, limit As Integer) As EntityDataReaderResult(Of DynamicEntityBase) Implements IEntityRepository.GetBy
             Dim qb = New EntitySelectQueryBuilder(Manifest, EntityType)
             Using cmd = qb.GetSelectQueryWhereFilter(filter, limit)
                 Return ExecuteDataReaderExternalCount(cmd)
@@ -124,7 +124,7 @@ Namespace Repositories
         ''' Orphaned entities are inserted like new ones. Both branches pass a freshly created
         ''' converter along with the command, and MarkClean runs only after the command succeeds.
         ''' </summary>
-        Public Sub Save(ent As DynamicEntityBase) Implements IWriteRepository(Of DynamicEntityBase).Save
+        Public Sub Save(ent As DynamicEntityBase) Implements IEntityRepository.Save
             If ent.IsNew Or ent.IsOrphaned Then 'Insert
                 Dim qb = New EntityInsertQueryBuilder(Manifest, EntityType)
                 Using cmd = qb.GetInsertQuery(ent)
@@ -144,7 +144,7 @@ Namespace Repositories
         ''' in a single ExecuteMultipleDynamicEntityQuery call. Here only IsNew selects an insert,
         ''' so an orphaned entity that is not new gets an update command.
         ''' </summary>
-        Public Sub Save(ents As IEnumerable(Of DynamicEntityBase)) Implements IWriteRepository(Of DynamicEntityBase).Save
+        Public Sub Save(ents As IEnumerable(Of DynamicEntityBase)) Implements IEntityRepository.Save
             Dim multiCmdList As New List(Of MultipleSQLCommand)
             Dim insertQueryBuilder = New EntityInsertQueryBuilder(Manifest, EntityType)
             Dim updateQueryBuilder = New EntityUpdateQueryBuilder(Manifest, EntityType)
@@ -171,11 +171,11 @@ Namespace Repositories
             Next
         End Sub
 
-        Public Sub Delete(ent As DynamicEntityBase) Implements IWriteRepository(Of DynamicEntityBase).Delete
+        Public Sub Delete(ent As DynamicEntityBase) Implements IEntityRepository.Delete
             Delete(ent.GetId)
         End Sub
 
-        Public Sub Delete(id As Integer) Implements IWriteRepository(Of DynamicEntityBase).Delete
+        Public Sub Delete(id As Integer) Implements IEntityRepository.Delete
             Dim qb = New EntityDeleteQueryBuilder(Manifest, EntityType)
             Using cmd = qb.GetDeleteQuery(id)
                 ExecuteNonQuery(cmd)
@@ -186,7 +186,7 @@ Namespace Repositories
         ''' The whole collection goes into one command from GetDeleteQuery(ents), run by
         ''' ExecuteMultipleNonQuery instead of one call per id.
         ''' </summary>
-        Public Sub Delete(ents As IEnumerable(Of DynamicEntityBase)) Implements IWriteRepository(Of DynamicEntityBase).Delete
+        Public Sub Delete(ents As IEnumerable(Of DynamicEntityBase)) Implements IEntityRepository.Delete
             Dim qb = New EntityDeleteQueryBuilder(Manifest, EntityType)
             Using cmd = qb.GetDeleteQuery(ents)
                 ExecuteMultipleNonQuery(cmd)

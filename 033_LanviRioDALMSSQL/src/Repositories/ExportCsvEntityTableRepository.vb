@@ -28,7 +28,7 @@ Namespace Repositories
         ''' Reads until the reader is exhausted and reuses one converter for every row, so a query
         ''' with no rows yields an empty collection rather than Nothing.
         ''' </summary>
-        Public Overrides Function Fill(dr As SqlDataReader) As IEntityCollection(Of ExportCsvEntityTable) Implements IReadRepository(Of ExportCsvEntityTable).Fill
+        Public Overrides Function Fill(dr As SqlDataReader) As IEntityCollection(Of ExportCsvEntityTable)
             Dim resultCollection = New EntityCollection(Of ExportCsvEntityTable)
             Dim converter = New ExportCsvEntityTableResultToEntityConverter(Manifest)
             While dr.Read
@@ -48,7 +48,7 @@ Namespace Repositories
         ''' ExecuteDataReaderSingle reduces the reader result to one ExportCsvEntityTable instead of
         ''' a collection.
         ''' </summary>
-        Public Function GetBy(id As Integer) As ExportCsvEntityTable Implements IReadRepository(Of ExportCsvEntityTable).GetBy
+        Public Function GetBy(id As Integer) As ExportCsvEntityTable Implements IExportCsvEntityTableRepository.GetBy
             Dim qb As New ExportCsvEntityTableSelectQueryBuilder(Manifest)
             Using cmd = qb.GetSelectByIdQuery(id)
                 Return ExecuteDataReaderSingle(cmd)
@@ -58,11 +58,11 @@ Namespace Repositories
         ''' <summary>
         ''' Only the entity's Id is used; the call forwards to the id overload.
         ''' </summary>
-        Public Sub Delete(ent As ExportCsvEntityTable) Implements IWriteRepository(Of ExportCsvEntityTable).Delete
+        Public Sub Delete(ent As ExportCsvEntityTable) Implements IExportCsvEntityTableRepository.Delete
             Delete(ent.Id)
         End Sub
 
-        Public Sub Delete(id As Integer) Implements IWriteRepository(Of ExportCsvEntityTable).Delete
+        Public Sub Delete(id As Integer) Implements IExportCsvEntityTableRepository.Delete
             Dim qb As New ExportCsvEntityTableDeleteQueryBuilder(Manifest)
             Using cmd = qb.GetDeleteQuery(id)
                 ExecuteNonQuery(cmd)
@@ -74,7 +74,7 @@ Namespace Repositories
         ''' the query returns, so if it throws the entity stays new or dirty and a later Save
         ''' repeats the same insert or update.
         ''' </summary>
-        Public Sub Save(ent As ExportCsvEntityTable) Implements IWriteRepository(Of ExportCsvEntityTable).Save
+        Public Sub Save(ent As ExportCsvEntityTable) Implements IExportCsvEntityTableRepository.Save
             If ent.IsNew Then
                 Dim qb As New ExportCsvEntityTableInsertQueryBuilder(Manifest)
                 Using cmd = qb.GetInsertQuery(ent)

@@ -4,7 +4,7 @@ Imports LanviRio.Domain.FieldDefinition
 Imports LanviRio.Domain.FieldAttribute
 Imports LanviRio.DAL.MSSQL.Repositories
 Imports LanviRio.DAL.MSSQL.Helpers
-Imports LangResource = LanviRio.DAL.MSSQL.My.Resources.LangResource
+Imports LangResource = LanviRio.Common.Language.My.Resources.LangResource
 
 Namespace Scheme
 

@@ -6,7 +6,7 @@ Imports System.IO
 Imports LanviRio.DAL.MSSQL.Model
 Imports LanviRio.DAL.MSSQL.Scheme
 Imports LanviRio.Common
-Imports LanviRio.DAL.MSSQL.My.Resources
+Imports LanviRio.Common.Language.My.Resources
 Imports LanviRio.DAL.MSSQL.Repositories
 Imports LanviRio.Domain.Manifest
 
@@ -18,7 +18,7 @@ Namespace Validator
     ''' available through read-only properties.
     ''' </summary>
     Public Class DatabaseValidator
-        Implements IValidatable
+        Implements Domain.IDatabaseValidation
 
         Private _Manifest As IManifest
         ''' <summary>

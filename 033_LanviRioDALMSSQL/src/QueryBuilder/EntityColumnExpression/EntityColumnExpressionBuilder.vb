@@ -66,7 +66,7 @@ Public Class EntityColumnExpressionBuilder
                     ' An enum field's expression is "raw column,alias.value". The raw column
                     ' drives the NULL test, and the looked-up value is what gets shown.
                     If TypeOf cfsf.Field Is EnumFieldDefinition Then
-                        Dim es = ecebi.ColumnColumnExpression.Split(","c, StringSplitOptions.None)
+                        Dim es = ecebi.ColumnColumnExpression.Split({","c}, StringSplitOptions.None)
                         If (es.Count <> 2) Then
                             Throw New Exception("Enum ColumnColumnExpression not as expected")
                         End If
