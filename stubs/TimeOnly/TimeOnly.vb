@@ -23,6 +23,12 @@ Namespace System
             End Get
         End Property
 
+        Public ReadOnly Property Ticks As Long
+            Get
+                Return _ticks
+            End Get
+        End Property
+
         Public ReadOnly Property Hour As Integer
             Get
                 Return ToTimeSpan().Hours
