@@ -1,0 +1,230 @@
+Imports System.ComponentModel
+Imports System.Reflection
+Imports System.Reflection.Emit
+Imports System.Xml
+Imports LanviRio.Common
+Imports LanviRio.Common.Helpers
+Imports LanviRio.Domain
+Imports LanviRio.Domain.Entity
+Imports LanviRio.Domain.FieldDefinition
+Imports LanviRio.Domain.Manifest
+Imports LanviRio.Domain.Summary
+Imports LanviRio.Domain.Toolbar
+Imports LanviRio.Loader.Entity
+Imports LanviRio.UI.Clipboard
+Imports LanviRio.UI.EntityTable.EntityTable
+Imports Xunit
+
+''' <summary>
+''' The shared UI parts as the Viewer uses them, on entities of a small manifest: the entity list
+''' (027) loads, sorts on a header click, selects and reports a column width; the clipboard (031)
+''' copies the view and the details as HTML with the values.
+''' </summary>
+Public Class UiTests
+
+    Private Const EntityXml As String =
+        "<entity name=""Contact"" nameplural=""Contacts"" databasetable=""tbl_contacts"" displaynamefieldid=""3"">" &
+        "<category id=""1"" name=""General"" order=""1""/>" &
+        "<fields>" &
+        "<idfielddefinition id=""1"" name=""Id"" databasecolumn=""id"" order=""1"" categoryid=""1"" defaultcolumnwidth=""50""/>" &
+        "<modifiedfielddefinition id=""2"" name=""Modified"" databasecolumn=""modified"" order=""2"" categoryid=""1"" defaultcolumnwidth=""90""/>" &
+        "<stringfielddefinition id=""3"" name=""Name"" databasecolumn=""name"" order=""3"" categoryid=""1"" defaultcolumnwidth=""90"" defaulttext="""" maxlenght=""50""/>" &
+        "<integerfielddefinition id=""4"" name=""Born"" databasecolumn=""born"" order=""4"" categoryid=""1"" defaultcolumnwidth=""90"" defaultvalue=""1980""/>" &
+        "<colorfielddefinition id=""5"" name=""Colour"" databasecolumn=""colour"" order=""5"" categoryid=""1"" defaultcolumnwidth=""90"" defaultvalue=""-65536""/>" &
+        "<booleanfielddefinition id=""6"" name=""Active"" databasecolumn=""active"" order=""6"" categoryid=""1"" defaultcolumnwidth=""90"" defaultvalue=""true""/>" &
+        "</fields>" &
+        "<summarycontrol id=""1"" order=""1""><fieldcategorysummarytab id=""1"" order=""1"" fieldcategoryid=""1""/><tagssummarytab id=""2"" order=""2""/></summarycontrol>" &
+        "</entity>"
+
+    Private Shared Function NewContacts(manifest As UiManifest) As List(Of DynamicEntityBase)
+        Dim result As New List(Of DynamicEntityBase)
+        For Each c In {("Smith", 1975), ("Adams", 1990), ("Brown", 1960)}
+            Dim ent As DynamicEntityBase = manifest.GetNewEntity()
+            ent.GetType().GetProperty("Id").SetValue(ent, result.Count + 1)
+            ent.GetType().GetProperty("Name").SetValue(ent, c.Item1)
+            ent.GetType().GetProperty("Born").SetValue(ent, c.Item2)
+            result.Add(ent)
+        Next
+        Return result
+    End Function
+
+    Private Shared Sub Mouse(control As Control, method As String, x As Integer, y As Integer)
+        GetType(Control).GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
+    End Sub
+
+    Private Shared Function Names(table As DynamicEntityTable) As String
+        Return String.Join(",", From r As XPTable.Models.Row In table.TableModel.Rows Select CStr(r.Cells(1).Text))
+    End Function
+
+    <Fact>
+    Public Sub EntityListLoadsSortsOnHeaderClickAndSelects()
+        Dim manifest As New UiManifest(EntityXml)
+        Dim contacts As List(Of DynamicEntityBase) = NewContacts(manifest)
+        Using form As New Form With {.Width = 700, .Height = 400}
+            Dim table As New DynamicEntityTable With {.Dock = DockStyle.Fill, .FullRowSelect = True, .MultiSelect = True}
+            form.Controls.Add(table)
+            form.Show()
+            table.Manifest = manifest
+            table.EntityType = manifest.EntityType
+            table.ColumnFields = manifest.EntityDefinition.DefaultColumnsEntityTable
+            table.LoadColumns()
+            table.Entities = contacts
+            table.ExternalTotalCount = contacts.Count
+            table.LoadEntities()
+            Application.DoEvents()
+
+            ' Columns Id, Name, Born, Colour, Active. The rows keep the order the query gave; the
+            ' configured sort (Name ascending) shows on the Name header.
+            Assert.Equal(5, table.ColumnModel.Columns.Count)
+            Assert.Equal("Smith,Adams,Brown", Names(table))
+            Assert.Equal(1, table.SortingColumn)
+            Assert.Equal(SortOrder.Ascending, table.ColumnModel.Columns(1).SortOrder)
+
+            ' A click on the Born header sorts by it, a second click reverses the order.
+            Dim bornX As Integer = table.ColumnModel.Columns(0).Width + table.ColumnModel.Columns(1).Width + 10
+            Dim headerY As Integer = table.HeaderRectangle.Y + 5
+            Mouse(table, "OnMouseDown", bornX, headerY) : Mouse(table, "OnMouseUp", bornX, headerY)
+            Assert.Equal("Brown,Smith,Adams", Names(table))
+            Mouse(table, "OnMouseDown", bornX, headerY) : Mouse(table, "OnMouseUp", bornX, headerY)
+            Assert.Equal("Adams,Smith,Brown", Names(table))
+
+            ' A click on the first row selects its entity.
+            Dim rowY As Integer = table.HeaderRectangle.Bottom + 3
+            Mouse(table, "OnMouseDown", 10, rowY) : Mouse(table, "OnMouseUp", 10, rowY)
+            Assert.Equal("Adams", CStr(table.SelectedEntities.Single().GetType().GetProperty("Name").GetValue(table.SelectedEntities.Single())))
+            Assert.Equal(String.Format(Common.Language.My.Resources.LangResource.Total0Selected1, 3, 1), table.GetTotalAndSelectedItemCountString())
+
+            ' A width change reaches the column info it was built from.
+            Dim changed As EntityListColumnInfo = Nothing
+            AddHandler table.ColumnWidthChanged, Sub(s, e) changed = e.ColumnInfo
+            table.ColumnModel.Columns(2).Width = 123
+            Assert.Equal("Born", changed.Field.Name)
+            Assert.Equal(123, changed.Width)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClipboardCopiesViewAndDetailsAsHtml()
+        Dim manifest As New UiManifest(EntityXml)
+        Dim contacts As List(Of DynamicEntityBase) = NewContacts(manifest)
+        Dim columns = manifest.EntityDefinition.DefaultColumnsEntityTable.Columns
+
+        ' Copy view, as PanEntity does it for the selected entities.
+        Using menu As New ClipboardContextMenu(manifest)
+            menu.ViewColumns = columns
+            menu.Entities = contacts
+            menu.OnCopyViewClick(Nothing, EventArgs.Empty)
+        End Using
+        Dim html As String = ClipboardHtml()
+        Assert.Contains("<td style='border: 1px solid black; border-collapse: collapse;'>Smith</td>", html)
+        Assert.Contains(">1990</td>", html)
+        Assert.Contains("background-color:rgb(255, 0, 0)", html)
+        Assert.Equal(3, CountOf(html, "<tr>"))
+
+        ' Copy details of one entity: a row per field with its name and value.
+        EntityDetailsToClipboardCreator.GetEntityToClipboard(manifest, contacts(1), manifest.EntityDefinition.Fields).ToClipboard()
+        html = ClipboardHtml()
+        Assert.Contains(">Name</td><td style='border: 1px solid black; border-collapse: collapse;'>Adams</td>", html)
+        Assert.Contains(">Born</td><td style='border: 1px solid black; border-collapse: collapse;'>1990</td>", html)
+        Assert.Equal(6, CountOf(html, "<tr>"))
+    End Sub
+
+    ''' <summary>
+    ''' The HTML on the clipboard, checked against the offsets its header gives: the fragment
+    ''' between StartFragment and EndFragment is the table.
+    ''' </summary>
+    Private Shared Function ClipboardHtml() As String
+        Dim data As String = CStr(Clipboard.GetData(DataFormats.Html))
+        Dim bytes As Byte() = Text.Encoding.UTF8.GetBytes(data)
+        Dim offset = Function(name As String) CInt(Text.RegularExpressions.Regex.Match(data, name & ":(\d+)").Groups(1).Value)
+        Dim fragment As String = Text.Encoding.UTF8.GetString(bytes, offset("StartFragment"), offset("EndFragment") - offset("StartFragment"))
+        Assert.StartsWith("<table", fragment)
+        Assert.EndsWith("</table>", fragment)
+        Assert.StartsWith("<html>", Text.Encoding.UTF8.GetString(bytes, offset("StartHTML"), 6))
+        Return fragment
+    End Function
+
+    Private Shared Function CountOf(text As String, part As String) As Integer
+        Return (text.Length - text.Replace(part, String.Empty).Length) \ part.Length
+    End Function
+
+    ''' <summary>
+    ''' A manifest made from the entity XML with the domain's own constructors (fields, default
+    ''' list columns sorted by Name, summary controls); entities come from 005's loaders as
+    ''' EntityManifest builds them.
+    ''' </summary>
+    Private Class UiManifest
+        Implements IManifest
+
+        Private _EntityType As Type
+        Private _EntityCreator As IEntityCreator
+
+        Public Sub New(xml As String)
+            Dim doc As New XmlDocument
+            doc.LoadXml(xml)
+            Dim root As XmlNode = doc.DocumentElement
+            Dim cats As New Dictionary(Of Integer, IFieldCategoryDefinition)
+            Dim category As New FieldCategoryDefinition(root.SelectSingleNode("category"))
+            cats.Add(category.Id, category)
+            Dim fields As New Dictionary(Of String, IBaseFieldDefinition)
+            For Each n As XmlNode In root.SelectSingleNode("fields").ChildNodes
+                Dim f As IBaseFieldDefinition
+                Select Case n.Name
+                    Case "idfielddefinition" : f = New IdFieldDefinition(n, cats)
+                    Case "modifiedfielddefinition" : f = New ModifiedFieldDefinition(n, cats)
+                    Case "stringfielddefinition" : f = New StringFieldDefinition(n, cats)
+                    Case "integerfielddefinition" : f = New IntegerFieldDefinition(n, cats)
+                    Case "colorfielddefinition" : f = New ColorFieldDefinition(n, cats)
+                    Case Else : f = New BooleanFieldDefinition(n, cats)
+                End Select
+                fields.Add(f.Name, f)
+            Next
+            Dim listColumns As New List(Of EntityListColumnInfo)
+            For Each name In {"Id", "Name", "Born", "Colour", "Active"}
+                listColumns.Add(New EntityListColumnInfo(listColumns.Count + 1, fields(name), 80))
+            Next
+            Dim defaultColumns As New EntityListColumnCollectionStatic(listColumns, listColumns(1), ListSortDirection.Ascending, 0)
+            Dim summaries As New List(Of ISummaryControl)
+            For Each n As XmlNode In root.SelectNodes("summarycontrol")
+                summaries.Add(New SummaryControl(n, cats, fields))
+            Next
+            EntityDefinition = New EntityDefinition.EntityDefinition(root, fields.Values.ToList(), cats.Values.ToList(), defaultColumns,
+                                                                    New List(Of EntityAction.IEntityActionDefinition), summaries)
+            GetNewEntity()
+        End Sub
+
+        Public Function GetNewEntity() As DynamicEntityBase Implements IManifest.GetNewEntity
+            If _EntityType Is Nothing Then
+                _EntityType = New EntityLoader(Me).GetEntityType()
+                Dim creatorType As Type = New EntityCreatorLoader(Me, _EntityType).GetEntityCreatorType()
+                _EntityCreator = CType(Activator.CreateInstance(creatorType), IEntityCreator)
+            End If
+            Return _EntityCreator.GetNew()
+        End Function
+
+        Public ReadOnly Property EntityDefinition As EntityDefinition.EntityDefinition Implements IManifest.EntityDefinition
+        Public ReadOnly Property ModuleBuilder As ModuleBuilder = New ModuleBuilderHelper().GetModuleBuilder() Implements IManifest.ModuleBuilder
+        Public ReadOnly Property EnumLists As IEnumerable(Of EnumFieldList) = New List(Of EnumFieldList) Implements IManifest.EnumLists
+        Public ReadOnly Property EntityType As Type Implements IManifest.EntityType
+            Get
+                Return _EntityType
+            End Get
+        End Property
+        Public ReadOnly Property DynamicObjectCache As New Dictionary(Of String, Object) Implements IManifest.DynamicObjectCache
+        Public ReadOnly Property Info As IManifestInfo = New ManifestInfo() Implements IManifest.Info
+        Public ReadOnly Property MaximumEntitiesView As Integer = 10000 Implements IManifest.MaximumEntitiesView
+        Public ReadOnly Property MaximumEntitiesNonView As Integer = 50000 Implements IManifest.MaximumEntitiesNonView
+        Public ReadOnly Property EntityFormType As Type Implements IManifest.EntityFormType
+        Public ReadOnly Property MainFormToolbarItems As IEnumerable(Of IToolbarControlDefinition) = New List(Of IToolbarControlDefinition) Implements IManifest.MainFormToolbarItems
+        Public ReadOnly Property DatabaseConnection As IDatabaseConnection Implements IManifestBase.DatabaseConnection
+        Public ReadOnly Property Id As Guid = Guid.NewGuid() Implements IManifestBase.Id
+        Public ReadOnly Property SchemeVersionRequiredByApp As Integer Implements IManifestBase.SchemeVersionRequiredByApp
+        Public ReadOnly Property SchemeVersion As Integer Implements IManifestBase.SchemeVersion
+        Public ReadOnly Property ManifestRawContents As String Implements IManifestBase.ManifestRawContents
+
+        Public Sub Validate(validationresult As ValidationResult) Implements IManifest.Validate
+            EntityDefinition.Validate(validationresult)
+        End Sub
+    End Class
+
+End Class
