@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.Export.MassEmail.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to BCC.
         '''</summary>
-        Friend Shared ReadOnly Property BCC() As String
+        Friend ReadOnly Property BCC() As String
             Get
                 Return ResourceManager.GetString("BCC", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to CC.
         '''</summary>
-        Friend Shared ReadOnly Property CC() As String
+        Friend ReadOnly Property CC() As String
             Get
                 Return ResourceManager.GetString("CC", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Could not find e-mail application with id {0}.
         '''</summary>
-        Friend Shared ReadOnly Property CouldNotFindEmailApplicationWithId0() As String
+        Friend ReadOnly Property CouldNotFindEmailApplicationWithId0() As String
             Get
                 Return ResourceManager.GetString("CouldNotFindEmailApplicationWithId0", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete this e-mail application?.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteThisEmailApplication() As String
+        Friend ReadOnly Property DoYouWantToDeleteThisEmailApplication() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteThisEmailApplication", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to E-mail.
         '''</summary>
-        Friend Shared ReadOnly Property Email() As String
+        Friend ReadOnly Property Email() As String
             Get
                 Return ResourceManager.GetString("Email", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Google g mail web application.
         '''</summary>
-        Friend Shared ReadOnly Property GoogleGMailWebApplication() As String
+        Friend ReadOnly Property GoogleGMailWebApplication() As String
             Get
                 Return ResourceManager.GetString("GoogleGMailWebApplication", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Mass e-mail.
         '''</summary>
-        Friend Shared ReadOnly Property MassEmail() As String
+        Friend ReadOnly Property MassEmail() As String
             Get
                 Return ResourceManager.GetString("MassEmail", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Mass e-mail multiple entities.
         '''</summary>
-        Friend Shared ReadOnly Property MassEmailMultipleEntities() As String
+        Friend ReadOnly Property MassEmailMultipleEntities() As String
             Get
                 Return ResourceManager.GetString("MassEmailMultipleEntities", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Message.
         '''</summary>
-        Friend Shared ReadOnly Property Message() As String
+        Friend ReadOnly Property Message() As String
             Get
                 Return ResourceManager.GetString("Message", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No entities provided. Export will be aborted.
         '''</summary>
-        Friend Shared ReadOnly Property NoEntitiesProvidedExportWillBeAborted() As String
+        Friend ReadOnly Property NoEntitiesProvidedExportWillBeAborted() As String
             Get
                 Return ResourceManager.GetString("NoEntitiesProvidedExportWillBeAborted", resourceCulture)
             End Get
@@ -148,7 +144,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Question.
         '''</summary>
-        Friend Shared ReadOnly Property Question() As String
+        Friend ReadOnly Property Question() As String
             Get
                 Return ResourceManager.GetString("Question", resourceCulture)
             End Get
@@ -157,7 +153,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Report not found.
         '''</summary>
-        Friend Shared ReadOnly Property ReportNotFound() As String
+        Friend ReadOnly Property ReportNotFound() As String
             Get
                 Return ResourceManager.GetString("ReportNotFound", resourceCulture)
             End Get
@@ -166,7 +162,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to The e-mail application is no longer present in the database.
         '''</summary>
-        Friend Shared ReadOnly Property TheEmailApplicationIsNoLongerPresentInTheDatabase() As String
+        Friend ReadOnly Property TheEmailApplicationIsNoLongerPresentInTheDatabase() As String
             Get
                 Return ResourceManager.GetString("TheEmailApplicationIsNoLongerPresentInTheDatabase", resourceCulture)
             End Get
@@ -175,7 +171,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Windows default e-mail application.
         '''</summary>
-        Friend Shared ReadOnly Property WindowsDefaultEmailApplication() As String
+        Friend ReadOnly Property WindowsDefaultEmailApplication() As String
             Get
                 Return ResourceManager.GetString("WindowsDefaultEmailApplication", resourceCulture)
             End Get
@@ -184,7 +180,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error.
         '''</summary>
-        Friend Shared ReadOnly Property _Error() As String
+        Friend ReadOnly Property _Error() As String
             Get
                 Return ResourceManager.GetString("Error", resourceCulture)
             End Get
@@ -193,10 +189,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to To.
         '''</summary>
-        Friend Shared ReadOnly Property _To() As String
+        Friend ReadOnly Property _To() As String
             Get
                 Return ResourceManager.GetString("To", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
