@@ -15,23 +15,19 @@ Namespace LanviRio.Common.Language.My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Public Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Public Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Public ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.Common.Language.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Public Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to An error occurred during printing.
         '''</summary>
-        Public Shared ReadOnly Property AnErrorOccuredDuringPrinting() As String
+        Public ReadOnly Property AnErrorOccuredDuringPrinting() As String
             Get
                 Return ResourceManager.GetString("AnErrorOccuredDuringPrinting", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Ascending.
         '''</summary>
-        Public Shared ReadOnly Property Ascending() As String
+        Public ReadOnly Property Ascending() As String
             Get
                 Return ResourceManager.GetString("Ascending", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to At least one field mapping is required to start the import.
         '''</summary>
-        Public Shared ReadOnly Property AtLeastOneFieldMappingIsRequiredToStartTheImport() As String
+        Public ReadOnly Property AtLeastOneFieldMappingIsRequiredToStartTheImport() As String
             Get
                 Return ResourceManager.GetString("AtLeastOneFieldMappingIsRequiredToStartTheImport", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Automatic.
         '''</summary>
-        Public Shared ReadOnly Property Automatic() As String
+        Public ReadOnly Property Automatic() As String
             Get
                 Return ResourceManager.GetString("Automatic", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Cannot launch editor application executable file not found.
         '''</summary>
-        Public Shared ReadOnly Property CannotLanuchEditorApplicationExecutableFileNotFound() As String
+        Public ReadOnly Property CannotLanuchEditorApplicationExecutableFileNotFound() As String
             Get
                 Return ResourceManager.GetString("CannotLanuchEditorApplicationExecutableFileNotFound", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Check network connectivity.
         '''</summary>
-        Public Shared ReadOnly Property CheckNetworkConnectivity() As String
+        Public ReadOnly Property CheckNetworkConnectivity() As String
             Get
                 Return ResourceManager.GetString("CheckNetworkConnectivity", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Check user account permissions on SQL server.
         '''</summary>
-        Public Shared ReadOnly Property CheckUserAccountPermissionsOnSQLServer() As String
+        Public ReadOnly Property CheckUserAccountPermissionsOnSQLServer() As String
             Get
                 Return ResourceManager.GetString("CheckUserAccountPermissionsOnSQLServer", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Copy.
         '''</summary>
-        Public Shared ReadOnly Property Copy() As String
+        Public ReadOnly Property Copy() As String
             Get
                 Return ResourceManager.GetString("Copy", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Copy view.
         '''</summary>
-        Public Shared ReadOnly Property CopyView() As String
+        Public ReadOnly Property CopyView() As String
             Get
                 Return ResourceManager.GetString("CopyView", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Could not find entitylabelsheet with id {0}.
         '''</summary>
-        Public Shared ReadOnly Property CouldNotFindEntitylabelsheetWithId0() As String
+        Public ReadOnly Property CouldNotFindEntitylabelsheetWithId0() As String
             Get
                 Return ResourceManager.GetString("CouldNotFindEntitylabelsheetWithId0", resourceCulture)
             End Get
@@ -148,7 +144,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Could not find printer on this computer {0}. Check pre configured printer settings in labelsheet.
         '''</summary>
-        Public Shared ReadOnly Property CouldNotFindPrinterOnThisComputer0CheckPreConfiguredPrinterSettingsInLabelsheet() As String
+        Public ReadOnly Property CouldNotFindPrinterOnThisComputer0CheckPreConfiguredPrinterSettingsInLabelsheet() As String
             Get
                 Return ResourceManager.GetString("CouldNotFindPrinterOnThisComputer0CheckPreConfiguredPrinterSettingsInLabelsheet", resourceCulture)
             End Get
@@ -157,7 +153,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Custom.
         '''</summary>
-        Public Shared ReadOnly Property Custom() As String
+        Public ReadOnly Property Custom() As String
             Get
                 Return ResourceManager.GetString("Custom", resourceCulture)
             End Get
@@ -166,7 +162,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Dark.
         '''</summary>
-        Public Shared ReadOnly Property Dark() As String
+        Public ReadOnly Property Dark() As String
             Get
                 Return ResourceManager.GetString("Dark", resourceCulture)
             End Get
@@ -175,7 +171,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database already exists. Choose a file location that does not exist yet.
         '''</summary>
-        Public Shared ReadOnly Property DatabaseAlreadyExistsChooseAFileLocationThatDoesNotExistYet() As String
+        Public ReadOnly Property DatabaseAlreadyExistsChooseAFileLocationThatDoesNotExistYet() As String
             Get
                 Return ResourceManager.GetString("DatabaseAlreadyExistsChooseAFileLocationThatDoesNotExistYet", resourceCulture)
             End Get
@@ -184,7 +180,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database file does not exist.
         '''</summary>
-        Public Shared ReadOnly Property DatabaseFileDoesNotExist() As String
+        Public ReadOnly Property DatabaseFileDoesNotExist() As String
             Get
                 Return ResourceManager.GetString("DatabaseFileDoesNotExist", resourceCulture)
             End Get
@@ -193,7 +189,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database file exists.
         '''</summary>
-        Public Shared ReadOnly Property DatabaseFileExists() As String
+        Public ReadOnly Property DatabaseFileExists() As String
             Get
                 Return ResourceManager.GetString("DatabaseFileExists", resourceCulture)
             End Get
@@ -202,7 +198,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database file has correct extension.
         '''</summary>
-        Public Shared ReadOnly Property DatabaseFileHasCorrectExtension() As String
+        Public ReadOnly Property DatabaseFileHasCorrectExtension() As String
             Get
                 Return ResourceManager.GetString("DatabaseFileHasCorrectExtension", resourceCulture)
             End Get
@@ -211,7 +207,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Descending.
         '''</summary>
-        Public Shared ReadOnly Property Descending() As String
+        Public ReadOnly Property Descending() As String
             Get
                 Return ResourceManager.GetString("Descending", resourceCulture)
             End Get
@@ -220,7 +216,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete enumeration {0}? This action cannot be undone.
         '''</summary>
-        Public Shared ReadOnly Property DoYouWantToDeleteEnumeration0ThisActionCannotBeUndone() As String
+        Public ReadOnly Property DoYouWantToDeleteEnumeration0ThisActionCannotBeUndone() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteEnumeration0ThisActionCannotBeUndone", resourceCulture)
             End Get
@@ -229,7 +225,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete tab {0}? This action cannot be undone.
         '''</summary>
-        Public Shared ReadOnly Property DoYouWantToDeleteTab0ThisActionCannotBeUndone() As String
+        Public ReadOnly Property DoYouWantToDeleteTab0ThisActionCannotBeUndone() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteTab0ThisActionCannotBeUndone", resourceCulture)
             End Get
@@ -238,7 +234,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete tabcontrol? All underlying tabs will be deleted as well. This action cannot be undone.
         '''</summary>
-        Public Shared ReadOnly Property DoYouWantToDeleteTabcontrolAllUnderlyingTabsWillBeDeletedAsWellThisActionCannotBeUndone() As String
+        Public ReadOnly Property DoYouWantToDeleteTabcontrolAllUnderlyingTabsWillBeDeletedAsWellThisActionCannotBeUndone() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteTabcontrolAllUnderlyingTabsWillBeDeletedAsWellThisActionCannotBeUndone", resourceCulture)
             End Get
@@ -247,7 +243,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete this report?.
         '''</summary>
-        Public Shared ReadOnly Property DoYouWantToDeleteThisReport() As String
+        Public ReadOnly Property DoYouWantToDeleteThisReport() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteThisReport", resourceCulture)
             End Get
@@ -256,7 +252,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete this table?.
         '''</summary>
-        Public Shared ReadOnly Property DoYouWantToDeleteThisTable() As String
+        Public ReadOnly Property DoYouWantToDeleteThisTable() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteThisTable", resourceCulture)
             End Get
@@ -265,7 +261,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to open the database again {0}?.
         '''</summary>
-        Public Shared ReadOnly Property DoYouWantToOpenTheDatabaseAgain0() As String
+        Public ReadOnly Property DoYouWantToOpenTheDatabaseAgain0() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToOpenTheDatabaseAgain0", resourceCulture)
             End Get
@@ -274,7 +270,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Dynamic.
         '''</summary>
-        Public Shared ReadOnly Property Dynamic() As String
+        Public ReadOnly Property Dynamic() As String
             Get
                 Return ResourceManager.GetString("Dynamic", resourceCulture)
             End Get
@@ -283,7 +279,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Dynamic entity database table does not exist.
         '''</summary>
-        Public Shared ReadOnly Property DynamicEntityDatabaseTableDoesNotExist() As String
+        Public ReadOnly Property DynamicEntityDatabaseTableDoesNotExist() As String
             Get
                 Return ResourceManager.GetString("DynamicEntityDatabaseTableDoesNotExist", resourceCulture)
             End Get
@@ -292,7 +288,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Entity default columns.
         '''</summary>
-        Public Shared ReadOnly Property EntityDefaultColumns() As String
+        Public ReadOnly Property EntityDefaultColumns() As String
             Get
                 Return ResourceManager.GetString("EntityDefaultColumns", resourceCulture)
             End Get
@@ -301,7 +297,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Entity field {0} with column name {1} does not have a correct foreign key constraint with enum table {2} ({3}).
         '''</summary>
-        Public Shared ReadOnly Property EntityField0WithColumnName1DoesNotHaveCorrectForeignKeyConstraintWithEnumTable23() As String
+        Public ReadOnly Property EntityField0WithColumnName1DoesNotHaveCorrectForeignKeyConstraintWithEnumTable23() As String
             Get
                 Return ResourceManager.GetString("EntityField0WithColumnName1DoesNotHaveCorrectForeignKeyConstraintWithEnumTable23", resourceCulture)
             End Get
@@ -310,7 +306,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Entity field {0} with column name {1} not present in dynamic entity table.
         '''</summary>
-        Public Shared ReadOnly Property EntityField0WithColumnName1NotPresentInDynamicEntityTable() As String
+        Public ReadOnly Property EntityField0WithColumnName1NotPresentInDynamicEntityTable() As String
             Get
                 Return ResourceManager.GetString("EntityField0WithColumnName1NotPresentInDynamicEntityTable", resourceCulture)
             End Get
@@ -319,7 +315,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Entitylabelsheet not found.
         '''</summary>
-        Public Shared ReadOnly Property EntitylabelsheetNotFound() As String
+        Public ReadOnly Property EntitylabelsheetNotFound() As String
             Get
                 Return ResourceManager.GetString("EntitylabelsheetNotFound", resourceCulture)
             End Get
@@ -328,7 +324,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Enum database table {0} column count not valid.
         '''</summary>
-        Public Shared ReadOnly Property EnumDatabaseTable0ColumnCountNotValid() As String
+        Public ReadOnly Property EnumDatabaseTable0ColumnCountNotValid() As String
             Get
                 Return ResourceManager.GetString("EnumDatabaseTable0ColumnCountNotValid", resourceCulture)
             End Get
@@ -337,7 +333,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Enum database table {0} column ID not valid.
         '''</summary>
-        Public Shared ReadOnly Property EnumDatabaseTable0ColumnIDNotValid() As String
+        Public ReadOnly Property EnumDatabaseTable0ColumnIDNotValid() As String
             Get
                 Return ResourceManager.GetString("EnumDatabaseTable0ColumnIDNotValid", resourceCulture)
             End Get
@@ -346,7 +342,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Enum database table {0} column VALUE not valid.
         '''</summary>
-        Public Shared ReadOnly Property EnumDatabaseTable0ColumnVALUENotValid() As String
+        Public ReadOnly Property EnumDatabaseTable0ColumnVALUENotValid() As String
             Get
                 Return ResourceManager.GetString("EnumDatabaseTable0ColumnVALUENotValid", resourceCulture)
             End Get
@@ -355,7 +351,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Enum database table {0} does not exist.
         '''</summary>
-        Public Shared ReadOnly Property EnumDatabaseTable0DoesNotExist() As String
+        Public ReadOnly Property EnumDatabaseTable0DoesNotExist() As String
             Get
                 Return ResourceManager.GetString("EnumDatabaseTable0DoesNotExist", resourceCulture)
             End Get
@@ -364,7 +360,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Enum database table {0} item {1} ({2}) does not match with manifest item {3} ({4}), list index {5}.
         '''</summary>
-        Public Shared ReadOnly Property EnumDatabaseTable0Item12DoesNotMatchWithManifestItem34ListIdex5() As String
+        Public ReadOnly Property EnumDatabaseTable0Item12DoesNotMatchWithManifestItem34ListIdex5() As String
             Get
                 Return ResourceManager.GetString("EnumDatabaseTable0Item12DoesNotMatchWithManifestItem34ListIdex5", resourceCulture)
             End Get
@@ -373,7 +369,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Enum database table {0} item count {1} does not match with manifest count {2}.
         '''</summary>
-        Public Shared ReadOnly Property EnumDatabaseTable0ItemCount1DoesNotMatchWithManifestCount2() As String
+        Public ReadOnly Property EnumDatabaseTable0ItemCount1DoesNotMatchWithManifestCount2() As String
             Get
                 Return ResourceManager.GetString("EnumDatabaseTable0ItemCount1DoesNotMatchWithManifestCount2", resourceCulture)
             End Get
@@ -382,7 +378,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Excel export.
         '''</summary>
-        Public Shared ReadOnly Property ExcelExport() As String
+        Public ReadOnly Property ExcelExport() As String
             Get
                 Return ResourceManager.GetString("ExcelExport", resourceCulture)
             End Get
@@ -391,7 +387,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Failed to send e-mail to {0}.
         '''</summary>
-        Public Shared ReadOnly Property FailedToSendEmailTo0() As String
+        Public ReadOnly Property FailedToSendEmailTo0() As String
             Get
                 Return ResourceManager.GetString("FailedToSendEmailTo0", resourceCulture)
             End Get
@@ -400,7 +396,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Failure during caching result to entity converter.
         '''</summary>
-        Public Shared ReadOnly Property FailureDuringCachingResultToEntityConverter() As String
+        Public ReadOnly Property FailureDuringCachingResultToEntityConverter() As String
             Get
                 Return ResourceManager.GetString("FailureDuringCachingResultToEntityConverter", resourceCulture)
             End Get
@@ -409,7 +405,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to General.
         '''</summary>
-        Public Shared ReadOnly Property General() As String
+        Public ReadOnly Property General() As String
             Get
                 Return ResourceManager.GetString("General", resourceCulture)
             End Get
@@ -418,7 +414,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Images.
         '''</summary>
-        Public Shared ReadOnly Property Images() As String
+        Public ReadOnly Property Images() As String
             Get
                 Return ResourceManager.GetString("Images", resourceCulture)
             End Get
@@ -427,7 +423,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Import.
         '''</summary>
-        Public Shared ReadOnly Property Import() As String
+        Public ReadOnly Property Import() As String
             Get
                 Return ResourceManager.GetString("Import", resourceCulture)
             End Get
@@ -436,7 +432,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Label sheet.
         '''</summary>
-        Public Shared ReadOnly Property LabelSheet() As String
+        Public ReadOnly Property LabelSheet() As String
             Get
                 Return ResourceManager.GetString("LabelSheet", resourceCulture)
             End Get
@@ -445,7 +441,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Light default.
         '''</summary>
-        Public Shared ReadOnly Property LightDefault() As String
+        Public ReadOnly Property LightDefault() As String
             Get
                 Return ResourceManager.GetString("LightDefault", resourceCulture)
             End Get
@@ -454,7 +450,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to MSSQL.
         '''</summary>
-        Public Shared ReadOnly Property MSSQL() As String
+        Public ReadOnly Property MSSQL() As String
             Get
                 Return ResourceManager.GetString("MSSQL", resourceCulture)
             End Get
@@ -463,7 +459,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest XML checksum failure database has been tampered with.
         '''</summary>
-        Public Shared ReadOnly Property ManifestXMLChecksumFailureDatabaseHasBeenTamperedWith() As String
+        Public ReadOnly Property ManifestXMLChecksumFailureDatabaseHasBeenTamperedWith() As String
             Get
                 Return ResourceManager.GetString("ManifestXMLChecksumFailureDatabaseHasBeenTamperedWith", resourceCulture)
             End Get
@@ -472,7 +468,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Message.
         '''</summary>
-        Public Shared ReadOnly Property Message() As String
+        Public ReadOnly Property Message() As String
             Get
                 Return ResourceManager.GetString("Message", resourceCulture)
             End Get
@@ -481,7 +477,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My CSV export.
         '''</summary>
-        Public Shared ReadOnly Property MyCsvExport() As String
+        Public ReadOnly Property MyCsvExport() As String
             Get
                 Return ResourceManager.GetString("MyCsvExport", resourceCulture)
             End Get
@@ -490,7 +486,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My database.
         '''</summary>
-        Public Shared ReadOnly Property MyDatabase() As String
+        Public ReadOnly Property MyDatabase() As String
             Get
                 Return ResourceManager.GetString("MyDatabase", resourceCulture)
             End Get
@@ -499,7 +495,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to NA.
         '''</summary>
-        Public Shared ReadOnly Property NA() As String
+        Public ReadOnly Property NA() As String
             Get
                 Return ResourceManager.GetString("NA", resourceCulture)
             End Get
@@ -508,7 +504,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New container.
         '''</summary>
-        Public Shared ReadOnly Property NewContainer() As String
+        Public ReadOnly Property NewContainer() As String
             Get
                 Return ResourceManager.GetString("NewContainer", resourceCulture)
             End Get
@@ -517,7 +513,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No data present.
         '''</summary>
-        Public Shared ReadOnly Property NoDataPresent() As String
+        Public ReadOnly Property NoDataPresent() As String
             Get
                 Return ResourceManager.GetString("NoDataPresent", resourceCulture)
             End Get
@@ -526,7 +522,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No e-mail address supplied for {0}.
         '''</summary>
-        Public Shared ReadOnly Property NoEmailAddressSuppliedFor0() As String
+        Public ReadOnly Property NoEmailAddressSuppliedFor0() As String
             Get
                 Return ResourceManager.GetString("NoEmailAddressSuppliedFor0", resourceCulture)
             End Get
@@ -535,7 +531,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No entities provided. Export will be aborted.
         '''</summary>
-        Public Shared ReadOnly Property NoEntitiesProvidedExportWillBeAborted() As String
+        Public ReadOnly Property NoEntitiesProvidedExportWillBeAborted() As String
             Get
                 Return ResourceManager.GetString("NoEntitiesProvidedExportWillBeAborted", resourceCulture)
             End Get
@@ -544,7 +540,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No file path provided.
         '''</summary>
-        Public Shared ReadOnly Property NoFilePathProvided() As String
+        Public ReadOnly Property NoFilePathProvided() As String
             Get
                 Return ResourceManager.GetString("NoFilePathProvided", resourceCulture)
             End Get
@@ -553,7 +549,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No items present.
         '''</summary>
-        Public Shared ReadOnly Property NoItemsPresent() As String
+        Public ReadOnly Property NoItemsPresent() As String
             Get
                 Return ResourceManager.GetString("NoItemsPresent", resourceCulture)
             End Get
@@ -562,7 +558,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Not all required items are present data source initial catalog integrated security.
         '''</summary>
-        Public Shared ReadOnly Property NotAllRequiredItemsArePresentDataSourceInitialCatalogIntegratedSecurity() As String
+        Public ReadOnly Property NotAllRequiredItemsArePresentDataSourceInitialCatalogIntegratedSecurity() As String
             Get
                 Return ResourceManager.GetString("NotAllRequiredItemsArePresentDataSourceInitialCatalogIntegratedSecurity", resourceCulture)
             End Get
@@ -571,7 +567,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Opening labelsheet container.
         '''</summary>
-        Public Shared ReadOnly Property OpeningLabelsheetContainer() As String
+        Public ReadOnly Property OpeningLabelsheetContainer() As String
             Get
                 Return ResourceManager.GetString("OpeningLabelsheetContainer", resourceCulture)
             End Get
@@ -580,7 +576,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Pattern.
         '''</summary>
-        Public Shared ReadOnly Property Pattern() As String
+        Public ReadOnly Property Pattern() As String
             Get
                 Return ResourceManager.GetString("Pattern", resourceCulture)
             End Get
@@ -589,7 +585,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Print multiple entities on label sheets.
         '''</summary>
-        Public Shared ReadOnly Property PrintMultipleEntitiesOnLabelSheets() As String
+        Public ReadOnly Property PrintMultipleEntitiesOnLabelSheets() As String
             Get
                 Return ResourceManager.GetString("PrintMultipleEntitiesOnLabelSheets", resourceCulture)
             End Get
@@ -598,7 +594,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Printer was found on this computer {0} could not find paper within the printer {1}. Check pre configured printer settings in labelsheet.
         '''</summary>
-        Public Shared ReadOnly Property PrinterWasFoundOnThisComputer0CouldNotFindPaperWithinThePrinter1CheckPreConfiguredPrinterSettingsInLabelsheet() As String
+        Public ReadOnly Property PrinterWasFoundOnThisComputer0CouldNotFindPaperWithinThePrinter1CheckPreConfiguredPrinterSettingsInLabelsheet() As String
             Get
                 Return ResourceManager.GetString("PrinterWasFoundOnThisComputer0CouldNotFindPaperWithinThePrinter1CheckPreConfiguredPrinterSettingsInLabelsheet", resourceCulture)
             End Get
@@ -607,7 +603,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Printing.
         '''</summary>
-        Public Shared ReadOnly Property Printing() As String
+        Public ReadOnly Property Printing() As String
             Get
                 Return ResourceManager.GetString("Printing", resourceCulture)
             End Get
@@ -616,7 +612,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property column field is not set.
         '''</summary>
-        Public Shared ReadOnly Property PropertyColumnFieldIsNotSet() As String
+        Public ReadOnly Property PropertyColumnFieldIsNotSet() As String
             Get
                 Return ResourceManager.GetString("PropertyColumnFieldIsNotSet", resourceCulture)
             End Get
@@ -625,7 +621,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property Columns must contain at least 1 default column.
         '''</summary>
-        Public Shared ReadOnly Property PropertyColumnsMustContainAtLeast1DefaultColumn() As String
+        Public ReadOnly Property PropertyColumnsMustContainAtLeast1DefaultColumn() As String
             Get
                 Return ResourceManager.GetString("PropertyColumnsMustContainAtLeast1DefaultColumn", resourceCulture)
             End Get
@@ -634,7 +630,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property plugin name is empty.
         '''</summary>
-        Public Shared ReadOnly Property PropertyPluginNameIsEmpty() As String
+        Public ReadOnly Property PropertyPluginNameIsEmpty() As String
             Get
                 Return ResourceManager.GetString("PropertyPluginNameIsEmpty", resourceCulture)
             End Get
@@ -643,7 +639,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property RowHeight cannot be less than {0}.
         '''</summary>
-        Public Shared ReadOnly Property PropertyRowHeightCannotBeLesThan0() As String
+        Public ReadOnly Property PropertyRowHeightCannotBeLesThan0() As String
             Get
                 Return ResourceManager.GetString("PropertyRowHeightCannotBeLesThan0", resourceCulture)
             End Get
@@ -652,7 +648,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property sort column is not part of columns collection.
         '''</summary>
-        Public Shared ReadOnly Property PropertySortColumnIsNotPartOfColumnsCollection() As String
+        Public ReadOnly Property PropertySortColumnIsNotPartOfColumnsCollection() As String
             Get
                 Return ResourceManager.GetString("PropertySortColumnIsNotPartOfColumnsCollection", resourceCulture)
             End Get
@@ -661,7 +657,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property sort column is not set.
         '''</summary>
-        Public Shared ReadOnly Property PropertySortColumnIsNotSet() As String
+        Public ReadOnly Property PropertySortColumnIsNotSet() As String
             Get
                 Return ResourceManager.GetString("PropertySortColumnIsNotSet", resourceCulture)
             End Get
@@ -670,7 +666,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Provided path has invalid extension.
         '''</summary>
-        Public Shared ReadOnly Property ProvidedPathHasInvalidExtension() As String
+        Public ReadOnly Property ProvidedPathHasInvalidExtension() As String
             Get
                 Return ResourceManager.GetString("ProvidedPathHasInvalidExtension", resourceCulture)
             End Get
@@ -679,7 +675,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Question.
         '''</summary>
-        Public Shared ReadOnly Property Question() As String
+        Public ReadOnly Property Question() As String
             Get
                 Return ResourceManager.GetString("Question", resourceCulture)
             End Get
@@ -688,7 +684,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Reporting.
         '''</summary>
-        Public Shared ReadOnly Property Reporting() As String
+        Public ReadOnly Property Reporting() As String
             Get
                 Return ResourceManager.GetString("Reporting", resourceCulture)
             End Get
@@ -697,7 +693,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to SMTP mass e-mail.
         '''</summary>
-        Public Shared ReadOnly Property SMTPMassEmail() As String
+        Public ReadOnly Property SMTPMassEmail() As String
             Get
                 Return ResourceManager.GetString("SMTPMassEmail", resourceCulture)
             End Get
@@ -706,7 +702,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to SQLite.
         '''</summary>
-        Public Shared ReadOnly Property SQLite() As String
+        Public ReadOnly Property SQLite() As String
             Get
                 Return ResourceManager.GetString("SQLite", resourceCulture)
             End Get
@@ -715,7 +711,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Select picture from disk.
         '''</summary>
-        Public Shared ReadOnly Property SelectPictureFromDisk() As String
+        Public ReadOnly Property SelectPictureFromDisk() As String
             Get
                 Return ResourceManager.GetString("SelectPictureFromDisk", resourceCulture)
             End Get
@@ -724,7 +720,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Size.
         '''</summary>
-        Public Shared ReadOnly Property Size() As String
+        Public ReadOnly Property Size() As String
             Get
                 Return ResourceManager.GetString("Size", resourceCulture)
             End Get
@@ -733,7 +729,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Sort order ascending.
         '''</summary>
-        Public Shared ReadOnly Property SortOrderAscending() As String
+        Public ReadOnly Property SortOrderAscending() As String
             Get
                 Return ResourceManager.GetString("SortOrderAscending", resourceCulture)
             End Get
@@ -742,7 +738,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Sort order descending.
         '''</summary>
-        Public Shared ReadOnly Property SortOrderDescending() As String
+        Public ReadOnly Property SortOrderDescending() As String
             Get
                 Return ResourceManager.GetString("SortOrderDescending", resourceCulture)
             End Get
@@ -751,7 +747,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Started altering database.
         '''</summary>
-        Public Shared ReadOnly Property StartedAlteringDatabase() As String
+        Public ReadOnly Property StartedAlteringDatabase() As String
             Get
                 Return ResourceManager.GetString("StartedAlteringDatabase", resourceCulture)
             End Get
@@ -760,7 +756,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Static text.
         '''</summary>
-        Public Shared ReadOnly Property StaticText() As String
+        Public ReadOnly Property StaticText() As String
             Get
                 Return ResourceManager.GetString("StaticText", resourceCulture)
             End Get
@@ -769,7 +765,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully altered database.
         '''</summary>
-        Public Shared ReadOnly Property SuccesfullyAlteredDatabase() As String
+        Public ReadOnly Property SuccesfullyAlteredDatabase() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyAlteredDatabase", resourceCulture)
             End Get
@@ -778,7 +774,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully cached result to entity converter.
         '''</summary>
-        Public Shared ReadOnly Property SuccesfullyCachedResultToEntityConverter() As String
+        Public ReadOnly Property SuccesfullyCachedResultToEntityConverter() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCachedResultToEntityConverter", resourceCulture)
             End Get
@@ -787,7 +783,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully checked field id integrity in database data.
         '''</summary>
-        Public Shared ReadOnly Property SuccesfullyCheckedFieldIdIntegrityInDatabaseData() As String
+        Public ReadOnly Property SuccesfullyCheckedFieldIdIntegrityInDatabaseData() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCheckedFieldIdIntegrityInDatabaseData", resourceCulture)
             End Get
@@ -796,7 +792,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully checked manifest XML checksum.
         '''</summary>
-        Public Shared ReadOnly Property SuccesfullyCheckedManifestXMLChecksum() As String
+        Public ReadOnly Property SuccesfullyCheckedManifestXMLChecksum() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCheckedManifestXMLChecksum", resourceCulture)
             End Get
@@ -805,7 +801,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully created database connection object.
         '''</summary>
-        Public Shared ReadOnly Property SuccesfullyCreatedDatabaseConnectionObject() As String
+        Public ReadOnly Property SuccesfullyCreatedDatabaseConnectionObject() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCreatedDatabaseConnectionObject", resourceCulture)
             End Get
@@ -814,7 +810,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully created file info object from path.
         '''</summary>
-        Public Shared ReadOnly Property SuccesfullyCreatedFileInfoObjectFromPath() As String
+        Public ReadOnly Property SuccesfullyCreatedFileInfoObjectFromPath() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCreatedFileInfoObjectFromPath", resourceCulture)
             End Get
@@ -823,7 +819,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully established connection to the SQL server.
         '''</summary>
-        Public Shared ReadOnly Property SuccesfullyEstablishedConnectionToTheSQLServer() As String
+        Public ReadOnly Property SuccesfullyEstablishedConnectionToTheSQLServer() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyEstablishedConnectionToTheSQLServer", resourceCulture)
             End Get
@@ -832,7 +828,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully imported {0} entities.
         '''</summary>
-        Public Shared ReadOnly Property SuccesfullyImported0Entities() As String
+        Public ReadOnly Property SuccesfullyImported0Entities() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyImported0Entities", resourceCulture)
             End Get
@@ -841,7 +837,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully matched dynamic entity table with entity definition from manifest.
         '''</summary>
-        Public Shared ReadOnly Property SuccesfullyMatchedDynamicEntityTableWithEntityDefinitionFromManifest() As String
+        Public ReadOnly Property SuccesfullyMatchedDynamicEntityTableWithEntityDefinitionFromManifest() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyMatchedDynamicEntityTableWithEntityDefinitionFromManifest", resourceCulture)
             End Get
@@ -850,7 +846,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully parsed XML from database file.
         '''</summary>
-        Public Shared ReadOnly Property SuccesfullyParsedXMLFromDatabaseFile() As String
+        Public ReadOnly Property SuccesfullyParsedXMLFromDatabaseFile() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyParsedXMLFromDatabaseFile", resourceCulture)
             End Get
@@ -859,7 +855,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully read MSSQL connection info from manifest.
         '''</summary>
-        Public Shared ReadOnly Property SuccesfullyReadMSSQLConnectionInfoFromManifest() As String
+        Public ReadOnly Property SuccesfullyReadMSSQLConnectionInfoFromManifest() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyReadMSSQLConnectionInfoFromManifest", resourceCulture)
             End Get
@@ -868,7 +864,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully read SQLite connection info from manifest.
         '''</summary>
-        Public Shared ReadOnly Property SuccesfullyReadSqliteConnectionInfoFromManifest() As String
+        Public ReadOnly Property SuccesfullyReadSqliteConnectionInfoFromManifest() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyReadSqliteConnectionInfoFromManifest", resourceCulture)
             End Get
@@ -877,7 +873,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully read XML from database file.
         '''</summary>
-        Public Shared ReadOnly Property SuccesfullyReadXMLFromDatabaseFile() As String
+        Public ReadOnly Property SuccesfullyReadXMLFromDatabaseFile() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyReadXMLFromDatabaseFile", resourceCulture)
             End Get
@@ -886,7 +882,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully send e-mail to {0}.
         '''</summary>
-        Public Shared ReadOnly Property SuccesfullySendEmailTo0() As String
+        Public ReadOnly Property SuccesfullySendEmailTo0() As String
             Get
                 Return ResourceManager.GetString("SuccesfullySendEmailTo0", resourceCulture)
             End Get
@@ -895,7 +891,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to System.
         '''</summary>
-        Public Shared ReadOnly Property System() As String
+        Public ReadOnly Property System() As String
             Get
                 Return ResourceManager.GetString("System", resourceCulture)
             End Get
@@ -904,7 +900,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Tabcontainer.
         '''</summary>
-        Public Shared ReadOnly Property Tabcontainer() As String
+        Public ReadOnly Property Tabcontainer() As String
             Get
                 Return ResourceManager.GetString("Tabcontainer", resourceCulture)
             End Get
@@ -913,7 +909,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Table conditions contains unknown field id {0} ({1} times).
         '''</summary>
-        Public Shared ReadOnly Property TableConditionsContainsUnknownFieldId01Times() As String
+        Public ReadOnly Property TableConditionsContainsUnknownFieldId01Times() As String
             Get
                 Return ResourceManager.GetString("TableConditionsContainsUnknownFieldId01Times", resourceCulture)
             End Get
@@ -922,7 +918,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Table entity filters contains unknown field id {0} ({1} times).
         '''</summary>
-        Public Shared ReadOnly Property TableEntityFiltersContainsUnknownFieldId01Times() As String
+        Public ReadOnly Property TableEntityFiltersContainsUnknownFieldId01Times() As String
             Get
                 Return ResourceManager.GetString("TableEntityFiltersContainsUnknownFieldId01Times", resourceCulture)
             End Get
@@ -931,7 +927,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Table print entity report columns contains unknown field id {0} ({1} times).
         '''</summary>
-        Public Shared ReadOnly Property TablePrintEntityReportColumnsContainsUnknownFieldId01Times() As String
+        Public ReadOnly Property TablePrintEntityReportColumnsContainsUnknownFieldId01Times() As String
             Get
                 Return ResourceManager.GetString("TablePrintEntityReportColumnsContainsUnknownFieldId01Times", resourceCulture)
             End Get
@@ -940,7 +936,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Table print entity summary rows contains unknown field id {0} ({1} times).
         '''</summary>
-        Public Shared ReadOnly Property TablePrintEntitySummaryRowsContainsUnknownFieldId01Times() As String
+        Public ReadOnly Property TablePrintEntitySummaryRowsContainsUnknownFieldId01Times() As String
             Get
                 Return ResourceManager.GetString("TablePrintEntitySummaryRowsContainsUnknownFieldId01Times", resourceCulture)
             End Get
@@ -949,7 +945,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to The table is no longer present in the database.
         '''</summary>
-        Public Shared ReadOnly Property TheTableIsNoLongerPresentInTheDatabase() As String
+        Public ReadOnly Property TheTableIsNoLongerPresentInTheDatabase() As String
             Get
                 Return ResourceManager.GetString("TheTableIsNoLongerPresentInTheDatabase", resourceCulture)
             End Get
@@ -958,7 +954,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Too many failures. E-mail sending aborted.
         '''</summary>
-        Public Shared ReadOnly Property TooManyFailuresEmailSendingAborted() As String
+        Public ReadOnly Property TooManyFailuresEmailSendingAborted() As String
             Get
                 Return ResourceManager.GetString("TooManyFailuresEmailSendingAborted", resourceCulture)
             End Get
@@ -967,7 +963,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to {0} total, {1} selected.
         '''</summary>
-        Public Shared ReadOnly Property Total0Selected1() As String
+        Public ReadOnly Property Total0Selected1() As String
             Get
                 Return ResourceManager.GetString("Total0Selected1", resourceCulture)
             End Get
@@ -976,7 +972,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to alter database structure.
         '''</summary>
-        Public Shared ReadOnly Property UnableToAlterDatabaseStructure() As String
+        Public ReadOnly Property UnableToAlterDatabaseStructure() As String
             Get
                 Return ResourceManager.GetString("UnableToAlterDatabaseStructure", resourceCulture)
             End Get
@@ -985,7 +981,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to connect to SMTP server.
         '''</summary>
-        Public Shared ReadOnly Property UnableToConnectToSMTPServer() As String
+        Public ReadOnly Property UnableToConnectToSMTPServer() As String
             Get
                 Return ResourceManager.GetString("UnableToConnectToSMTPServer", resourceCulture)
             End Get
@@ -994,7 +990,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create database.
         '''</summary>
-        Public Shared ReadOnly Property UnableToCreateDatabase() As String
+        Public ReadOnly Property UnableToCreateDatabase() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateDatabase", resourceCulture)
             End Get
@@ -1003,7 +999,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create directory for custom labelsheet templates.
         '''</summary>
-        Public Shared ReadOnly Property UnableToCreateDirectoryForCustomLabelsheetTemplates() As String
+        Public ReadOnly Property UnableToCreateDirectoryForCustomLabelsheetTemplates() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateDirectoryForCustomLabelsheetTemplates", resourceCulture)
             End Get
@@ -1012,7 +1008,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create dynamic database DDL.
         '''</summary>
-        Public Shared ReadOnly Property UnableToCreateDynamicDatabaseDDL() As String
+        Public ReadOnly Property UnableToCreateDynamicDatabaseDDL() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateDynamicDatabaseDDL", resourceCulture)
             End Get
@@ -1021,7 +1017,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create static database DDL.
         '''</summary>
-        Public Shared ReadOnly Property UnableToCreateStaticDatabaseDDL() As String
+        Public ReadOnly Property UnableToCreateStaticDatabaseDDL() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateStaticDatabaseDDL", resourceCulture)
             End Get
@@ -1030,7 +1026,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to disconnect from SMTP server.
         '''</summary>
-        Public Shared ReadOnly Property UnableToDisconnectFromSMTPServer() As String
+        Public ReadOnly Property UnableToDisconnectFromSMTPServer() As String
             Get
                 Return ResourceManager.GetString("UnableToDisconnectFromSMTPServer", resourceCulture)
             End Get
@@ -1039,7 +1035,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to establish connection to the SQL server.
         '''</summary>
-        Public Shared ReadOnly Property UnableToEstablishConnectionToTheSQLServer() As String
+        Public ReadOnly Property UnableToEstablishConnectionToTheSQLServer() As String
             Get
                 Return ResourceManager.GetString("UnableToEstablishConnectionToTheSQLServer", resourceCulture)
             End Get
@@ -1048,7 +1044,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to get file info object from path.
         '''</summary>
-        Public Shared ReadOnly Property UnableToGetFileInfoObjectFromPath() As String
+        Public ReadOnly Property UnableToGetFileInfoObjectFromPath() As String
             Get
                 Return ResourceManager.GetString("UnableToGetFileInfoObjectFromPath", resourceCulture)
             End Get
@@ -1057,7 +1053,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to import row {0}.
         '''</summary>
-        Public Shared ReadOnly Property UnableToImportRow0() As String
+        Public ReadOnly Property UnableToImportRow0() As String
             Get
                 Return ResourceManager.GetString("UnableToImportRow0", resourceCulture)
             End Get
@@ -1066,7 +1062,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to load picture from disk.
         '''</summary>
-        Public Shared ReadOnly Property UnableToLoadPictureFromDisk() As String
+        Public ReadOnly Property UnableToLoadPictureFromDisk() As String
             Get
                 Return ResourceManager.GetString("UnableToLoadPictureFromDisk", resourceCulture)
             End Get
@@ -1075,7 +1071,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to match dynamic entity table with entity definition from manifest.
         '''</summary>
-        Public Shared ReadOnly Property UnableToMatchDynamicEntityTableWithEntityDefinitionFromManifest() As String
+        Public ReadOnly Property UnableToMatchDynamicEntityTableWithEntityDefinitionFromManifest() As String
             Get
                 Return ResourceManager.GetString("UnableToMatchDynamicEntityTableWithEntityDefinitionFromManifest", resourceCulture)
             End Get
@@ -1084,7 +1080,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to parse field integrated security not a valid boolean value.
         '''</summary>
-        Public Shared ReadOnly Property UnableToParseFieldIntegratedSecurityNotAValidBooleanValue() As String
+        Public ReadOnly Property UnableToParseFieldIntegratedSecurityNotAValidBooleanValue() As String
             Get
                 Return ResourceManager.GetString("UnableToParseFieldIntegratedSecurityNotAValidBooleanValue", resourceCulture)
             End Get
@@ -1093,7 +1089,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to parse field trust server certificate not a valid boolean value.
         '''</summary>
-        Public Shared ReadOnly Property UnableToParseFieldTrustServerCertificateNotAValidBooleanValue() As String
+        Public ReadOnly Property UnableToParseFieldTrustServerCertificateNotAValidBooleanValue() As String
             Get
                 Return ResourceManager.GetString("UnableToParseFieldTrustServerCertificateNotAValidBooleanValue", resourceCulture)
             End Get
@@ -1102,7 +1098,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to parse XML from database file.
         '''</summary>
-        Public Shared ReadOnly Property UnableToParseXMLFromDatabaseFile() As String
+        Public ReadOnly Property UnableToParseXMLFromDatabaseFile() As String
             Get
                 Return ResourceManager.GetString("UnableToParseXMLFromDatabaseFile", resourceCulture)
             End Get
@@ -1111,7 +1107,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to read MSSQL connection info from manifest.
         '''</summary>
-        Public Shared ReadOnly Property UnableToReadMSSQLConnectionInfoFromManifest() As String
+        Public ReadOnly Property UnableToReadMSSQLConnectionInfoFromManifest() As String
             Get
                 Return ResourceManager.GetString("UnableToReadMSSQLConnectionInfoFromManifest", resourceCulture)
             End Get
@@ -1120,7 +1116,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to read manifest XML from database.
         '''</summary>
-        Public Shared ReadOnly Property UnableToReadManifestXMLFromDatabase() As String
+        Public ReadOnly Property UnableToReadManifestXMLFromDatabase() As String
             Get
                 Return ResourceManager.GetString("UnableToReadManifestXMLFromDatabase", resourceCulture)
             End Get
@@ -1129,7 +1125,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to read SQLite connection info from manifest.
         '''</summary>
-        Public Shared ReadOnly Property UnableToReadSqliteConnectionInfoFromManifest() As String
+        Public ReadOnly Property UnableToReadSqliteConnectionInfoFromManifest() As String
             Get
                 Return ResourceManager.GetString("UnableToReadSqliteConnectionInfoFromManifest", resourceCulture)
             End Get
@@ -1138,7 +1134,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to read XML from database file.
         '''</summary>
-        Public Shared ReadOnly Property UnableToReadXMLFromDatabaseFile() As String
+        Public ReadOnly Property UnableToReadXMLFromDatabaseFile() As String
             Get
                 Return ResourceManager.GetString("UnableToReadXMLFromDatabaseFile", resourceCulture)
             End Get
@@ -1147,7 +1143,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to verify dynamic tables in database.
         '''</summary>
-        Public Shared ReadOnly Property UnableToVerifyDynamicTablesInDatabase() As String
+        Public ReadOnly Property UnableToVerifyDynamicTablesInDatabase() As String
             Get
                 Return ResourceManager.GetString("UnableToVerifyDynamicTablesInDatabase", resourceCulture)
             End Get
@@ -1156,7 +1152,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unknown column with name {0} CID {1} present in dynamic entity table.
         '''</summary>
-        Public Shared ReadOnly Property UnknownColumnWithName0CID1PresentInDynamicEntityTable() As String
+        Public ReadOnly Property UnknownColumnWithName0CID1PresentInDynamicEntityTable() As String
             Get
                 Return ResourceManager.GetString("UnknownColumnWithName0CID1PresentInDynamicEntityTable", resourceCulture)
             End Get
@@ -1165,7 +1161,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Value.
         '''</summary>
-        Public Shared ReadOnly Property Value() As String
+        Public ReadOnly Property Value() As String
             Get
                 Return ResourceManager.GetString("Value", resourceCulture)
             End Get
@@ -1174,7 +1170,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to View exception.
         '''</summary>
-        Public Shared ReadOnly Property ViewException() As String
+        Public ReadOnly Property ViewException() As String
             Get
                 Return ResourceManager.GetString("ViewException", resourceCulture)
             End Get
@@ -1183,7 +1179,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to When using a PDF printer and overwriting an existing file, make sure the file is not used by another program.
         '''</summary>
-        Public Shared ReadOnly Property WhenUsingAPDFPrinterAndOverwritingAnExistingFileMakeSureTheFileIsNotUsedByAnotherProgram() As String
+        Public ReadOnly Property WhenUsingAPDFPrinterAndOverwritingAnExistingFileMakeSureTheFileIsNotUsedByAnotherProgram() As String
             Get
                 Return ResourceManager.GetString("WhenUsingAPDFPrinterAndOverwritingAnExistingFileMakeSureTheFileIsNotUsedByAnotherProgram", resourceCulture)
             End Get
@@ -1192,7 +1188,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to {0} too many validation errors occurred. Aborting validation.
         '''</summary>
-        Public Shared ReadOnly Property _0TooManyValidationErrorsOccuredAbortingValidation() As String
+        Public ReadOnly Property _0TooManyValidationErrorsOccuredAbortingValidation() As String
             Get
                 Return ResourceManager.GetString("0TooManyValidationErrorsOccuredAbortingValidation", resourceCulture)
             End Get
@@ -1201,7 +1197,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to {4}: error on row {0}, column {1}: enum value {2} is not present in enum list {3}.
         '''</summary>
-        Public Shared ReadOnly Property _4ErrorOnRow0Column1EnumValue2IsNotPresentInEnumList3() As String
+        Public ReadOnly Property _4ErrorOnRow0Column1EnumValue2IsNotPresentInEnumList3() As String
             Get
                 Return ResourceManager.GetString("4ErrorOnRow0Column1EnumValue2IsNotPresentInEnumList3", resourceCulture)
             End Get
@@ -1210,7 +1206,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to {4}: error on row {0}, column {1}: value {2} cannot be converted to datatype {3}.
         '''</summary>
-        Public Shared ReadOnly Property _4ErrorOnRow0Column1Value2CannotBeConvertedToDatatype3() As String
+        Public ReadOnly Property _4ErrorOnRow0Column1Value2CannotBeConvertedToDatatype3() As String
             Get
                 Return ResourceManager.GetString("4ErrorOnRow0Column1Value2CannotBeConvertedToDatatype3", resourceCulture)
             End Get
@@ -1219,7 +1215,7 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error.
         '''</summary>
-        Public Shared ReadOnly Property _Error() As String
+        Public ReadOnly Property _Error() As String
             Get
                 Return ResourceManager.GetString("Error", resourceCulture)
             End Get
@@ -1228,10 +1224,10 @@ Namespace LanviRio.Common.Language.My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property.
         '''</summary>
-        Public Shared ReadOnly Property _Property() As String
+        Public ReadOnly Property _Property() As String
             Get
                 Return ResourceManager.GetString("Property", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
