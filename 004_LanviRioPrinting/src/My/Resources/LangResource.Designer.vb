@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.Printing.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Browse.
         '''</summary>
-        Friend Shared ReadOnly Property Browse() As String
+        Friend ReadOnly Property Browse() As String
             Get
                 Return ResourceManager.GetString("Browse", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error when retrieving list of installed printers.
         '''</summary>
-        Friend Shared ReadOnly Property ErrorWhenRetrievingListOfInstalledPrinters() As String
+        Friend ReadOnly Property ErrorWhenRetrievingListOfInstalledPrinters() As String
             Get
                 Return ResourceManager.GetString("ErrorWhenRetrievingListOfInstalledPrinters", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Finished loading default printer.
         '''</summary>
-        Friend Shared ReadOnly Property FinishedLoadingDefaultPrinter() As String
+        Friend ReadOnly Property FinishedLoadingDefaultPrinter() As String
             Get
                 Return ResourceManager.GetString("FinishedLoadingDefaultPrinter", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Finished loading selected printer.
         '''</summary>
-        Friend Shared ReadOnly Property FinishedLoadingSelectedPrinter() As String
+        Friend ReadOnly Property FinishedLoadingSelectedPrinter() As String
             Get
                 Return ResourceManager.GetString("FinishedLoadingSelectedPrinter", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No paper sizes found for default printer.
         '''</summary>
-        Friend Shared ReadOnly Property NoPaperSizesFoundForDefaultPrinter() As String
+        Friend ReadOnly Property NoPaperSizesFoundForDefaultPrinter() As String
             Get
                 Return ResourceManager.GetString("NoPaperSizesFoundForDefaultPrinter", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No paper sizes found for selected printer.
         '''</summary>
-        Friend Shared ReadOnly Property NoPaperSizesFoundForSelectedPrinter() As String
+        Friend ReadOnly Property NoPaperSizesFoundForSelectedPrinter() As String
             Get
                 Return ResourceManager.GetString("NoPaperSizesFoundForSelectedPrinter", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No print options available.
         '''</summary>
-        Friend Shared ReadOnly Property NoPrintOptionsAvailable() As String
+        Friend ReadOnly Property NoPrintOptionsAvailable() As String
             Get
                 Return ResourceManager.GetString("NoPrintOptionsAvailable", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No printers found.
         '''</summary>
-        Friend Shared ReadOnly Property NoPrintersFound() As String
+        Friend ReadOnly Property NoPrintersFound() As String
             Get
                 Return ResourceManager.GetString("NoPrintersFound", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Print.
         '''</summary>
-        Friend Shared ReadOnly Property Print() As String
+        Friend ReadOnly Property Print() As String
             Get
                 Return ResourceManager.GetString("Print", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Printing.
         '''</summary>
-        Friend Shared ReadOnly Property Printing() As String
+        Friend ReadOnly Property Printing() As String
             Get
                 Return ResourceManager.GetString("Printing", resourceCulture)
             End Get
@@ -148,7 +144,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Started loading default printer.
         '''</summary>
-        Friend Shared ReadOnly Property StartedLoadingDefaultPrinter() As String
+        Friend ReadOnly Property StartedLoadingDefaultPrinter() As String
             Get
                 Return ResourceManager.GetString("StartedLoadingDefaultPrinter", resourceCulture)
             End Get
@@ -157,7 +153,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Started loading selected printer.
         '''</summary>
-        Friend Shared ReadOnly Property StartedLoadingSelectedPrinter() As String
+        Friend ReadOnly Property StartedLoadingSelectedPrinter() As String
             Get
                 Return ResourceManager.GetString("StartedLoadingSelectedPrinter", resourceCulture)
             End Get
@@ -166,10 +162,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Auto.
         '''</summary>
-        Friend Shared ReadOnly Property _Auto() As String
+        Friend ReadOnly Property _Auto() As String
             Get
                 Return ResourceManager.GetString("_Auto", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
