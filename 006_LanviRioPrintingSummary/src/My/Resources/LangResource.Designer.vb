@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.Printing.Summary.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Could not find summary with id {0}.
         '''</summary>
-        Friend Shared ReadOnly Property CouldNotFindSummaryWithId0() As String
+        Friend ReadOnly Property CouldNotFindSummaryWithId0() As String
             Get
                 Return ResourceManager.GetString("CouldNotFindSummaryWithId0", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete this summary?.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteThisSummary() As String
+        Friend ReadOnly Property DoYouWantToDeleteThisSummary() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteThisSummary", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Finished summary printing.
         '''</summary>
-        Friend Shared ReadOnly Property FinishedSummaryPrinting() As String
+        Friend ReadOnly Property FinishedSummaryPrinting() As String
             Get
                 Return ResourceManager.GetString("FinishedSummaryPrinting", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Margins are shown blue rectangle indicates physical printable area from printer driver for this paper.
         '''</summary>
-        Friend Shared ReadOnly Property MarginsAreShownBlueRectangleIndicatesPhysicalPrintableAreaFromPrinterDriverForThisPaper() As String
+        Friend ReadOnly Property MarginsAreShownBlueRectangleIndicatesPhysicalPrintableAreaFromPrinterDriverForThisPaper() As String
             Get
                 Return ResourceManager.GetString("MarginsAreShownBlueRectangleIndicatesPhysicalPrintableAreaFromPrinterDriverForThisPaper", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Margins are shown red rectangle indicates area used for printing can be adjusted by custom margins.
         '''</summary>
-        Friend Shared ReadOnly Property MarginsAreShownRedRectangleIndicatesAreaUsedForPrintingCanBeAdjustedByCustomMargins() As String
+        Friend ReadOnly Property MarginsAreShownRedRectangleIndicatesAreaUsedForPrintingCanBeAdjustedByCustomMargins() As String
             Get
                 Return ResourceManager.GetString("MarginsAreShownRedRectangleIndicatesAreaUsedForPrintingCanBeAdjustedByCustomMargins", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Message.
         '''</summary>
-        Friend Shared ReadOnly Property Message() As String
+        Friend ReadOnly Property Message() As String
             Get
                 Return ResourceManager.GetString("Message", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No entities provided printing will be aborted.
         '''</summary>
-        Friend Shared ReadOnly Property NoEntitiesProvidedPrintingWillBeAborted() As String
+        Friend ReadOnly Property NoEntitiesProvidedPrintingWillBeAborted() As String
             Get
                 Return ResourceManager.GetString("NoEntitiesProvidedPrintingWillBeAborted", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Page {0} of {1}.
         '''</summary>
-        Friend Shared ReadOnly Property Page0Of1() As String
+        Friend ReadOnly Property Page0Of1() As String
             Get
                 Return ResourceManager.GetString("Page0Of1", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Print induvidual summary of each entity.
         '''</summary>
-        Friend Shared ReadOnly Property PrintInduvidualSummaryOfEachEntity() As String
+        Friend ReadOnly Property PrintInduvidualSummaryOfEachEntity() As String
             Get
                 Return ResourceManager.GetString("PrintInduvidualSummaryOfEachEntity", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Printing.
         '''</summary>
-        Friend Shared ReadOnly Property Printing() As String
+        Friend ReadOnly Property Printing() As String
             Get
                 Return ResourceManager.GetString("Printing", resourceCulture)
             End Get
@@ -148,7 +144,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Question.
         '''</summary>
-        Friend Shared ReadOnly Property Question() As String
+        Friend ReadOnly Property Question() As String
             Get
                 Return ResourceManager.GetString("Question", resourceCulture)
             End Get
@@ -157,7 +153,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Reporting.
         '''</summary>
-        Friend Shared ReadOnly Property Reporting() As String
+        Friend ReadOnly Property Reporting() As String
             Get
                 Return ResourceManager.GetString("Reporting", resourceCulture)
             End Get
@@ -166,7 +162,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Started summary printing.
         '''</summary>
-        Friend Shared ReadOnly Property StartedSummaryPrinting() As String
+        Friend ReadOnly Property StartedSummaryPrinting() As String
             Get
                 Return ResourceManager.GetString("StartedSummaryPrinting", resourceCulture)
             End Get
@@ -175,7 +171,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Summary.
         '''</summary>
-        Friend Shared ReadOnly Property Summary() As String
+        Friend ReadOnly Property Summary() As String
             Get
                 Return ResourceManager.GetString("Summary", resourceCulture)
             End Get
@@ -184,7 +180,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Summary not found.
         '''</summary>
-        Friend Shared ReadOnly Property SummaryNotFound() As String
+        Friend ReadOnly Property SummaryNotFound() As String
             Get
                 Return ResourceManager.GetString("SummaryNotFound", resourceCulture)
             End Get
@@ -193,7 +189,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to The summary is no longer present in the database.
         '''</summary>
-        Friend Shared ReadOnly Property TheSummaryIsNoLongerPresentInTheDatabase() As String
+        Friend ReadOnly Property TheSummaryIsNoLongerPresentInTheDatabase() As String
             Get
                 Return ResourceManager.GetString("TheSummaryIsNoLongerPresentInTheDatabase", resourceCulture)
             End Get
@@ -202,10 +198,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error.
         '''</summary>
-        Friend Shared ReadOnly Property _Error() As String
+        Friend ReadOnly Property _Error() As String
             Get
                 Return ResourceManager.GetString("Error", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
