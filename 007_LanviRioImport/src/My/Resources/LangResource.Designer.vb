@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.Import.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Import.
         '''</summary>
-        Friend Shared ReadOnly Property Import() As String
+        Friend ReadOnly Property Import() As String
             Get
                 Return ResourceManager.GetString("Import", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to The primary key column of the imported data is mapped to no field; every row is imported as a new entity.
         '''</summary>
-        Friend Shared ReadOnly Property ImportPKMessage1() As String
+        Friend ReadOnly Property ImportPKMessage1() As String
             Get
                 Return ResourceManager.GetString("ImportPKMessage1", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Rows whose primary key matches an existing entity update that entity.
         '''</summary>
-        Friend Shared ReadOnly Property ImportPKMessage2() As String
+        Friend ReadOnly Property ImportPKMessage2() As String
             Get
                 Return ResourceManager.GetString("ImportPKMessage2", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Rows whose primary key matches no existing entity are added as new entities.
         '''</summary>
-        Friend Shared ReadOnly Property ImportPKMessage3() As String
+        Friend ReadOnly Property ImportPKMessage3() As String
             Get
                 Return ResourceManager.GetString("ImportPKMessage3", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to None.
         '''</summary>
-        Friend Shared ReadOnly Property None() As String
+        Friend ReadOnly Property None() As String
             Get
                 Return ResourceManager.GetString("None", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Validating.
         '''</summary>
-        Friend Shared ReadOnly Property Validating() As String
+        Friend ReadOnly Property Validating() As String
             Get
                 Return ResourceManager.GetString("Validating", resourceCulture)
             End Get
@@ -112,10 +108,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to {0} rows with validation errors.
         '''</summary>
-        Friend Shared ReadOnly Property _0RowsWithValidationErrors() As String
+        Friend ReadOnly Property _0RowsWithValidationErrors() As String
             Get
                 Return ResourceManager.GetString("0RowsWithValidationErrors", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
