@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.Export.SMTP.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to BCC.
         '''</summary>
-        Friend Shared ReadOnly Property BCC() As String
+        Friend ReadOnly Property BCC() As String
             Get
                 Return ResourceManager.GetString("BCC", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to CC.
         '''</summary>
-        Friend Shared ReadOnly Property CC() As String
+        Friend ReadOnly Property CC() As String
             Get
                 Return ResourceManager.GetString("CC", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Could not find HTML body file.
         '''</summary>
-        Friend Shared ReadOnly Property CouldNotFindHTMLBodyFile() As String
+        Friend ReadOnly Property CouldNotFindHTMLBodyFile() As String
             Get
                 Return ResourceManager.GetString("CouldNotFindHTMLBodyFile", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Could not find plain text body file.
         '''</summary>
-        Friend Shared ReadOnly Property CouldNotFindPlainTextBodyFile() As String
+        Friend ReadOnly Property CouldNotFindPlainTextBodyFile() As String
             Get
                 Return ResourceManager.GetString("CouldNotFindPlainTextBodyFile", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Could not find SMTP e-mail with id {0}.
         '''</summary>
-        Friend Shared ReadOnly Property CouldNotFindSMTPEmailWithId0() As String
+        Friend ReadOnly Property CouldNotFindSMTPEmailWithId0() As String
             Get
                 Return ResourceManager.GetString("CouldNotFindSMTPEmailWithId0", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Could not read HTML body file.
         '''</summary>
-        Friend Shared ReadOnly Property CouldNotReadHTMLBodyFile() As String
+        Friend ReadOnly Property CouldNotReadHTMLBodyFile() As String
             Get
                 Return ResourceManager.GetString("CouldNotReadHTMLBodyFile", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Could not read plain text body file.
         '''</summary>
-        Friend Shared ReadOnly Property CouldNotReadPlainTextBodyFile() As String
+        Friend ReadOnly Property CouldNotReadPlainTextBodyFile() As String
             Get
                 Return ResourceManager.GetString("CouldNotReadPlainTextBodyFile", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Current date brackets.
         '''</summary>
-        Friend Shared ReadOnly Property CurrentDateBrackets() As String
+        Friend ReadOnly Property CurrentDateBrackets() As String
             Get
                 Return ResourceManager.GetString("CurrentDateBrackets", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Current date time brackets.
         '''</summary>
-        Friend Shared ReadOnly Property CurrentDateTimeBrackets() As String
+        Friend ReadOnly Property CurrentDateTimeBrackets() As String
             Get
                 Return ResourceManager.GetString("CurrentDateTimeBrackets", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Current time brackets.
         '''</summary>
-        Friend Shared ReadOnly Property CurrentTimeBrackets() As String
+        Friend ReadOnly Property CurrentTimeBrackets() As String
             Get
                 Return ResourceManager.GetString("CurrentTimeBrackets", resourceCulture)
             End Get
@@ -148,7 +144,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete this SMTP e-mail?.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteThisSMTPEmail() As String
+        Friend ReadOnly Property DoYouWantToDeleteThisSMTPEmail() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteThisSMTPEmail", resourceCulture)
             End Get
@@ -157,7 +153,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to E-mail.
         '''</summary>
-        Friend Shared ReadOnly Property Email() As String
+        Friend ReadOnly Property Email() As String
             Get
                 Return ResourceManager.GetString("Email", resourceCulture)
             End Get
@@ -166,7 +162,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Enter the e-mail address where the first e-mail will be send to.
         '''</summary>
-        Friend Shared ReadOnly Property EnterTheEmailAddressWhereTheFirstEmailWillBeSendTo() As String
+        Friend ReadOnly Property EnterTheEmailAddressWhereTheFirstEmailWillBeSendTo() As String
             Get
                 Return ResourceManager.GetString("EnterTheEmailAddressWhereTheFirstEmailWillBeSendTo", resourceCulture)
             End Get
@@ -175,7 +171,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to HTML body and plain text body are both empty.
         '''</summary>
-        Friend Shared ReadOnly Property HTMLBodyAndPlainTextBodyAreBothEmpty() As String
+        Friend ReadOnly Property HTMLBodyAndPlainTextBodyAreBothEmpty() As String
             Get
                 Return ResourceManager.GetString("HTMLBodyAndPlainTextBodyAreBothEmpty", resourceCulture)
             End Get
@@ -184,7 +180,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Input validation failed.
         '''</summary>
-        Friend Shared ReadOnly Property InputValidationFailed() As String
+        Friend ReadOnly Property InputValidationFailed() As String
             Get
                 Return ResourceManager.GetString("InputValidationFailed", resourceCulture)
             End Get
@@ -193,7 +189,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Mass e-mail multiple entities via SMTP directly.
         '''</summary>
-        Friend Shared ReadOnly Property MassEmailMultipleEntitiesViaSMTPDirectly() As String
+        Friend ReadOnly Property MassEmailMultipleEntitiesViaSMTPDirectly() As String
             Get
                 Return ResourceManager.GetString("MassEmailMultipleEntitiesViaSMTPDirectly", resourceCulture)
             End Get
@@ -202,7 +198,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Mass e-mail SMTP.
         '''</summary>
-        Friend Shared ReadOnly Property MassEmailSMTP() As String
+        Friend ReadOnly Property MassEmailSMTP() As String
             Get
                 Return ResourceManager.GetString("MassEmailSMTP", resourceCulture)
             End Get
@@ -211,7 +207,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Message.
         '''</summary>
-        Friend Shared ReadOnly Property Message() As String
+        Friend ReadOnly Property Message() As String
             Get
                 Return ResourceManager.GetString("Message", resourceCulture)
             End Get
@@ -220,7 +216,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No entities provided. Export will be aborted.
         '''</summary>
-        Friend Shared ReadOnly Property NoEntitiesProvidedExportWillBeAborted() As String
+        Friend ReadOnly Property NoEntitiesProvidedExportWillBeAborted() As String
             Get
                 Return ResourceManager.GetString("NoEntitiesProvidedExportWillBeAborted", resourceCulture)
             End Get
@@ -229,7 +225,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Password entry cancelled.
         '''</summary>
-        Friend Shared ReadOnly Property PasswordEntryCancelled() As String
+        Friend ReadOnly Property PasswordEntryCancelled() As String
             Get
                 Return ResourceManager.GetString("PasswordEntryCancelled", resourceCulture)
             End Get
@@ -238,7 +234,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Question.
         '''</summary>
-        Friend Shared ReadOnly Property Question() As String
+        Friend ReadOnly Property Question() As String
             Get
                 Return ResourceManager.GetString("Question", resourceCulture)
             End Get
@@ -247,7 +243,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Report not found.
         '''</summary>
-        Friend Shared ReadOnly Property ReportNotFound() As String
+        Friend ReadOnly Property ReportNotFound() As String
             Get
                 Return ResourceManager.GetString("ReportNotFound", resourceCulture)
             End Get
@@ -256,7 +252,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to SMTP mass e-mail.
         '''</summary>
-        Friend Shared ReadOnly Property SMTPMassEmail() As String
+        Friend ReadOnly Property SMTPMassEmail() As String
             Get
                 Return ResourceManager.GetString("SMTPMassEmail", resourceCulture)
             End Get
@@ -265,7 +261,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to SMTP mass e-mail results.
         '''</summary>
-        Friend Shared ReadOnly Property SMTPMassEmailResults() As String
+        Friend ReadOnly Property SMTPMassEmailResults() As String
             Get
                 Return ResourceManager.GetString("SMTPMassEmailResults", resourceCulture)
             End Get
@@ -274,7 +270,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Send test e-mail.
         '''</summary>
-        Friend Shared ReadOnly Property SendTestEmail() As String
+        Friend ReadOnly Property SendTestEmail() As String
             Get
                 Return ResourceManager.GetString("SendTestEmail", resourceCulture)
             End Get
@@ -283,7 +279,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully found HTML body file.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyFoundHTMLBodyFile() As String
+        Friend ReadOnly Property SuccesfullyFoundHTMLBodyFile() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyFoundHTMLBodyFile", resourceCulture)
             End Get
@@ -292,7 +288,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully found plain text body file.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyFoundPlainTextBodyFile() As String
+        Friend ReadOnly Property SuccesfullyFoundPlainTextBodyFile() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyFoundPlainTextBodyFile", resourceCulture)
             End Get
@@ -301,7 +297,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully read HTML body file.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyReadHTMLBodyFile() As String
+        Friend ReadOnly Property SuccesfullyReadHTMLBodyFile() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyReadHTMLBodyFile", resourceCulture)
             End Get
@@ -310,7 +306,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully read plain text body file.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyReadPlainTextBodyFile() As String
+        Friend ReadOnly Property SuccesfullyReadPlainTextBodyFile() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyReadPlainTextBodyFile", resourceCulture)
             End Get
@@ -319,7 +315,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to The SMTP e-mail is no longer present in the database.
         '''</summary>
-        Friend Shared ReadOnly Property TheSMTPEmailIsNoLongerPresentInTheDatabase() As String
+        Friend ReadOnly Property TheSMTPEmailIsNoLongerPresentInTheDatabase() As String
             Get
                 Return ResourceManager.GetString("TheSMTPEmailIsNoLongerPresentInTheDatabase", resourceCulture)
             End Get
@@ -328,7 +324,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to copy text to clipboard.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCopyTextToClipboard() As String
+        Friend ReadOnly Property UnableToCopyTextToClipboard() As String
             Get
                 Return ResourceManager.GetString("UnableToCopyTextToClipboard", resourceCulture)
             End Get
@@ -337,7 +333,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error.
         '''</summary>
-        Friend Shared ReadOnly Property _Error() As String
+        Friend ReadOnly Property _Error() As String
             Get
                 Return ResourceManager.GetString("Error", resourceCulture)
             End Get
@@ -346,10 +342,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to To.
         '''</summary>
-        Friend Shared ReadOnly Property _To() As String
+        Friend ReadOnly Property _To() As String
             Get
                 Return ResourceManager.GetString("To", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
