@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.UI.Components.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -56,9 +52,27 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to A new version of {0} is available. Click here for details.
+        '''</summary>
+        Friend ReadOnly Property ANewVersionOf0IsAvailableClickHereForDetails() As String
+            Get
+                Return ResourceManager.GetString("ANewVersionOf0IsAvailableClickHereForDetails", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to About {0}.
+        '''</summary>
+        Friend ReadOnly Property About0() As String
+            Get
+                Return ResourceManager.GetString("About0", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to An error occurred during loading of filter {0}. Do you want to delete the broken filter?.
         '''</summary>
-        Friend Shared ReadOnly Property AnErrorOccuredDuringLoadingOfFilter0DoYouWantToDeleteTheBrokenFilter() As String
+        Friend ReadOnly Property AnErrorOccuredDuringLoadingOfFilter0DoYouWantToDeleteTheBrokenFilter() As String
             Get
                 Return ResourceManager.GetString("AnErrorOccuredDuringLoadingOfFilter0DoYouWantToDeleteTheBrokenFilter", resourceCulture)
             End Get
@@ -67,16 +81,25 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Central database multi user.
         '''</summary>
-        Friend Shared ReadOnly Property CentralDatabaseMultiUser() As String
+        Friend ReadOnly Property CentralDatabaseMultiUser() As String
             Get
                 Return ResourceManager.GetString("CentralDatabaseMultiUser", resourceCulture)
             End Get
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to Close.
+        '''</summary>
+        Friend ReadOnly Property Close() As String
+            Get
+                Return ResourceManager.GetString("Close", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to Create a centralized database on a network based Microsoft SQL server the database is stored on the network server the Microsoft SQL server must already be running and network accessable this database type is used in a multi user environment where multiple computers can access the database.
         '''</summary>
-        Friend Shared ReadOnly Property CreateACentralizedDatabaseOnANetworkBasedMicrosoftSQLServerTheDatabaseIsStoredOnTheNetworkServerTheMicrosoftSQLServerMustAlreadyBeRunningAndNetworkAccessableThisDatabaseTypeIsUsedInAMultiUserEnvironmentWhereMultipleComputersCanAccessTheDatabase() As String
+        Friend ReadOnly Property CreateACentralizedDatabaseOnANetworkBasedMicrosoftSQLServerTheDatabaseIsStoredOnTheNetworkServerTheMicrosoftSQLServerMustAlreadyBeRunningAndNetworkAccessableThisDatabaseTypeIsUsedInAMultiUserEnvironmentWhereMultipleComputersCanAccessTheDatabase() As String
             Get
                 Return ResourceManager.GetString("CreateACentralizedDatabaseOnANetworkBasedMicrosoftSQLServerTheDatabaseIsStoredOnTheNetworkServerTheMicrosoftSQLServerMustAlreadyBeRunningAndNetworkAccessableThisDatabaseTypeIsUsedInAMultiUserEnvironmentWhereMultipleComputersCanAccessTheDatabase", resourceCulture)
             End Get
@@ -85,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Create a local database stored on this computer the database is a single file that can be moved to other computers via removable devices this database type is used in a single user environment the database technology used is SQLite.
         '''</summary>
-        Friend Shared ReadOnly Property CreateALocalDatabaseStoredOnThisComputerTheDatabaseIsASingleFileThatCanBeMovedToOtherComputersViaRemovableDevicesThisDatabaseTypeIsUsedInASingleUserEnvironmentTheDatabaseTechnologyUsedIsSQLite() As String
+        Friend ReadOnly Property CreateALocalDatabaseStoredOnThisComputerTheDatabaseIsASingleFileThatCanBeMovedToOtherComputersViaRemovableDevicesThisDatabaseTypeIsUsedInASingleUserEnvironmentTheDatabaseTechnologyUsedIsSQLite() As String
             Get
                 Return ResourceManager.GetString("CreateALocalDatabaseStoredOnThisComputerTheDatabaseIsASingleFileThatCanBeMovedToOtherComputersViaRemovableDevicesThisDatabaseTypeIsUsedInASingleUserEnvironmentTheDatabaseTechnologyUsedIsSQLite", resourceCulture)
             End Get
@@ -94,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database.
         '''</summary>
-        Friend Shared ReadOnly Property Database() As String
+        Friend ReadOnly Property Database() As String
             Get
                 Return ResourceManager.GetString("Database", resourceCulture)
             End Get
@@ -103,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database connection info validation.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseConnectionInfoValidation() As String
+        Friend ReadOnly Property DatabaseConnectionInfoValidation() As String
             Get
                 Return ResourceManager.GetString("DatabaseConnectionInfoValidation", resourceCulture)
             End Get
@@ -112,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database connection test.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseConnectionTest() As String
+        Friend ReadOnly Property DatabaseConnectionTest() As String
             Get
                 Return ResourceManager.GetString("DatabaseConnectionTest", resourceCulture)
             End Get
@@ -121,7 +144,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Digital siganture subject is not valid.
         '''</summary>
-        Friend Shared ReadOnly Property DigitalSigantureSubjectIsNotValid() As String
+        Friend ReadOnly Property DigitalSigantureSubjectIsNotValid() As String
             Get
                 Return ResourceManager.GetString("DigitalSigantureSubjectIsNotValid", resourceCulture)
             End Get
@@ -130,7 +153,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Digital signature is missing.
         '''</summary>
-        Friend Shared ReadOnly Property DigitalSignatureIsMissing() As String
+        Friend ReadOnly Property DigitalSignatureIsMissing() As String
             Get
                 Return ResourceManager.GetString("DigitalSignatureIsMissing", resourceCulture)
             End Get
@@ -139,7 +162,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Digital signature is self signed.
         '''</summary>
-        Friend Shared ReadOnly Property DigitalSignatureIsSelfSigned() As String
+        Friend ReadOnly Property DigitalSignatureIsSelfSigned() As String
             Get
                 Return ResourceManager.GetString("DigitalSignatureIsSelfSigned", resourceCulture)
             End Get
@@ -148,7 +171,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Digital signature verification failed.
         '''</summary>
-        Friend Shared ReadOnly Property DigitalSignatureVerificationFailed() As String
+        Friend ReadOnly Property DigitalSignatureVerificationFailed() As String
             Get
                 Return ResourceManager.GetString("DigitalSignatureVerificationFailed", resourceCulture)
             End Get
@@ -157,7 +180,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete filter {0}?.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteFilter0() As String
+        Friend ReadOnly Property DoYouWantToDeleteFilter0() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteFilter0", resourceCulture)
             End Get
@@ -166,7 +189,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Editor application.
         '''</summary>
-        Friend Shared ReadOnly Property EditorApplication() As String
+        Friend ReadOnly Property EditorApplication() As String
             Get
                 Return ResourceManager.GetString("EditorApplication", resourceCulture)
             End Get
@@ -175,7 +198,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Enter name of new folder.
         '''</summary>
-        Friend Shared ReadOnly Property EnterNameOfNewFolder() As String
+        Friend ReadOnly Property EnterNameOfNewFolder() As String
             Get
                 Return ResourceManager.GetString("EnterNameOfNewFolder", resourceCulture)
             End Get
@@ -184,7 +207,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error during downloading update.
         '''</summary>
-        Friend Shared ReadOnly Property ErrorDuringDownloadingUpdate() As String
+        Friend ReadOnly Property ErrorDuringDownloadingUpdate() As String
             Get
                 Return ResourceManager.GetString("ErrorDuringDownloadingUpdate", resourceCulture)
             End Get
@@ -193,7 +216,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Failure.
         '''</summary>
-        Friend Shared ReadOnly Property Failure() As String
+        Friend ReadOnly Property Failure() As String
             Get
                 Return ResourceManager.GetString("Failure", resourceCulture)
             End Get
@@ -202,7 +225,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Filter.
         '''</summary>
-        Friend Shared ReadOnly Property Filter() As String
+        Friend ReadOnly Property Filter() As String
             Get
                 Return ResourceManager.GetString("Filter", resourceCulture)
             End Get
@@ -211,7 +234,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Folder.
         '''</summary>
-        Friend Shared ReadOnly Property Folder() As String
+        Friend ReadOnly Property Folder() As String
             Get
                 Return ResourceManager.GetString("Folder", resourceCulture)
             End Get
@@ -220,7 +243,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Local database single user.
         '''</summary>
-        Friend Shared ReadOnly Property LocalDatabaseSingleUser() As String
+        Friend ReadOnly Property LocalDatabaseSingleUser() As String
             Get
                 Return ResourceManager.GetString("LocalDatabaseSingleUser", resourceCulture)
             End Get
@@ -229,7 +252,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Message.
         '''</summary>
-        Friend Shared ReadOnly Property Message() As String
+        Friend ReadOnly Property Message() As String
             Get
                 Return ResourceManager.GetString("Message", resourceCulture)
             End Get
@@ -238,7 +261,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My database without spaces.
         '''</summary>
-        Friend Shared ReadOnly Property MyDatabaseWithoutSpaces() As String
+        Friend ReadOnly Property MyDatabaseWithoutSpaces() As String
             Get
                 Return ResourceManager.GetString("MyDatabaseWithoutSpaces", resourceCulture)
             End Get
@@ -247,7 +270,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to NA.
         '''</summary>
-        Friend Shared ReadOnly Property NA() As String
+        Friend ReadOnly Property NA() As String
             Get
                 Return ResourceManager.GetString("NA", resourceCulture)
             End Get
@@ -256,7 +279,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New folder default name.
         '''</summary>
-        Friend Shared ReadOnly Property NewFolderDefaultName() As String
+        Friend ReadOnly Property NewFolderDefaultName() As String
             Get
                 Return ResourceManager.GetString("NewFolderDefaultName", resourceCulture)
             End Get
@@ -265,7 +288,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New folder title.
         '''</summary>
-        Friend Shared ReadOnly Property NewFolderTitle() As String
+        Friend ReadOnly Property NewFolderTitle() As String
             Get
                 Return ResourceManager.GetString("NewFolderTitle", resourceCulture)
             End Get
@@ -274,7 +297,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No {0} selected.
         '''</summary>
-        Friend Shared ReadOnly Property No0Selected() As String
+        Friend ReadOnly Property No0Selected() As String
             Get
                 Return ResourceManager.GetString("No0Selected", resourceCulture)
             End Get
@@ -283,25 +306,43 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No actions defined.
         '''</summary>
-        Friend Shared ReadOnly Property NoActionsDefined() As String
+        Friend ReadOnly Property NoActionsDefined() As String
             Get
                 Return ResourceManager.GetString("NoActionsDefined", resourceCulture)
             End Get
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to No address for the version information is set (setting VersionInformationUrl); no update check was made.
+        '''</summary>
+        Friend ReadOnly Property NoAddressForVersionInformationIsSetSettingVersionInformationUrl() As String
+            Get
+                Return ResourceManager.GetString("NoAddressForVersionInformationIsSetSettingVersionInformationUrl", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to Open database.
         '''</summary>
-        Friend Shared ReadOnly Property OpenDatabase() As String
+        Friend ReadOnly Property OpenDatabase() As String
             Get
                 Return ResourceManager.GetString("OpenDatabase", resourceCulture)
             End Get
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to Please enter a name for the new tag.
+        '''</summary>
+        Friend ReadOnly Property PleaseEnterANameForTheNewTag() As String
+            Get
+                Return ResourceManager.GetString("PleaseEnterANameForTheNewTag", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to Printer.
         '''</summary>
-        Friend Shared ReadOnly Property Printer() As String
+        Friend ReadOnly Property Printer() As String
             Get
                 Return ResourceManager.GetString("Printer", resourceCulture)
             End Get
@@ -310,7 +351,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Printing result.
         '''</summary>
-        Friend Shared ReadOnly Property PrintingResult() As String
+        Friend ReadOnly Property PrintingResult() As String
             Get
                 Return ResourceManager.GetString("PrintingResult", resourceCulture)
             End Get
@@ -319,7 +360,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Search queries.
         '''</summary>
-        Friend Shared ReadOnly Property SearchQueries() As String
+        Friend ReadOnly Property SearchQueries() As String
             Get
                 Return ResourceManager.GetString("SearchQueries", resourceCulture)
             End Get
@@ -328,7 +369,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Search queries root.
         '''</summary>
-        Friend Shared ReadOnly Property SearchQueriesRoot() As String
+        Friend ReadOnly Property SearchQueriesRoot() As String
             Get
                 Return ResourceManager.GetString("SearchQueriesRoot", resourceCulture)
             End Get
@@ -337,7 +378,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Select path for new database.
         '''</summary>
-        Friend Shared ReadOnly Property SelectPathForNewDatabase() As String
+        Friend ReadOnly Property SelectPathForNewDatabase() As String
             Get
                 Return ResourceManager.GetString("SelectPathForNewDatabase", resourceCulture)
             End Get
@@ -346,7 +387,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successful.
         '''</summary>
-        Friend Shared ReadOnly Property Succesfull() As String
+        Friend ReadOnly Property Succesfull() As String
             Get
                 Return ResourceManager.GetString("Succesfull", resourceCulture)
             End Get
@@ -355,7 +396,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully established connection to the SQL server.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyEstablishedConnectionToTheSQLServer() As String
+        Friend ReadOnly Property SuccesfullyEstablishedConnectionToTheSQLServer() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyEstablishedConnectionToTheSQLServer", resourceCulture)
             End Get
@@ -364,7 +405,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Tags.
         '''</summary>
-        Friend Shared ReadOnly Property Tags() As String
+        Friend ReadOnly Property Tags() As String
             Get
                 Return ResourceManager.GetString("Tags", resourceCulture)
             End Get
@@ -373,37 +414,82 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to The entered value "{1}" was not a valid {0}.
         '''</summary>
-        Friend Shared ReadOnly Property TheEnteredValue1WasNotAValid0() As String
+        Friend ReadOnly Property TheEnteredValue1WasNotAValid0() As String
             Get
                 Return ResourceManager.GetString("TheEnteredValue1WasNotAValid0", resourceCulture)
             End Get
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to The update was saved as {0}. Run it to install the new version.
+        '''</summary>
+        Friend ReadOnly Property TheUpdateWasSavedAs0() As String
+            Get
+                Return ResourceManager.GetString("TheUpdateWasSavedAs0", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Unable to check for updates: {0}.
+        '''</summary>
+        Friend ReadOnly Property UnableToCheckForUpdates0() As String
+            Get
+                Return ResourceManager.GetString("UnableToCheckForUpdates0", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to Update file is invalid visit our website to download the most recent version.
         '''</summary>
-        Friend Shared ReadOnly Property UpdateFileIsInvalidVisitOurWebsiteToDownloadTheMostRecentVersion() As String
+        Friend ReadOnly Property UpdateFileIsInvalidVisitOurWebsiteToDownloadTheMostRecentVersion() As String
             Get
                 Return ResourceManager.GetString("UpdateFileIsInvalidVisitOurWebsiteToDownloadTheMostRecentVersion", resourceCulture)
             End Get
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to Version {0}.
+        '''</summary>
+        Friend ReadOnly Property Version0() As String
+            Get
+                Return ResourceManager.GetString("Version0", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to Viewer application.
         '''</summary>
-        Friend Shared ReadOnly Property ViewerApplication() As String
+        Friend ReadOnly Property ViewerApplication() As String
             Get
                 Return ResourceManager.GetString("ViewerApplication", resourceCulture)
             End Get
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to Warning.
+        '''</summary>
+        Friend ReadOnly Property Warning() As String
+            Get
+                Return ResourceManager.GetString("Warning", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to You are using the most recent version of {0}.
+        '''</summary>
+        Friend ReadOnly Property YouAreUsingTheMostRecentVersionOf0() As String
+            Get
+                Return ResourceManager.GetString("YouAreUsingTheMostRecentVersionOf0", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to Error.
         '''</summary>
-        Friend Shared ReadOnly Property _Error() As String
+        Friend ReadOnly Property _Error() As String
             Get
                 Return ResourceManager.GetString("Error", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
