@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.Common.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to A desktop shortcut for {0} has been created.
         '''</summary>
-        Friend Shared ReadOnly Property DesktopShortcutCreated0() As String
+        Friend ReadOnly Property DesktopShortcutCreated0() As String
             Get
                 Return ResourceManager.GetString("DesktopShortcutCreated0", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to close the application?.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToCloseTheApplication() As String
+        Friend ReadOnly Property DoYouWantToCloseTheApplication() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToCloseTheApplication", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to close the application without saving the pending changes? The changes will be lost.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToCloseTheApplicationWithoutSavingThePendingChangesTheChangesWillBeLost() As String
+        Friend ReadOnly Property DoYouWantToCloseTheApplicationWithoutSavingThePendingChangesTheChangesWillBeLost() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToCloseTheApplicationWithoutSavingThePendingChangesTheChangesWillBeLost", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to close the database without saving the pending changes? The changes will be lost.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToCloseTheDatabaseWithoutSavingThePendingChangesTheChangesWillBeLost() As String
+        Friend ReadOnly Property DoYouWantToCloseTheDatabaseWithoutSavingThePendingChangesTheChangesWillBeLost() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToCloseTheDatabaseWithoutSavingThePendingChangesTheChangesWillBeLost", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to launch {0}?.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToLaunch0() As String
+        Friend ReadOnly Property DoYouWantToLaunch0() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToLaunch0", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to launch online help?.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToLaunchOnlineHelp() As String
+        Friend ReadOnly Property DoYouWantToLaunchOnlineHelp() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToLaunchOnlineHelp", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to save the current changes?.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToSaveTheCurrentChanges() As String
+        Friend ReadOnly Property DoYouWantToSaveTheCurrentChanges() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToSaveTheCurrentChanges", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error when launching exported file {0}.
         '''</summary>
-        Friend Shared ReadOnly Property ErrorWhenLaunchingExportedFile0() As String
+        Friend ReadOnly Property ErrorWhenLaunchingExportedFile0() As String
             Get
                 Return ResourceManager.GetString("ErrorWhenLaunchingExportedFile0", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error when launching exported folder {0}.
         '''</summary>
-        Friend Shared ReadOnly Property ErrorWhenLaunchingExportedFolder0() As String
+        Friend ReadOnly Property ErrorWhenLaunchingExportedFolder0() As String
             Get
                 Return ResourceManager.GetString("ErrorWhenLaunchingExportedFolder0", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Message.
         '''</summary>
-        Friend Shared ReadOnly Property Message() As String
+        Friend ReadOnly Property Message() As String
             Get
                 Return ResourceManager.GetString("Message", resourceCulture)
             End Get
@@ -148,7 +144,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No.
         '''</summary>
-        Friend Shared ReadOnly Property No() As String
+        Friend ReadOnly Property No() As String
             Get
                 Return ResourceManager.GetString("No", resourceCulture)
             End Get
@@ -157,7 +153,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No entities provided. Export will be aborted.
         '''</summary>
-        Friend Shared ReadOnly Property NoEntitiesProvidedExportWillBeAborted() As String
+        Friend ReadOnly Property NoEntitiesProvidedExportWillBeAborted() As String
             Get
                 Return ResourceManager.GetString("NoEntitiesProvidedExportWillBeAborted", resourceCulture)
             End Get
@@ -166,7 +162,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Online help.
         '''</summary>
-        Friend Shared ReadOnly Property OnlineHelp() As String
+        Friend ReadOnly Property OnlineHelp() As String
             Get
                 Return ResourceManager.GetString("OnlineHelp", resourceCulture)
             End Get
@@ -175,7 +171,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Open exported file.
         '''</summary>
-        Friend Shared ReadOnly Property OpenExportedFile() As String
+        Friend ReadOnly Property OpenExportedFile() As String
             Get
                 Return ResourceManager.GetString("OpenExportedFile", resourceCulture)
             End Get
@@ -184,7 +180,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Open exported folder.
         '''</summary>
-        Friend Shared ReadOnly Property OpenExportedFolder() As String
+        Friend ReadOnly Property OpenExportedFolder() As String
             Get
                 Return ResourceManager.GetString("OpenExportedFolder", resourceCulture)
             End Get
@@ -193,7 +189,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to PID: {0}.
         '''</summary>
-        Friend Shared ReadOnly Property PID0() As String
+        Friend ReadOnly Property PID0() As String
             Get
                 Return ResourceManager.GetString("PID0", resourceCulture)
             End Get
@@ -202,7 +198,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create the desktop shortcut: {0}.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateDesktopShortcut0() As String
+        Friend ReadOnly Property UnableToCreateDesktopShortcut0() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateDesktopShortcut0", resourceCulture)
             End Get
@@ -211,7 +207,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Yes.
         '''</summary>
-        Friend Shared ReadOnly Property Yes() As String
+        Friend ReadOnly Property Yes() As String
             Get
                 Return ResourceManager.GetString("Yes", resourceCulture)
             End Get
@@ -220,7 +216,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error.
         '''</summary>
-        Friend Shared ReadOnly Property _Error() As String
+        Friend ReadOnly Property _Error() As String
             Get
                 Return ResourceManager.GetString("Error", resourceCulture)
             End Get
@@ -229,10 +225,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New.
         '''</summary>
-        Friend Shared ReadOnly Property _New() As String
+        Friend ReadOnly Property _New() As String
             Get
                 Return ResourceManager.GetString("New", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
