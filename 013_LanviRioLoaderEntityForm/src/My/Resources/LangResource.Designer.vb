@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.Loader.EntityForm.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete this {0}?.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteThisEntity() As String
+        Friend ReadOnly Property DoYouWantToDeleteThisEntity() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteThisEntity", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New {0}.
         '''</summary>
-        Friend Shared ReadOnly Property New0() As String
+        Friend ReadOnly Property New0() As String
             Get
                 Return ResourceManager.GetString("New0", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Properties of {0} {1} ({2}).
         '''</summary>
-        Friend Shared ReadOnly Property PropertiesOf012() As String
+        Friend ReadOnly Property PropertiesOf012() As String
             Get
                 Return ResourceManager.GetString("PropertiesOf012", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Question.
         '''</summary>
-        Friend Shared ReadOnly Property Question() As String
+        Friend ReadOnly Property Question() As String
             Get
                 Return ResourceManager.GetString("Question", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to The entity could not be updated in the database.
         '''</summary>
-        Friend Shared ReadOnly Property TheEntityCouldNotBeUpdatedInTheDatabase() As String
+        Friend ReadOnly Property TheEntityCouldNotBeUpdatedInTheDatabase() As String
             Get
                 Return ResourceManager.GetString("TheEntityCouldNotBeUpdatedInTheDatabase", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to The entity does not exist anymore in the database.
         '''</summary>
-        Friend Shared ReadOnly Property TheEntityDoesNotExistAnymoreInTheDatabase() As String
+        Friend ReadOnly Property TheEntityDoesNotExistAnymoreInTheDatabase() As String
             Get
                 Return ResourceManager.GetString("TheEntityDoesNotExistAnymoreInTheDatabase", resourceCulture)
             End Get
@@ -112,10 +108,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Warning.
         '''</summary>
-        Friend Shared ReadOnly Property Warning() As String
+        Friend ReadOnly Property Warning() As String
             Get
                 Return ResourceManager.GetString("Warning", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
