@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.Printing.Labels.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete this entity label sheet?.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteThisEntityLabelSheet2() As String
+        Friend ReadOnly Property DoYouWantToDeleteThisEntityLabelSheet2() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteThisEntityLabelSheet2", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete this entity labelsheet?.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteThisEntityLabelsheet() As String
+        Friend ReadOnly Property DoYouWantToDeleteThisEntityLabelsheet() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteThisEntityLabelsheet", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Enter the start position of first label.
         '''</summary>
-        Friend Shared ReadOnly Property EnterTheStartPositionOfFirstLabel() As String
+        Friend ReadOnly Property EnterTheStartPositionOfFirstLabel() As String
             Get
                 Return ResourceManager.GetString("EnterTheStartPositionOfFirstLabel", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Entity label sheet.
         '''</summary>
-        Friend Shared ReadOnly Property EntityLabelSheet() As String
+        Friend ReadOnly Property EntityLabelSheet() As String
             Get
                 Return ResourceManager.GetString("EntityLabelSheet", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error when creating font object.
         '''</summary>
-        Friend Shared ReadOnly Property ErrorWhenCreatingFontObject() As String
+        Friend ReadOnly Property ErrorWhenCreatingFontObject() As String
             Get
                 Return ResourceManager.GetString("ErrorWhenCreatingFontObject", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error when creating font object open labelsheet in editor to resolve error.
         '''</summary>
-        Friend Shared ReadOnly Property ErrorWhenCreatingFontObjectOpenLabelsheetInEditorToResolveError() As String
+        Friend ReadOnly Property ErrorWhenCreatingFontObjectOpenLabelsheetInEditorToResolveError() As String
             Get
                 Return ResourceManager.GetString("ErrorWhenCreatingFontObjectOpenLabelsheetInEditorToResolveError", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Labelsheet title.
         '''</summary>
-        Friend Shared ReadOnly Property LabelsheetTitle() As String
+        Friend ReadOnly Property LabelsheetTitle() As String
             Get
                 Return ResourceManager.GetString("LabelsheetTitle", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No font selected.
         '''</summary>
-        Friend Shared ReadOnly Property NoFontSelected() As String
+        Friend ReadOnly Property NoFontSelected() As String
             Get
                 Return ResourceManager.GetString("NoFontSelected", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No label sheet format selected.
         '''</summary>
-        Friend Shared ReadOnly Property NoLabelSheetFormatSelected() As String
+        Friend ReadOnly Property NoLabelSheetFormatSelected() As String
             Get
                 Return ResourceManager.GetString("NoLabelSheetFormatSelected", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Open labelsheet container.
         '''</summary>
-        Friend Shared ReadOnly Property OpenLabelsheetContainer() As String
+        Friend ReadOnly Property OpenLabelsheetContainer() As String
             Get
                 Return ResourceManager.GetString("OpenLabelsheetContainer", resourceCulture)
             End Get
@@ -148,7 +144,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Pre configured papername is too long maximum length is {0} characters.
         '''</summary>
-        Friend Shared ReadOnly Property PreConfiguredPapernameIsTooLongMaximumLengthIs0Characters() As String
+        Friend ReadOnly Property PreConfiguredPapernameIsTooLongMaximumLengthIs0Characters() As String
             Get
                 Return ResourceManager.GetString("PreConfiguredPapernameIsTooLongMaximumLengthIs0Characters", resourceCulture)
             End Get
@@ -157,7 +153,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Pre configured printer was found but pre configured paper format was not found on this computer.
         '''</summary>
-        Friend Shared ReadOnly Property PreConfiguredPrinterWasFoundButPreConfiguredPaperFormatWasNotFoundOnThisComputer() As String
+        Friend ReadOnly Property PreConfiguredPrinterWasFoundButPreConfiguredPaperFormatWasNotFoundOnThisComputer() As String
             Get
                 Return ResourceManager.GetString("PreConfiguredPrinterWasFoundButPreConfiguredPaperFormatWasNotFoundOnThisComputer", resourceCulture)
             End Get
@@ -166,7 +162,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Pre configured printer was not found on this computer.
         '''</summary>
-        Friend Shared ReadOnly Property PreConfiguredPrinterWasNotFoundOnThisComputer() As String
+        Friend ReadOnly Property PreConfiguredPrinterWasNotFoundOnThisComputer() As String
             Get
                 Return ResourceManager.GetString("PreConfiguredPrinterWasNotFoundOnThisComputer", resourceCulture)
             End Get
@@ -175,7 +171,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Pre configured printername is too long maximum length is {0} characters.
         '''</summary>
-        Friend Shared ReadOnly Property PreConfiguredPrinternameIsTooLongMaximumLengthIs0Characters() As String
+        Friend ReadOnly Property PreConfiguredPrinternameIsTooLongMaximumLengthIs0Characters() As String
             Get
                 Return ResourceManager.GetString("PreConfiguredPrinternameIsTooLongMaximumLengthIs0Characters", resourceCulture)
             End Get
@@ -184,7 +180,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Print with label offset.
         '''</summary>
-        Friend Shared ReadOnly Property PrintWithLabelOffset() As String
+        Friend ReadOnly Property PrintWithLabelOffset() As String
             Get
                 Return ResourceManager.GetString("PrintWithLabelOffset", resourceCulture)
             End Get
@@ -193,7 +189,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Question.
         '''</summary>
-        Friend Shared ReadOnly Property Question() As String
+        Friend ReadOnly Property Question() As String
             Get
                 Return ResourceManager.GetString("Question", resourceCulture)
             End Get
@@ -202,7 +198,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Save labelsheet container.
         '''</summary>
-        Friend Shared ReadOnly Property SaveLabelsheetContainer() As String
+        Friend ReadOnly Property SaveLabelsheetContainer() As String
             Get
                 Return ResourceManager.GetString("SaveLabelsheetContainer", resourceCulture)
             End Get
@@ -211,7 +207,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully validated entity label sheet object.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyValidatedEntityLabelSheetObject() As String
+        Friend ReadOnly Property SuccesfullyValidatedEntityLabelSheetObject() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyValidatedEntityLabelSheetObject", resourceCulture)
             End Get
@@ -220,7 +216,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to The entity labelsheet is no longer present in the database.
         '''</summary>
-        Friend Shared ReadOnly Property TheEntityLabelsheetIsNoLongerPresentInTheDatabase() As String
+        Friend ReadOnly Property TheEntityLabelsheetIsNoLongerPresentInTheDatabase() As String
             Get
                 Return ResourceManager.GetString("TheEntityLabelsheetIsNoLongerPresentInTheDatabase", resourceCulture)
             End Get
@@ -229,7 +225,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to preview entity labelsheet because validation failed see validation errors below.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToPreviewEntityLabelsheetBecauseValidationFailedSeeValidationErrorsBelow() As String
+        Friend ReadOnly Property UnableToPreviewEntityLabelsheetBecauseValidationFailedSeeValidationErrorsBelow() As String
             Get
                 Return ResourceManager.GetString("UnableToPreviewEntityLabelsheetBecauseValidationFailedSeeValidationErrorsBelow", resourceCulture)
             End Get
@@ -238,7 +234,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to save entity labelsheet because validation failed see validation errors below.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToSaveEntityLabelsheetBecauseValidationFailedSeeValidationErrorsBelow() As String
+        Friend ReadOnly Property UnableToSaveEntityLabelsheetBecauseValidationFailedSeeValidationErrorsBelow() As String
             Get
                 Return ResourceManager.GetString("UnableToSaveEntityLabelsheetBecauseValidationFailedSeeValidationErrorsBelow", resourceCulture)
             End Get
@@ -247,7 +243,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to save labelsheet container.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToSaveLabelsheetContainer() As String
+        Friend ReadOnly Property UnableToSaveLabelsheetContainer() As String
             Get
                 Return ResourceManager.GetString("UnableToSaveLabelsheetContainer", resourceCulture)
             End Get
@@ -256,7 +252,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Version of labelsheet document {0} does not match version of application {1}.
         '''</summary>
-        Friend Shared ReadOnly Property VersionOfLabelsheetDocument0DoesNotMatchVersionOfApplication1() As String
+        Friend ReadOnly Property VersionOfLabelsheetDocument0DoesNotMatchVersionOfApplication1() As String
             Get
                 Return ResourceManager.GetString("VersionOfLabelsheetDocument0DoesNotMatchVersionOfApplication1", resourceCulture)
             End Get
@@ -265,10 +261,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error.
         '''</summary>
-        Friend Shared ReadOnly Property _Error() As String
+        Friend ReadOnly Property _Error() As String
             Get
                 Return ResourceManager.GetString("Error", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
