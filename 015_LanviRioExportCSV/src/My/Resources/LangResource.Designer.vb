@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.Export.CSV.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to CSV.
         '''</summary>
-        Friend Shared ReadOnly Property CSV() As String
+        Friend ReadOnly Property CSV() As String
             Get
                 Return ResourceManager.GetString("CSV", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error when trying to delete existing CSV file.
         '''</summary>
-        Friend Shared ReadOnly Property ErrorWhenTryingToDeleteExistingCSVFile() As String
+        Friend ReadOnly Property ErrorWhenTryingToDeleteExistingCSVFile() As String
             Get
                 Return ResourceManager.GetString("ErrorWhenTryingToDeleteExistingCSVFile", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error when trying to save CSV file to disk.
         '''</summary>
-        Friend Shared ReadOnly Property ErrorWhenTryingToSaveCSVFileToDisk() As String
+        Friend ReadOnly Property ErrorWhenTryingToSaveCSVFileToDisk() As String
             Get
                 Return ResourceManager.GetString("ErrorWhenTryingToSaveCSVFileToDisk", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully deleted existing CSV file.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyDeletedExistingCSVFile() As String
+        Friend ReadOnly Property SuccesfullyDeletedExistingCSVFile() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyDeletedExistingCSVFile", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully saved CSV file.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullySavedCSVFile() As String
+        Friend ReadOnly Property SuccesfullySavedCSVFile() As String
             Get
                 Return ResourceManager.GetString("SuccesfullySavedCSVFile", resourceCulture)
             End Get
@@ -103,10 +99,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Table must contain at least one column.
         '''</summary>
-        Friend Shared ReadOnly Property TableMustContainAtLeastOneColumn() As String
+        Friend ReadOnly Property TableMustContainAtLeastOneColumn() As String
             Get
                 Return ResourceManager.GetString("TableMustContainAtLeastOneColumn", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
