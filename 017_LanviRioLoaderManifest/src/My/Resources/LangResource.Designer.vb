@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.Loader.Manifest.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Application scheme version {1} is newer than manifest scheme version {0}.
         '''</summary>
-        Friend Shared ReadOnly Property ApplicationSchemeVersion1IsNewerThanManifestSchemeVersion0() As String
+        Friend ReadOnly Property ApplicationSchemeVersion1IsNewerThanManifestSchemeVersion0() As String
             Get
                 Return ResourceManager.GetString("ApplicationSchemeVersion1IsNewerThanManifestSchemeVersion0", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Cancelled.
         '''</summary>
-        Friend Shared ReadOnly Property Cancelled() As String
+        Friend ReadOnly Property Cancelled() As String
             Get
                 Return ResourceManager.GetString("Cancelled", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to skip loading key value settings from database all your current settings will be lost? This action cannot be undone.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToSkipLoadingKeyValueSettingsFromDatabaseAllYourCurrentSettingsWillBeLostThisActionCannotBeUndone() As String
+        Friend ReadOnly Property DoYouWantToSkipLoadingKeyValueSettingsFromDatabaseAllYourCurrentSettingsWillBeLostThisActionCannotBeUndone() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToSkipLoadingKeyValueSettingsFromDatabaseAllYourCurrentSettingsWillBeLostThisActionCannotBeUndone", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Embedded XSD file not found {0}.
         '''</summary>
-        Friend Shared ReadOnly Property EmbeddedXSDFileNotFound0() As String
+        Friend ReadOnly Property EmbeddedXSDFileNotFound0() As String
             Get
                 Return ResourceManager.GetString("EmbeddedXSDFileNotFound0", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Failed validation of information object.
         '''</summary>
-        Friend Shared ReadOnly Property FailedValidationOfInformationObject() As String
+        Friend ReadOnly Property FailedValidationOfInformationObject() As String
             Get
                 Return ResourceManager.GetString("FailedValidationOfInformationObject", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to General.
         '''</summary>
-        Friend Shared ReadOnly Property General() As String
+        Friend ReadOnly Property General() As String
             Get
                 Return ResourceManager.GetString("General", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Launching migration wizard.
         '''</summary>
-        Friend Shared ReadOnly Property LaunchingMigrationWizard() As String
+        Friend ReadOnly Property LaunchingMigrationWizard() As String
             Get
                 Return ResourceManager.GetString("LaunchingMigrationWizard", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest allows overwriting of information object data by database.
         '''</summary>
-        Friend Shared ReadOnly Property ManifestAllowsOverwritingOfInformationObjectDataByDatabase() As String
+        Friend ReadOnly Property ManifestAllowsOverwritingOfInformationObjectDataByDatabase() As String
             Get
                 Return ResourceManager.GetString("ManifestAllowsOverwritingOfInformationObjectDataByDatabase", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest does not allow overwriting of information object data by database.
         '''</summary>
-        Friend Shared ReadOnly Property ManifestDoesNotAllowOverwritingOfInformationObjectDataByDatabase() As String
+        Friend ReadOnly Property ManifestDoesNotAllowOverwritingOfInformationObjectDataByDatabase() As String
             Get
                 Return ResourceManager.GetString("ManifestDoesNotAllowOverwritingOfInformationObjectDataByDatabase", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest does not exists on disk.
         '''</summary>
-        Friend Shared ReadOnly Property ManifestDoesNotExistsOnDisk() As String
+        Friend ReadOnly Property ManifestDoesNotExistsOnDisk() As String
             Get
                 Return ResourceManager.GetString("ManifestDoesNotExistsOnDisk", resourceCulture)
             End Get
@@ -148,7 +144,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest file successfully validated against full XSD.
         '''</summary>
-        Friend Shared ReadOnly Property ManifestFileSuccesfullyValidatedAgainstFullXSD() As String
+        Friend ReadOnly Property ManifestFileSuccesfullyValidatedAgainstFullXSD() As String
             Get
                 Return ResourceManager.GetString("ManifestFileSuccesfullyValidatedAgainstFullXSD", resourceCulture)
             End Get
@@ -157,7 +153,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest file successfully validated against version XSD.
         '''</summary>
-        Friend Shared ReadOnly Property ManifestFileSuccesfullyValidatedAgainstVersionXSD() As String
+        Friend ReadOnly Property ManifestFileSuccesfullyValidatedAgainstVersionXSD() As String
             Get
                 Return ResourceManager.GetString("ManifestFileSuccesfullyValidatedAgainstVersionXSD", resourceCulture)
             End Get
@@ -166,7 +162,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest file unsuccesfully validated against full XSD.
         '''</summary>
-        Friend Shared ReadOnly Property ManifestFileUnsuccesfullyValidatedAgainstFullXSD() As String
+        Friend ReadOnly Property ManifestFileUnsuccesfullyValidatedAgainstFullXSD() As String
             Get
                 Return ResourceManager.GetString("ManifestFileUnsuccesfullyValidatedAgainstFullXSD", resourceCulture)
             End Get
@@ -175,7 +171,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest file unsuccesfully validated against version XSD.
         '''</summary>
-        Friend Shared ReadOnly Property ManifestFileUnsuccesfullyValidatedAgainstVersionXSD() As String
+        Friend ReadOnly Property ManifestFileUnsuccesfullyValidatedAgainstVersionXSD() As String
             Get
                 Return ResourceManager.GetString("ManifestFileUnsuccesfullyValidatedAgainstVersionXSD", resourceCulture)
             End Get
@@ -184,7 +180,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest ID successfully read {0}.
         '''</summary>
-        Friend Shared ReadOnly Property ManifestIDSuccesfullyRead0() As String
+        Friend ReadOnly Property ManifestIDSuccesfullyRead0() As String
             Get
                 Return ResourceManager.GetString("ManifestIDSuccesfullyRead0", resourceCulture)
             End Get
@@ -193,7 +189,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest must contain exactly one entity definition multiple entity definitions are NOT supported.
         '''</summary>
-        Friend Shared ReadOnly Property ManifestMustContainExactlyOneEntityDefinitionMultipleEntityDefinitionsAreNOTSupported() As String
+        Friend ReadOnly Property ManifestMustContainExactlyOneEntityDefinitionMultipleEntityDefinitionsAreNOTSupported() As String
             Get
                 Return ResourceManager.GetString("ManifestMustContainExactlyOneEntityDefinitionMultipleEntityDefinitionsAreNOTSupported", resourceCulture)
             End Get
@@ -202,7 +198,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest scheme version {0} is newer than application scheme manifest version {1}. Try updating application.
         '''</summary>
-        Friend Shared ReadOnly Property ManifestSchemeVersion0IsNewerThanApplicationSchemeManifestVersion1TryUpdatingApplication() As String
+        Friend ReadOnly Property ManifestSchemeVersion0IsNewerThanApplicationSchemeManifestVersion1TryUpdatingApplication() As String
             Get
                 Return ResourceManager.GetString("ManifestSchemeVersion0IsNewerThanApplicationSchemeManifestVersion1TryUpdatingApplication", resourceCulture)
             End Get
@@ -211,7 +207,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest scheme version matches with application scheme version {0}.
         '''</summary>
-        Friend Shared ReadOnly Property ManifestSchemeVersionMatchesWithApplicationSchemeVersion0() As String
+        Friend ReadOnly Property ManifestSchemeVersionMatchesWithApplicationSchemeVersion0() As String
             Get
                 Return ResourceManager.GetString("ManifestSchemeVersionMatchesWithApplicationSchemeVersion0", resourceCulture)
             End Get
@@ -220,7 +216,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest scheme version migrate failed.
         '''</summary>
-        Friend Shared ReadOnly Property ManifestSchemeVersionMigrateFailed() As String
+        Friend ReadOnly Property ManifestSchemeVersionMigrateFailed() As String
             Get
                 Return ResourceManager.GetString("ManifestSchemeVersionMigrateFailed", resourceCulture)
             End Get
@@ -229,7 +225,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest scheme version successfully migrated to version {0}.
         '''</summary>
-        Friend Shared ReadOnly Property ManifestSchemeVersionSuccesfullyMigratedToVersion0() As String
+        Friend ReadOnly Property ManifestSchemeVersionSuccesfullyMigratedToVersion0() As String
             Get
                 Return ResourceManager.GetString("ManifestSchemeVersionSuccesfullyMigratedToVersion0", resourceCulture)
             End Get
@@ -238,7 +234,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest scheme version successfully read {0}.
         '''</summary>
-        Friend Shared ReadOnly Property ManifestSchemeVersionSuccesfullyRead0() As String
+        Friend ReadOnly Property ManifestSchemeVersionSuccesfullyRead0() As String
             Get
                 Return ResourceManager.GetString("ManifestSchemeVersionSuccesfullyRead0", resourceCulture)
             End Get
@@ -247,7 +243,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Migration.
         '''</summary>
-        Friend Shared ReadOnly Property Migration() As String
+        Friend ReadOnly Property Migration() As String
             Get
                 Return ResourceManager.GetString("Migration", resourceCulture)
             End Get
@@ -256,7 +252,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Migration cancelled.
         '''</summary>
-        Friend Shared ReadOnly Property MigrationCancelled() As String
+        Friend ReadOnly Property MigrationCancelled() As String
             Get
                 Return ResourceManager.GetString("MigrationCancelled", resourceCulture)
             End Get
@@ -265,7 +261,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Migration failed.
         '''</summary>
-        Friend Shared ReadOnly Property MigrationFailed() As String
+        Friend ReadOnly Property MigrationFailed() As String
             Get
                 Return ResourceManager.GetString("MigrationFailed", resourceCulture)
             End Get
@@ -274,7 +270,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No data access connection provided.
         '''</summary>
-        Friend Shared ReadOnly Property NoDataAccessConnectionProvided() As String
+        Friend ReadOnly Property NoDataAccessConnectionProvided() As String
             Get
                 Return ResourceManager.GetString("NoDataAccessConnectionProvided", resourceCulture)
             End Get
@@ -283,7 +279,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Parameter error.
         '''</summary>
-        Friend Shared ReadOnly Property ParameterError() As String
+        Friend ReadOnly Property ParameterError() As String
             Get
                 Return ResourceManager.GetString("ParameterError", resourceCulture)
             End Get
@@ -292,7 +288,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property ID is empty.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyIDIsEmpty() As String
+        Friend ReadOnly Property PropertyIDIsEmpty() As String
             Get
                 Return ResourceManager.GetString("PropertyIDIsEmpty", resourceCulture)
             End Get
@@ -301,7 +297,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property ID is not set.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyIDIsNotSet() As String
+        Friend ReadOnly Property PropertyIDIsNotSet() As String
             Get
                 Return ResourceManager.GetString("PropertyIDIsNotSet", resourceCulture)
             End Get
@@ -310,7 +306,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Question.
         '''</summary>
-        Friend Shared ReadOnly Property Question() As String
+        Friend ReadOnly Property Question() As String
             Get
                 Return ResourceManager.GetString("Question", resourceCulture)
             End Get
@@ -319,7 +315,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Re running all validation checks.
         '''</summary>
-        Friend Shared ReadOnly Property ReRunningAllValidationChecks() As String
+        Friend ReadOnly Property ReRunningAllValidationChecks() As String
             Get
                 Return ResourceManager.GetString("ReRunningAllValidationChecks", resourceCulture)
             End Get
@@ -328,7 +324,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Skipped loading key value settings from database.
         '''</summary>
-        Friend Shared ReadOnly Property SkippedLoadingKeyValueSettingsFromDatabase() As String
+        Friend ReadOnly Property SkippedLoadingKeyValueSettingsFromDatabase() As String
             Get
                 Return ResourceManager.GetString("SkippedLoadingKeyValueSettingsFromDatabase", resourceCulture)
             End Get
@@ -337,7 +333,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully created and validated categories object.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyCreatedAndValidatedCategoriesObject() As String
+        Friend ReadOnly Property SuccesfullyCreatedAndValidatedCategoriesObject() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCreatedAndValidatedCategoriesObject", resourceCulture)
             End Get
@@ -346,7 +342,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully created and validated default columns object.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyCreatedAndValidatedDefaultColumnsObject() As String
+        Friend ReadOnly Property SuccesfullyCreatedAndValidatedDefaultColumnsObject() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCreatedAndValidatedDefaultColumnsObject", resourceCulture)
             End Get
@@ -355,7 +351,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully created and validated entity action object.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyCreatedAndValidatedEntityActionObject() As String
+        Friend ReadOnly Property SuccesfullyCreatedAndValidatedEntityActionObject() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCreatedAndValidatedEntityActionObject", resourceCulture)
             End Get
@@ -364,7 +360,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully created and validated entity definition object.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyCreatedAndValidatedEntityDefinitionObject() As String
+        Friend ReadOnly Property SuccesfullyCreatedAndValidatedEntityDefinitionObject() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCreatedAndValidatedEntityDefinitionObject", resourceCulture)
             End Get
@@ -373,7 +369,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully created and validated enum field lists object.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyCreatedAndValidatedEnumFieldListsObject() As String
+        Friend ReadOnly Property SuccesfullyCreatedAndValidatedEnumFieldListsObject() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCreatedAndValidatedEnumFieldListsObject", resourceCulture)
             End Get
@@ -382,7 +378,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully created and validated fields object.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyCreatedAndValidatedFieldsObject() As String
+        Friend ReadOnly Property SuccesfullyCreatedAndValidatedFieldsObject() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCreatedAndValidatedFieldsObject", resourceCulture)
             End Get
@@ -391,7 +387,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully created entity object.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyCreatedEntityObject() As String
+        Friend ReadOnly Property SuccesfullyCreatedEntityObject() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCreatedEntityObject", resourceCulture)
             End Get
@@ -400,7 +396,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully created information object.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyCreatedInformationObject() As String
+        Friend ReadOnly Property SuccesfullyCreatedInformationObject() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCreatedInformationObject", resourceCulture)
             End Get
@@ -409,7 +405,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully created manifest object.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyCreatedManifestObject() As String
+        Friend ReadOnly Property SuccesfullyCreatedManifestObject() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCreatedManifestObject", resourceCulture)
             End Get
@@ -418,7 +414,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully created summary definition object.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyCreatedSummaryDefinitionObject() As String
+        Friend ReadOnly Property SuccesfullyCreatedSummaryDefinitionObject() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCreatedSummaryDefinitionObject", resourceCulture)
             End Get
@@ -427,7 +423,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully created toolbar items definition object.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyCreatedToolbarItemsDefinitionObject() As String
+        Friend ReadOnly Property SuccesfullyCreatedToolbarItemsDefinitionObject() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCreatedToolbarItemsDefinitionObject", resourceCulture)
             End Get
@@ -436,7 +432,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully created XML document object from manifest file.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyCreatedXMLDocumentObjectFromManifestFile() As String
+        Friend ReadOnly Property SuccesfullyCreatedXMLDocumentObjectFromManifestFile() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCreatedXMLDocumentObjectFromManifestFile", resourceCulture)
             End Get
@@ -445,7 +441,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully loaded key value settings from database.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyLoadedKeyValueSettingsFromDatabase() As String
+        Friend ReadOnly Property SuccesfullyLoadedKeyValueSettingsFromDatabase() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyLoadedKeyValueSettingsFromDatabase", resourceCulture)
             End Get
@@ -454,7 +450,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully validated information object.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyValidatedInformationObject() As String
+        Friend ReadOnly Property SuccesfullyValidatedInformationObject() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyValidatedInformationObject", resourceCulture)
             End Get
@@ -463,7 +459,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully saved manifest info into key value settings in database.
         '''</summary>
-        Friend Shared ReadOnly Property SuccessfullySavedManifestInfoIntoKeyValueSettingsInDatabase() As String
+        Friend ReadOnly Property SuccessfullySavedManifestInfoIntoKeyValueSettingsInDatabase() As String
             Get
                 Return ResourceManager.GetString("SuccessfullySavedManifestInfoIntoKeyValueSettingsInDatabase", resourceCulture)
             End Get
@@ -472,7 +468,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Summary definition cannot contain more than {0} summary controls.
         '''</summary>
-        Friend Shared ReadOnly Property SummaryDefinitionCannotContainMoreThan0SummaryControls() As String
+        Friend ReadOnly Property SummaryDefinitionCannotContainMoreThan0SummaryControls() As String
             Get
                 Return ResourceManager.GetString("SummaryDefinitionCannotContainMoreThan0SummaryControls", resourceCulture)
             End Get
@@ -481,7 +477,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Total amount of entity field categories {0} exceeds limit {1}.
         '''</summary>
-        Friend Shared ReadOnly Property TotalAmountOfEntityFieldCategories0ExceedsLimit1() As String
+        Friend ReadOnly Property TotalAmountOfEntityFieldCategories0ExceedsLimit1() As String
             Get
                 Return ResourceManager.GetString("TotalAmountOfEntityFieldCategories0ExceedsLimit1", resourceCulture)
             End Get
@@ -490,7 +486,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Total amount of entity fields {0} exceeds limit {1}.
         '''</summary>
-        Friend Shared ReadOnly Property TotalAmountOfEntityFields0ExceedsLimit1() As String
+        Friend ReadOnly Property TotalAmountOfEntityFields0ExceedsLimit1() As String
             Get
                 Return ResourceManager.GetString("TotalAmountOfEntityFields0ExceedsLimit1", resourceCulture)
             End Get
@@ -499,7 +495,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Total amount of entity fields of type enum field definition {0} exceeds limit {1}.
         '''</summary>
-        Friend Shared ReadOnly Property TotalAmountOfEntityFieldsOfTypeEnumFieldDefinition0ExceedsLimit1() As String
+        Friend ReadOnly Property TotalAmountOfEntityFieldsOfTypeEnumFieldDefinition0ExceedsLimit1() As String
             Get
                 Return ResourceManager.GetString("TotalAmountOfEntityFieldsOfTypeEnumFieldDefinition0ExceedsLimit1", resourceCulture)
             End Get
@@ -508,7 +504,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Total amount of fields {0} in category {2} exceeds limit {1}.
         '''</summary>
-        Friend Shared ReadOnly Property TotalAmountOfFields0InCategory2ExceedsLimit1() As String
+        Friend ReadOnly Property TotalAmountOfFields0InCategory2ExceedsLimit1() As String
             Get
                 Return ResourceManager.GetString("TotalAmountOfFields0InCategory2ExceedsLimit1", resourceCulture)
             End Get
@@ -517,7 +513,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Two categories with same ID detected {0} ID must be unique.
         '''</summary>
-        Friend Shared ReadOnly Property TwoCategoriesWithSameIDDetected0IDMustBeUnique() As String
+        Friend ReadOnly Property TwoCategoriesWithSameIDDetected0IDMustBeUnique() As String
             Get
                 Return ResourceManager.GetString("TwoCategoriesWithSameIDDetected0IDMustBeUnique", resourceCulture)
             End Get
@@ -526,7 +522,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Two categories with same ORDER detected {0} ORDER must be unique.
         '''</summary>
-        Friend Shared ReadOnly Property TwoCategoriesWithSameORDERDetected0ORDERMustBeUnique() As String
+        Friend ReadOnly Property TwoCategoriesWithSameORDERDetected0ORDERMustBeUnique() As String
             Get
                 Return ResourceManager.GetString("TwoCategoriesWithSameORDERDetected0ORDERMustBeUnique", resourceCulture)
             End Get
@@ -535,7 +531,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Two entity actions with same ID detected {0} ID must be unique.
         '''</summary>
-        Friend Shared ReadOnly Property TwoEntityActionsWithSameIDDetected0IDMustBeUnique() As String
+        Friend ReadOnly Property TwoEntityActionsWithSameIDDetected0IDMustBeUnique() As String
             Get
                 Return ResourceManager.GetString("TwoEntityActionsWithSameIDDetected0IDMustBeUnique", resourceCulture)
             End Get
@@ -544,7 +540,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Two entity actions with same ORDER detected {0} ORDER must be unique.
         '''</summary>
-        Friend Shared ReadOnly Property TwoEntityActionsWithSameORDERDetected0ORDERMustBeUnique() As String
+        Friend ReadOnly Property TwoEntityActionsWithSameORDERDetected0ORDERMustBeUnique() As String
             Get
                 Return ResourceManager.GetString("TwoEntityActionsWithSameORDERDetected0ORDERMustBeUnique", resourceCulture)
             End Get
@@ -553,7 +549,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Two enumitems with same ID detected {0} ID must be unique.
         '''</summary>
-        Friend Shared ReadOnly Property TwoEnumitemsWithSameIDDetected0IDMustBeUnique() As String
+        Friend ReadOnly Property TwoEnumitemsWithSameIDDetected0IDMustBeUnique() As String
             Get
                 Return ResourceManager.GetString("TwoEnumitemsWithSameIDDetected0IDMustBeUnique", resourceCulture)
             End Get
@@ -562,7 +558,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Two enumlists with same ID detected {0} ID must be unique.
         '''</summary>
-        Friend Shared ReadOnly Property TwoEnumlistsWithSameIDDetected0IDMustBeUnique() As String
+        Friend ReadOnly Property TwoEnumlistsWithSameIDDetected0IDMustBeUnique() As String
             Get
                 Return ResourceManager.GetString("TwoEnumlistsWithSameIDDetected0IDMustBeUnique", resourceCulture)
             End Get
@@ -571,7 +567,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Two fields with same databasecolumn detected {0} databasecolumn must be unique.
         '''</summary>
-        Friend Shared ReadOnly Property TwoFieldsWithSameDatabasecolumnDetected0DatabasecolumnMustBeUnique() As String
+        Friend ReadOnly Property TwoFieldsWithSameDatabasecolumnDetected0DatabasecolumnMustBeUnique() As String
             Get
                 Return ResourceManager.GetString("TwoFieldsWithSameDatabasecolumnDetected0DatabasecolumnMustBeUnique", resourceCulture)
             End Get
@@ -580,7 +576,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Two fields with same ID detected {0} ID must be unique.
         '''</summary>
-        Friend Shared ReadOnly Property TwoFieldsWithSameIDDetected0IDMustBeUnique() As String
+        Friend ReadOnly Property TwoFieldsWithSameIDDetected0IDMustBeUnique() As String
             Get
                 Return ResourceManager.GetString("TwoFieldsWithSameIDDetected0IDMustBeUnique", resourceCulture)
             End Get
@@ -589,7 +585,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Two fields with same name detected {0} name must be unique.
         '''</summary>
-        Friend Shared ReadOnly Property TwoFieldsWithSameNameDetected0NameMustBeUnique() As String
+        Friend ReadOnly Property TwoFieldsWithSameNameDetected0NameMustBeUnique() As String
             Get
                 Return ResourceManager.GetString("TwoFieldsWithSameNameDetected0NameMustBeUnique", resourceCulture)
             End Get
@@ -598,7 +594,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Two fields with same ORDER within the same category detected {0} ORDER must be unique within the category.
         '''</summary>
-        Friend Shared ReadOnly Property TwoFieldsWithSameORDERWithinTheSameCategoryDetected0ORDERMustBeUniqueWithinTheCategory() As String
+        Friend ReadOnly Property TwoFieldsWithSameORDERWithinTheSameCategoryDetected0ORDERMustBeUniqueWithinTheCategory() As String
             Get
                 Return ResourceManager.GetString("TwoFieldsWithSameORDERWithinTheSameCategoryDetected0ORDERMustBeUniqueWithinTheCategory", resourceCulture)
             End Get
@@ -607,7 +603,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Two summarytabcontrols with same ID detected {0} ID must be unique.
         '''</summary>
-        Friend Shared ReadOnly Property TwoSummarytabcontrolsWithSameIDDetected0IDMustBeUnique() As String
+        Friend ReadOnly Property TwoSummarytabcontrolsWithSameIDDetected0IDMustBeUnique() As String
             Get
                 Return ResourceManager.GetString("TwoSummarytabcontrolsWithSameIDDetected0IDMustBeUnique", resourceCulture)
             End Get
@@ -616,7 +612,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Two summarytabcontrols with same ORDER detected {0} ORDER must be unique.
         '''</summary>
-        Friend Shared ReadOnly Property TwoSummarytabcontrolsWithSameORDERDetected0ORDERMustBeUnique() As String
+        Friend ReadOnly Property TwoSummarytabcontrolsWithSameORDERDetected0ORDERMustBeUnique() As String
             Get
                 Return ResourceManager.GetString("TwoSummarytabcontrolsWithSameORDERDetected0ORDERMustBeUnique", resourceCulture)
             End Get
@@ -625,7 +621,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Two toolbar items with same ID detected {0} ID must be unique.
         '''</summary>
-        Friend Shared ReadOnly Property TwoToolbarItemsWithSameIDDetected0IDMustBeUnique() As String
+        Friend ReadOnly Property TwoToolbarItemsWithSameIDDetected0IDMustBeUnique() As String
             Get
                 Return ResourceManager.GetString("TwoToolbarItemsWithSameIDDetected0IDMustBeUnique", resourceCulture)
             End Get
@@ -634,7 +630,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Two toolbar items with same ORDER detected {0} ORDER must be unique.
         '''</summary>
-        Friend Shared ReadOnly Property TwoToolbarItemsWithSameORDERDetected0ORDERMustBeUnique() As String
+        Friend ReadOnly Property TwoToolbarItemsWithSameORDERDetected0ORDERMustBeUnique() As String
             Get
                 Return ResourceManager.GetString("TwoToolbarItemsWithSameORDERDetected0ORDERMustBeUnique", resourceCulture)
             End Get
@@ -643,7 +639,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create category object from manifest file.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateCategoryObjectFromManifestFile() As String
+        Friend ReadOnly Property UnableToCreateCategoryObjectFromManifestFile() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateCategoryObjectFromManifestFile", resourceCulture)
             End Get
@@ -652,7 +648,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create default columns object from manifest file.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateDefaultColumnsObjectFromManifestFile() As String
+        Friend ReadOnly Property UnableToCreateDefaultColumnsObjectFromManifestFile() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateDefaultColumnsObjectFromManifestFile", resourceCulture)
             End Get
@@ -661,7 +657,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create entity action object from manifest file.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateEntityActionObjectFromManifestFile() As String
+        Friend ReadOnly Property UnableToCreateEntityActionObjectFromManifestFile() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateEntityActionObjectFromManifestFile", resourceCulture)
             End Get
@@ -670,7 +666,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create entity definition object from manifest file.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateEntityDefinitionObjectFromManifestFile() As String
+        Friend ReadOnly Property UnableToCreateEntityDefinitionObjectFromManifestFile() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateEntityDefinitionObjectFromManifestFile", resourceCulture)
             End Get
@@ -679,7 +675,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create entity object from manifest file.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateEntityObjectFromManifestFile() As String
+        Friend ReadOnly Property UnableToCreateEntityObjectFromManifestFile() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateEntityObjectFromManifestFile", resourceCulture)
             End Get
@@ -688,7 +684,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create enum field item object from manifest file.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateEnumFieldItemObjectFromManifestFile() As String
+        Friend ReadOnly Property UnableToCreateEnumFieldItemObjectFromManifestFile() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateEnumFieldItemObjectFromManifestFile", resourceCulture)
             End Get
@@ -697,7 +693,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create enum field list object from manifest file.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateEnumFieldListObjectFromManifestFile() As String
+        Friend ReadOnly Property UnableToCreateEnumFieldListObjectFromManifestFile() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateEnumFieldListObjectFromManifestFile", resourceCulture)
             End Get
@@ -706,7 +702,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create field object from manifest file.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateFieldObjectFromManifestFile() As String
+        Friend ReadOnly Property UnableToCreateFieldObjectFromManifestFile() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateFieldObjectFromManifestFile", resourceCulture)
             End Get
@@ -715,7 +711,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create information object from manifest file.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateInformationObjectFromManifestFile() As String
+        Friend ReadOnly Property UnableToCreateInformationObjectFromManifestFile() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateInformationObjectFromManifestFile", resourceCulture)
             End Get
@@ -724,7 +720,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create manifest object from manifest file.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateManifestObjectFromManifestFile() As String
+        Friend ReadOnly Property UnableToCreateManifestObjectFromManifestFile() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateManifestObjectFromManifestFile", resourceCulture)
             End Get
@@ -733,7 +729,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create summary definition object from manifest file.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateSummaryDefinitionObjectFromManifestFile() As String
+        Friend ReadOnly Property UnableToCreateSummaryDefinitionObjectFromManifestFile() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateSummaryDefinitionObjectFromManifestFile", resourceCulture)
             End Get
@@ -742,7 +738,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create toolbar item definition object from manifest file.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateToolbarItemDefinitionObjectFromManifestFile() As String
+        Friend ReadOnly Property UnableToCreateToolbarItemDefinitionObjectFromManifestFile() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateToolbarItemDefinitionObjectFromManifestFile", resourceCulture)
             End Get
@@ -751,7 +747,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create XML document object from manifest file.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateXMLDocumentObjectFromManifestFile() As String
+        Friend ReadOnly Property UnableToCreateXMLDocumentObjectFromManifestFile() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateXMLDocumentObjectFromManifestFile", resourceCulture)
             End Get
@@ -760,7 +756,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to load key value settings from database.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToLoadKeyValueSettingsFromDatabase() As String
+        Friend ReadOnly Property UnableToLoadKeyValueSettingsFromDatabase() As String
             Get
                 Return ResourceManager.GetString("UnableToLoadKeyValueSettingsFromDatabase", resourceCulture)
             End Get
@@ -769,7 +765,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to read ID from manifest file.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToReadIDFromManifestFile() As String
+        Friend ReadOnly Property UnableToReadIDFromManifestFile() As String
             Get
                 Return ResourceManager.GetString("UnableToReadIDFromManifestFile", resourceCulture)
             End Get
@@ -778,7 +774,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to read scheme version from manifest file.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToReadSchemeVersionFromManifestFile() As String
+        Friend ReadOnly Property UnableToReadSchemeVersionFromManifestFile() As String
             Get
                 Return ResourceManager.GetString("UnableToReadSchemeVersionFromManifestFile", resourceCulture)
             End Get
@@ -787,7 +783,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to save key value settings from database.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToSaveKeyValueSettingsFromDatabase() As String
+        Friend ReadOnly Property UnableToSaveKeyValueSettingsFromDatabase() As String
             Get
                 Return ResourceManager.GetString("UnableToSaveKeyValueSettingsFromDatabase", resourceCulture)
             End Get
@@ -796,7 +792,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Valid data access connection provided.
         '''</summary>
-        Friend Shared ReadOnly Property ValidDataAccessConnectionProvided() As String
+        Friend ReadOnly Property ValidDataAccessConnectionProvided() As String
             Get
                 Return ResourceManager.GetString("ValidDataAccessConnectionProvided", resourceCulture)
             End Get
@@ -805,7 +801,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to XSD validation: {0} {1}.
         '''</summary>
-        Friend Shared ReadOnly Property XSDValidation01() As String
+        Friend ReadOnly Property XSDValidation01() As String
             Get
                 Return ResourceManager.GetString("XSDValidation01", resourceCulture)
             End Get
@@ -814,10 +810,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to XSD validation fatal error {0}.
         '''</summary>
-        Friend Shared ReadOnly Property XSDValidationFatalError0() As String
+        Friend ReadOnly Property XSDValidationFatalError0() As String
             Get
                 Return ResourceManager.GetString("XSDValidationFatalError0", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
