@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.Domain.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Concat string cannot contain another concat field.
         '''</summary>
-        Friend Shared ReadOnly Property ConcatStringCannotContainAnotherConcatField() As String
+        Friend ReadOnly Property ConcatStringCannotContainAnotherConcatField() As String
             Get
                 Return ResourceManager.GetString("ConcatStringCannotContainAnotherConcatField", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Concat string cannot contain itself as a field.
         '''</summary>
-        Friend Shared ReadOnly Property ConcatStringCannotContainItselfAsAField() As String
+        Friend ReadOnly Property ConcatStringCannotContainItselfAsAField() As String
             Get
                 Return ResourceManager.GetString("ConcatStringCannotContainItselfAsAField", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Concat string cannot contain picture fields.
         '''</summary>
-        Friend Shared ReadOnly Property ConcatStringCannotContainPictureFields() As String
+        Friend ReadOnly Property ConcatStringCannotContainPictureFields() As String
             Get
                 Return ResourceManager.GetString("ConcatStringCannotContainPictureFields", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Concat string does not point to an entity field.
         '''</summary>
-        Friend Shared ReadOnly Property ConcatStringDoesNotPointToAnEntityField() As String
+        Friend ReadOnly Property ConcatStringDoesNotPointToAnEntityField() As String
             Get
                 Return ResourceManager.GetString("ConcatStringDoesNotPointToAnEntityField", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Current date.
         '''</summary>
-        Friend Shared ReadOnly Property CurrentDate() As String
+        Friend ReadOnly Property CurrentDate() As String
             Get
                 Return ResourceManager.GetString("CurrentDate", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Current date {0} / {1}.
         '''</summary>
-        Friend Shared ReadOnly Property CurrentDate01() As String
+        Friend ReadOnly Property CurrentDate01() As String
             Get
                 Return ResourceManager.GetString("CurrentDate01", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Current date {0} days.
         '''</summary>
-        Friend Shared ReadOnly Property CurrentDateMinus0Days() As String
+        Friend ReadOnly Property CurrentDateMinus0Days() As String
             Get
                 Return ResourceManager.GetString("CurrentDateMinus0Days", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Current date +{0} days.
         '''</summary>
-        Friend Shared ReadOnly Property CurrentDatePlus0Days() As String
+        Friend ReadOnly Property CurrentDatePlus0Days() As String
             Get
                 Return ResourceManager.GetString("CurrentDatePlus0Days", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Action &apos;{0}&apos; (Id {1}).
         '''</summary>
-        Friend Shared ReadOnly Property EntityAction01() As String
+        Friend ReadOnly Property EntityAction01() As String
             Get
                 Return ResourceManager.GetString("EntityAction01", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Category &apos;{0}&apos; (Id {1}).
         '''</summary>
-        Friend Shared ReadOnly Property EntityCategory01() As String
+        Friend ReadOnly Property EntityCategory01() As String
             Get
                 Return ResourceManager.GetString("EntityCategory01", resourceCulture)
             End Get
@@ -148,7 +144,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Entity definition format object message.
         '''</summary>
-        Friend Shared ReadOnly Property EntityDefinitionFormatObjectMessage() As String
+        Friend ReadOnly Property EntityDefinitionFormatObjectMessage() As String
             Get
                 Return ResourceManager.GetString("EntityDefinitionFormatObjectMessage", resourceCulture)
             End Get
@@ -157,7 +153,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Field &apos;{0}&apos; (Id {1}).
         '''</summary>
-        Friend Shared ReadOnly Property EntityField01() As String
+        Friend ReadOnly Property EntityField01() As String
             Get
                 Return ResourceManager.GetString("EntityField01", resourceCulture)
             End Get
@@ -166,7 +162,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Enum list contains item with key {0} that exceeds the maximum character limit of {1}.
         '''</summary>
-        Friend Shared ReadOnly Property EnumListContainsItemWithKey0ThatExceedMaximumCharachterLimitOf0() As String
+        Friend ReadOnly Property EnumListContainsItemWithKey0ThatExceedMaximumCharachterLimitOf0() As String
             Get
                 Return ResourceManager.GetString("EnumListContainsItemWithKey0ThatExceedMaximumCharachterLimitOf0", resourceCulture)
             End Get
@@ -175,7 +171,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Enum list contains items with duplicate key {0}.
         '''</summary>
-        Friend Shared ReadOnly Property EnumListContainsItemsWithDuplicateKey0() As String
+        Friend ReadOnly Property EnumListContainsItemsWithDuplicateKey0() As String
             Get
                 Return ResourceManager.GetString("EnumListContainsItemsWithDuplicateKey0", resourceCulture)
             End Get
@@ -184,7 +180,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Enum list must contain at least one item.
         '''</summary>
-        Friend Shared ReadOnly Property EnumListMustContainAtLeastOneItem() As String
+        Friend ReadOnly Property EnumListMustContainAtLeastOneItem() As String
             Get
                 Return ResourceManager.GetString("EnumListMustContainAtLeastOneItem", resourceCulture)
             End Get
@@ -193,7 +189,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Enumeration &apos;{0}&apos; (Id {1}).
         '''</summary>
-        Friend Shared ReadOnly Property Enumeration01() As String
+        Friend ReadOnly Property Enumeration01() As String
             Get
                 Return ResourceManager.GetString("Enumeration01", resourceCulture)
             End Get
@@ -202,7 +198,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to General.
         '''</summary>
-        Friend Shared ReadOnly Property General() As String
+        Friend ReadOnly Property General() As String
             Get
                 Return ResourceManager.GetString("General", resourceCulture)
             End Get
@@ -211,7 +207,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Toolbar item &apos;{0}&apos; (Id {1}).
         '''</summary>
-        Friend Shared ReadOnly Property MainformToolbarItem01() As String
+        Friend ReadOnly Property MainformToolbarItem01() As String
             Get
                 Return ResourceManager.GetString("MainformToolbarItem01", resourceCulture)
             End Get
@@ -220,7 +216,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to {0} days.
         '''</summary>
-        Friend Shared ReadOnly Property Minus0Days() As String
+        Friend ReadOnly Property Minus0Days() As String
             Get
                 Return ResourceManager.GetString("Minus0Days", resourceCulture)
             End Get
@@ -229,7 +225,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My category.
         '''</summary>
-        Friend Shared ReadOnly Property MyCategory() As String
+        Friend ReadOnly Property MyCategory() As String
             Get
                 Return ResourceManager.GetString("MyCategory", resourceCulture)
             End Get
@@ -238,7 +234,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My CSV export.
         '''</summary>
-        Friend Shared ReadOnly Property MyCsvExport() As String
+        Friend ReadOnly Property MyCsvExport() As String
             Get
                 Return ResourceManager.GetString("MyCsvExport", resourceCulture)
             End Get
@@ -247,7 +243,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My e-mail app.
         '''</summary>
-        Friend Shared ReadOnly Property MyEmailApp() As String
+        Friend ReadOnly Property MyEmailApp() As String
             Get
                 Return ResourceManager.GetString("MyEmailApp", resourceCulture)
             End Get
@@ -256,7 +252,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My entity label sheet.
         '''</summary>
-        Friend Shared ReadOnly Property MyEntityLabelSheet() As String
+        Friend ReadOnly Property MyEntityLabelSheet() As String
             Get
                 Return ResourceManager.GetString("MyEntityLabelSheet", resourceCulture)
             End Get
@@ -265,7 +261,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My Excel export.
         '''</summary>
-        Friend Shared ReadOnly Property MyExcelExport() As String
+        Friend ReadOnly Property MyExcelExport() As String
             Get
                 Return ResourceManager.GetString("MyExcelExport", resourceCulture)
             End Get
@@ -274,7 +270,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My field merge export.
         '''</summary>
-        Friend Shared ReadOnly Property MyFieldMergeExport() As String
+        Friend ReadOnly Property MyFieldMergeExport() As String
             Get
                 Return ResourceManager.GetString("MyFieldMergeExport", resourceCulture)
             End Get
@@ -283,7 +279,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My label sheet.
         '''</summary>
-        Friend Shared ReadOnly Property MyLabelSheet() As String
+        Friend ReadOnly Property MyLabelSheet() As String
             Get
                 Return ResourceManager.GetString("MyLabelSheet", resourceCulture)
             End Get
@@ -292,7 +288,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My report.
         '''</summary>
-        Friend Shared ReadOnly Property MyReport() As String
+        Friend ReadOnly Property MyReport() As String
             Get
                 Return ResourceManager.GetString("MyReport", resourceCulture)
             End Get
@@ -301,7 +297,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My SMTP e-mail.
         '''</summary>
-        Friend Shared ReadOnly Property MySMTPEmail() As String
+        Friend ReadOnly Property MySMTPEmail() As String
             Get
                 Return ResourceManager.GetString("MySMTPEmail", resourceCulture)
             End Get
@@ -310,7 +306,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My summary.
         '''</summary>
-        Friend Shared ReadOnly Property MySummary() As String
+        Friend ReadOnly Property MySummary() As String
             Get
                 Return ResourceManager.GetString("MySummary", resourceCulture)
             End Get
@@ -319,7 +315,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Place your text and placeholders here.
         '''</summary>
-        Friend Shared ReadOnly Property PlaceYourTextAndPlaceholdersHere() As String
+        Friend ReadOnly Property PlaceYourTextAndPlaceholdersHere() As String
             Get
                 Return ResourceManager.GetString("PlaceYourTextAndPlaceholdersHere", resourceCulture)
             End Get
@@ -328,7 +324,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to +{0} days.
         '''</summary>
-        Friend Shared ReadOnly Property Plus0Days() As String
+        Friend ReadOnly Property Plus0Days() As String
             Get
                 Return ResourceManager.GetString("Plus0Days", resourceCulture)
             End Get
@@ -337,7 +333,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Properties filename and arguments are empty the action is doing nothing.
         '''</summary>
-        Friend Shared ReadOnly Property PropertiesFilenameAndArgumentsAreEmptyTheActionIsDoingNothing() As String
+        Friend ReadOnly Property PropertiesFilenameAndArgumentsAreEmptyTheActionIsDoingNothing() As String
             Get
                 Return ResourceManager.GetString("PropertiesFilenameAndArgumentsAreEmptyTheActionIsDoingNothing", resourceCulture)
             End Get
@@ -346,7 +342,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property action id does reference a valid entity action definition.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyActionIdDoesReferenceAValidEntityActionDefinition() As String
+        Friend ReadOnly Property PropertyActionIdDoesReferenceAValidEntityActionDefinition() As String
             Get
                 Return ResourceManager.GetString("PropertyActionIdDoesReferenceAValidEntityActionDefinition", resourceCulture)
             End Get
@@ -355,7 +351,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property age end field definition cannot reference the same field as property age source field definition.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyAgeEndFieldDefinitionCannotReferenceTheSameFieldAsPropertyAgeSourceFieldDefinition() As String
+        Friend ReadOnly Property PropertyAgeEndFieldDefinitionCannotReferenceTheSameFieldAsPropertyAgeSourceFieldDefinition() As String
             Get
                 Return ResourceManager.GetString("PropertyAgeEndFieldDefinitionCannotReferenceTheSameFieldAsPropertyAgeSourceFieldDefinition", resourceCulture)
             End Get
@@ -364,7 +360,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property age end field definition must be of the same fieldtype as property age source field definition.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyAgeEndFieldDefinitionMustBeOfTheSameFieldtypeAsPropertyAgeSourceFieldDefinition() As String
+        Friend ReadOnly Property PropertyAgeEndFieldDefinitionMustBeOfTheSameFieldtypeAsPropertyAgeSourceFieldDefinition() As String
             Get
                 Return ResourceManager.GetString("PropertyAgeEndFieldDefinitionMustBeOfTheSameFieldtypeAsPropertyAgeSourceFieldDefinition", resourceCulture)
             End Get
@@ -373,7 +369,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property anniversary source field id does reference a valid date field definition.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyAnniversarySourceFieldIdDoesReferenceAValidDateFieldDefinition() As String
+        Friend ReadOnly Property PropertyAnniversarySourceFieldIdDoesReferenceAValidDateFieldDefinition() As String
             Get
                 Return ResourceManager.GetString("PropertyAnniversarySourceFieldIdDoesReferenceAValidDateFieldDefinition", resourceCulture)
             End Get
@@ -382,7 +378,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property Categories must contain at least 1 category.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyCategoriesMustContainAtLeast1Category() As String
+        Friend ReadOnly Property PropertyCategoriesMustContainAtLeast1Category() As String
             Get
                 Return ResourceManager.GetString("PropertyCategoriesMustContainAtLeast1Category", resourceCulture)
             End Get
@@ -391,7 +387,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property concat string id does reference a valid concat field string.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyConcatStringIdDoesReferenceAValidConcatFieldString() As String
+        Friend ReadOnly Property PropertyConcatStringIdDoesReferenceAValidConcatFieldString() As String
             Get
                 Return ResourceManager.GetString("PropertyConcatStringIdDoesReferenceAValidConcatFieldString", resourceCulture)
             End Get
@@ -400,7 +396,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property concat string id points to an empty concat field string.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyConcatStringIdPointsToAnEmptyConcatFieldString() As String
+        Friend ReadOnly Property PropertyConcatStringIdPointsToAnEmptyConcatFieldString() As String
             Get
                 Return ResourceManager.GetString("PropertyConcatStringIdPointsToAnEmptyConcatFieldString", resourceCulture)
             End Get
@@ -409,7 +405,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property database column contains invalid character(s).
         '''</summary>
-        Friend Shared ReadOnly Property PropertyDatabaseColumnContainsInvalidCharacterS() As String
+        Friend ReadOnly Property PropertyDatabaseColumnContainsInvalidCharacterS() As String
             Get
                 Return ResourceManager.GetString("PropertyDatabaseColumnContainsInvalidCharacterS", resourceCulture)
             End Get
@@ -418,7 +414,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property database column is empty.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyDatabaseColumnIsEmpty() As String
+        Friend ReadOnly Property PropertyDatabaseColumnIsEmpty() As String
             Get
                 Return ResourceManager.GetString("PropertyDatabaseColumnIsEmpty", resourceCulture)
             End Get
@@ -427,7 +423,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property database table contains invalid character(s).
         '''</summary>
-        Friend Shared ReadOnly Property PropertyDatabaseTableContainsInvalidCharacterS() As String
+        Friend ReadOnly Property PropertyDatabaseTableContainsInvalidCharacterS() As String
             Get
                 Return ResourceManager.GetString("PropertyDatabaseTableContainsInvalidCharacterS", resourceCulture)
             End Get
@@ -436,7 +432,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property database table is empty.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyDatabaseTableIsEmpty() As String
+        Friend ReadOnly Property PropertyDatabaseTableIsEmpty() As String
             Get
                 Return ResourceManager.GetString("PropertyDatabaseTableIsEmpty", resourceCulture)
             End Get
@@ -445,7 +441,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property date time field id does reference a valid date field definition.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyDateTimeFieldIdDoesReferenceAValidDateFieldDefinition() As String
+        Friend ReadOnly Property PropertyDateTimeFieldIdDoesReferenceAValidDateFieldDefinition() As String
             Get
                 Return ResourceManager.GetString("PropertyDateTimeFieldIdDoesReferenceAValidDateFieldDefinition", resourceCulture)
             End Get
@@ -454,7 +450,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property default text length cannot be larger than max lenght.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyDefaultTextLengthCannotBeLargerThanMaxLenght() As String
+        Friend ReadOnly Property PropertyDefaultTextLengthCannotBeLargerThanMaxLenght() As String
             Get
                 Return ResourceManager.GetString("PropertyDefaultTextLengthCannotBeLargerThanMaxLenght", resourceCulture)
             End Get
@@ -463,7 +459,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property default value is nothing.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyDefaultValueIsNothing() As String
+        Friend ReadOnly Property PropertyDefaultValueIsNothing() As String
             Get
                 Return ResourceManager.GetString("PropertyDefaultValueIsNothing", resourceCulture)
             End Get
@@ -472,7 +468,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property default value key with key {0} is not present in enum list.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyDefaultValueKeyWithKey0IsNotPresentInEnumList() As String
+        Friend ReadOnly Property PropertyDefaultValueKeyWithKey0IsNotPresentInEnumList() As String
             Get
                 Return ResourceManager.GetString("PropertyDefaultValueKeyWithKey0IsNotPresentInEnumList", resourceCulture)
             End Get
@@ -481,7 +477,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property default value must be larger than min.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyDefaultValueMustBeLargerThanMin() As String
+        Friend ReadOnly Property PropertyDefaultValueMustBeLargerThanMin() As String
             Get
                 Return ResourceManager.GetString("PropertyDefaultValueMustBeLargerThanMin", resourceCulture)
             End Get
@@ -490,7 +486,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property default value must be smaller than max.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyDefaultValueMustBeSmallerThanMax() As String
+        Friend ReadOnly Property PropertyDefaultValueMustBeSmallerThanMax() As String
             Get
                 Return ResourceManager.GetString("PropertyDefaultValueMustBeSmallerThanMax", resourceCulture)
             End Get
@@ -499,7 +495,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property default value with key {0} is not present in enum list.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyDefaultValueWithKey0IsNotPresentInEnumList() As String
+        Friend ReadOnly Property PropertyDefaultValueWithKey0IsNotPresentInEnumList() As String
             Get
                 Return ResourceManager.GetString("PropertyDefaultValueWithKey0IsNotPresentInEnumList", resourceCulture)
             End Get
@@ -508,7 +504,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property display name field is not set.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyDisplayNameFieldIsNotSet() As String
+        Friend ReadOnly Property PropertyDisplayNameFieldIsNotSet() As String
             Get
                 Return ResourceManager.GetString("PropertyDisplayNameFieldIsNotSet", resourceCulture)
             End Get
@@ -517,7 +513,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property enum definition is nothing.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyEnumDefinitionIsNothing() As String
+        Friend ReadOnly Property PropertyEnumDefinitionIsNothing() As String
             Get
                 Return ResourceManager.GetString("PropertyEnumDefinitionIsNothing", resourceCulture)
             End Get
@@ -526,7 +522,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property field category id does reference a valid field category definition.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyFieldCategoryIdDoesReferenceAValidFieldCategoryDefinition() As String
+        Friend ReadOnly Property PropertyFieldCategoryIdDoesReferenceAValidFieldCategoryDefinition() As String
             Get
                 Return ResourceManager.GetString("PropertyFieldCategoryIdDoesReferenceAValidFieldCategoryDefinition", resourceCulture)
             End Get
@@ -535,7 +531,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property Fields must contain 1 field of type IdFieldDefinition.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyFieldsMustContain1FieldOfTypeIdFieldDefinition() As String
+        Friend ReadOnly Property PropertyFieldsMustContain1FieldOfTypeIdFieldDefinition() As String
             Get
                 Return ResourceManager.GetString("PropertyFieldsMustContain1FieldOfTypeIdFieldDefinition", resourceCulture)
             End Get
@@ -544,7 +540,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property Fields must contain 1 field of type ModifiedFieldDefinition.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyFieldsMustContain1FieldOfTypeModifiedFieldDefinition() As String
+        Friend ReadOnly Property PropertyFieldsMustContain1FieldOfTypeModifiedFieldDefinition() As String
             Get
                 Return ResourceManager.GetString("PropertyFieldsMustContain1FieldOfTypeModifiedFieldDefinition", resourceCulture)
             End Get
@@ -553,7 +549,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property Fields must contain at least 1 field.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyFieldsMustContainAtLeast1Field() As String
+        Friend ReadOnly Property PropertyFieldsMustContainAtLeast1Field() As String
             Get
                 Return ResourceManager.GetString("PropertyFieldsMustContainAtLeast1Field", resourceCulture)
             End Get
@@ -562,7 +558,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property id cannot be negative.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyIdCannotBeNegative() As String
+        Friend ReadOnly Property PropertyIdCannotBeNegative() As String
             Get
                 Return ResourceManager.GetString("PropertyIdCannotBeNegative", resourceCulture)
             End Get
@@ -571,7 +567,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property MaximumHeight must be larger than or equal to 1.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyMaximumHeightMustBeLargerOrEqualThan1() As String
+        Friend ReadOnly Property PropertyMaximumHeightMustBeLargerOrEqualThan1() As String
             Get
                 Return ResourceManager.GetString("PropertyMaximumHeightMustBeLargerOrEqualThan1", resourceCulture)
             End Get
@@ -580,7 +576,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property MaximumWidth must be larger than or equal to 1.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyMaximumWidthMustBeLargerOrEqualThan1() As String
+        Friend ReadOnly Property PropertyMaximumWidthMustBeLargerOrEqualThan1() As String
             Get
                 Return ResourceManager.GetString("PropertyMaximumWidthMustBeLargerOrEqualThan1", resourceCulture)
             End Get
@@ -589,7 +585,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property min must be smaller or equal than max.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyMinMustBeSmallerOrEqualThanMax() As String
+        Friend ReadOnly Property PropertyMinMustBeSmallerOrEqualThanMax() As String
             Get
                 Return ResourceManager.GetString("PropertyMinMustBeSmallerOrEqualThanMax", resourceCulture)
             End Get
@@ -598,7 +594,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property name contains invalid character(s).
         '''</summary>
-        Friend Shared ReadOnly Property PropertyNameContainsInvalidCharacterS() As String
+        Friend ReadOnly Property PropertyNameContainsInvalidCharacterS() As String
             Get
                 Return ResourceManager.GetString("PropertyNameContainsInvalidCharacterS", resourceCulture)
             End Get
@@ -607,7 +603,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property name is empty.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyNameIsEmpty() As String
+        Friend ReadOnly Property PropertyNameIsEmpty() As String
             Get
                 Return ResourceManager.GetString("PropertyNameIsEmpty", resourceCulture)
             End Get
@@ -616,7 +612,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property name plural is empty.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyNamePluralIsEmpty() As String
+        Friend ReadOnly Property PropertyNamePluralIsEmpty() As String
             Get
                 Return ResourceManager.GetString("PropertyNamePluralIsEmpty", resourceCulture)
             End Get
@@ -625,7 +621,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property picture field id does reference a valid picture field definition.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyPictureFieldIdDoesReferenceAValidPictureFieldDefinition() As String
+        Friend ReadOnly Property PropertyPictureFieldIdDoesReferenceAValidPictureFieldDefinition() As String
             Get
                 Return ResourceManager.GetString("PropertyPictureFieldIdDoesReferenceAValidPictureFieldDefinition", resourceCulture)
             End Get
@@ -634,7 +630,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property plugin name is empty.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyPluginNameIsEmpty() As String
+        Friend ReadOnly Property PropertyPluginNameIsEmpty() As String
             Get
                 Return ResourceManager.GetString("PropertyPluginNameIsEmpty", resourceCulture)
             End Get
@@ -643,7 +639,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property SummaryTabList cannot contain more than {0} summary tabs.
         '''</summary>
-        Friend Shared ReadOnly Property PropertySummaryTabListCannotContainMoreThan10Summarytabs() As String
+        Friend ReadOnly Property PropertySummaryTabListCannotContainMoreThan10Summarytabs() As String
             Get
                 Return ResourceManager.GetString("PropertySummaryTabListCannotContainMoreThan10Summarytabs", resourceCulture)
             End Get
@@ -652,7 +648,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property SummaryTabList must contain at least 1 summary tab.
         '''</summary>
-        Friend Shared ReadOnly Property PropertySummaryTabListMustContainAtLeast1Summarytab() As String
+        Friend ReadOnly Property PropertySummaryTabListMustContainAtLeast1Summarytab() As String
             Get
                 Return ResourceManager.GetString("PropertySummaryTabListMustContainAtLeast1Summarytab", resourceCulture)
             End Get
@@ -661,7 +657,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Property text field id does reference a valid text field definition.
         '''</summary>
-        Friend Shared ReadOnly Property PropertyTextFieldIdDoesReferenceAValidTextFieldDefinition() As String
+        Friend ReadOnly Property PropertyTextFieldIdDoesReferenceAValidTextFieldDefinition() As String
             Get
                 Return ResourceManager.GetString("PropertyTextFieldIdDoesReferenceAValidTextFieldDefinition", resourceCulture)
             End Get
@@ -670,7 +666,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Summary tab &apos;{0}&apos; (Id {1}).
         '''</summary>
-        Friend Shared ReadOnly Property Summarytab01() As String
+        Friend ReadOnly Property Summarytab01() As String
             Get
                 Return ResourceManager.GetString("Summarytab01", resourceCulture)
             End Get
@@ -679,7 +675,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Summary tab control &apos;{0}&apos; (Id {1}).
         '''</summary>
-        Friend Shared ReadOnly Property Summarytabcontrol01() As String
+        Friend ReadOnly Property Summarytabcontrol01() As String
             Get
                 Return ResourceManager.GetString("Summarytabcontrol01", resourceCulture)
             End Get
@@ -688,10 +684,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unknown key.
         '''</summary>
-        Friend Shared ReadOnly Property UnknownKey() As String
+        Friend ReadOnly Property UnknownKey() As String
             Get
                 Return ResourceManager.GetString("UnknownKey", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
