@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.UI.Templates.Simple.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Addressbook.
         '''</summary>
-        Friend Shared ReadOnly Property Addressbook() As String
+        Friend ReadOnly Property Addressbook() As String
             Get
                 Return ResourceManager.GetString("Addressbook", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to All {0}.
         '''</summary>
-        Friend Shared ReadOnly Property All0() As String
+        Friend ReadOnly Property All0() As String
             Get
                 Return ResourceManager.GetString("All0", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to All fields.
         '''</summary>
-        Friend Shared ReadOnly Property AllFields() As String
+        Friend ReadOnly Property AllFields() As String
             Get
                 Return ResourceManager.GetString("AllFields", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Basic.
         '''</summary>
-        Friend Shared ReadOnly Property Basic() As String
+        Friend ReadOnly Property Basic() As String
             Get
                 Return ResourceManager.GetString("Basic", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Basic report.
         '''</summary>
-        Friend Shared ReadOnly Property BasicReport() As String
+        Friend ReadOnly Property BasicReport() As String
             Get
                 Return ResourceManager.GetString("BasicReport", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Basic report landscape.
         '''</summary>
-        Friend Shared ReadOnly Property BasicReportLandscape() As String
+        Friend ReadOnly Property BasicReportLandscape() As String
             Get
                 Return ResourceManager.GetString("BasicReportLandscape", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Basic report portrait.
         '''</summary>
-        Friend Shared ReadOnly Property BasicReportPortrait() As String
+        Friend ReadOnly Property BasicReportPortrait() As String
             Get
                 Return ResourceManager.GetString("BasicReportPortrait", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Blank.
         '''</summary>
-        Friend Shared ReadOnly Property Blank() As String
+        Friend ReadOnly Property Blank() As String
             Get
                 Return ResourceManager.GetString("Blank", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Blank database that can be completely arranged according to your wishes.
         '''</summary>
-        Friend Shared ReadOnly Property BlankDatabaseThatCanBeCompletelyArrangedAccordingToYourWishes() As String
+        Friend ReadOnly Property BlankDatabaseThatCanBeCompletelyArrangedAccordingToYourWishes() As String
             Get
                 Return ResourceManager.GetString("BlankDatabaseThatCanBeCompletelyArrangedAccordingToYourWishes", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Coin collection.
         '''</summary>
-        Friend Shared ReadOnly Property CoinCollection() As String
+        Friend ReadOnly Property CoinCollection() As String
             Get
                 Return ResourceManager.GetString("CoinCollection", resourceCulture)
             End Get
@@ -148,7 +144,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Dummy data database application pro.
         '''</summary>
-        Friend Shared ReadOnly Property DummyDataDatabaseApplicationPro() As String
+        Friend ReadOnly Property DummyDataDatabaseApplicationPro() As String
             Get
                 Return ResourceManager.GetString("DummyDataDatabaseApplicationPro", resourceCulture)
             End Get
@@ -157,7 +153,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Dummy data https databaseapplicationpro net.
         '''</summary>
-        Friend Shared ReadOnly Property DummyDataHttpsDatabaseapplicationproNet() As String
+        Friend ReadOnly Property DummyDataHttpsDatabaseapplicationproNet() As String
             Get
                 Return ResourceManager.GetString("DummyDataHttpsDatabaseapplicationproNet", resourceCulture)
             End Get
@@ -166,7 +162,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Dummy data info databaseapplicationpro net.
         '''</summary>
-        Friend Shared ReadOnly Property DummyDataInfoDatabaseapplicationproNet() As String
+        Friend ReadOnly Property DummyDataInfoDatabaseapplicationproNet() As String
             Get
                 Return ResourceManager.GetString("DummyDataInfoDatabaseapplicationproNet", resourceCulture)
             End Get
@@ -175,7 +171,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Dummy data to.
         '''</summary>
-        Friend Shared ReadOnly Property DummyDataTo() As String
+        Friend ReadOnly Property DummyDataTo() As String
             Get
                 Return ResourceManager.GetString("DummyDataTo", resourceCulture)
             End Get
@@ -184,7 +180,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Dummy data welcome.
         '''</summary>
-        Friend Shared ReadOnly Property DummyDataWelcome() As String
+        Friend ReadOnly Property DummyDataWelcome() As String
             Get
                 Return ResourceManager.GetString("DummyDataWelcome", resourceCulture)
             End Get
@@ -193,7 +189,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Export current fields in the view.
         '''</summary>
-        Friend Shared ReadOnly Property ExportCurrentFieldsInTheView() As String
+        Friend ReadOnly Property ExportCurrentFieldsInTheView() As String
             Get
                 Return ResourceManager.GetString("ExportCurrentFieldsInTheView", resourceCulture)
             End Get
@@ -202,7 +198,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to General.
         '''</summary>
-        Friend Shared ReadOnly Property General() As String
+        Friend ReadOnly Property General() As String
             Get
                 Return ResourceManager.GetString("General", resourceCulture)
             End Get
@@ -211,7 +207,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Keep track of your phone numbers with this simple phone book.
         '''</summary>
-        Friend Shared ReadOnly Property KeepTrackOfYourPhoneNumbersWithThisSimplePhoneBook() As String
+        Friend ReadOnly Property KeepTrackOfYourPhoneNumbersWithThisSimplePhoneBook() As String
             Get
                 Return ResourceManager.GetString("KeepTrackOfYourPhoneNumbersWithThisSimplePhoneBook", resourceCulture)
             End Get
@@ -220,7 +216,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manage your coin collection easily with this database template.
         '''</summary>
-        Friend Shared ReadOnly Property ManageYourCoinCollectionEasilyWithThisDatabaseTemplate() As String
+        Friend ReadOnly Property ManageYourCoinCollectionEasilyWithThisDatabaseTemplate() As String
             Get
                 Return ResourceManager.GetString("ManageYourCoinCollectionEasilyWithThisDatabaseTemplate", resourceCulture)
             End Get
@@ -229,7 +225,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manage your contacts easily and quickly in this address book.
         '''</summary>
-        Friend Shared ReadOnly Property ManageYourContactsEasilyAndQuicklyInThisAddressBook() As String
+        Friend ReadOnly Property ManageYourContactsEasilyAndQuicklyInThisAddressBook() As String
             Get
                 Return ResourceManager.GetString("ManageYourContactsEasilyAndQuicklyInThisAddressBook", resourceCulture)
             End Get
@@ -238,7 +234,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Print the provided columns to a report in landscape orientation.
         '''</summary>
-        Friend Shared ReadOnly Property PrintTheProvidedColumnsToAReportInLandscapeOrientation() As String
+        Friend ReadOnly Property PrintTheProvidedColumnsToAReportInLandscapeOrientation() As String
             Get
                 Return ResourceManager.GetString("PrintTheProvidedColumnsToAReportInLandscapeOrientation", resourceCulture)
             End Get
@@ -247,7 +243,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Print the provided columns to a report in portrait orientation.
         '''</summary>
-        Friend Shared ReadOnly Property PrintTheProvidedColumnsToAReportInPortraitOrientation() As String
+        Friend ReadOnly Property PrintTheProvidedColumnsToAReportInPortraitOrientation() As String
             Get
                 Return ResourceManager.GetString("PrintTheProvidedColumnsToAReportInPortraitOrientation", resourceCulture)
             End Get
@@ -256,7 +252,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Prints all fields of the entity.
         '''</summary>
-        Friend Shared ReadOnly Property PrintsAllFieldsOfTheEntity() As String
+        Friend ReadOnly Property PrintsAllFieldsOfTheEntity() As String
             Get
                 Return ResourceManager.GetString("PrintsAllFieldsOfTheEntity", resourceCulture)
             End Get
@@ -265,7 +261,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully added default CSV export to the database.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyAddedDefaultCSVExportToTheDatabase() As String
+        Friend ReadOnly Property SuccesfullyAddedDefaultCSVExportToTheDatabase() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyAddedDefaultCSVExportToTheDatabase", resourceCulture)
             End Get
@@ -274,7 +270,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully added default e-mail application export to the database.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyAddedDefaultEmailApplicationExportToTheDatabase() As String
+        Friend ReadOnly Property SuccesfullyAddedDefaultEmailApplicationExportToTheDatabase() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyAddedDefaultEmailApplicationExportToTheDatabase", resourceCulture)
             End Get
@@ -283,7 +279,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully added default Excel export to the database.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyAddedDefaultExcelExportToTheDatabase() As String
+        Friend ReadOnly Property SuccesfullyAddedDefaultExcelExportToTheDatabase() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyAddedDefaultExcelExportToTheDatabase", resourceCulture)
             End Get
@@ -292,7 +288,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully added default print entity reports to the database.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyAddedDefaultPrintEntityReportsToTheDatabase() As String
+        Friend ReadOnly Property SuccesfullyAddedDefaultPrintEntityReportsToTheDatabase() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyAddedDefaultPrintEntityReportsToTheDatabase", resourceCulture)
             End Get
@@ -301,7 +297,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully added default print entity summary to the database.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyAddedDefaultPrintEntitySummaryToTheDatabase() As String
+        Friend ReadOnly Property SuccesfullyAddedDefaultPrintEntitySummaryToTheDatabase() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyAddedDefaultPrintEntitySummaryToTheDatabase", resourceCulture)
             End Get
@@ -310,7 +306,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully added dummy data.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyAddedDummyData() As String
+        Friend ReadOnly Property SuccesfullyAddedDummyData() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyAddedDummyData", resourceCulture)
             End Get
@@ -319,7 +315,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully set filter as startup filter.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullySetFilterAsStartupFilter() As String
+        Friend ReadOnly Property SuccesfullySetFilterAsStartupFilter() As String
             Get
                 Return ResourceManager.GetString("SuccesfullySetFilterAsStartupFilter", resourceCulture)
             End Get
@@ -328,7 +324,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully added empty filter to database.
         '''</summary>
-        Friend Shared ReadOnly Property SuccessfullyAddedEmptyFilterToDatabase() As String
+        Friend ReadOnly Property SuccessfullyAddedEmptyFilterToDatabase() As String
             Get
                 Return ResourceManager.GetString("SuccessfullyAddedEmptyFilterToDatabase", resourceCulture)
             End Get
@@ -337,7 +333,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Telephonelist.
         '''</summary>
-        Friend Shared ReadOnly Property Telephonelist() As String
+        Friend ReadOnly Property Telephonelist() As String
             Get
                 Return ResourceManager.GetString("Telephonelist", resourceCulture)
             End Get
@@ -346,7 +342,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to add default CSV export to the database.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToAddDefaultCSVExportToTheDatabase() As String
+        Friend ReadOnly Property UnableToAddDefaultCSVExportToTheDatabase() As String
             Get
                 Return ResourceManager.GetString("UnableToAddDefaultCSVExportToTheDatabase", resourceCulture)
             End Get
@@ -355,7 +351,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to add default e-mail application export to the database.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToAddDefaultEmailApplicationExportToTheDatabase() As String
+        Friend ReadOnly Property UnableToAddDefaultEmailApplicationExportToTheDatabase() As String
             Get
                 Return ResourceManager.GetString("UnableToAddDefaultEmailApplicationExportToTheDatabase", resourceCulture)
             End Get
@@ -364,7 +360,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to add default Excel export to the database.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToAddDefaultExcelExportToTheDatabase() As String
+        Friend ReadOnly Property UnableToAddDefaultExcelExportToTheDatabase() As String
             Get
                 Return ResourceManager.GetString("UnableToAddDefaultExcelExportToTheDatabase", resourceCulture)
             End Get
@@ -373,7 +369,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to add default print entity reports to database.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToAddDefaultPrintEntityReportsToDatabase() As String
+        Friend ReadOnly Property UnableToAddDefaultPrintEntityReportsToDatabase() As String
             Get
                 Return ResourceManager.GetString("UnableToAddDefaultPrintEntityReportsToDatabase", resourceCulture)
             End Get
@@ -382,7 +378,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to add default print entity summary to the database.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToAddDefaultPrintEntitySummaryToTheDatabase() As String
+        Friend ReadOnly Property UnableToAddDefaultPrintEntitySummaryToTheDatabase() As String
             Get
                 Return ResourceManager.GetString("UnableToAddDefaultPrintEntitySummaryToTheDatabase", resourceCulture)
             End Get
@@ -391,7 +387,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to add dummy data.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToAddDummyData() As String
+        Friend ReadOnly Property UnableToAddDummyData() As String
             Get
                 Return ResourceManager.GetString("UnableToAddDummyData", resourceCulture)
             End Get
@@ -400,7 +396,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to add empty filter to database.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToAddEmptyFilterToDatabase() As String
+        Friend ReadOnly Property UnableToAddEmptyFilterToDatabase() As String
             Get
                 Return ResourceManager.GetString("UnableToAddEmptyFilterToDatabase", resourceCulture)
             End Get
@@ -409,7 +405,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to set filter as startup filter.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToSetFilterAsStartupFilter() As String
+        Friend ReadOnly Property UnableToSetFilterAsStartupFilter() As String
             Get
                 Return ResourceManager.GetString("UnableToSetFilterAsStartupFilter", resourceCulture)
             End Get
@@ -418,10 +414,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Use the default e-mail program as defined in Windows.
         '''</summary>
-        Friend Shared ReadOnly Property UseTheDefaultEmailProgramAsDefinedInWindows() As String
+        Friend ReadOnly Property UseTheDefaultEmailProgramAsDefinedInWindows() As String
             Get
                 Return ResourceManager.GetString("UseTheDefaultEmailProgramAsDefinedInWindows", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
