@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.UI.ErrorHandling.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Anonymous.
         '''</summary>
-        Friend Shared ReadOnly Property Anonymous() As String
+        Friend ReadOnly Property Anonymous() As String
             Get
                 Return ResourceManager.GetString("Anonymous", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Please describe what you were doing when the error occurred.
         '''</summary>
-        Friend Shared ReadOnly Property DescribeWhatYouWereDoingWhenTheErrorOccurred() As String
+        Friend ReadOnly Property DescribeWhatYouWereDoingWhenTheErrorOccurred() As String
             Get
                 Return ResourceManager.GetString("DescribeWhatYouWereDoingWhenTheErrorOccurred", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Message.
         '''</summary>
-        Friend Shared ReadOnly Property Message() As String
+        Friend ReadOnly Property Message() As String
             Get
                 Return ResourceManager.GetString("Message", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Message error report.
         '''</summary>
-        Friend Shared ReadOnly Property MessageErrorReport() As String
+        Friend ReadOnly Property MessageErrorReport() As String
             Get
                 Return ResourceManager.GetString("MessageErrorReport", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No address for error reports and feedback is set (setting ErrorReportUrl); nothing was sent.
         '''</summary>
-        Friend Shared ReadOnly Property NoAddressForReportsIsSetNothingWasSent() As String
+        Friend ReadOnly Property NoAddressForReportsIsSetNothingWasSent() As String
             Get
                 Return ResourceManager.GetString("NoAddressForReportsIsSetNothingWasSent", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Please fill the e-mail field.
         '''</summary>
-        Friend Shared ReadOnly Property PleaseFillTheEmailField() As String
+        Friend ReadOnly Property PleaseFillTheEmailField() As String
             Get
                 Return ResourceManager.GetString("PleaseFillTheEmailField", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Please fill the name field.
         '''</summary>
-        Friend Shared ReadOnly Property PleaseFillTheNameField() As String
+        Friend ReadOnly Property PleaseFillTheNameField() As String
             Get
                 Return ResourceManager.GetString("PleaseFillTheNameField", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Send error report.
         '''</summary>
-        Friend Shared ReadOnly Property SendErrorReport() As String
+        Friend ReadOnly Property SendErrorReport() As String
             Get
                 Return ResourceManager.GetString("SendErrorReport", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Stacktrace error report.
         '''</summary>
-        Friend Shared ReadOnly Property StacktraceErrorReport() As String
+        Friend ReadOnly Property StacktraceErrorReport() As String
             Get
                 Return ResourceManager.GetString("StacktraceErrorReport", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Thank you for sharing your feedback.
         '''</summary>
-        Friend Shared ReadOnly Property ThankYouForSharingYourFeedback() As String
+        Friend ReadOnly Property ThankYouForSharingYourFeedback() As String
             Get
                 Return ResourceManager.GetString("ThankYouForSharingYourFeedback", resourceCulture)
             End Get
@@ -148,7 +144,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Thank you for your error report.
         '''</summary>
-        Friend Shared ReadOnly Property ThankYouForYourErrorReport() As String
+        Friend ReadOnly Property ThankYouForYourErrorReport() As String
             Get
                 Return ResourceManager.GetString("ThankYouForYourErrorReport", resourceCulture)
             End Get
@@ -157,7 +153,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to The application will be closed.
         '''</summary>
-        Friend Shared ReadOnly Property TheApplicationWillBeClosed() As String
+        Friend ReadOnly Property TheApplicationWillBeClosed() As String
             Get
                 Return ResourceManager.GetString("TheApplicationWillBeClosed", resourceCulture)
             End Get
@@ -166,7 +162,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to send the report: {0}.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToSendTheReport0() As String
+        Friend ReadOnly Property UnableToSendTheReport0() As String
             Get
                 Return ResourceManager.GetString("UnableToSendTheReport0", resourceCulture)
             End Get
@@ -175,10 +171,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error.
         '''</summary>
-        Friend Shared ReadOnly Property _Error() As String
+        Friend ReadOnly Property _Error() As String
             Get
                 Return ResourceManager.GetString("Error", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
