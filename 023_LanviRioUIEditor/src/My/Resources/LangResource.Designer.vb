@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.UI.Editor.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Action direct on entity selection.
         '''</summary>
-        Friend Shared ReadOnly Property ActionDirectOnEntitySelection() As String
+        Friend ReadOnly Property ActionDirectOnEntitySelection() As String
             Get
                 Return ResourceManager.GetString("ActionDirectOnEntitySelection", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Action dropdown on entity selection.
         '''</summary>
-        Friend Shared ReadOnly Property ActionDropdownOnEntitySelection() As String
+        Friend ReadOnly Property ActionDropdownOnEntitySelection() As String
             Get
                 Return ResourceManager.GetString("ActionDropdownOnEntitySelection", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Actions.
         '''</summary>
-        Friend Shared ReadOnly Property Actions() As String
+        Friend ReadOnly Property Actions() As String
             Get
                 Return ResourceManager.GetString("Actions", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Add new field.
         '''</summary>
-        Friend Shared ReadOnly Property AddNewField() As String
+        Friend ReadOnly Property AddNewField() As String
             Get
                 Return ResourceManager.GetString("AddNewField", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Add new toolbar item.
         '''</summary>
-        Friend Shared ReadOnly Property AddNewToolbarItem() As String
+        Friend ReadOnly Property AddNewToolbarItem() As String
             Get
                 Return ResourceManager.GetString("AddNewToolbarItem", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to All {0}.
         '''</summary>
-        Friend Shared ReadOnly Property All0() As String
+        Friend ReadOnly Property All0() As String
             Get
                 Return ResourceManager.GetString("All0", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to An error occurred during altering the database the database could be corrupt now.
         '''</summary>
-        Friend Shared ReadOnly Property AnErrorOccuredDuringAlteringTheDatabaseTheDatabaseCouldBeCorruptNow() As String
+        Friend ReadOnly Property AnErrorOccuredDuringAlteringTheDatabaseTheDatabaseCouldBeCorruptNow() As String
             Get
                 Return ResourceManager.GetString("AnErrorOccuredDuringAlteringTheDatabaseTheDatabaseCouldBeCorruptNow", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Automatic.
         '''</summary>
-        Friend Shared ReadOnly Property Automatic() As String
+        Friend ReadOnly Property Automatic() As String
             Get
                 Return ResourceManager.GetString("Automatic", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Blank database detected updated name and columns of initial filter.
         '''</summary>
-        Friend Shared ReadOnly Property BlankDatabaseDetectedUpdatedNameAndColumnsOfInitialFilter() As String
+        Friend ReadOnly Property BlankDatabaseDetectedUpdatedNameAndColumnsOfInitialFilter() As String
             Get
                 Return ResourceManager.GetString("BlankDatabaseDetectedUpdatedNameAndColumnsOfInitialFilter", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Cannot delete this category because it contains a system field first move those fields to another category and try again.
         '''</summary>
-        Friend Shared ReadOnly Property CannotDeleteThisCategoryBecauseItContainsASystemFieldFirstMoveThoseFieldsToAnotherCategoryAndTryAgain() As String
+        Friend ReadOnly Property CannotDeleteThisCategoryBecauseItContainsASystemFieldFirstMoveThoseFieldsToAnotherCategoryAndTryAgain() As String
             Get
                 Return ResourceManager.GetString("CannotDeleteThisCategoryBecauseItContainsASystemFieldFirstMoveThoseFieldsToAnotherCategoryAndTryAgain", resourceCulture)
             End Get
@@ -148,7 +144,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Category {0}.
         '''</summary>
-        Friend Shared ReadOnly Property Category0() As String
+        Friend ReadOnly Property Category0() As String
             Get
                 Return ResourceManager.GetString("Category0", resourceCulture)
             End Get
@@ -157,7 +153,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Clipboard dropdown on entity filter.
         '''</summary>
-        Friend Shared ReadOnly Property ClipboardDropdownOnEntityFilter() As String
+        Friend ReadOnly Property ClipboardDropdownOnEntityFilter() As String
             Get
                 Return ResourceManager.GetString("ClipboardDropdownOnEntityFilter", resourceCulture)
             End Get
@@ -166,7 +162,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Clipboard dropdown on entity selection.
         '''</summary>
-        Friend Shared ReadOnly Property ClipboardDropdownOnEntitySelection() As String
+        Friend ReadOnly Property ClipboardDropdownOnEntitySelection() As String
             Get
                 Return ResourceManager.GetString("ClipboardDropdownOnEntitySelection", resourceCulture)
             End Get
@@ -175,7 +171,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Commandline parameters.
         '''</summary>
-        Friend Shared ReadOnly Property CommandlineParameters() As String
+        Friend ReadOnly Property CommandlineParameters() As String
             Get
                 Return ResourceManager.GetString("CommandlineParameters", resourceCulture)
             End Get
@@ -184,7 +180,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Custom.
         '''</summary>
-        Friend Shared ReadOnly Property Custom() As String
+        Friend ReadOnly Property Custom() As String
             Get
                 Return ResourceManager.GetString("Custom", resourceCulture)
             End Get
@@ -193,7 +189,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Dark.
         '''</summary>
-        Friend Shared ReadOnly Property Dark() As String
+        Friend ReadOnly Property Dark() As String
             Get
                 Return ResourceManager.GetString("Dark", resourceCulture)
             End Get
@@ -202,7 +198,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database backup available at.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseBackupAvailableAt() As String
+        Friend ReadOnly Property DatabaseBackupAvailableAt() As String
             Get
                 Return ResourceManager.GetString("DatabaseBackupAvailableAt", resourceCulture)
             End Get
@@ -211,7 +207,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database creation results.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseCreationResults() As String
+        Friend ReadOnly Property DatabaseCreationResults() As String
             Get
                 Return ResourceManager.GetString("DatabaseCreationResults", resourceCulture)
             End Get
@@ -220,7 +216,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to {0} - Editor.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseProgrammaProEditor() As String
+        Friend ReadOnly Property DatabaseProgrammaProEditor() As String
             Get
                 Return ResourceManager.GetString("DatabaseProgrammaProEditor", resourceCulture)
             End Get
@@ -229,7 +225,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to {0} - Editor - {1}.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseProgrammaProEditor0() As String
+        Friend ReadOnly Property DatabaseProgrammaProEditor0() As String
             Get
                 Return ResourceManager.GetString("DatabaseProgrammaProEditor0", resourceCulture)
             End Get
@@ -238,7 +234,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to {0} - Fatal error.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseProgrammaProFatalError() As String
+        Friend ReadOnly Property DatabaseProgrammaProFatalError() As String
             Get
                 Return ResourceManager.GetString("DatabaseProgrammaProFatalError", resourceCulture)
             End Get
@@ -247,7 +243,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Default columns.
         '''</summary>
-        Friend Shared ReadOnly Property DefaultColumns() As String
+        Friend ReadOnly Property DefaultColumns() As String
             Get
                 Return ResourceManager.GetString("DefaultColumns", resourceCulture)
             End Get
@@ -256,7 +252,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Delete entity selection.
         '''</summary>
-        Friend Shared ReadOnly Property DeleteEntitySelection() As String
+        Friend ReadOnly Property DeleteEntitySelection() As String
             Get
                 Return ResourceManager.GetString("DeleteEntitySelection", resourceCulture)
             End Get
@@ -265,7 +261,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete action {0}? This action cannot be undone.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteAction0ThisActionCannotBeUndone() As String
+        Friend ReadOnly Property DoYouWantToDeleteAction0ThisActionCannotBeUndone() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteAction0ThisActionCannotBeUndone", resourceCulture)
             End Get
@@ -274,7 +270,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete category {0}? All underlying fields will be deleted as well. This action cannot be undone.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteCategory0AllUnderlyingFieldsWillBeDeletedAsWellThisActionCannotBeUndone() As String
+        Friend ReadOnly Property DoYouWantToDeleteCategory0AllUnderlyingFieldsWillBeDeletedAsWellThisActionCannotBeUndone() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteCategory0AllUnderlyingFieldsWillBeDeletedAsWellThisActionCannotBeUndone", resourceCulture)
             End Get
@@ -283,7 +279,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete field {0}? This action cannot be undone.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteField0ThisActionCannotBeUndone() As String
+        Friend ReadOnly Property DoYouWantToDeleteField0ThisActionCannotBeUndone() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteField0ThisActionCannotBeUndone", resourceCulture)
             End Get
@@ -292,7 +288,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete selected concatenate item? This action cannot be undone.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteSelectedConcatenateItemThisActionCannotBeUndone() As String
+        Friend ReadOnly Property DoYouWantToDeleteSelectedConcatenateItemThisActionCannotBeUndone() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteSelectedConcatenateItemThisActionCannotBeUndone", resourceCulture)
             End Get
@@ -301,7 +297,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete the selected argument? This action cannot be undone.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteTheSelectedArgumentThisActionCannotBeUndone() As String
+        Friend ReadOnly Property DoYouWantToDeleteTheSelectedArgumentThisActionCannotBeUndone() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteTheSelectedArgumentThisActionCannotBeUndone", resourceCulture)
             End Get
@@ -310,7 +306,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete the selected column? This action cannot be undone.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteTheSelectedColumnThisActionCannotBeUndone() As String
+        Friend ReadOnly Property DoYouWantToDeleteTheSelectedColumnThisActionCannotBeUndone() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteTheSelectedColumnThisActionCannotBeUndone", resourceCulture)
             End Get
@@ -319,7 +315,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete the selected enumeration item? This action cannot be undone.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteTheSelectedEnumerationItemThisActionCannotBeUndone() As String
+        Friend ReadOnly Property DoYouWantToDeleteTheSelectedEnumerationItemThisActionCannotBeUndone() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteTheSelectedEnumerationItemThisActionCannotBeUndone", resourceCulture)
             End Get
@@ -328,7 +324,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete the selected toolbar item {0}? This action cannot be undone.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteTheSelectedToolbarItemThisActionCannotBeUndone() As String
+        Friend ReadOnly Property DoYouWantToDeleteTheSelectedToolbarItemThisActionCannotBeUndone() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteTheSelectedToolbarItemThisActionCannotBeUndone", resourceCulture)
             End Get
@@ -337,7 +333,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Edit argument item.
         '''</summary>
-        Friend Shared ReadOnly Property EditArgumentItem() As String
+        Friend ReadOnly Property EditArgumentItem() As String
             Get
                 Return ResourceManager.GetString("EditArgumentItem", resourceCulture)
             End Get
@@ -346,7 +342,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Edit concat item.
         '''</summary>
-        Friend Shared ReadOnly Property EditConcatItem() As String
+        Friend ReadOnly Property EditConcatItem() As String
             Get
                 Return ResourceManager.GetString("EditConcatItem", resourceCulture)
             End Get
@@ -355,7 +351,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Edit default column.
         '''</summary>
-        Friend Shared ReadOnly Property EditDefaultColumn() As String
+        Friend ReadOnly Property EditDefaultColumn() As String
             Get
                 Return ResourceManager.GetString("EditDefaultColumn", resourceCulture)
             End Get
@@ -364,7 +360,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Edit enumeration item.
         '''</summary>
-        Friend Shared ReadOnly Property EditEnumerationItem() As String
+        Friend ReadOnly Property EditEnumerationItem() As String
             Get
                 Return ResourceManager.GetString("EditEnumerationItem", resourceCulture)
             End Get
@@ -373,7 +369,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Edit filter columns.
         '''</summary>
-        Friend Shared ReadOnly Property EditFilterColumns() As String
+        Friend ReadOnly Property EditFilterColumns() As String
             Get
                 Return ResourceManager.GetString("EditFilterColumns", resourceCulture)
             End Get
@@ -382,7 +378,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Editor.
         '''</summary>
-        Friend Shared ReadOnly Property Editor() As String
+        Friend ReadOnly Property Editor() As String
             Get
                 Return ResourceManager.GetString("Editor", resourceCulture)
             End Get
@@ -391,7 +387,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Entities.
         '''</summary>
-        Friend Shared ReadOnly Property Entities() As String
+        Friend ReadOnly Property Entities() As String
             Get
                 Return ResourceManager.GetString("Entities", resourceCulture)
             End Get
@@ -400,7 +396,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Entity.
         '''</summary>
-        Friend Shared ReadOnly Property Entity() As String
+        Friend ReadOnly Property Entity() As String
             Get
                 Return ResourceManager.GetString("Entity", resourceCulture)
             End Get
@@ -409,7 +405,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Entity definition.
         '''</summary>
-        Friend Shared ReadOnly Property EntityDefinition() As String
+        Friend ReadOnly Property EntityDefinition() As String
             Get
                 Return ResourceManager.GetString("EntityDefinition", resourceCulture)
             End Get
@@ -418,7 +414,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Entity tags tab.
         '''</summary>
-        Friend Shared ReadOnly Property EntityTagsTab() As String
+        Friend ReadOnly Property EntityTagsTab() As String
             Get
                 Return ResourceManager.GetString("EntityTagsTab", resourceCulture)
             End Get
@@ -427,7 +423,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Enumerations.
         '''</summary>
-        Friend Shared ReadOnly Property Enumerations() As String
+        Friend ReadOnly Property Enumerations() As String
             Get
                 Return ResourceManager.GetString("Enumerations", resourceCulture)
             End Get
@@ -436,7 +432,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error when converting manifest object model to manifest XML.
         '''</summary>
-        Friend Shared ReadOnly Property ErrorWhenConvertingManifestObjectModelToManifestXML() As String
+        Friend ReadOnly Property ErrorWhenConvertingManifestObjectModelToManifestXML() As String
             Get
                 Return ResourceManager.GetString("ErrorWhenConvertingManifestObjectModelToManifestXML", resourceCulture)
             End Get
@@ -445,7 +441,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Export direct on entity filter.
         '''</summary>
-        Friend Shared ReadOnly Property ExportDirectOnEntityFilter() As String
+        Friend ReadOnly Property ExportDirectOnEntityFilter() As String
             Get
                 Return ResourceManager.GetString("ExportDirectOnEntityFilter", resourceCulture)
             End Get
@@ -454,7 +450,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Export direct on entity selection.
         '''</summary>
-        Friend Shared ReadOnly Property ExportDirectOnEntitySelection() As String
+        Friend ReadOnly Property ExportDirectOnEntitySelection() As String
             Get
                 Return ResourceManager.GetString("ExportDirectOnEntitySelection", resourceCulture)
             End Get
@@ -463,7 +459,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Export dropdown on entity filter.
         '''</summary>
-        Friend Shared ReadOnly Property ExportDropdownOnEntityFilter() As String
+        Friend ReadOnly Property ExportDropdownOnEntityFilter() As String
             Get
                 Return ResourceManager.GetString("ExportDropdownOnEntityFilter", resourceCulture)
             End Get
@@ -472,7 +468,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Export dropdown on entity selection.
         '''</summary>
-        Friend Shared ReadOnly Property ExportDropdownOnEntitySelection() As String
+        Friend ReadOnly Property ExportDropdownOnEntitySelection() As String
             Get
                 Return ResourceManager.GetString("ExportDropdownOnEntitySelection", resourceCulture)
             End Get
@@ -481,7 +477,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Failed validating manifest object model.
         '''</summary>
-        Friend Shared ReadOnly Property FailedValidatingManifestObjectModel() As String
+        Friend ReadOnly Property FailedValidatingManifestObjectModel() As String
             Get
                 Return ResourceManager.GetString("FailedValidatingManifestObjectModel", resourceCulture)
             End Get
@@ -490,7 +486,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Failure during saving changes.
         '''</summary>
-        Friend Shared ReadOnly Property FailureDuringSavingChanges() As String
+        Friend ReadOnly Property FailureDuringSavingChanges() As String
             Get
                 Return ResourceManager.GetString("FailureDuringSavingChanges", resourceCulture)
             End Get
@@ -499,7 +495,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Field category tab.
         '''</summary>
-        Friend Shared ReadOnly Property FieldCategoryTab() As String
+        Friend ReadOnly Property FieldCategoryTab() As String
             Get
                 Return ResourceManager.GetString("FieldCategoryTab", resourceCulture)
             End Get
@@ -508,7 +504,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Field of type &apos;{0}&apos; cannot be deleted.
         '''</summary>
-        Friend Shared ReadOnly Property FieldOfType0CannotBeDeleted() As String
+        Friend ReadOnly Property FieldOfType0CannotBeDeleted() As String
             Get
                 Return ResourceManager.GetString("FieldOfType0CannotBeDeleted", resourceCulture)
             End Get
@@ -517,7 +513,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Fields.
         '''</summary>
-        Friend Shared ReadOnly Property Fields() As String
+        Friend ReadOnly Property Fields() As String
             Get
                 Return ResourceManager.GetString("Fields", resourceCulture)
             End Get
@@ -526,7 +522,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Import entities.
         '''</summary>
-        Friend Shared ReadOnly Property ImportEntities() As String
+        Friend ReadOnly Property ImportEntities() As String
             Get
                 Return ResourceManager.GetString("ImportEntities", resourceCulture)
             End Get
@@ -535,7 +531,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Light default.
         '''</summary>
-        Friend Shared ReadOnly Property LightDefault() As String
+        Friend ReadOnly Property LightDefault() As String
             Get
                 Return ResourceManager.GetString("LightDefault", resourceCulture)
             End Get
@@ -544,7 +540,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Mainform toolbar.
         '''</summary>
-        Friend Shared ReadOnly Property MainformToolbar() As String
+        Friend ReadOnly Property MainformToolbar() As String
             Get
                 Return ResourceManager.GetString("MainformToolbar", resourceCulture)
             End Get
@@ -553,7 +549,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manage entity action.
         '''</summary>
-        Friend Shared ReadOnly Property ManageEntityAction() As String
+        Friend ReadOnly Property ManageEntityAction() As String
             Get
                 Return ResourceManager.GetString("ManageEntityAction", resourceCulture)
             End Get
@@ -562,7 +558,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manage entity actions.
         '''</summary>
-        Friend Shared ReadOnly Property ManageEntityActions() As String
+        Friend ReadOnly Property ManageEntityActions() As String
             Get
                 Return ResourceManager.GetString("ManageEntityActions", resourceCulture)
             End Get
@@ -571,7 +567,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manage entity default columns.
         '''</summary>
-        Friend Shared ReadOnly Property ManageEntityDefaultColumns() As String
+        Friend ReadOnly Property ManageEntityDefaultColumns() As String
             Get
                 Return ResourceManager.GetString("ManageEntityDefaultColumns", resourceCulture)
             End Get
@@ -580,7 +576,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manage entity definition.
         '''</summary>
-        Friend Shared ReadOnly Property ManageEntityDefinition() As String
+        Friend ReadOnly Property ManageEntityDefinition() As String
             Get
                 Return ResourceManager.GetString("ManageEntityDefinition", resourceCulture)
             End Get
@@ -589,7 +585,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manage entity field.
         '''</summary>
-        Friend Shared ReadOnly Property ManageEntityField() As String
+        Friend ReadOnly Property ManageEntityField() As String
             Get
                 Return ResourceManager.GetString("ManageEntityField", resourceCulture)
             End Get
@@ -598,7 +594,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manage entity fields.
         '''</summary>
-        Friend Shared ReadOnly Property ManageEntityFields() As String
+        Friend ReadOnly Property ManageEntityFields() As String
             Get
                 Return ResourceManager.GetString("ManageEntityFields", resourceCulture)
             End Get
@@ -607,7 +603,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manage entity summary definition.
         '''</summary>
-        Friend Shared ReadOnly Property ManageEntitySummaryDefinition() As String
+        Friend ReadOnly Property ManageEntitySummaryDefinition() As String
             Get
                 Return ResourceManager.GetString("ManageEntitySummaryDefinition", resourceCulture)
             End Get
@@ -616,7 +612,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manage entity summary tab.
         '''</summary>
-        Friend Shared ReadOnly Property ManageEntitySummaryTab() As String
+        Friend ReadOnly Property ManageEntitySummaryTab() As String
             Get
                 Return ResourceManager.GetString("ManageEntitySummaryTab", resourceCulture)
             End Get
@@ -625,7 +621,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manage enumeration.
         '''</summary>
-        Friend Shared ReadOnly Property ManageEnumeration() As String
+        Friend ReadOnly Property ManageEnumeration() As String
             Get
                 Return ResourceManager.GetString("ManageEnumeration", resourceCulture)
             End Get
@@ -634,7 +630,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manage enumerations.
         '''</summary>
-        Friend Shared ReadOnly Property ManageEnumerations() As String
+        Friend ReadOnly Property ManageEnumerations() As String
             Get
                 Return ResourceManager.GetString("ManageEnumerations", resourceCulture)
             End Get
@@ -643,7 +639,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manage mainform toolbar item.
         '''</summary>
-        Friend Shared ReadOnly Property ManageMainformToolbarItem() As String
+        Friend ReadOnly Property ManageMainformToolbarItem() As String
             Get
                 Return ResourceManager.GetString("ManageMainformToolbarItem", resourceCulture)
             End Get
@@ -652,7 +648,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manage mainform toolbar items.
         '''</summary>
-        Friend Shared ReadOnly Property ManageMainformToolbarItems() As String
+        Friend ReadOnly Property ManageMainformToolbarItems() As String
             Get
                 Return ResourceManager.GetString("ManageMainformToolbarItems", resourceCulture)
             End Get
@@ -661,7 +657,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manage manifest information.
         '''</summary>
-        Friend Shared ReadOnly Property ManageManifestInformation() As String
+        Friend ReadOnly Property ManageManifestInformation() As String
             Get
                 Return ResourceManager.GetString("ManageManifestInformation", resourceCulture)
             End Get
@@ -670,7 +666,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest information.
         '''</summary>
-        Friend Shared ReadOnly Property ManifestInformation() As String
+        Friend ReadOnly Property ManifestInformation() As String
             Get
                 Return ResourceManager.GetString("ManifestInformation", resourceCulture)
             End Get
@@ -679,7 +675,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Message.
         '''</summary>
-        Friend Shared ReadOnly Property Message() As String
+        Friend ReadOnly Property Message() As String
             Get
                 Return ResourceManager.GetString("Message", resourceCulture)
             End Get
@@ -688,7 +684,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My action.
         '''</summary>
-        Friend Shared ReadOnly Property MyAction() As String
+        Friend ReadOnly Property MyAction() As String
             Get
                 Return ResourceManager.GetString("MyAction", resourceCulture)
             End Get
@@ -697,7 +693,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My enumeration.
         '''</summary>
-        Friend Shared ReadOnly Property MyEnumeration() As String
+        Friend ReadOnly Property MyEnumeration() As String
             Get
                 Return ResourceManager.GetString("MyEnumeration", resourceCulture)
             End Get
@@ -706,7 +702,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My enumeration item.
         '''</summary>
-        Friend Shared ReadOnly Property MyEnumerationItem() As String
+        Friend ReadOnly Property MyEnumerationItem() As String
             Get
                 Return ResourceManager.GetString("MyEnumerationItem", resourceCulture)
             End Get
@@ -715,7 +711,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My toolbar.
         '''</summary>
-        Friend Shared ReadOnly Property MyToolbar() As String
+        Friend ReadOnly Property MyToolbar() As String
             Get
                 Return ResourceManager.GetString("MyToolbar", resourceCulture)
             End Get
@@ -724,7 +720,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New category.
         '''</summary>
-        Friend Shared ReadOnly Property NewCategory() As String
+        Friend ReadOnly Property NewCategory() As String
             Get
                 Return ResourceManager.GetString("NewCategory", resourceCulture)
             End Get
@@ -733,7 +729,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New concat item.
         '''</summary>
-        Friend Shared ReadOnly Property NewConcatItem() As String
+        Friend ReadOnly Property NewConcatItem() As String
             Get
                 Return ResourceManager.GetString("NewConcatItem", resourceCulture)
             End Get
@@ -742,7 +738,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New default column.
         '''</summary>
-        Friend Shared ReadOnly Property NewDefaultColumn() As String
+        Friend ReadOnly Property NewDefaultColumn() As String
             Get
                 Return ResourceManager.GetString("NewDefaultColumn", resourceCulture)
             End Get
@@ -751,7 +747,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New entity.
         '''</summary>
-        Friend Shared ReadOnly Property NewEntity() As String
+        Friend ReadOnly Property NewEntity() As String
             Get
                 Return ResourceManager.GetString("NewEntity", resourceCulture)
             End Get
@@ -760,7 +756,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New enumeration item.
         '''</summary>
-        Friend Shared ReadOnly Property NewEnumerationItem() As String
+        Friend ReadOnly Property NewEnumerationItem() As String
             Get
                 Return ResourceManager.GetString("NewEnumerationItem", resourceCulture)
             End Get
@@ -769,7 +765,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New enumeration items bulk.
         '''</summary>
-        Friend Shared ReadOnly Property NewEnumerationItemsBulk() As String
+        Friend ReadOnly Property NewEnumerationItemsBulk() As String
             Get
                 Return ResourceManager.GetString("NewEnumerationItemsBulk", resourceCulture)
             End Get
@@ -778,7 +774,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New field.
         '''</summary>
-        Friend Shared ReadOnly Property NewField() As String
+        Friend ReadOnly Property NewField() As String
             Get
                 Return ResourceManager.GetString("NewField", resourceCulture)
             End Get
@@ -787,7 +783,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No action selected.
         '''</summary>
-        Friend Shared ReadOnly Property NoActionSelected() As String
+        Friend ReadOnly Property NoActionSelected() As String
             Get
                 Return ResourceManager.GetString("NoActionSelected", resourceCulture)
             End Get
@@ -796,7 +792,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No category selected.
         '''</summary>
-        Friend Shared ReadOnly Property NoCategorySelected() As String
+        Friend ReadOnly Property NoCategorySelected() As String
             Get
                 Return ResourceManager.GetString("NoCategorySelected", resourceCulture)
             End Get
@@ -805,7 +801,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No description available.
         '''</summary>
-        Friend Shared ReadOnly Property NoDescriptionAvailable() As String
+        Friend ReadOnly Property NoDescriptionAvailable() As String
             Get
                 Return ResourceManager.GetString("NoDescriptionAvailable", resourceCulture)
             End Get
@@ -814,7 +810,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No enumeration item selected.
         '''</summary>
-        Friend Shared ReadOnly Property NoEnumerationItemSelected() As String
+        Friend ReadOnly Property NoEnumerationItemSelected() As String
             Get
                 Return ResourceManager.GetString("NoEnumerationItemSelected", resourceCulture)
             End Get
@@ -823,7 +819,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No enumeration list selected.
         '''</summary>
-        Friend Shared ReadOnly Property NoEnumerationListSelected() As String
+        Friend ReadOnly Property NoEnumerationListSelected() As String
             Get
                 Return ResourceManager.GetString("NoEnumerationListSelected", resourceCulture)
             End Get
@@ -832,7 +828,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No field selected.
         '''</summary>
-        Friend Shared ReadOnly Property NoFieldSelected() As String
+        Friend ReadOnly Property NoFieldSelected() As String
             Get
                 Return ResourceManager.GetString("NoFieldSelected", resourceCulture)
             End Get
@@ -841,7 +837,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Not set.
         '''</summary>
-        Friend Shared ReadOnly Property NotSet() As String
+        Friend ReadOnly Property NotSet() As String
             Get
                 Return ResourceManager.GetString("NotSet", resourceCulture)
             End Get
@@ -850,7 +846,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Picture field {0}.
         '''</summary>
-        Friend Shared ReadOnly Property PictureField0() As String
+        Friend ReadOnly Property PictureField0() As String
             Get
                 Return ResourceManager.GetString("PictureField0", resourceCulture)
             End Get
@@ -859,7 +855,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Picture field tab.
         '''</summary>
-        Friend Shared ReadOnly Property PictureFieldTab() As String
+        Friend ReadOnly Property PictureFieldTab() As String
             Get
                 Return ResourceManager.GetString("PictureFieldTab", resourceCulture)
             End Get
@@ -868,7 +864,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Print direct on entity filter.
         '''</summary>
-        Friend Shared ReadOnly Property PrintDirectOnEntityFilter() As String
+        Friend ReadOnly Property PrintDirectOnEntityFilter() As String
             Get
                 Return ResourceManager.GetString("PrintDirectOnEntityFilter", resourceCulture)
             End Get
@@ -877,7 +873,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Print direct on entity selection.
         '''</summary>
-        Friend Shared ReadOnly Property PrintDirectOnEntitySelection() As String
+        Friend ReadOnly Property PrintDirectOnEntitySelection() As String
             Get
                 Return ResourceManager.GetString("PrintDirectOnEntitySelection", resourceCulture)
             End Get
@@ -886,7 +882,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Print dropdown on entity filter.
         '''</summary>
-        Friend Shared ReadOnly Property PrintDropdownOnEntityFilter() As String
+        Friend ReadOnly Property PrintDropdownOnEntityFilter() As String
             Get
                 Return ResourceManager.GetString("PrintDropdownOnEntityFilter", resourceCulture)
             End Get
@@ -895,7 +891,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Print dropdown on entity selection.
         '''</summary>
-        Friend Shared ReadOnly Property PrintDropdownOnEntitySelection() As String
+        Friend ReadOnly Property PrintDropdownOnEntitySelection() As String
             Get
                 Return ResourceManager.GetString("PrintDropdownOnEntitySelection", resourceCulture)
             End Get
@@ -904,7 +900,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Quick search.
         '''</summary>
-        Friend Shared ReadOnly Property QuickSearch() As String
+        Friend ReadOnly Property QuickSearch() As String
             Get
                 Return ResourceManager.GetString("QuickSearch", resourceCulture)
             End Get
@@ -913,7 +909,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Read manifest from database results.
         '''</summary>
-        Friend Shared ReadOnly Property ReadManifestFromDatabaseResults() As String
+        Friend ReadOnly Property ReadManifestFromDatabaseResults() As String
             Get
                 Return ResourceManager.GetString("ReadManifestFromDatabaseResults", resourceCulture)
             End Get
@@ -922,7 +918,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Refresh filter.
         '''</summary>
-        Friend Shared ReadOnly Property RefreshFilter() As String
+        Friend ReadOnly Property RefreshFilter() As String
             Get
                 Return ResourceManager.GetString("RefreshFilter", resourceCulture)
             End Get
@@ -931,7 +927,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Saving.
         '''</summary>
-        Friend Shared ReadOnly Property Saving() As String
+        Friend ReadOnly Property Saving() As String
             Get
                 Return ResourceManager.GetString("Saving", resourceCulture)
             End Get
@@ -940,7 +936,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Search.
         '''</summary>
-        Friend Shared ReadOnly Property Search() As String
+        Friend ReadOnly Property Search() As String
             Get
                 Return ResourceManager.GetString("Search", resourceCulture)
             End Get
@@ -949,7 +945,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Select enumeration list first.
         '''</summary>
-        Friend Shared ReadOnly Property SelectEnumerationListFirst() As String
+        Friend ReadOnly Property SelectEnumerationListFirst() As String
             Get
                 Return ResourceManager.GetString("SelectEnumerationListFirst", resourceCulture)
             End Get
@@ -958,7 +954,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Separator.
         '''</summary>
-        Friend Shared ReadOnly Property Seperator() As String
+        Friend ReadOnly Property Seperator() As String
             Get
                 Return ResourceManager.GetString("Seperator", resourceCulture)
             End Get
@@ -967,7 +963,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Started modifying database structure.
         '''</summary>
-        Friend Shared ReadOnly Property StartedModifyingDatabaseStructure() As String
+        Friend ReadOnly Property StartedModifyingDatabaseStructure() As String
             Get
                 Return ResourceManager.GetString("StartedModifyingDatabaseStructure", resourceCulture)
             End Get
@@ -976,7 +972,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Started re opening database to reflect changes.
         '''</summary>
-        Friend Shared ReadOnly Property StartedReOpeningDatabaseToReflectChanges() As String
+        Friend ReadOnly Property StartedReOpeningDatabaseToReflectChanges() As String
             Get
                 Return ResourceManager.GetString("StartedReOpeningDatabaseToReflectChanges", resourceCulture)
             End Get
@@ -985,7 +981,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Started saving changes.
         '''</summary>
-        Friend Shared ReadOnly Property StartedSavingChanges() As String
+        Friend ReadOnly Property StartedSavingChanges() As String
             Get
                 Return ResourceManager.GetString("StartedSavingChanges", resourceCulture)
             End Get
@@ -994,7 +990,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Started validation of manifest object model.
         '''</summary>
-        Friend Shared ReadOnly Property StartedValidationOfManifestObjectModel() As String
+        Friend ReadOnly Property StartedValidationOfManifestObjectModel() As String
             Get
                 Return ResourceManager.GetString("StartedValidationOfManifestObjectModel", resourceCulture)
             End Get
@@ -1003,7 +999,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Started validation of manifest XML.
         '''</summary>
-        Friend Shared ReadOnly Property StartedValidationOfManifestXML() As String
+        Friend ReadOnly Property StartedValidationOfManifestXML() As String
             Get
                 Return ResourceManager.GetString("StartedValidationOfManifestXML", resourceCulture)
             End Get
@@ -1012,7 +1008,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully modified database structure.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyModifiedDatabaseStructure() As String
+        Friend ReadOnly Property SuccesfullyModifiedDatabaseStructure() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyModifiedDatabaseStructure", resourceCulture)
             End Get
@@ -1021,7 +1017,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully re opened database.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyReOpenedDatabase() As String
+        Friend ReadOnly Property SuccesfullyReOpenedDatabase() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyReOpenedDatabase", resourceCulture)
             End Get
@@ -1030,7 +1026,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully saved changes.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullySavedChanges() As String
+        Friend ReadOnly Property SuccesfullySavedChanges() As String
             Get
                 Return ResourceManager.GetString("SuccesfullySavedChanges", resourceCulture)
             End Get
@@ -1039,7 +1035,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully converted manifest object model to manifest XML.
         '''</summary>
-        Friend Shared ReadOnly Property SuccessfullyConvertedManifestObjectModelToManifestXML() As String
+        Friend ReadOnly Property SuccessfullyConvertedManifestObjectModelToManifestXML() As String
             Get
                 Return ResourceManager.GetString("SuccessfullyConvertedManifestObjectModelToManifestXML", resourceCulture)
             End Get
@@ -1048,7 +1044,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully validated manifest object model.
         '''</summary>
-        Friend Shared ReadOnly Property SuccessfullyValidatedManifestObjectModel() As String
+        Friend ReadOnly Property SuccessfullyValidatedManifestObjectModel() As String
             Get
                 Return ResourceManager.GetString("SuccessfullyValidatedManifestObjectModel", resourceCulture)
             End Get
@@ -1057,7 +1053,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully validated manifest XML.
         '''</summary>
-        Friend Shared ReadOnly Property SuccessfullyValidatedManifestXML() As String
+        Friend ReadOnly Property SuccessfullyValidatedManifestXML() As String
             Get
                 Return ResourceManager.GetString("SuccessfullyValidatedManifestXML", resourceCulture)
             End Get
@@ -1066,7 +1062,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Summary.
         '''</summary>
-        Friend Shared ReadOnly Property Summary() As String
+        Friend ReadOnly Property Summary() As String
             Get
                 Return ResourceManager.GetString("Summary", resourceCulture)
             End Get
@@ -1075,7 +1071,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to System.
         '''</summary>
-        Friend Shared ReadOnly Property System() As String
+        Friend ReadOnly Property System() As String
             Get
                 Return ResourceManager.GetString("System", resourceCulture)
             End Get
@@ -1084,7 +1080,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Tag manager.
         '''</summary>
-        Friend Shared ReadOnly Property TagManager() As String
+        Friend ReadOnly Property TagManager() As String
             Get
                 Return ResourceManager.GetString("TagManager", resourceCulture)
             End Get
@@ -1093,7 +1089,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Tags.
         '''</summary>
-        Friend Shared ReadOnly Property Tags() As String
+        Friend ReadOnly Property Tags() As String
             Get
                 Return ResourceManager.GetString("Tags", resourceCulture)
             End Get
@@ -1102,7 +1098,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Text field {0}.
         '''</summary>
-        Friend Shared ReadOnly Property TextField0() As String
+        Friend ReadOnly Property TextField0() As String
             Get
                 Return ResourceManager.GetString("TextField0", resourceCulture)
             End Get
@@ -1111,7 +1107,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Text field tab.
         '''</summary>
-        Friend Shared ReadOnly Property TextFieldTab() As String
+        Friend ReadOnly Property TextFieldTab() As String
             Get
                 Return ResourceManager.GetString("TextFieldTab", resourceCulture)
             End Get
@@ -1120,7 +1116,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create data directory {0}. The application will now exit.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateDataDirectory0TheApplicationWillNowExit() As String
+        Friend ReadOnly Property UnableToCreateDataDirectory0TheApplicationWillNowExit() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateDataDirectory0TheApplicationWillNowExit", resourceCulture)
             End Get
@@ -1129,7 +1125,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create editor backup directory {0}. The application will now exit.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateEditorBackupDirectory0TheApplicationWillNowExit() As String
+        Friend ReadOnly Property UnableToCreateEditorBackupDirectory0TheApplicationWillNowExit() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateEditorBackupDirectory0TheApplicationWillNowExit", resourceCulture)
             End Get
@@ -1138,7 +1134,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to open backup location.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToOpenBackupLocation() As String
+        Friend ReadOnly Property UnableToOpenBackupLocation() As String
             Get
                 Return ResourceManager.GetString("UnableToOpenBackupLocation", resourceCulture)
             End Get
@@ -1147,7 +1143,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Validation.
         '''</summary>
-        Friend Shared ReadOnly Property Validation() As String
+        Friend ReadOnly Property Validation() As String
             Get
                 Return ResourceManager.GetString("Validation", resourceCulture)
             End Get
@@ -1156,7 +1152,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Validation successfull.
         '''</summary>
-        Friend Shared ReadOnly Property ValidationSuccessfull() As String
+        Friend ReadOnly Property ValidationSuccessfull() As String
             Get
                 Return ResourceManager.GetString("ValidationSuccessfull", resourceCulture)
             End Get
@@ -1165,7 +1161,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Validation successfull no errors.
         '''</summary>
-        Friend Shared ReadOnly Property ValidationSuccessfullNoErrors() As String
+        Friend ReadOnly Property ValidationSuccessfullNoErrors() As String
             Get
                 Return ResourceManager.GetString("ValidationSuccessfullNoErrors", resourceCulture)
             End Get
@@ -1174,7 +1170,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Welcome.
         '''</summary>
-        Friend Shared ReadOnly Property Welcome() As String
+        Friend ReadOnly Property Welcome() As String
             Get
                 Return ResourceManager.GetString("Welcome", resourceCulture)
             End Get
@@ -1183,10 +1179,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error.
         '''</summary>
-        Friend Shared ReadOnly Property _Error() As String
+        Friend ReadOnly Property _Error() As String
             Get
                 Return ResourceManager.GetString("Error", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
