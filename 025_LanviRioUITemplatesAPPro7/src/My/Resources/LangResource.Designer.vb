@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.UI.Templates.APPro7.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to APPro7 conversion.
         '''</summary>
-        Friend Shared ReadOnly Property APPro7Conversion() As String
+        Friend ReadOnly Property APPro7Conversion() As String
             Get
                 Return ResourceManager.GetString("APPro7Conversion", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Adressen Programma Pro 7 database conversion.
         '''</summary>
-        Friend Shared ReadOnly Property AdressenProgrammaPro7DatabaseConversion() As String
+        Friend ReadOnly Property AdressenProgrammaPro7DatabaseConversion() As String
             Get
                 Return ResourceManager.GetString("AdressenProgrammaPro7DatabaseConversion", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Category mapping the given key {0} was not present in the dictionary mapping category old id new id.
         '''</summary>
-        Friend Shared ReadOnly Property CategoryMappingTheGivenKey0WasNotPresentInTheDictionaryMappingCategoryOldIdNewId() As String
+        Friend ReadOnly Property CategoryMappingTheGivenKey0WasNotPresentInTheDictionaryMappingCategoryOldIdNewId() As String
             Get
                 Return ResourceManager.GetString("CategoryMappingTheGivenKey0WasNotPresentInTheDictionaryMappingCategoryOldIdNewId", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Category mapping the given key {0} was not present in the dictionary mapping group old id new id.
         '''</summary>
-        Friend Shared ReadOnly Property CategoryMappingTheGivenKey0WasNotPresentInTheDictionaryMappingGroupOldIdNewId() As String
+        Friend ReadOnly Property CategoryMappingTheGivenKey0WasNotPresentInTheDictionaryMappingGroupOldIdNewId() As String
             Get
                 Return ResourceManager.GetString("CategoryMappingTheGivenKey0WasNotPresentInTheDictionaryMappingGroupOldIdNewId", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Category the given key {0} was not present in the dictionary mapping contact old id new id.
         '''</summary>
-        Friend Shared ReadOnly Property CategoryTheGivenKey0WasNotPresentInTheDictionaryMappingContactOldIdNewId() As String
+        Friend ReadOnly Property CategoryTheGivenKey0WasNotPresentInTheDictionaryMappingContactOldIdNewId() As String
             Get
                 Return ResourceManager.GetString("CategoryTheGivenKey0WasNotPresentInTheDictionaryMappingContactOldIdNewId", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Convert an Adressen Programma Pro 7 address book into a new database for Database Application Pro. All contacts, tags, categories and groups will be converted. From contacts all data, the default e-mail address and job data will be converted.
         '''</summary>
-        Friend Shared ReadOnly Property ConvertAnAdressenProgrammaPro7AddressbookIntoANewDatabaseForDatabaseApplicationProAllContactsTagsCategoriesAndGroupsWillBeConvertedFromContactsAllDataDefaultEmailAddressAndJobDataWillBeConverted() As String
+        Friend ReadOnly Property ConvertAnAdressenProgrammaPro7AddressbookIntoANewDatabaseForDatabaseApplicationProAllContactsTagsCategoriesAndGroupsWillBeConvertedFromContactsAllDataDefaultEmailAddressAndJobDataWillBeConverted() As String
             Get
                 Return ResourceManager.GetString("ConvertAnAdressenProgrammaPro7AddressbookIntoANewDatabaseForDatabaseApplicationProAllContactsTagsCategoriesAndGroupsWillBeConvertedFromContactsAllDataDefaultEmailAddressAndJobDataWillBeConverted", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Enum criteria on filter {0} is not converted. This is not supported.
         '''</summary>
-        Friend Shared ReadOnly Property EnumCriteriaOnFilter0IsNotConvertedThisIsNotSupported() As String
+        Friend ReadOnly Property EnumCriteriaOnFilter0IsNotConvertedThisIsNotSupported() As String
             Get
                 Return ResourceManager.GetString("EnumCriteriaOnFilter0IsNotConvertedThisIsNotSupported", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error during converting of criteria.
         '''</summary>
-        Friend Shared ReadOnly Property ErrorDuringConvertingOfCriteria() As String
+        Friend ReadOnly Property ErrorDuringConvertingOfCriteria() As String
             Get
                 Return ResourceManager.GetString("ErrorDuringConvertingOfCriteria", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Finished with conversion procedure of Adressen Programma Pro 7 address book.
         '''</summary>
-        Friend Shared ReadOnly Property FinishedWithConversionProcedureOfAdressenProgrammaPro7Addressbook() As String
+        Friend ReadOnly Property FinishedWithConversionProcedureOfAdressenProgrammaPro7Addressbook() As String
             Get
                 Return ResourceManager.GetString("FinishedWithConversionProcedureOfAdressenProgrammaPro7Addressbook", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Group the given key {0} was not present in the dictionary mapping group old id new id.
         '''</summary>
-        Friend Shared ReadOnly Property GroupTheGivenKey0WasNotPresentInTheDictionaryMappingGroupOldIdNewId() As String
+        Friend ReadOnly Property GroupTheGivenKey0WasNotPresentInTheDictionaryMappingGroupOldIdNewId() As String
             Get
                 Return ResourceManager.GetString("GroupTheGivenKey0WasNotPresentInTheDictionaryMappingGroupOldIdNewId", resourceCulture)
             End Get
@@ -148,7 +144,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No Adressen Programma Pro 7 address book file selected.
         '''</summary>
-        Friend Shared ReadOnly Property NoAdressenProgrammaPro7AddressbookFileSelected() As String
+        Friend ReadOnly Property NoAdressenProgrammaPro7AddressbookFileSelected() As String
             Get
                 Return ResourceManager.GetString("NoAdressenProgrammaPro7AddressbookFileSelected", resourceCulture)
             End Get
@@ -157,7 +153,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No name.
         '''</summary>
-        Friend Shared ReadOnly Property NoName() As String
+        Friend ReadOnly Property NoName() As String
             Get
                 Return ResourceManager.GetString("NoName", resourceCulture)
             End Get
@@ -166,7 +162,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Select an Adressen Programma Pro 7 address book.
         '''</summary>
-        Friend Shared ReadOnly Property SelectAAdressenProgrammaPro7Addressbook() As String
+        Friend ReadOnly Property SelectAAdressenProgrammaPro7Addressbook() As String
             Get
                 Return ResourceManager.GetString("SelectAAdressenProgrammaPro7Addressbook", resourceCulture)
             End Get
@@ -175,7 +171,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Started with conversion procedure of Adressen Programma Pro 7 address book.
         '''</summary>
-        Friend Shared ReadOnly Property StartedWithConversionProcedureOfAdressenProgrammaPro7Addressbook() As String
+        Friend ReadOnly Property StartedWithConversionProcedureOfAdressenProgrammaPro7Addressbook() As String
             Get
                 Return ResourceManager.GetString("StartedWithConversionProcedureOfAdressenProgrammaPro7Addressbook", resourceCulture)
             End Get
@@ -184,7 +180,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Tag mapping the given key {0} was not present in the dictionary mapping group old id new id.
         '''</summary>
-        Friend Shared ReadOnly Property TagMappingTheGivenKey0WasNotPresentInTheDictionaryMappingGroupOldIdNewId() As String
+        Friend ReadOnly Property TagMappingTheGivenKey0WasNotPresentInTheDictionaryMappingGroupOldIdNewId() As String
             Get
                 Return ResourceManager.GetString("TagMappingTheGivenKey0WasNotPresentInTheDictionaryMappingGroupOldIdNewId", resourceCulture)
             End Get
@@ -193,7 +189,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Tag mapping the given key {0} was not present in the dictionary mapping tag old id new id.
         '''</summary>
-        Friend Shared ReadOnly Property TagMappingTheGivenKey0WasNotPresentInTheDictionaryMappingTagOldIdNewId() As String
+        Friend ReadOnly Property TagMappingTheGivenKey0WasNotPresentInTheDictionaryMappingTagOldIdNewId() As String
             Get
                 Return ResourceManager.GetString("TagMappingTheGivenKey0WasNotPresentInTheDictionaryMappingTagOldIdNewId", resourceCulture)
             End Get
@@ -202,10 +198,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Tag the given key {0} was not present in the dictionary mapping contact old id new id.
         '''</summary>
-        Friend Shared ReadOnly Property TagTheGivenKey0WasNotPresentInTheDictionaryMappingContactOldIdNewId() As String
+        Friend ReadOnly Property TagTheGivenKey0WasNotPresentInTheDictionaryMappingContactOldIdNewId() As String
             Get
                 Return ResourceManager.GetString("TagTheGivenKey0WasNotPresentInTheDictionaryMappingContactOldIdNewId", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
