@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.Export.Excel.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Could not find Microsoft Excel on this computer. Make sure Excel desktop application is installed.
         '''</summary>
-        Friend Shared ReadOnly Property CouldNotFindMicrosoftExcelOnThisComputerMakeSureExcelDesktopApplicationIsInstalled() As String
+        Friend ReadOnly Property CouldNotFindMicrosoftExcelOnThisComputerMakeSureExcelDesktopApplicationIsInstalled() As String
             Get
                 Return ResourceManager.GetString("CouldNotFindMicrosoftExcelOnThisComputerMakeSureExcelDesktopApplicationIsInstalled", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Could not find table with id {0}.
         '''</summary>
-        Friend Shared ReadOnly Property CouldNotFindTableWithId0() As String
+        Friend ReadOnly Property CouldNotFindTableWithId0() As String
             Get
                 Return ResourceManager.GetString("CouldNotFindTableWithId0", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete this report?.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteThisReport() As String
+        Friend ReadOnly Property DoYouWantToDeleteThisReport() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteThisReport", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete this table?.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteThisTable() As String
+        Friend ReadOnly Property DoYouWantToDeleteThisTable() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteThisTable", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Dynamic.
         '''</summary>
-        Friend Shared ReadOnly Property Dynamic() As String
+        Friend ReadOnly Property Dynamic() As String
             Get
                 Return ResourceManager.GetString("Dynamic", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error when trying to save Excel file to disk.
         '''</summary>
-        Friend Shared ReadOnly Property ErrorWhenTryingToSaveExcelFileToDisk() As String
+        Friend ReadOnly Property ErrorWhenTryingToSaveExcelFileToDisk() As String
             Get
                 Return ResourceManager.GetString("ErrorWhenTryingToSaveExcelFileToDisk", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Excel.
         '''</summary>
-        Friend Shared ReadOnly Property Excel() As String
+        Friend ReadOnly Property Excel() As String
             Get
                 Return ResourceManager.GetString("Excel", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Excel export.
         '''</summary>
-        Friend Shared ReadOnly Property ExcelExport() As String
+        Friend ReadOnly Property ExcelExport() As String
             Get
                 Return ResourceManager.GetString("ExcelExport", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Excel file.
         '''</summary>
-        Friend Shared ReadOnly Property ExcelFile() As String
+        Friend ReadOnly Property ExcelFile() As String
             Get
                 Return ResourceManager.GetString("ExcelFile", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Export multiple entities to one Excel file.
         '''</summary>
-        Friend Shared ReadOnly Property ExportMultipleEntitiesToOneExcelFile() As String
+        Friend ReadOnly Property ExportMultipleEntitiesToOneExcelFile() As String
             Get
                 Return ResourceManager.GetString("ExportMultipleEntitiesToOneExcelFile", resourceCulture)
             End Get
@@ -148,7 +144,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Message.
         '''</summary>
-        Friend Shared ReadOnly Property Message() As String
+        Friend ReadOnly Property Message() As String
             Get
                 Return ResourceManager.GetString("Message", resourceCulture)
             End Get
@@ -157,7 +153,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Microsoft Excel could not be found on this computer install Microsoft Excel and try again.
         '''</summary>
-        Friend Shared ReadOnly Property MicrosoftExcelCouldNotBeFoundOnThisComputerInstallMicrosoftExcelAndTryAgain() As String
+        Friend ReadOnly Property MicrosoftExcelCouldNotBeFoundOnThisComputerInstallMicrosoftExcelAndTryAgain() As String
             Get
                 Return ResourceManager.GetString("MicrosoftExcelCouldNotBeFoundOnThisComputerInstallMicrosoftExcelAndTryAgain", resourceCulture)
             End Get
@@ -166,7 +162,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to NA.
         '''</summary>
-        Friend Shared ReadOnly Property NA() As String
+        Friend ReadOnly Property NA() As String
             Get
                 Return ResourceManager.GetString("NA", resourceCulture)
             End Get
@@ -175,7 +171,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No entities provided. Export will be aborted.
         '''</summary>
-        Friend Shared ReadOnly Property NoEntitiesProvidedExportWillBeAborted() As String
+        Friend ReadOnly Property NoEntitiesProvidedExportWillBeAborted() As String
             Get
                 Return ResourceManager.GetString("NoEntitiesProvidedExportWillBeAborted", resourceCulture)
             End Get
@@ -184,7 +180,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Question.
         '''</summary>
-        Friend Shared ReadOnly Property Question() As String
+        Friend ReadOnly Property Question() As String
             Get
                 Return ResourceManager.GetString("Question", resourceCulture)
             End Get
@@ -193,7 +189,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Report not found.
         '''</summary>
-        Friend Shared ReadOnly Property ReportNotFound() As String
+        Friend ReadOnly Property ReportNotFound() As String
             Get
                 Return ResourceManager.GetString("ReportNotFound", resourceCulture)
             End Get
@@ -202,7 +198,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Spreadsheet.
         '''</summary>
-        Friend Shared ReadOnly Property Spreadsheet() As String
+        Friend ReadOnly Property Spreadsheet() As String
             Get
                 Return ResourceManager.GetString("Spreadsheet", resourceCulture)
             End Get
@@ -211,7 +207,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Static text.
         '''</summary>
-        Friend Shared ReadOnly Property StaticText() As String
+        Friend ReadOnly Property StaticText() As String
             Get
                 Return ResourceManager.GetString("StaticText", resourceCulture)
             End Get
@@ -220,7 +216,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully saved Excel file.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullySavedExcelFile() As String
+        Friend ReadOnly Property SuccesfullySavedExcelFile() As String
             Get
                 Return ResourceManager.GetString("SuccesfullySavedExcelFile", resourceCulture)
             End Get
@@ -229,7 +225,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Table must contain at least one column.
         '''</summary>
-        Friend Shared ReadOnly Property TableMustContainAtLeastOneColumn() As String
+        Friend ReadOnly Property TableMustContainAtLeastOneColumn() As String
             Get
                 Return ResourceManager.GetString("TableMustContainAtLeastOneColumn", resourceCulture)
             End Get
@@ -238,7 +234,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to The table is no longer present in the database.
         '''</summary>
-        Friend Shared ReadOnly Property TheTableIsNoLongerPresentInTheDatabase() As String
+        Friend ReadOnly Property TheTableIsNoLongerPresentInTheDatabase() As String
             Get
                 Return ResourceManager.GetString("TheTableIsNoLongerPresentInTheDatabase", resourceCulture)
             End Get
@@ -247,7 +243,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Auto.
         '''</summary>
-        Friend Shared ReadOnly Property _Auto() As String
+        Friend ReadOnly Property _Auto() As String
             Get
                 Return ResourceManager.GetString("_Auto", resourceCulture)
             End Get
@@ -256,10 +252,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error.
         '''</summary>
-        Friend Shared ReadOnly Property _Error() As String
+        Friend ReadOnly Property _Error() As String
             Get
                 Return ResourceManager.GetString("Error", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
