@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.DAL.SQLite.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Backup failed because backup target file already exists {0}.
         '''</summary>
-        Friend Shared ReadOnly Property BackupFailedBecauseBackupTargetFileAlreadyExists0() As String
+        Friend ReadOnly Property BackupFailedBecauseBackupTargetFileAlreadyExists0() As String
             Get
                 Return ResourceManager.GetString("BackupFailedBecauseBackupTargetFileAlreadyExists0", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database connection string is too long select a shorter database file path current length {0} maximum length {1}.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseConnectionStringIsTooLongSelectAShorterDatabaseFilePathCurrentLenth0MaximumLength1() As String
+        Friend ReadOnly Property DatabaseConnectionStringIsTooLongSelectAShorterDatabaseFilePathCurrentLenth0MaximumLength1() As String
             Get
                 Return ResourceManager.GetString("DatabaseConnectionStringIsTooLongSelectAShorterDatabaseFilePathCurrentLenth0MaximumLength1", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database currently exist.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseCurrentlyExist() As String
+        Friend ReadOnly Property DatabaseCurrentlyExist() As String
             Get
                 Return ResourceManager.GetString("DatabaseCurrentlyExist", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database directory does not exists {0}.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseDirectoryDoesNotExists0() As String
+        Friend ReadOnly Property DatabaseDirectoryDoesNotExists0() As String
             Get
                 Return ResourceManager.GetString("DatabaseDirectoryDoesNotExists0", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database directory exists.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseDirectoryExists() As String
+        Friend ReadOnly Property DatabaseDirectoryExists() As String
             Get
                 Return ResourceManager.GetString("DatabaseDirectoryExists", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database does not exist.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseDoesNotExist() As String
+        Friend ReadOnly Property DatabaseDoesNotExist() As String
             Get
                 Return ResourceManager.GetString("DatabaseDoesNotExist", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database file has correct extension.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseFileHasCorrectExtension() As String
+        Friend ReadOnly Property DatabaseFileHasCorrectExtension() As String
             Get
                 Return ResourceManager.GetString("DatabaseFileHasCorrectExtension", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database file is marked as READONLY check permissions.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseFileIsMarkedAsREADONLYCheckPermissions() As String
+        Friend ReadOnly Property DatabaseFileIsMarkedAsREADONLYCheckPermissions() As String
             Get
                 Return ResourceManager.GetString("DatabaseFileIsMarkedAsREADONLYCheckPermissions", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database file is not marked as READONLY.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseFileIsNotMarkedAsREADONLY() As String
+        Friend ReadOnly Property DatabaseFileIsNotMarkedAsREADONLY() As String
             Get
                 Return ResourceManager.GetString("DatabaseFileIsNotMarkedAsREADONLY", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database file is writeable.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseFileIsWriteable() As String
+        Friend ReadOnly Property DatabaseFileIsWriteable() As String
             Get
                 Return ResourceManager.GetString("DatabaseFileIsWriteable", resourceCulture)
             End Get
@@ -148,7 +144,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database folder is writeable.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseFolderIsWriteable() As String
+        Friend ReadOnly Property DatabaseFolderIsWriteable() As String
             Get
                 Return ResourceManager.GetString("DatabaseFolderIsWriteable", resourceCulture)
             End Get
@@ -157,7 +153,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error when reading database table {0}.
         '''</summary>
-        Friend Shared ReadOnly Property ErrorWhenReadingDatabaseTable0() As String
+        Friend ReadOnly Property ErrorWhenReadingDatabaseTable0() As String
             Get
                 Return ResourceManager.GetString("ErrorWhenReadingDatabaseTable0", resourceCulture)
             End Get
@@ -166,7 +162,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error when reading database version {0}.
         '''</summary>
-        Friend Shared ReadOnly Property ErrorWhenReadingDatabaseVersion0() As String
+        Friend ReadOnly Property ErrorWhenReadingDatabaseVersion0() As String
             Get
                 Return ResourceManager.GetString("ErrorWhenReadingDatabaseVersion0", resourceCulture)
             End Get
@@ -175,7 +171,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error when searching database tables {0}.
         '''</summary>
-        Friend Shared ReadOnly Property ErrorWhenSearchingDatabaseTables0() As String
+        Friend ReadOnly Property ErrorWhenSearchingDatabaseTables0() As String
             Get
                 Return ResourceManager.GetString("ErrorWhenSearchingDatabaseTables0", resourceCulture)
             End Get
@@ -184,7 +180,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Failed migration to version {0}.
         '''</summary>
-        Friend Shared ReadOnly Property FailedMigrationToVersion0() As String
+        Friend ReadOnly Property FailedMigrationToVersion0() As String
             Get
                 Return ResourceManager.GetString("FailedMigrationToVersion0", resourceCulture)
             End Get
@@ -193,7 +189,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to File locked by {0} (PID {1}).
         '''</summary>
-        Friend Shared ReadOnly Property FileLockedBy0PID1() As String
+        Friend ReadOnly Property FileLockedBy0PID1() As String
             Get
                 Return ResourceManager.GetString("FileLockedBy0PID1", resourceCulture)
             End Get
@@ -202,7 +198,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Manifest XML checksum failure database has been tampered with.
         '''</summary>
-        Friend Shared ReadOnly Property ManifestXMLChecksumFailureDatabaseHasBeenTamperedWith() As String
+        Friend ReadOnly Property ManifestXMLChecksumFailureDatabaseHasBeenTamperedWith() As String
             Get
                 Return ResourceManager.GetString("ManifestXMLChecksumFailureDatabaseHasBeenTamperedWith", resourceCulture)
             End Get
@@ -211,7 +207,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Migration.
         '''</summary>
-        Friend Shared ReadOnly Property Migration() As String
+        Friend ReadOnly Property Migration() As String
             Get
                 Return ResourceManager.GetString("Migration", resourceCulture)
             End Get
@@ -220,7 +216,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Migration controller finished successfully.
         '''</summary>
-        Friend Shared ReadOnly Property MigrationControllerFinishedSuccesfully() As String
+        Friend ReadOnly Property MigrationControllerFinishedSuccesfully() As String
             Get
                 Return ResourceManager.GetString("MigrationControllerFinishedSuccesfully", resourceCulture)
             End Get
@@ -229,7 +225,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Migration controller started.
         '''</summary>
-        Friend Shared ReadOnly Property MigrationControllerStarted() As String
+        Friend ReadOnly Property MigrationControllerStarted() As String
             Get
                 Return ResourceManager.GetString("MigrationControllerStarted", resourceCulture)
             End Get
@@ -238,7 +234,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Migration failed.
         '''</summary>
-        Friend Shared ReadOnly Property MigrationFailed() As String
+        Friend ReadOnly Property MigrationFailed() As String
             Get
                 Return ResourceManager.GetString("MigrationFailed", resourceCulture)
             End Get
@@ -247,7 +243,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No database migration available to get from version {0} to {1}.
         '''</summary>
-        Friend Shared ReadOnly Property NoDatabaseMigrationAvailableToGetFromVersion0To1() As String
+        Friend ReadOnly Property NoDatabaseMigrationAvailableToGetFromVersion0To1() As String
             Get
                 Return ResourceManager.GetString("NoDatabaseMigrationAvailableToGetFromVersion0To1", resourceCulture)
             End Get
@@ -256,7 +252,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No file path provided.
         '''</summary>
-        Friend Shared ReadOnly Property NoFilePathProvided() As String
+        Friend ReadOnly Property NoFilePathProvided() As String
             Get
                 Return ResourceManager.GetString("NoFilePathProvided", resourceCulture)
             End Get
@@ -265,7 +261,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No write access to database directory check permissions.
         '''</summary>
-        Friend Shared ReadOnly Property NoWriteAccessToDatabaseDirectoryCheckPermissions() As String
+        Friend ReadOnly Property NoWriteAccessToDatabaseDirectoryCheckPermissions() As String
             Get
                 Return ResourceManager.GetString("NoWriteAccessToDatabaseDirectoryCheckPermissions", resourceCulture)
             End Get
@@ -274,7 +270,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No write access to database file check permissions.
         '''</summary>
-        Friend Shared ReadOnly Property NoWriteAccessToDatabaseFileCheckPermissions() As String
+        Friend ReadOnly Property NoWriteAccessToDatabaseFileCheckPermissions() As String
             Get
                 Return ResourceManager.GetString("NoWriteAccessToDatabaseFileCheckPermissions", resourceCulture)
             End Get
@@ -283,7 +279,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to PID of this application {0}.
         '''</summary>
-        Friend Shared ReadOnly Property PIDOfThisApplication0() As String
+        Friend ReadOnly Property PIDOfThisApplication0() As String
             Get
                 Return ResourceManager.GetString("PIDOfThisApplication0", resourceCulture)
             End Get
@@ -292,7 +288,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Provided path has invalid extension.
         '''</summary>
-        Friend Shared ReadOnly Property ProvidedPathHasInvalidExtension() As String
+        Friend ReadOnly Property ProvidedPathHasInvalidExtension() As String
             Get
                 Return ResourceManager.GetString("ProvidedPathHasInvalidExtension", resourceCulture)
             End Get
@@ -301,7 +297,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to SQLite.
         '''</summary>
-        Friend Shared ReadOnly Property SQLite() As String
+        Friend ReadOnly Property SQLite() As String
             Get
                 Return ResourceManager.GetString("SQLite", resourceCulture)
             End Get
@@ -310,7 +306,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to SQLite import.
         '''</summary>
-        Friend Shared ReadOnly Property SQLiteImport() As String
+        Friend ReadOnly Property SQLiteImport() As String
             Get
                 Return ResourceManager.GetString("SQLiteImport", resourceCulture)
             End Get
@@ -319,7 +315,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Started migration to version {0}.
         '''</summary>
-        Friend Shared ReadOnly Property StartedMigrationToVersion0() As String
+        Friend ReadOnly Property StartedMigrationToVersion0() As String
             Get
                 Return ResourceManager.GetString("StartedMigrationToVersion0", resourceCulture)
             End Get
@@ -328,7 +324,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successful migration to version {0}.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullMigrationToVersion0() As String
+        Friend ReadOnly Property SuccesfullMigrationToVersion0() As String
             Get
                 Return ResourceManager.GetString("SuccesfullMigrationToVersion0", resourceCulture)
             End Get
@@ -337,7 +333,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully checked manifest XML checksum.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyCheckedManifestXMLChecksum() As String
+        Friend ReadOnly Property SuccesfullyCheckedManifestXMLChecksum() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCheckedManifestXMLChecksum", resourceCulture)
             End Get
@@ -346,7 +342,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully created database backup {0}.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyCreatedDatabaseBackup0() As String
+        Friend ReadOnly Property SuccesfullyCreatedDatabaseBackup0() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCreatedDatabaseBackup0", resourceCulture)
             End Get
@@ -355,7 +351,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully created file info object from path.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyCreatedFileInfoObjectFromPath() As String
+        Friend ReadOnly Property SuccesfullyCreatedFileInfoObjectFromPath() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyCreatedFileInfoObjectFromPath", resourceCulture)
             End Get
@@ -364,7 +360,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully read manifest XML from database.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyReadManifestXMLFromDatabase() As String
+        Friend ReadOnly Property SuccesfullyReadManifestXMLFromDatabase() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyReadManifestXMLFromDatabase", resourceCulture)
             End Get
@@ -373,7 +369,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to The database can only be opened by one user at any time (PID {0}).
         '''</summary>
-        Friend Shared ReadOnly Property TheDatabaseCanOnlyBeOpenedByOneUserAtAnyTime() As String
+        Friend ReadOnly Property TheDatabaseCanOnlyBeOpenedByOneUserAtAnyTime() As String
             Get
                 Return ResourceManager.GetString("TheDatabaseCanOnlyBeOpenedByOneUserAtAnyTime", resourceCulture)
             End Get
@@ -382,7 +378,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to The database you try to open is stored on a NETWORK location (PID {0}).
         '''</summary>
-        Friend Shared ReadOnly Property TheDatabaseYouTryToOpenIsStoredOnANETWORKLocation() As String
+        Friend ReadOnly Property TheDatabaseYouTryToOpenIsStoredOnANETWORKLocation() As String
             Get
                 Return ResourceManager.GetString("TheDatabaseYouTryToOpenIsStoredOnANETWORKLocation", resourceCulture)
             End Get
@@ -391,7 +387,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Toolbar control filter.
         '''</summary>
-        Friend Shared ReadOnly Property ToolbarControlFilter() As String
+        Friend ReadOnly Property ToolbarControlFilter() As String
             Get
                 Return ResourceManager.GetString("ToolbarControlFilter", resourceCulture)
             End Get
@@ -400,7 +396,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Toolbar control selection.
         '''</summary>
-        Friend Shared ReadOnly Property ToolbarControlSelection() As String
+        Friend ReadOnly Property ToolbarControlSelection() As String
             Get
                 Return ResourceManager.GetString("ToolbarControlSelection", resourceCulture)
             End Get
@@ -409,7 +405,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create database backup.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateDatabaseBackup() As String
+        Friend ReadOnly Property UnableToCreateDatabaseBackup() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateDatabaseBackup", resourceCulture)
             End Get
@@ -418,7 +414,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create directory info object from database location.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateDirectoryInfoObjectFromDatabaseLocation() As String
+        Friend ReadOnly Property UnableToCreateDirectoryInfoObjectFromDatabaseLocation() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateDirectoryInfoObjectFromDatabaseLocation", resourceCulture)
             End Get
@@ -427,7 +423,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to get file info object from path.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToGetFileInfoObjectFromPath() As String
+        Friend ReadOnly Property UnableToGetFileInfoObjectFromPath() As String
             Get
                 Return ResourceManager.GetString("UnableToGetFileInfoObjectFromPath", resourceCulture)
             End Get
@@ -436,7 +432,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to read manifest XML from database.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToReadManifestXMLFromDatabase() As String
+        Friend ReadOnly Property UnableToReadManifestXMLFromDatabase() As String
             Get
                 Return ResourceManager.GetString("UnableToReadManifestXMLFromDatabase", resourceCulture)
             End Get
@@ -445,10 +441,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Version of database is not valid. Make sure the database can be opened with Adressen Programma Pro version 7.03.11.
         '''</summary>
-        Friend Shared ReadOnly Property VersionOfDatabaseIsNotValidMakeSureTheDatabaseCanBeOpenedWithAdressenProgrammaProVersion70311() As String
+        Friend ReadOnly Property VersionOfDatabaseIsNotValidMakeSureTheDatabaseCanBeOpenedWithAdressenProgrammaProVersion70311() As String
             Get
                 Return ResourceManager.GetString("VersionOfDatabaseIsNotValidMakeSureTheDatabaseCanBeOpenedWithAdressenProgrammaProVersion70311", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
