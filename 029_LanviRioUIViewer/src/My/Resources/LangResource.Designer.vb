@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.UI.Viewer.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -59,7 +55,7 @@ Namespace My.Resources
         '''  Looks up a localized string similar to Action
         '''selection.
         '''</summary>
-        Friend Shared ReadOnly Property Action0Selection() As String
+        Friend ReadOnly Property Action0Selection() As String
             Get
                 Return ResourceManager.GetString("Action0Selection", resourceCulture)
             End Get
@@ -68,7 +64,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Action selection.
         '''</summary>
-        Friend Shared ReadOnly Property ActionSelection() As String
+        Friend ReadOnly Property ActionSelection() As String
             Get
                 Return ResourceManager.GetString("ActionSelection", resourceCulture)
             End Get
@@ -77,7 +73,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Action selection{0}{1}.
         '''</summary>
-        Friend Shared ReadOnly Property ActionSelection01() As String
+        Friend ReadOnly Property ActionSelection01() As String
             Get
                 Return ResourceManager.GetString("ActionSelection01", resourceCulture)
             End Get
@@ -86,7 +82,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Action selection with {0}.
         '''</summary>
-        Friend Shared ReadOnly Property ActionSelectionWith0() As String
+        Friend ReadOnly Property ActionSelectionWith0() As String
             Get
                 Return ResourceManager.GetString("ActionSelectionWith0", resourceCulture)
             End Get
@@ -96,7 +92,7 @@ Namespace My.Resources
         '''  Looks up a localized string similar to Clipboard
         '''filter.
         '''</summary>
-        Friend Shared ReadOnly Property Clipboard0Filter() As String
+        Friend ReadOnly Property Clipboard0Filter() As String
             Get
                 Return ResourceManager.GetString("Clipboard0Filter", resourceCulture)
             End Get
@@ -106,7 +102,7 @@ Namespace My.Resources
         '''  Looks up a localized string similar to Clipboard
         '''selection.
         '''</summary>
-        Friend Shared ReadOnly Property Clipboard0Selection() As String
+        Friend ReadOnly Property Clipboard0Selection() As String
             Get
                 Return ResourceManager.GetString("Clipboard0Selection", resourceCulture)
             End Get
@@ -115,7 +111,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Clipboard filter.
         '''</summary>
-        Friend Shared ReadOnly Property ClipboardFilter() As String
+        Friend ReadOnly Property ClipboardFilter() As String
             Get
                 Return ResourceManager.GetString("ClipboardFilter", resourceCulture)
             End Get
@@ -124,7 +120,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Clipboard selection.
         '''</summary>
-        Friend Shared ReadOnly Property ClipboardSelection() As String
+        Friend ReadOnly Property ClipboardSelection() As String
             Get
                 Return ResourceManager.GetString("ClipboardSelection", resourceCulture)
             End Get
@@ -133,7 +129,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Columns.
         '''</summary>
-        Friend Shared ReadOnly Property Columns() As String
+        Friend ReadOnly Property Columns() As String
             Get
                 Return ResourceManager.GetString("Columns", resourceCulture)
             End Get
@@ -142,7 +138,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Commandline parameters.
         '''</summary>
-        Friend Shared ReadOnly Property CommandlineParameters() As String
+        Friend ReadOnly Property CommandlineParameters() As String
             Get
                 Return ResourceManager.GetString("CommandlineParameters", resourceCulture)
             End Get
@@ -151,7 +147,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Ctrl double click to edit this data.
         '''</summary>
-        Friend Shared ReadOnly Property CtrlDoubleClickToEditThisData() As String
+        Friend ReadOnly Property CtrlDoubleClickToEditThisData() As String
             Get
                 Return ResourceManager.GetString("CtrlDoubleClickToEditThisData", resourceCulture)
             End Get
@@ -160,7 +156,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database backup results.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseBackupResults() As String
+        Friend ReadOnly Property DatabaseBackupResults() As String
             Get
                 Return ResourceManager.GetString("DatabaseBackupResults", resourceCulture)
             End Get
@@ -169,7 +165,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Database creation results.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseCreationResults() As String
+        Friend ReadOnly Property DatabaseCreationResults() As String
             Get
                 Return ResourceManager.GetString("DatabaseCreationResults", resourceCulture)
             End Get
@@ -178,7 +174,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to {0} - Fatal error.
         '''</summary>
-        Friend Shared ReadOnly Property DatabaseProgrammaProFatalError() As String
+        Friend ReadOnly Property DatabaseProgrammaProFatalError() As String
             Get
                 Return ResourceManager.GetString("DatabaseProgrammaProFatalError", resourceCulture)
             End Get
@@ -188,7 +184,7 @@ Namespace My.Resources
         '''  Looks up a localized string similar to Delete
         '''selection.
         '''</summary>
-        Friend Shared ReadOnly Property Delete0Selection() As String
+        Friend ReadOnly Property Delete0Selection() As String
             Get
                 Return ResourceManager.GetString("Delete0Selection", resourceCulture)
             End Get
@@ -197,7 +193,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Delete selection.
         '''</summary>
-        Friend Shared ReadOnly Property DeleteSelection() As String
+        Friend ReadOnly Property DeleteSelection() As String
             Get
                 Return ResourceManager.GetString("DeleteSelection", resourceCulture)
             End Get
@@ -206,7 +202,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Disabled.
         '''</summary>
-        Friend Shared ReadOnly Property Disabled() As String
+        Friend ReadOnly Property Disabled() As String
             Get
                 Return ResourceManager.GetString("Disabled", resourceCulture)
             End Get
@@ -215,7 +211,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete tag {0}?.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteTag0() As String
+        Friend ReadOnly Property DoYouWantToDeleteTag0() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteTag0", resourceCulture)
             End Get
@@ -224,7 +220,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Edit filter columns.
         '''</summary>
-        Friend Shared ReadOnly Property EditFilterColumns() As String
+        Friend ReadOnly Property EditFilterColumns() As String
             Get
                 Return ResourceManager.GetString("EditFilterColumns", resourceCulture)
             End Get
@@ -233,7 +229,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Enter name of new tag.
         '''</summary>
-        Friend Shared ReadOnly Property EnterNameOfNewTag() As String
+        Friend ReadOnly Property EnterNameOfNewTag() As String
             Get
                 Return ResourceManager.GetString("EnterNameOfNewTag", resourceCulture)
             End Get
@@ -242,7 +238,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Entity.
         '''</summary>
-        Friend Shared ReadOnly Property Entity() As String
+        Friend ReadOnly Property Entity() As String
             Get
                 Return ResourceManager.GetString("Entity", resourceCulture)
             End Get
@@ -251,7 +247,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Excessive amount of database backups detected.
         '''</summary>
-        Friend Shared ReadOnly Property ExcessiveAmountOfDatabaseBackupsDetected() As String
+        Friend ReadOnly Property ExcessiveAmountOfDatabaseBackupsDetected() As String
             Get
                 Return ResourceManager.GetString("ExcessiveAmountOfDatabaseBackupsDetected", resourceCulture)
             End Get
@@ -261,7 +257,7 @@ Namespace My.Resources
         '''  Looks up a localized string similar to Export
         '''filter.
         '''</summary>
-        Friend Shared ReadOnly Property Export0Filter() As String
+        Friend ReadOnly Property Export0Filter() As String
             Get
                 Return ResourceManager.GetString("Export0Filter", resourceCulture)
             End Get
@@ -271,7 +267,7 @@ Namespace My.Resources
         '''  Looks up a localized string similar to Export
         '''selection.
         '''</summary>
-        Friend Shared ReadOnly Property Export0Selection() As String
+        Friend ReadOnly Property Export0Selection() As String
             Get
                 Return ResourceManager.GetString("Export0Selection", resourceCulture)
             End Get
@@ -280,7 +276,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Export filter.
         '''</summary>
-        Friend Shared ReadOnly Property ExportFilter() As String
+        Friend ReadOnly Property ExportFilter() As String
             Get
                 Return ResourceManager.GetString("ExportFilter", resourceCulture)
             End Get
@@ -289,7 +285,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Export filter{0}{1}.
         '''</summary>
-        Friend Shared ReadOnly Property ExportFilter01() As String
+        Friend ReadOnly Property ExportFilter01() As String
             Get
                 Return ResourceManager.GetString("ExportFilter01", resourceCulture)
             End Get
@@ -298,7 +294,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Export filter with {0}.
         '''</summary>
-        Friend Shared ReadOnly Property ExportFilterWith0() As String
+        Friend ReadOnly Property ExportFilterWith0() As String
             Get
                 Return ResourceManager.GetString("ExportFilterWith0", resourceCulture)
             End Get
@@ -307,7 +303,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Export selection.
         '''</summary>
-        Friend Shared ReadOnly Property ExportSelection() As String
+        Friend ReadOnly Property ExportSelection() As String
             Get
                 Return ResourceManager.GetString("ExportSelection", resourceCulture)
             End Get
@@ -316,7 +312,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Export selection{0}{1}.
         '''</summary>
-        Friend Shared ReadOnly Property ExportSelection01() As String
+        Friend ReadOnly Property ExportSelection01() As String
             Get
                 Return ResourceManager.GetString("ExportSelection01", resourceCulture)
             End Get
@@ -325,7 +321,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Export selection with {0}.
         '''</summary>
-        Friend Shared ReadOnly Property ExportSelectionWith0() As String
+        Friend ReadOnly Property ExportSelectionWith0() As String
             Get
                 Return ResourceManager.GetString("ExportSelectionWith0", resourceCulture)
             End Get
@@ -334,7 +330,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Filters.
         '''</summary>
-        Friend Shared ReadOnly Property Filters() As String
+        Friend ReadOnly Property Filters() As String
             Get
                 Return ResourceManager.GetString("Filters", resourceCulture)
             End Get
@@ -343,7 +339,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Import {0}.
         '''</summary>
-        Friend Shared ReadOnly Property Import0() As String
+        Friend ReadOnly Property Import0() As String
             Get
                 Return ResourceManager.GetString("Import0", resourceCulture)
             End Get
@@ -353,7 +349,7 @@ Namespace My.Resources
         '''  Looks up a localized string similar to Import
         '''entities.
         '''</summary>
-        Friend Shared ReadOnly Property Import01() As String
+        Friend ReadOnly Property Import01() As String
             Get
                 Return ResourceManager.GetString("Import01", resourceCulture)
             End Get
@@ -362,7 +358,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Information.
         '''</summary>
-        Friend Shared ReadOnly Property Information() As String
+        Friend ReadOnly Property Information() As String
             Get
                 Return ResourceManager.GetString("Information", resourceCulture)
             End Get
@@ -371,7 +367,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Import {0}...
         '''</summary>
-        Friend Shared ReadOnly Property MenuImport0() As String
+        Friend ReadOnly Property MenuImport0() As String
             Get
                 Return ResourceManager.GetString("MenuImport0", resourceCulture)
             End Get
@@ -380,7 +376,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New {0}...
         '''</summary>
-        Friend Shared ReadOnly Property MenuNew0() As String
+        Friend ReadOnly Property MenuNew0() As String
             Get
                 Return ResourceManager.GetString("MenuNew0", resourceCulture)
             End Get
@@ -389,7 +385,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Message.
         '''</summary>
-        Friend Shared ReadOnly Property Message() As String
+        Friend ReadOnly Property Message() As String
             Get
                 Return ResourceManager.GetString("Message", resourceCulture)
             End Get
@@ -398,7 +394,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to My search.
         '''</summary>
-        Friend Shared ReadOnly Property MySearch() As String
+        Friend ReadOnly Property MySearch() As String
             Get
                 Return ResourceManager.GetString("MySearch", resourceCulture)
             End Get
@@ -408,7 +404,7 @@ Namespace My.Resources
         '''  Looks up a localized string similar to New
         '''entity.
         '''</summary>
-        Friend Shared ReadOnly Property New01() As String
+        Friend ReadOnly Property New01() As String
             Get
                 Return ResourceManager.GetString("New01", resourceCulture)
             End Get
@@ -417,7 +413,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New {0}.
         '''</summary>
-        Friend Shared ReadOnly Property New0ToolTip() As String
+        Friend ReadOnly Property New0ToolTip() As String
             Get
                 Return ResourceManager.GetString("New0ToolTip", resourceCulture)
             End Get
@@ -426,7 +422,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New filter default name.
         '''</summary>
-        Friend Shared ReadOnly Property NewFilterDefaultName() As String
+        Friend ReadOnly Property NewFilterDefaultName() As String
             Get
                 Return ResourceManager.GetString("NewFilterDefaultName", resourceCulture)
             End Get
@@ -435,7 +431,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New tag.
         '''</summary>
-        Friend Shared ReadOnly Property NewTag() As String
+        Friend ReadOnly Property NewTag() As String
             Get
                 Return ResourceManager.GetString("NewTag", resourceCulture)
             End Get
@@ -444,7 +440,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No backup directory for this database found.
         '''</summary>
-        Friend Shared ReadOnly Property NoBackupDirectoryForThisDatabaseFound() As String
+        Friend ReadOnly Property NoBackupDirectoryForThisDatabaseFound() As String
             Get
                 Return ResourceManager.GetString("NoBackupDirectoryForThisDatabaseFound", resourceCulture)
             End Get
@@ -453,7 +449,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No recently opened paths.
         '''</summary>
-        Friend Shared ReadOnly Property NoRecentlyOpenedPaths() As String
+        Friend ReadOnly Property NoRecentlyOpenedPaths() As String
             Get
                 Return ResourceManager.GetString("NoRecentlyOpenedPaths", resourceCulture)
             End Get
@@ -462,7 +458,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No tags present.
         '''</summary>
-        Friend Shared ReadOnly Property NoTagsPresent() As String
+        Friend ReadOnly Property NoTagsPresent() As String
             Get
                 Return ResourceManager.GetString("NoTagsPresent", resourceCulture)
             End Get
@@ -472,7 +468,7 @@ Namespace My.Resources
         '''  Looks up a localized string similar to Print
         '''filter.
         '''</summary>
-        Friend Shared ReadOnly Property Print0Filter() As String
+        Friend ReadOnly Property Print0Filter() As String
             Get
                 Return ResourceManager.GetString("Print0Filter", resourceCulture)
             End Get
@@ -482,7 +478,7 @@ Namespace My.Resources
         '''  Looks up a localized string similar to Print
         '''selection.
         '''</summary>
-        Friend Shared ReadOnly Property Print0Selection() As String
+        Friend ReadOnly Property Print0Selection() As String
             Get
                 Return ResourceManager.GetString("Print0Selection", resourceCulture)
             End Get
@@ -491,7 +487,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Print filter.
         '''</summary>
-        Friend Shared ReadOnly Property PrintFilter() As String
+        Friend ReadOnly Property PrintFilter() As String
             Get
                 Return ResourceManager.GetString("PrintFilter", resourceCulture)
             End Get
@@ -500,7 +496,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Print filter{0}{1}.
         '''</summary>
-        Friend Shared ReadOnly Property PrintFilter01() As String
+        Friend ReadOnly Property PrintFilter01() As String
             Get
                 Return ResourceManager.GetString("PrintFilter01", resourceCulture)
             End Get
@@ -509,7 +505,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Print filter with {0}.
         '''</summary>
-        Friend Shared ReadOnly Property PrintFilterWith0() As String
+        Friend ReadOnly Property PrintFilterWith0() As String
             Get
                 Return ResourceManager.GetString("PrintFilterWith0", resourceCulture)
             End Get
@@ -518,7 +514,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Print selection.
         '''</summary>
-        Friend Shared ReadOnly Property PrintSelection() As String
+        Friend ReadOnly Property PrintSelection() As String
             Get
                 Return ResourceManager.GetString("PrintSelection", resourceCulture)
             End Get
@@ -527,7 +523,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Print selection{0}{1}.
         '''</summary>
-        Friend Shared ReadOnly Property PrintSelection01() As String
+        Friend ReadOnly Property PrintSelection01() As String
             Get
                 Return ResourceManager.GetString("PrintSelection01", resourceCulture)
             End Get
@@ -536,7 +532,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Print selection with {0}.
         '''</summary>
-        Friend Shared ReadOnly Property PrintSelectionWith0() As String
+        Friend ReadOnly Property PrintSelectionWith0() As String
             Get
                 Return ResourceManager.GetString("PrintSelectionWith0", resourceCulture)
             End Get
@@ -545,7 +541,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Properties of {0} {1} ({2}).
         '''</summary>
-        Friend Shared ReadOnly Property PropertiesOf012() As String
+        Friend ReadOnly Property PropertiesOf012() As String
             Get
                 Return ResourceManager.GetString("PropertiesOf012", resourceCulture)
             End Get
@@ -555,7 +551,7 @@ Namespace My.Resources
         '''  Looks up a localized string similar to Quick search
         '''database.
         '''</summary>
-        Friend Shared ReadOnly Property QuickSearch0Database() As String
+        Friend ReadOnly Property QuickSearch0Database() As String
             Get
                 Return ResourceManager.GetString("QuickSearch0Database", resourceCulture)
             End Get
@@ -564,7 +560,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Quick search database.
         '''</summary>
-        Friend Shared ReadOnly Property QuickSearchDatabase() As String
+        Friend ReadOnly Property QuickSearchDatabase() As String
             Get
                 Return ResourceManager.GetString("QuickSearchDatabase", resourceCulture)
             End Get
@@ -573,7 +569,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Read manifest from database results.
         '''</summary>
-        Friend Shared ReadOnly Property ReadManifestFromDatabaseResults() As String
+        Friend ReadOnly Property ReadManifestFromDatabaseResults() As String
             Get
                 Return ResourceManager.GetString("ReadManifestFromDatabaseResults", resourceCulture)
             End Get
@@ -582,7 +578,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Refresh.
         '''</summary>
-        Friend Shared ReadOnly Property Refesh() As String
+        Friend ReadOnly Property Refesh() As String
             Get
                 Return ResourceManager.GetString("Refesh", resourceCulture)
             End Get
@@ -591,7 +587,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Remove tag {0} from selected entities.
         '''</summary>
-        Friend Shared ReadOnly Property RemoveTag0FromSelectedEntities() As String
+        Friend ReadOnly Property RemoveTag0FromSelectedEntities() As String
             Get
                 Return ResourceManager.GetString("RemoveTag0FromSelectedEntities", resourceCulture)
             End Get
@@ -601,7 +597,7 @@ Namespace My.Resources
         '''  Looks up a localized string similar to Search
         '''database.
         '''</summary>
-        Friend Shared ReadOnly Property Search0Database() As String
+        Friend ReadOnly Property Search0Database() As String
             Get
                 Return ResourceManager.GetString("Search0Database", resourceCulture)
             End Get
@@ -610,7 +606,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Search database.
         '''</summary>
-        Friend Shared ReadOnly Property SearchDatabase() As String
+        Friend ReadOnly Property SearchDatabase() As String
             Get
                 Return ResourceManager.GetString("SearchDatabase", resourceCulture)
             End Get
@@ -619,7 +615,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Select field.
         '''</summary>
-        Friend Shared ReadOnly Property SelectField() As String
+        Friend ReadOnly Property SelectField() As String
             Get
                 Return ResourceManager.GetString("SelectField", resourceCulture)
             End Get
@@ -628,7 +624,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Summary.
         '''</summary>
-        Friend Shared ReadOnly Property Summary() As String
+        Friend ReadOnly Property Summary() As String
             Get
                 Return ResourceManager.GetString("Summary", resourceCulture)
             End Get
@@ -637,7 +633,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Summary of {0} {1}.
         '''</summary>
-        Friend Shared ReadOnly Property SummaryOf01() As String
+        Friend ReadOnly Property SummaryOf01() As String
             Get
                 Return ResourceManager.GetString("SummaryOf01", resourceCulture)
             End Get
@@ -647,7 +643,7 @@ Namespace My.Resources
         '''  Looks up a localized string similar to Tag
         '''manager.
         '''</summary>
-        Friend Shared ReadOnly Property Tag0Manager() As String
+        Friend ReadOnly Property Tag0Manager() As String
             Get
                 Return ResourceManager.GetString("Tag0Manager", resourceCulture)
             End Get
@@ -656,7 +652,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Tag manager.
         '''</summary>
-        Friend Shared ReadOnly Property TagManager() As String
+        Friend ReadOnly Property TagManager() As String
             Get
                 Return ResourceManager.GetString("TagManager", resourceCulture)
             End Get
@@ -665,7 +661,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Tags.
         '''</summary>
-        Friend Shared ReadOnly Property Tags() As String
+        Friend ReadOnly Property Tags() As String
             Get
                 Return ResourceManager.GetString("Tags", resourceCulture)
             End Get
@@ -674,7 +670,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to This filter is dependant on the current date time.
         '''</summary>
-        Friend Shared ReadOnly Property ThisFilterIsDependantOnTheCurrentDateTime() As String
+        Friend ReadOnly Property ThisFilterIsDependantOnTheCurrentDateTime() As String
             Get
                 Return ResourceManager.GetString("ThisFilterIsDependantOnTheCurrentDateTime", resourceCulture)
             End Get
@@ -683,7 +679,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Too many {0} selected.
         '''</summary>
-        Friend Shared ReadOnly Property TooMany0Selected() As String
+        Friend ReadOnly Property TooMany0Selected() As String
             Get
                 Return ResourceManager.GetString("TooMany0Selected", resourceCulture)
             End Get
@@ -692,7 +688,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to create data directory {0}. The application will now exit.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCreateDataDirectory0TheApplicationWillNowExit() As String
+        Friend ReadOnly Property UnableToCreateDataDirectory0TheApplicationWillNowExit() As String
             Get
                 Return ResourceManager.GetString("UnableToCreateDataDirectory0TheApplicationWillNowExit", resourceCulture)
             End Get
@@ -701,7 +697,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unnamed database.
         '''</summary>
-        Friend Shared ReadOnly Property UnnamedDatabase() As String
+        Friend ReadOnly Property UnnamedDatabase() As String
             Get
                 Return ResourceManager.GetString("UnnamedDatabase", resourceCulture)
             End Get
@@ -710,7 +706,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Warning.
         '''</summary>
-        Friend Shared ReadOnly Property Warning() As String
+        Friend ReadOnly Property Warning() As String
             Get
                 Return ResourceManager.GetString("Warning", resourceCulture)
             End Get
@@ -719,10 +715,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Welcome.
         '''</summary>
-        Friend Shared ReadOnly Property Welcome() As String
+        Friend ReadOnly Property Welcome() As String
             Get
                 Return ResourceManager.GetString("Welcome", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
