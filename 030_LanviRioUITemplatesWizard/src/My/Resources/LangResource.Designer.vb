@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.UI.Templates.Wizard.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Field name already present in list field names must be unique.
         '''</summary>
-        Friend Shared ReadOnly Property FieldNameAlreadyPresentInListFieldNamesMustBeUnique() As String
+        Friend ReadOnly Property FieldNameAlreadyPresentInListFieldNamesMustBeUnique() As String
             Get
                 Return ResourceManager.GetString("FieldNameAlreadyPresentInListFieldNamesMustBeUnique", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Field name cannot be empty.
         '''</summary>
-        Friend Shared ReadOnly Property FieldNameCannotBeEmpty() As String
+        Friend ReadOnly Property FieldNameCannotBeEmpty() As String
             Get
                 Return ResourceManager.GetString("FieldNameCannotBeEmpty", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to General.
         '''</summary>
-        Friend Shared ReadOnly Property General() As String
+        Friend ReadOnly Property General() As String
             Get
                 Return ResourceManager.GetString("General", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New database wizard.
         '''</summary>
-        Friend Shared ReadOnly Property NewDatabaseWizard() As String
+        Friend ReadOnly Property NewDatabaseWizard() As String
             Get
                 Return ResourceManager.GetString("NewDatabaseWizard", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to New database wizard text.
         '''</summary>
-        Friend Shared ReadOnly Property NewDatabaseWizardText() As String
+        Friend ReadOnly Property NewDatabaseWizardText() As String
             Get
                 Return ResourceManager.GetString("NewDatabaseWizardText", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully added dummy data.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullyAddedDummyData() As String
+        Friend ReadOnly Property SuccesfullyAddedDummyData() As String
             Get
                 Return ResourceManager.GetString("SuccesfullyAddedDummyData", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to add dummy data.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToAddDummyData() As String
+        Friend ReadOnly Property UnableToAddDummyData() As String
             Get
                 Return ResourceManager.GetString("UnableToAddDummyData", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Wizard cancelled.
         '''</summary>
-        Friend Shared ReadOnly Property WizardCancelled() As String
+        Friend ReadOnly Property WizardCancelled() As String
             Get
                 Return ResourceManager.GetString("WizardCancelled", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Wizard description.
         '''</summary>
-        Friend Shared ReadOnly Property WizardDescription() As String
+        Friend ReadOnly Property WizardDescription() As String
             Get
                 Return ResourceManager.GetString("WizardDescription", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Wizard started.
         '''</summary>
-        Friend Shared ReadOnly Property WizardStarted() As String
+        Friend ReadOnly Property WizardStarted() As String
             Get
                 Return ResourceManager.GetString("WizardStarted", resourceCulture)
             End Get
@@ -148,10 +144,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Wizard successful.
         '''</summary>
-        Friend Shared ReadOnly Property WizardSuccesfull() As String
+        Friend ReadOnly Property WizardSuccesfull() As String
             Get
                 Return ResourceManager.GetString("WizardSuccesfull", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
