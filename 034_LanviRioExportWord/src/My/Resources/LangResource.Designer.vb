@@ -15,23 +15,19 @@ Namespace My.Resources
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Class LangResource
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module LangResource
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
-        
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LanviRio.Export.Word.LangResource", GetType(LangResource).Assembly)
@@ -46,7 +42,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -58,7 +54,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Could not find Microsoft Word on this computer. Make sure Word desktop application is installed.
         '''</summary>
-        Friend Shared ReadOnly Property CouldNotFindMicrosoftWordOnThisComputerMakeSureWordDesktopApplicationIsInstalled() As String
+        Friend ReadOnly Property CouldNotFindMicrosoftWordOnThisComputerMakeSureWordDesktopApplicationIsInstalled() As String
             Get
                 Return ResourceManager.GetString("CouldNotFindMicrosoftWordOnThisComputerMakeSureWordDesktopApplicationIsInstalled", resourceCulture)
             End Get
@@ -67,7 +63,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Could not find Word field merge with id {0}.
         '''</summary>
-        Friend Shared ReadOnly Property CouldNotFindWordFieldMergeWithId0() As String
+        Friend ReadOnly Property CouldNotFindWordFieldMergeWithId0() As String
             Get
                 Return ResourceManager.GetString("CouldNotFindWordFieldMergeWithId0", resourceCulture)
             End Get
@@ -76,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Current date brackets.
         '''</summary>
-        Friend Shared ReadOnly Property CurrentDateBrackets() As String
+        Friend ReadOnly Property CurrentDateBrackets() As String
             Get
                 Return ResourceManager.GetString("CurrentDateBrackets", resourceCulture)
             End Get
@@ -85,7 +81,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Current date time brackets.
         '''</summary>
-        Friend Shared ReadOnly Property CurrentDateTimeBrackets() As String
+        Friend ReadOnly Property CurrentDateTimeBrackets() As String
             Get
                 Return ResourceManager.GetString("CurrentDateTimeBrackets", resourceCulture)
             End Get
@@ -94,7 +90,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Current time brackets.
         '''</summary>
-        Friend Shared ReadOnly Property CurrentTimeBrackets() As String
+        Friend ReadOnly Property CurrentTimeBrackets() As String
             Get
                 Return ResourceManager.GetString("CurrentTimeBrackets", resourceCulture)
             End Get
@@ -103,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Do you want to delete this Word field merge?.
         '''</summary>
-        Friend Shared ReadOnly Property DoYouWantToDeleteThisWordFieldMerge() As String
+        Friend ReadOnly Property DoYouWantToDeleteThisWordFieldMerge() As String
             Get
                 Return ResourceManager.GetString("DoYouWantToDeleteThisWordFieldMerge", resourceCulture)
             End Get
@@ -112,7 +108,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error when launching exported file {0}.
         '''</summary>
-        Friend Shared ReadOnly Property ErrorWhenLaunchingExportedFile0() As String
+        Friend ReadOnly Property ErrorWhenLaunchingExportedFile0() As String
             Get
                 Return ResourceManager.GetString("ErrorWhenLaunchingExportedFile0", resourceCulture)
             End Get
@@ -121,7 +117,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Field merge.
         '''</summary>
-        Friend Shared ReadOnly Property FieldMerge() As String
+        Friend ReadOnly Property FieldMerge() As String
             Get
                 Return ResourceManager.GetString("FieldMerge", resourceCulture)
             End Get
@@ -130,7 +126,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Fill Word template with entity data.
         '''</summary>
-        Friend Shared ReadOnly Property FillWordTemplateWithEntityData() As String
+        Friend ReadOnly Property FillWordTemplateWithEntityData() As String
             Get
                 Return ResourceManager.GetString("FillWordTemplateWithEntityData", resourceCulture)
             End Get
@@ -139,7 +135,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Message.
         '''</summary>
-        Friend Shared ReadOnly Property Message() As String
+        Friend ReadOnly Property Message() As String
             Get
                 Return ResourceManager.GetString("Message", resourceCulture)
             End Get
@@ -148,7 +144,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to NA.
         '''</summary>
-        Friend Shared ReadOnly Property NA() As String
+        Friend ReadOnly Property NA() As String
             Get
                 Return ResourceManager.GetString("NA", resourceCulture)
             End Get
@@ -157,7 +153,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to No entities provided. Export will be aborted.
         '''</summary>
-        Friend Shared ReadOnly Property NoEntitiesProvidedExportWillBeAborted() As String
+        Friend ReadOnly Property NoEntitiesProvidedExportWillBeAborted() As String
             Get
                 Return ResourceManager.GetString("NoEntitiesProvidedExportWillBeAborted", resourceCulture)
             End Get
@@ -166,7 +162,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Path to Word template file cannot be empty.
         '''</summary>
-        Friend Shared ReadOnly Property PathToWordTemplateFileCannotBeEmpty() As String
+        Friend ReadOnly Property PathToWordTemplateFileCannotBeEmpty() As String
             Get
                 Return ResourceManager.GetString("PathToWordTemplateFileCannotBeEmpty", resourceCulture)
             End Get
@@ -175,7 +171,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Question.
         '''</summary>
-        Friend Shared ReadOnly Property Question() As String
+        Friend ReadOnly Property Question() As String
             Get
                 Return ResourceManager.GetString("Question", resourceCulture)
             End Get
@@ -184,7 +180,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Report not found.
         '''</summary>
-        Friend Shared ReadOnly Property ReportNotFound() As String
+        Friend ReadOnly Property ReportNotFound() As String
             Get
                 Return ResourceManager.GetString("ReportNotFound", resourceCulture)
             End Get
@@ -193,7 +189,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Successfully saved Word file s.
         '''</summary>
-        Friend Shared ReadOnly Property SuccesfullySavedWordFileS() As String
+        Friend ReadOnly Property SuccesfullySavedWordFileS() As String
             Get
                 Return ResourceManager.GetString("SuccesfullySavedWordFileS", resourceCulture)
             End Get
@@ -202,7 +198,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Text.
         '''</summary>
-        Friend Shared ReadOnly Property Text() As String
+        Friend ReadOnly Property Text() As String
             Get
                 Return ResourceManager.GetString("Text", resourceCulture)
             End Get
@@ -211,7 +207,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to The Word field merge is no longer present in the database.
         '''</summary>
-        Friend Shared ReadOnly Property TheWordFieldMergeIsNoLongerPresentInTheDatabase() As String
+        Friend ReadOnly Property TheWordFieldMergeIsNoLongerPresentInTheDatabase() As String
             Get
                 Return ResourceManager.GetString("TheWordFieldMergeIsNoLongerPresentInTheDatabase", resourceCulture)
             End Get
@@ -220,7 +216,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Unable to copy text to clipboard.
         '''</summary>
-        Friend Shared ReadOnly Property UnableToCopyTextToClipboard() As String
+        Friend ReadOnly Property UnableToCopyTextToClipboard() As String
             Get
                 Return ResourceManager.GetString("UnableToCopyTextToClipboard", resourceCulture)
             End Get
@@ -229,7 +225,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Word field merge.
         '''</summary>
-        Friend Shared ReadOnly Property WordFieldMerge() As String
+        Friend ReadOnly Property WordFieldMerge() As String
             Get
                 Return ResourceManager.GetString("WordFieldMerge", resourceCulture)
             End Get
@@ -238,7 +234,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Word field merge export.
         '''</summary>
-        Friend Shared ReadOnly Property WordFieldMergeExport() As String
+        Friend ReadOnly Property WordFieldMergeExport() As String
             Get
                 Return ResourceManager.GetString("WordFieldMergeExport", resourceCulture)
             End Get
@@ -247,7 +243,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Word template file does not exist.
         '''</summary>
-        Friend Shared ReadOnly Property WordTemplateFileDoesNotExist() As String
+        Friend ReadOnly Property WordTemplateFileDoesNotExist() As String
             Get
                 Return ResourceManager.GetString("WordTemplateFileDoesNotExist", resourceCulture)
             End Get
@@ -256,7 +252,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Word template file does not have a valid file extension.
         '''</summary>
-        Friend Shared ReadOnly Property WordTemplateFileDoesNotHaveAValidFileExtension() As String
+        Friend ReadOnly Property WordTemplateFileDoesNotHaveAValidFileExtension() As String
             Get
                 Return ResourceManager.GetString("WordTemplateFileDoesNotHaveAValidFileExtension", resourceCulture)
             End Get
@@ -265,7 +261,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to {0} {1} failure exporting entity to Word file.
         '''</summary>
-        Friend Shared ReadOnly Property _01FailureExportingEntityToWordFile() As String
+        Friend ReadOnly Property _01FailureExportingEntityToWordFile() As String
             Get
                 Return ResourceManager.GetString("01FailureExportingEntityToWordFile", resourceCulture)
             End Get
@@ -274,7 +270,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to {0} {1} successfully exported entity to Word file.
         '''</summary>
-        Friend Shared ReadOnly Property _01SuccesfullyExportedEntityToWordFile() As String
+        Friend ReadOnly Property _01SuccesfullyExportedEntityToWordFile() As String
             Get
                 Return ResourceManager.GetString("01SuccesfullyExportedEntityToWordFile", resourceCulture)
             End Get
@@ -283,7 +279,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to {0} {1} unable to open Word document.
         '''</summary>
-        Friend Shared ReadOnly Property _01UnableToOpenWordDocument() As String
+        Friend ReadOnly Property _01UnableToOpenWordDocument() As String
             Get
                 Return ResourceManager.GetString("01UnableToOpenWordDocument", resourceCulture)
             End Get
@@ -292,7 +288,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to {0} {1} unable to process merge field.
         '''</summary>
-        Friend Shared ReadOnly Property _01UnableToProcessMergeField() As String
+        Friend ReadOnly Property _01UnableToProcessMergeField() As String
             Get
                 Return ResourceManager.GetString("01UnableToProcessMergeField", resourceCulture)
             End Get
@@ -301,7 +297,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to {0} {1} unable to save Word document.
         '''</summary>
-        Friend Shared ReadOnly Property _01UnableToSaveWordDocument() As String
+        Friend ReadOnly Property _01UnableToSaveWordDocument() As String
             Get
                 Return ResourceManager.GetString("01UnableToSaveWordDocument", resourceCulture)
             End Get
@@ -310,10 +306,10 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Error.
         '''</summary>
-        Friend Shared ReadOnly Property _Error() As String
+        Friend ReadOnly Property _Error() As String
             Get
                 Return ResourceManager.GetString("Error", resourceCulture)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
