@@ -1,7 +1,18 @@
+Imports System.Data.SQLite
 Imports System.IO
+Imports System.Reflection.Emit
 Imports System.Xml
+Imports LanviRio.Common
+Imports LanviRio.Common.Helpers
 Imports LanviRio.Common.XmlSettings
+Imports LanviRio.DAL
+Imports LanviRio.Domain
+Imports LanviRio.Domain.Entity
+Imports LanviRio.Domain.FieldDefinition
 Imports LanviRio.Domain.KeyValueSetting
+Imports LanviRio.Domain.Manifest
+Imports LanviRio.Domain.Toolbar
+Imports LanviRio.Loader.Entity
 Imports LanviRio.Settings.Viewer.Local
 Imports Xunit
 
@@ -9,6 +20,9 @@ Imports Xunit
 ''' The Viewer's local settings as its start-up joins them (My.Application.LoadLocalSettings): the
 ''' settingsViewer.xml in the data directory is read into KeyValueSettings.Instance through 003's
 ''' XmlSettingsController, and written back by the same controller when the main form closes.
+''' Each database keeps its own settings (Settings.Viewer.Database) in tbl_keyvalue_settings: the
+''' Viewer saves them through the DAL's key/value repository when it closes the database, and the
+''' manifest loader resets and loads them when the database is opened again.
 ''' </summary>
 Public Class SettingsTests
     Implements IDisposable
@@ -22,6 +36,10 @@ Public Class SettingsTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         KeyValueSettings.ResetInstance()
+        Settings.Viewer.Database.KeyValueSettings.ResetInstance()
+        SQLiteConnection.ClearAllPools()
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         Directory.Delete(_dir, True)
     End Sub
 
@@ -100,5 +118,151 @@ Public Class SettingsTests
         Assert.Equal(600, KeyValueSettings.Instance.MainForm.Width)
         Assert.False(KeyValueSettings.Instance.MainForm.LicenseAgreementAccepted)
     End Sub
+
+    <Fact>
+    Public Sub DatabaseKeyValueSettingsAreSavedAndLoadedAgain()
+        Dim file As String = Path.Combine(_dir, "settings.dbx1")
+        Dim created As New KeyValueManifest(New DAL.SQLite.DatabaseConnection(New DAL.SQLite.DatabaseConnectionInfo(file)))
+        Dim result As New ValidationResult
+        Factory.GetDatabaseCreatorInstance(created).CreateDatabase(result)
+        Assert.True(result.Valid, String.Join(Environment.NewLine, result.Rules.Select(Function(r) r.ToString())))
+
+        ' The Viewer opens the database: defaults first, then what the database holds (nothing yet).
+        Dim manifest As KeyValueManifest = OpenDatabase(file)
+        Settings.Viewer.Database.KeyValueSettings.ResetInstance()
+        Dim dbSettings = Settings.Viewer.Database.KeyValueSettings.Instance
+        Factory.GetKeyValueSettingRepositoryInstance(manifest, dbSettings).Load()
+        Assert.True(dbSettings.SummaryPane.Visible)
+        Assert.True(dbSettings.NavigationPane.Show)
+        Assert.Equal(0, dbSettings.EntityForm.Width)
+        Assert.Equal(String.Empty, dbSettings.ManifestInfo.Name)
+
+        ' The user changes the panes, the entity form, the backup options, the database info and the
+        ' mail settings; closing the database stores them.
+        dbSettings.SummaryPane.Visible = False
+        dbSettings.SummaryPane.TabSplittersDistance = New List(Of Integer) From {120, 80}
+        dbSettings.SummaryPane.TabKeyColumnWidth = 150
+        dbSettings.NavigationPane.Show = False
+        dbSettings.EntityForm.Width = 640
+        dbSettings.EntityForm.Height = 480
+        dbSettings.EntityForm.Maximized = True
+        dbSettings.EntityForm.BackupOnDatabaseOpen = False
+        dbSettings.ManifestInfo.Name = "Stamps"
+        dbSettings.ManifestInfo.Description = "My stamp collection"
+        dbSettings.ManifestInfo.Administrator = "Jan"
+        dbSettings.SmtpExport.SmtpServerAddress = "127.0.0.1"
+        dbSettings.SmtpExport.SmtpServerPort = 2525
+        dbSettings.SmtpExport.SmtpServerUseSsl = True
+        Factory.GetKeyValueSettingRepositoryInstance(manifest, dbSettings).Save()
+
+        ' Opened again later: a fresh manifest and fresh defaults, then the stored values.
+        Dim reopened As KeyValueManifest = OpenDatabase(file)
+        Settings.Viewer.Database.KeyValueSettings.ResetInstance()
+        dbSettings = Settings.Viewer.Database.KeyValueSettings.Instance
+        Assert.True(dbSettings.SummaryPane.Visible)
+        Factory.GetKeyValueSettingRepositoryInstance(reopened, dbSettings).Load()
+
+        Assert.False(dbSettings.SummaryPane.Visible)
+        Assert.True(dbSettings.SummaryPane.Gridlines)
+        Assert.Equal(New List(Of Integer) From {120, 80}, dbSettings.SummaryPane.TabSplittersDistance)
+        Assert.Equal(150, dbSettings.SummaryPane.TabKeyColumnWidth)
+        Assert.False(dbSettings.NavigationPane.Show)
+        Assert.Equal(640, dbSettings.EntityForm.Width)
+        Assert.Equal(480, dbSettings.EntityForm.Height)
+        Assert.True(dbSettings.EntityForm.Maximized)
+        Assert.False(dbSettings.EntityForm.BackupOnDatabaseOpen)
+        Assert.True(dbSettings.EntityForm.BackupNotifyOnExcessiveAmount)
+        Assert.Equal("Stamps", dbSettings.ManifestInfo.Name)
+        Assert.Equal("My stamp collection", dbSettings.ManifestInfo.Description)
+        Assert.Equal("Jan", dbSettings.ManifestInfo.Administrator)
+        Assert.Equal("127.0.0.1", dbSettings.SmtpExport.SmtpServerAddress)
+        Assert.Equal(2525, dbSettings.SmtpExport.SmtpServerPort)
+        Assert.True(dbSettings.SmtpExport.SmtpServerUseSsl)
+    End Sub
+
+    ''' <summary>
+    ''' Opens a database file the way the DAL is asked to: connection from the path, manifest text
+    ''' from the database.
+    ''' </summary>
+    Private Shared Function OpenDatabase(file As String) As KeyValueManifest
+        Dim result As New ValidationResult
+        Dim loader As IDatabaseConnectionLoader = Factory.GetDatabaseConnectionLoaderInstance(file)
+        loader.TryGetDatabaseConnection(result)
+        Dim manifestLoader As IDatabaseManifestLoader = Factory.GetDatabaseManifestLoaderInstance(loader.DatabaseConnection)
+        manifestLoader.TryGetManifestXml(result)
+        Assert.True(result.Valid, String.Join(Environment.NewLine, result.Rules.Select(Function(r) r.ToString())))
+        Assert.Equal(KeyValueManifest.RawManifest, manifestLoader.ManifestXml)
+        Return New KeyValueManifest(loader.DatabaseConnection)
+    End Function
+
+    ''' <summary>
+    ''' A manifest with one small entity (id, modified, name), enough for the DAL to create the
+    ''' database and keep its key/value settings.
+    ''' </summary>
+    Private Class KeyValueManifest
+        Implements IManifest
+
+        Public Const EntityXml As String =
+            "<entity name=""Stamp"" nameplural=""Stamps"" databasetable=""tbl_stamps"" displaynamefieldid=""3"">" &
+            "<category id=""1"" name=""General"" order=""1""/>" &
+            "<fields>" &
+            "<idfielddefinition id=""1"" name=""Id"" databasecolumn=""id"" order=""1"" categoryid=""1"" defaultcolumnwidth=""50""/>" &
+            "<modifiedfielddefinition id=""2"" name=""Modified"" databasecolumn=""modified"" order=""2"" categoryid=""1"" defaultcolumnwidth=""90""/>" &
+            "<stringfielddefinition id=""3"" name=""Name"" databasecolumn=""name"" order=""3"" categoryid=""1"" defaultcolumnwidth=""90"" maxlenght=""50""/>" &
+            "</fields></entity>"
+        Public Const RawManifest As String =
+            "<?xml version=""1.0"" encoding=""utf-16""?><manifest id=""0b7e2c1d-5a4f-4e63-9d2a-1f0c3b4a5d6e"" schemeversion=""11""><mainformtoolbaritems/><entities>" &
+            EntityXml & "</entities></manifest>"
+
+        Private ReadOnly _EntityCreator As IEntityCreator
+
+        Public Sub New(connection As IDatabaseConnection)
+            _DatabaseConnection = connection
+            Dim doc As New XmlDocument
+            doc.LoadXml(EntityXml)
+            Dim root As XmlNode = doc.DocumentElement
+            Dim category As New FieldCategoryDefinition(root.SelectSingleNode("category"))
+            Dim cats As New Dictionary(Of Integer, IFieldCategoryDefinition) From {{category.Id, category}}
+            Dim fields As New List(Of IBaseFieldDefinition)
+            For Each n As XmlNode In root.SelectSingleNode("fields").ChildNodes
+                Select Case n.Name
+                    Case "idfielddefinition" : fields.Add(New IdFieldDefinition(n, cats))
+                    Case "modifiedfielddefinition" : fields.Add(New ModifiedFieldDefinition(n, cats))
+                    Case Else : fields.Add(New StringFieldDefinition(n, cats))
+                End Select
+            Next
+            Dim columns As New XmlDocument
+            columns.LoadXml("<defaultcolumns sortcolumnindex=""0"" sortorder=""0"" rowheight=""20""><column order=""1"" fieldid=""3"" width=""150""/></defaultcolumns>")
+            Dim defaultColumns As New EntityListColumnCollectionStatic(columns.DocumentElement, columns.DocumentElement.SelectNodes("*"), fields)
+            _EntityDefinition = New EntityDefinition.EntityDefinition(root, fields, cats.Values.ToList(), defaultColumns,
+                                                                     New List(Of EntityAction.IEntityActionDefinition), New List(Of Summary.ISummaryControl))
+            _EntityType = New EntityLoader(Me).GetEntityType()
+            _EntityCreator = CType(Activator.CreateInstance(New EntityCreatorLoader(Me, _EntityType).GetEntityCreatorType()), IEntityCreator)
+        End Sub
+
+        Public Function GetNewEntity() As DynamicEntityBase Implements IManifest.GetNewEntity
+            Return _EntityCreator.GetNew()
+        End Function
+
+        Public ReadOnly Property EntityDefinition As EntityDefinition.EntityDefinition Implements IManifest.EntityDefinition
+        Public ReadOnly Property ModuleBuilder As ModuleBuilder = New ModuleBuilderHelper().GetModuleBuilder() Implements IManifest.ModuleBuilder
+        Public ReadOnly Property EnumLists As IEnumerable(Of EnumFieldList) = New List(Of EnumFieldList) Implements IManifest.EnumLists
+        Public ReadOnly Property EntityType As Type Implements IManifest.EntityType
+        Public ReadOnly Property DynamicObjectCache As New Dictionary(Of String, Object) Implements IManifest.DynamicObjectCache
+        Public ReadOnly Property Info As IManifestInfo = New ManifestInfo() Implements IManifest.Info
+        Public ReadOnly Property MaximumEntitiesView As Integer = 10000 Implements IManifest.MaximumEntitiesView
+        Public ReadOnly Property MaximumEntitiesNonView As Integer = 50000 Implements IManifest.MaximumEntitiesNonView
+        Public ReadOnly Property EntityFormType As Type Implements IManifest.EntityFormType
+        Public ReadOnly Property MainFormToolbarItems As IEnumerable(Of IToolbarControlDefinition) = New List(Of IToolbarControlDefinition) Implements IManifest.MainFormToolbarItems
+        Public ReadOnly Property DatabaseConnection As IDatabaseConnection Implements IManifestBase.DatabaseConnection
+        Public ReadOnly Property Id As Guid = New Guid("0b7e2c1d-5a4f-4e63-9d2a-1f0c3b4a5d6e") Implements IManifestBase.Id
+        Public ReadOnly Property SchemeVersionRequiredByApp As Integer = 11 Implements IManifestBase.SchemeVersionRequiredByApp
+        Public ReadOnly Property SchemeVersion As Integer = 11 Implements IManifestBase.SchemeVersion
+        Public ReadOnly Property ManifestRawContents As String = RawManifest Implements IManifestBase.ManifestRawContents
+
+        Public Sub Validate(validationresult As ValidationResult) Implements IManifest.Validate
+            EntityDefinition.Validate(validationresult)
+        End Sub
+    End Class
 
 End Class
