@@ -52,7 +52,7 @@ Public Class PictureTabPageLoader
         ' Uses the same naming as the category pages, for example "tabsTab3", so the index must be
         ' unique within one tab control.
         Dim tabPageFieldName As String = String.Format("{0}Tab{1}", tabControlField.Name, tabPageIdx)
-        Dim tabPageField As FieldBuilder = tb.DefineField(tabPageFieldName, GetType(TagTabPage), FieldAttributes.Private)
+        Dim tabPageField As FieldBuilder = tb.DefineField(tabPageFieldName, GetType(PictureTabPage), FieldAttributes.Private)
         Dim addTabPageMethod As MethodInfo = GetType(SummaryTabControl).GetMethod("AddPictureTabPage", New Type() {GetType(String)})
 
         ' The tab is created through AddPictureTabPage with the picture field's name. As in the

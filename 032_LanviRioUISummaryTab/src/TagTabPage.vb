@@ -49,7 +49,7 @@ Public Class TagTabPage
     End Sub
 
     Public Sub LoadTags(ByVal ent As Entity.DynamicEntityBase)
-        Dim LocTags As IEntityCollection(Of Tag.Tag) = ent.Tags
+        Dim LocTags As IEntityCollection(Of Domain.Tag.Tag) = ent.Tags
 
         ' The LINQ query is deferred, so the tags are sorted by Name whenever the list enumerates
         ' them, not on this line. An entity with no tags shows an empty list with no placeholder

@@ -69,7 +69,7 @@ Public Class TextTabPageLoader
         ' tabSummaryTab0.
         Dim tagTabPageField As FieldBuilder = tb.DefineField(
             String.Format("{0}Tab{1}", tabControlField.Name, tabPageIdx),
-            GetType(TagTabPage),
+            GetType(TextTabPage),
             Reflection.FieldAttributes.Private)
 
         Dim addTextTabPageMethod As MethodInfo =
