@@ -122,7 +122,7 @@ Public Class DataTableColumnValidator
 		Dim result As Date
 		' GetValue parses DateFieldDefinition cells with the same Culture, so a date cell that
 		' passes here will parse there.
-		If bValue And DateTime.TryParse(info.value.ToString(), Culture, result) = False Then
+		If bValue And DateTime.TryParse(info.value.ToString(), Culture, DateTimeStyles.None, result) = False Then
 			'if not a value then add error
 			AddFailureRow(info, GetType(DateTime))
 		End If
@@ -136,7 +136,7 @@ Public Class DataTableColumnValidator
 		If bDateTime And TimeOnly.TryParse(info.value.ToString(), Culture, result) = False Then
 			Dim bDate = Not String.IsNullOrEmpty(info.value.ToString)
 			Dim resultDate As Date
-			If bDate And DateTime.TryParse(info.value.ToString(), Culture, resultDate) = False Then
+			If bDate And DateTime.TryParse(info.value.ToString(), Culture, DateTimeStyles.None, resultDate) = False Then
 				AddFailureRow(info, GetType(TimeOnly))
 			End If
 		End If

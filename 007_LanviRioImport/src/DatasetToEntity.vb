@@ -159,7 +159,7 @@ Public Class DatasetToEntity
 					If TimeOnly.TryParse(value.ToString, Culture, Nothing) Then
 						Return TimeOnly.Parse(CStr(value), Culture, DateTimeStyles.None)
 					Else
-						If DateTime.TryParse(value.ToString, Culture, Nothing) Then
+						If DateTime.TryParse(value.ToString, Culture, DateTimeStyles.None, Nothing) Then
 							Return TimeOnly.FromDateTime(DateTime.Parse(CStr(value), Culture, DateTimeStyles.None))
 						Else
 							Return Nothing

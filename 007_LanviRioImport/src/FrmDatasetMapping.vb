@@ -280,7 +280,7 @@ Public Class FrmDatasetMapping
                     ' The result is captured through the closure so it can be read after the
                     ' dialog closes.
                     r = DataTransformer.ValidationResult
-                End Sub, progressReceiver) With {.PercentageDigits = 3}
+                End Sub, DirectCast(progressReceiver, Progress(Of Double))) With {.PercentageDigits = 3}
             ' ShowDialog blocks until the dialog closes; it is disposed right after.
             loadingf.ShowDialog()
             loadingf.Dispose()
