@@ -13,12 +13,14 @@ Imports LanviRio.Domain.Toolbar
 Imports LanviRio.Loader.Entity
 Imports LanviRio.UI.Clipboard
 Imports LanviRio.UI.EntityTable.EntityTable
+Imports LanviRio.UI.SummaryTab
 Imports Xunit
 
 ''' <summary>
 ''' The shared UI parts as the Viewer uses them, on entities of a small manifest: the entity list
 ''' (027) loads, sorts on a header click, selects and reports a column width; the clipboard (031)
-''' copies the view and the details as HTML with the values.
+''' copies the view and the details as HTML with the values; the summary (032) built from the
+''' manifest's summary controls shows an entity, copies its page and clears.
 ''' </summary>
 Public Class UiTests
 
@@ -127,6 +129,46 @@ Public Class UiTests
         Assert.Contains(">Name</td><td style='border: 1px solid black; border-collapse: collapse;'>Adams</td>", html)
         Assert.Contains(">Born</td><td style='border: 1px solid black; border-collapse: collapse;'>1990</td>", html)
         Assert.Equal(6, CountOf(html, "<tr>"))
+    End Sub
+
+    <Fact>
+    Public Sub SummaryShowsEntityCopiesPageAndClears()
+        Dim manifest As New UiManifest(EntityXml)
+        Dim contacts As List(Of DynamicEntityBase) = NewContacts(manifest)
+        ' As PanSummary does it: the control type emitted from the manifest, then one instance.
+        Dim controlType As Type = New SummaryControlLoader(manifest, manifest.EntityType).GetEntitySummaryTabControlType()
+        Using form As New Form With {.Width = 700, .Height = 400}
+            Dim summary As BaseSummaryControl = CType(Activator.CreateInstance(controlType), BaseSummaryControl)
+            summary.Manifest = manifest
+            summary.Dock = DockStyle.Fill
+            form.Controls.Add(summary)
+            form.Show()
+            summary.LoadSummary(contacts(1))
+            summary.FirstShown()
+            Application.DoEvents()
+
+            Assert.Same(contacts(1), summary.Entity)
+            Dim tabs As SummaryTabControl = summary.Controls.OfType(Of SummaryTabControl)().Single()
+            Dim page As FieldCategoryTabPage = CType(tabs.TabPages(0), FieldCategoryTabPage)
+            Assert.Equal("General", page.Text)
+            Assert.IsType(Of TagTabPage)(tabs.TabPages(1))
+            Dim rows As List(Of XPTable.Models.Row) = page.SummaryListview.TableModel.Rows.ToList()
+            Dim texts As List(Of String) = (From r In rows Select r.Cells(0).Text & "=" & r.Cells(1).Text).ToList()
+            Assert.Equal(6, rows.Count)
+            Assert.Contains("Name=Adams", texts)
+            Assert.Contains("Born=1990", texts)
+            Assert.Equal(Color.Red.ToArgb(), rows.Single(Function(r) r.Cells(0).Text = "Colour").Cells(1).BackColor.ToArgb())
+
+            ' The page's copy command.
+            Call New FieldCategoryTabToClipboard().ToClipboard(page.SummaryListview)
+            Dim html As String = ClipboardHtml()
+            Assert.Contains(">Name</td><td style='border: 1px solid black; border-collapse: collapse;'>Adams</td>", html)
+            Assert.Contains("background-color:rgb(255, 0, 0)", html)
+
+            summary.ClearSummary()
+            Assert.Null(summary.Entity)
+            Assert.Equal(0, page.SummaryListview.TableModel.Rows.Count)
+        End Using
     End Sub
 
     ''' <summary>
