@@ -60,20 +60,28 @@ Namespace System
         End Function
 
         Public Shared Function Parse(s As String) As TimeOnly
+            Return Parse(s, CultureInfo.CurrentCulture, DateTimeStyles.None)
+        End Function
+
+        Public Shared Function Parse(s As String, provider As IFormatProvider, style As DateTimeStyles) As TimeOnly
             Dim result As TimeOnly
-            If Not TryParse(s, result) Then Throw New FormatException(String.Format("'{0}' is not a valid time.", s))
+            If Not TryParse(s, provider, result) Then Throw New FormatException(String.Format("'{0}' is not a valid time.", s))
             Return result
         End Function
 
-        ''' <summary>Accepts a time of day, with or without a date, in the current culture or the invariant one.</summary>
         Public Shared Function TryParse(s As String, ByRef result As TimeOnly) As Boolean
+            Return TryParse(s, CultureInfo.CurrentCulture, result)
+        End Function
+
+        ''' <summary>Accepts a time of day, with or without a date, in the given culture or the invariant one.</summary>
+        Public Shared Function TryParse(s As String, provider As IFormatProvider, ByRef result As TimeOnly) As Boolean
             Dim span As TimeSpan
             Dim dt As DateTime
             If s IsNot Nothing AndAlso TimeSpan.TryParse(s, CultureInfo.InvariantCulture, span) AndAlso span >= TimeSpan.Zero AndAlso span.Ticks < TimeSpan.TicksPerDay Then
                 result = FromTimeSpan(span)
                 Return True
             End If
-            If DateTime.TryParse(s, CultureInfo.CurrentCulture, DateTimeStyles.NoCurrentDateDefault, dt) OrElse DateTime.TryParse(s, CultureInfo.InvariantCulture, DateTimeStyles.NoCurrentDateDefault, dt) Then
+            If DateTime.TryParse(s, provider, DateTimeStyles.NoCurrentDateDefault, dt) OrElse DateTime.TryParse(s, CultureInfo.InvariantCulture, DateTimeStyles.NoCurrentDateDefault, dt) Then
                 result = FromDateTime(dt)
                 Return True
             End If
