@@ -529,13 +529,13 @@ Public MustInherit Class FrmEntityBase : Inherits Form
     ''' current entity only.
     ''' </summary>
     Private Sub ExportEntity(ByVal sender As Object, ByVal e As EventArgs)
-        Dim ised As StaticColumnCollection = Manifest.EntityDefinition.GetNewDefaultEntityColumnCollection.ToStaticColumnCollection
+        Dim ised As EntityListColumnCollectionStatic = Manifest.EntityDefinition.GetNewDefaultEntityColumnCollection.ToStaticColumnCollection
         Dim epd As New ExportPluginsDialog(Manifest, Entity, ised)
         epd.ShowDialog()
     End Sub
 
     Private Sub PrintEntity(ByVal sender As Object, ByVal e As EventArgs)
-        Dim isep As StaticColumnCollection = Manifest.EntityDefinition.GetNewDefaultEntityColumnCollection.ToStaticColumnCollection
+        Dim isep As EntityListColumnCollectionStatic = Manifest.EntityDefinition.GetNewDefaultEntityColumnCollection.ToStaticColumnCollection
         Dim ppd As New PrintPluginsDialog(Manifest, Entity, isep)
         ppd.ShowDialog()
     End Sub
