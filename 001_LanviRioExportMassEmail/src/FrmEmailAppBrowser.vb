@@ -7,7 +7,6 @@ Imports LanviRio.Domain
 Imports LanviRio.Domain.Entity
 Imports LanviRio.Domain.ExportEmailApp
 Imports LanviRio.Domain.Manifest
-Imports LanviRio.Export.MassEmail.My.Resources
 
 ''' <summary>
 ''' Holds the manifest and entity set it was given and passes them to every designer or send it

@@ -6,7 +6,6 @@ Imports LanviRio.Domain.Entity
 Imports LanviRio.Domain.FieldDefinition
 Imports LanviRio.Domain.Filter
 Imports LanviRio.Domain.Manifest
-Imports LanviRio.UI.Templates.Simple.My.Resources
 
 ''' <summary>
 ''' Derives from BaseManifestTemplate. The constructor supplies the template's display metadata and

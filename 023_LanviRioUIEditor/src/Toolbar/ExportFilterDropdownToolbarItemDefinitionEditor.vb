@@ -2,7 +2,6 @@ Imports LanviRio.Domain.Toolbar
 Imports LanviRio.Common
 Imports LanviRio.UI.Editor.My.Resources
 Imports LanviRio.UI.Editor.Attributes
-Imports LanviRio.UI.Editor.My.Resources
 
 Namespace Toolbar
     ''' <summary>

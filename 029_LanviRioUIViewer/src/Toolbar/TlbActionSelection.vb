@@ -1,5 +1,4 @@
 Imports LanviRio.UI.Viewer.My.Resources
-Imports LanviRio.UI.Viewer.My.Resources
 Imports LanviRio.Common.Extern
 Imports LanviRio.Domain.Entity
 Imports LanviRio.Domain.EntityAction

@@ -1,5 +1,4 @@
 Imports LanviRio.UI.Viewer.My.Resources
-Imports LanviRio.UI.Viewer.My.Resources
 Imports LanviRio.Domain
 Imports LanviRio.UI.Viewer.Filter
 Imports LanviRio.UI.Viewer.Forms.Managers

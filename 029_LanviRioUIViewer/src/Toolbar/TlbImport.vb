@@ -1,5 +1,4 @@
 Imports LanviRio.UI.Viewer.My.Resources
-Imports LanviRio.UI.Viewer.My.Resources
 Imports LanviRio.UI.Viewer.Forms.Managers
 Imports LanviRio.Domain.Manifest
 Imports LanviRio.Import

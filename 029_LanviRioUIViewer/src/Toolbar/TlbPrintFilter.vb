@@ -1,5 +1,4 @@
 Imports LanviRio.UI.Viewer.My.Resources
-Imports LanviRio.UI.Viewer.My.Resources
 Imports LanviRio.Domain
 Imports LanviRio.Domain.Entity
 Imports LanviRio.UI.Viewer.Forms.Managers

@@ -1,6 +1,5 @@
 Imports LanviRio.UI.Viewer.My.Resources
 Imports LanviRio.Domain.Tag
-Imports LanviRio.UI.Viewer.My.Resources
 Imports LanviRio.UI.Viewer.Forms.Managers
 
 Namespace Toolbar

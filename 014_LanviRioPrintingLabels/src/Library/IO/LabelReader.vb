@@ -6,7 +6,6 @@ Imports LanviRio.Common
 Imports LanviRio.Printing.Labels.My.Resources
 Imports LanviRio.Domain.PrintEntityLabelsheet
 Imports LanviRio.Printing.Labels.Library.Sheets
-Imports LanviRio.Printing.Labels.My.Resources
 
 Namespace Library.IO
 ''' <summary>
