@@ -325,6 +325,14 @@ Public Class DatabaseController
 
 
     ''' <summary>
+    ''' Backs the database of the given backup up into the Viewer's backups directory, where the
+    ''' Viewer also counts and shows them; the outcome is added to validationResult.
+    ''' </summary>
+    Public Sub BackupDatabase(ByVal backup As DatabaseBackup, ByVal validationResult As ValidationResult)
+        backup.BackupDatabase(validationResult, DataDirectoryHelper.GetViewerBackupsDir())
+    End Sub
+
+    ''' <summary>
     ''' Handles the loader's TryManifestVersionUpdate; both flags are set to their refusing
     ''' values before asking, so an unhandled ShowMigrationRequiredDialog counts as a cancel.
     ''' </summary>

@@ -96,13 +96,13 @@ Public Class EntityManifest
         End Get
     End Property
 
-    Public ReadOnly Property EntityCreator As IEntityCreator Implements IManifest.EntityCreator
+    Public ReadOnly Property EntityCreator As IEntityCreator
         Get
             Return _EntityCreator
         End Get
     End Property
 
-    Public ReadOnly Property EntityFormCreator As IEntityFormCreator Implements IManifest.EntityFormCreator
+    Public ReadOnly Property EntityFormCreator As IEntityFormCreator
         Get
             Return _EntityFormCreator
         End Get
@@ -156,14 +156,14 @@ Public Class EntityManifest
         Return _EntityCreator.GetNew()
     End Function
 
-    Public Function GetNewEntityForm(mainForm As Form) As FrmEntityBase Implements IManifest.GetNewEntityForm
+    Public Function GetNewEntityForm(mainForm As Form) As FrmEntityBase
 
         ' Building a fresh record first also ensures EntityType is set before the form creator
         ' receives it.
         Return GetNewEntityForm(mainForm, GetNewEntity)
     End Function
 
-    Public Function GetNewEntityForm(mainForm As Form, ent As DynamicEntityBase) As FrmEntityBase Implements IManifest.GetNewEntityForm
+    Public Function GetNewEntityForm(mainForm As Form, ent As DynamicEntityBase) As FrmEntityBase
         ' The form type is built from the first record passed in and then reused for every later
         ' record, whatever record is supplied.
         If _EntityFormType Is Nothing Then
