@@ -138,7 +138,7 @@ Public MustInherit Class BaseManifestTemplate : Implements IManifestTemplate
     ''' {0} slot of LangResource.All0.
     ''' </summary>
     Protected Function AddAllItemsFilter(ByVal validationResult As ValidationResult, ByVal manifest As IManifest) As EntityFilter
-        Dim allNode As New FilterTreeNode(Domain.Filter.Filter.FilterType.EntityFilter, 0)
+        Dim allNode As New FilterTreeNode(Domain.Filter.Filter.FilterType.Filter, 0)
         allNode.Name = String.Format(LangResource.All0, manifest.EntityDefinition.NamePlural)
         allNode.ParentId = 0
         Dim allFilter As EntityFilter = Nothing
@@ -301,7 +301,7 @@ Public MustInherit Class BaseManifestTemplate : Implements IManifestTemplate
         Dim emailExport As New Domain.ExportEmailApp.ExportEmailApp(selectedEmailAddress)
         emailExport.Name = LangResource.Basic
         emailExport.Description = LangResource.UseTheDefaultEmailProgramAsDefinedInWindows
-        emailExport.AddressType = Domain.ExportEmailApp.ExportEmailApp.EmailAddressTypeEnum.NormalEmail
+        emailExport.AddressType = Domain.ExportEmailApp.ExportEmailApp.EmailAddressTypeEnum.To_
         emailExport.MailToType = Domain.ExportEmailApp.ExportEmailApp.MailToTypeEnum.Normal
 
         Try
