@@ -53,16 +53,15 @@ Public MustInherit Class BaseEntityFormEditorLoader(Of TField, TValue)
         ' this.Entity.Property = value
         _ChangedMethod = tb.DefineMethod(String.Format("field{0}_Changed", entityPropertyInfo.Name), MethodAttributes.Private Or MethodAttributes.HideBySig, Nothing, New Type() {valueType})
         Dim changedIL As ILGenerator = _ChangedMethod.GetILGenerator()
-        If entityPropertyInfo.CanWrite Then
-            changedIL.Emit(OpCodes.Ldarg_0)
-            changedIL.Emit(OpCodes.Call, getEntity)
-            changedIL.Emit(OpCodes.Castclass, entityType)
-            changedIL.Emit(OpCodes.Ldarg_1)
-            If Not entityPropertyInfo.PropertyType.IsAssignableFrom(valueType) Then
-                changedIL.Emit(OpCodes.Castclass, entityPropertyInfo.PropertyType)
-            End If
-            changedIL.Emit(OpCodes.Callvirt, entityPropertyInfo.GetSetMethod())
+        changedIL.Emit(OpCodes.Ldarg_0)
+        changedIL.Emit(OpCodes.Call, getEntity)
+        changedIL.Emit(OpCodes.Castclass, entityType)
+        changedIL.Emit(OpCodes.Ldarg_1)
+        ' The enum field hands over an IEnumFieldItem, the property takes an EnumFieldItem.
+        If Not entityPropertyInfo.PropertyType.IsAssignableFrom(valueType) Then
+            changedIL.Emit(OpCodes.Castclass, entityPropertyInfo.PropertyType)
         End If
+        changedIL.Emit(OpCodes.Callvirt, entityPropertyInfo.GetSetMethod())
         changedIL.Emit(OpCodes.Ret)
 
         AppendNewFieldStatement(ctor0IL, entityPropertyInfo, locTbl)
