@@ -374,7 +374,7 @@ Public Class Appro7ManifestTemplate
                 mappingTagOldIdNewId.Add(tagRow(0), newTag)
             Next
 
-            Dim appro7TagContactKeyImportController As New ImportAppro7Controller(Path, ImportAppro7Controller.Appro7ImportType.ContactTagKeys)
+            Dim appro7TagContactKeyImportController As New ImportAppro7Controller(Path, ImportAppro7Controller.Appro7ImportType.TagContactMapping)
             Dim dtContactTagKeys As DataTable = appro7TagContactKeyImportController.GetDatatable()
             v.Add(appro7TagContactKeyImportController.ValidationResult)
             If v.Valid Then
@@ -425,7 +425,7 @@ Public Class Appro7ManifestTemplate
                 mappingTagOldIdNewId.Add(categoryRow(0), newTag)
             Next
 
-            Dim appro7TagContactKeyImportController As New ImportAppro7Controller(Path, ImportAppro7Controller.Appro7ImportType.ContactCategoryKeys)
+            Dim appro7TagContactKeyImportController As New ImportAppro7Controller(Path, ImportAppro7Controller.Appro7ImportType.CategoryContactMapping)
             Dim dtContactTagKeys As DataTable = appro7TagContactKeyImportController.GetDatatable()
             v.Add(appro7TagContactKeyImportController.ValidationResult)
             If v.Valid Then
@@ -466,12 +466,12 @@ Public Class Appro7ManifestTemplate
             Dim groupRow As New Dictionary(Of Object, FilterTreeNode)
             For Each dr As DataRow In dtGroup.Rows
                 Dim groupNode As FilterTreeNode
-                ' Column 4 equal to 1 makes a smart group and any other value makes a static
-                ' one. The value must be convertible to Integer, so DBNull there throws.
+                ' Column 4 tells a smart group (1) from a static one; both become filter nodes.
+                ' The value must be convertible to Integer, so DBNull there throws.
                 If CInt(dr(4)) = 1 Then
-                    groupNode = New FilterTreeNode(Filter.FilterType.Smart, 0)
+                    groupNode = New FilterTreeNode(Filter.FilterType.Filter, 0)
                 Else
-                    groupNode = New FilterTreeNode(Filter.FilterType.Static, 0)
+                    groupNode = New FilterTreeNode(Filter.FilterType.Filter, 0)
                 End If
                 groupNode.Name = dr(1).ToString()
                 groupNode.Description = dr(2).ToString()
@@ -518,7 +518,7 @@ Public Class Appro7ManifestTemplate
     ''' </summary>
     Private Sub ConvertAppro7GroupTagMapping(manifest As IManifest, migrationInfo As migrationInfo, v As ValidationResult)
 
-        Dim appro7TagContactKeyImportController As New ImportAppro7Controller(Path, ImportAppro7Controller.Appro7ImportType.GroupTagMapping)
+        Dim appro7TagContactKeyImportController As New ImportAppro7Controller(Path, ImportAppro7Controller.Appro7ImportType.GroupsTagMap)
         Dim dtGroupTag As DataTable = appro7TagContactKeyImportController.GetDatatable()
         v.Add(appro7TagContactKeyImportController.ValidationResult)
         If v.Valid Then
@@ -589,7 +589,7 @@ Public Class Appro7ManifestTemplate
     ''' </summary>
     Private Sub ConvertAppro7GroupCategoryMapping(manifest As IManifest, migrationInfo As migrationInfo, v As ValidationResult)
 
-        Dim appro7TagContactKeyImportController As New ImportAppro7Controller(Path, ImportAppro7Controller.Appro7ImportType.GroupCategoryMapping)
+        Dim appro7TagContactKeyImportController As New ImportAppro7Controller(Path, ImportAppro7Controller.Appro7ImportType.GroupsCategoryMap)
         Dim dtGroupTag As DataTable = appro7TagContactKeyImportController.GetDatatable()
         v.Add(appro7TagContactKeyImportController.ValidationResult)
         If v.Valid Then
@@ -653,7 +653,7 @@ Public Class Appro7ManifestTemplate
     ''' consecutive rows, and this method skips those rows after consuming them.
     ''' </summary>
     Private Sub ConvertAppro7GroupCritereaMapping(manifest As IManifest, migrationInfo As migrationInfo, v As ValidationResult)
-        Dim appro7CriteriaImportController As New ImportAppro7Controller(Path, ImportAppro7Controller.Appro7ImportType.GroupCriteria)
+        Dim appro7CriteriaImportController As New ImportAppro7Controller(Path, ImportAppro7Controller.Appro7ImportType.GroupsCriteria)
         Dim dtCriteria As DataTable = appro7CriteriaImportController.GetDatatable()
         v.Add(appro7CriteriaImportController.ValidationResult)
 
