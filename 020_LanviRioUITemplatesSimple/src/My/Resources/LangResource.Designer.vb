@@ -142,7 +142,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Dummy data database application pro.
+        '''  Looks up a localized string similar to Database Application Pro.
         '''</summary>
         Friend ReadOnly Property DummyDataDatabaseApplicationPro() As String
             Get
@@ -151,7 +151,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Dummy data https databaseapplicationpro net.
+        '''  Looks up a localized string similar to https://databaseapplicationpro.net.
         '''</summary>
         Friend ReadOnly Property DummyDataHttpsDatabaseapplicationproNet() As String
             Get
@@ -160,7 +160,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Dummy data info databaseapplicationpro net.
+        '''  Looks up a localized string similar to info@databaseapplicationpro.net.
         '''</summary>
         Friend ReadOnly Property DummyDataInfoDatabaseapplicationproNet() As String
             Get
@@ -169,7 +169,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Dummy data to.
+        '''  Looks up a localized string similar to to.
         '''</summary>
         Friend ReadOnly Property DummyDataTo() As String
             Get
@@ -178,7 +178,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Dummy data welcome.
+        '''  Looks up a localized string similar to Welcome.
         '''</summary>
         Friend ReadOnly Property DummyDataWelcome() As String
             Get
