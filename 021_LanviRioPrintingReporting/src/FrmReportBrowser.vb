@@ -3,6 +3,7 @@ Imports LanviRio.Domain
 Imports LanviRio.Domain.Entity
 Imports LanviRio.Domain.Manifest
 Imports LanviRio.Domain.PrintEntityReport
+Imports PrintEntityReport = LanviRio.Domain.PrintEntityReport
 
 ''' <summary>
 ''' Keeps the manifest, records and list-view column layout passed to the constructor, and stores
@@ -10,10 +11,10 @@ Imports LanviRio.Domain.PrintEntityReport
 ''' can all act on the selected row.
 ''' </summary>
 Public Class FrmReportBrowser
-    Private ReadOnly FormHelp As Common.FormHelpHelper
+    Private ReadOnly FormHelp As LanviRio.Common.FormHelpHelper
 
     Public Sub New(manifest As IManifest, entities As IEnumerable(Of DynamicEntityBase), defaultColumns As EntityListColumnCollectionStatic)
-        FormHelp = New Common.FormHelpHelper(Me, Common.FormHelpHelper.ApplicationId.FrmReportBrowser)
+        FormHelp = New LanviRio.Common.FormHelpHelper(Me, LanviRio.Common.FormHelpHelper.ApplicationId.FrmReportBrowser)
         Font = Helpers.FontSizePercentageHelper.AdjustFont(Me.Font)
 
         ' Dieser Aufruf ist für den Designer erforderlich.
@@ -188,7 +189,7 @@ Public Class FrmReportBrowser
     ''' removes the list row itself.
     ''' </summary>
     Private Function DeleteReport(report As PrintEntityReport.PrintEntityReport) As Boolean
-        If MessageBox.Show(Common.Language.My.Resources.LangResource.DoYouWantToDeleteThisReport, Common.Language.My.Resources.LangResource.Question, MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
+        If MessageBox.Show(LanviRio.Common.Language.My.Resources.LangResource.DoYouWantToDeleteThisReport, LanviRio.Common.Language.My.Resources.LangResource.Question, MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
             Dim repository As IPrintEntityReportRepository = DAL.Factory.GetPrintEntityReportRepositoryInstance(Manifest)
 
             repository.Delete(report)
@@ -236,11 +237,11 @@ Public Class FrmReportBrowser
             item.Tag = rep
 
             If rep.DynamicColumns Then
-                item.SubItems.Add(Common.Language.My.Resources.LangResource.Dynamic)
+                item.SubItems.Add(LanviRio.Common.Language.My.Resources.LangResource.Dynamic)
 
                 item.ImageIndex = 1
             Else
-                item.SubItems.Add(Common.Language.My.Resources.LangResource.StaticText)
+                item.SubItems.Add(LanviRio.Common.Language.My.Resources.LangResource.StaticText)
 
                 item.ImageIndex = 0
             End If
