@@ -52,7 +52,8 @@ Public Class DateTimePickerEx
         ' The base paints the control normally first; the blanking below then paints over the date
         ' text.
         MyBase.WndProc(m)
-        If (m.Msg = WM_PAINT) Then
+        ' user32 is not at hand under Mono on Linux; there the control paints as it is.
+        If (m.Msg = WM_PAINT) AndAlso Environment.OSVersion.Platform <> PlatformID.Unix Then
             Dim i As DATETIMEPICKERINFO = New DATETIMEPICKERINFO()
             ' The control needs cbSize set to the marshalled size before it will fill the
             ' structure.

@@ -220,14 +220,14 @@ Public Class FilterTree
                 ' And binds tighter than Or here, so a node is skipped if it is the node being
                 ' moved, or if move mode is on and it is not a folder; e.g. with MoveFilterNodeId
                 ' 7, node 7 and every query are left out.
-                If (node.Id = Me.MoveFilterNodeId) Or (Me.MoveFilterNodeId <> 0) And Not (node.Type = Filter.FilterType.Folder) Then
+                If (node.Id = Me.MoveFilterNodeId) Or (Me.MoveFilterNodeId <> 0) And Not (node.Type = Filter.FilterType.Directory) Then
                     Continue For
                 End If
 
                 Dim treeNode As New TreeNode(node.Name)
 
                 Select Case node.Type
-                    Case Filter.FilterType.Folder
+                    Case Filter.FilterType.Directory
                         treeNode.SelectedImageIndex = 2
                         treeNode.ImageIndex = 2
                     Case Filter.FilterType.Filter
@@ -410,7 +410,7 @@ Public Class FilterTree
             If TypeOf e.Node.Tag Is FilterTreeNode Then
                 Dim filterNode = CType(e.Node.Tag, FilterTreeNode)
                 ' Check whether filter node is a filter (not a directs folder)
-                If filterNode.Type = FilterTreeNode.FilterType.Filter Then
+                If filterNode.Type = Filter.FilterType.Filter Then
                     Dim filterRepo As IEntityFilterRepository = Factory.GetEntityFilterRepositoryInstance(Manifest)
                     Dim ex As Exception = Nothing
                     Dim myFilter = filterRepo.TryGetBy(filterNode.Id, ex)
@@ -491,7 +491,7 @@ Public Class FilterTree
                 filterNode = CType(activeNode.Tag, FilterTreeNode)
                 CmsFilterOpenProperties.Enabled = True
 
-                If filterNode.Type = FilterTreeNode.FilterType.Folder Then
+                If filterNode.Type = Filter.FilterType.Directory Then
                     CmsFilterOpenProperties.Text = String.Format(openPropertiesRawText, LangResource.Folder)
                     CmsFilterOpenProperties.Image = My.Resources.BitmapResource.folder
                 Else
@@ -499,15 +499,15 @@ Public Class FilterTree
                     CmsFilterOpenProperties.Image = My.Resources.BitmapResource.filter
                 End If
 
-                CmsFilterSep2.Visible = filterNode.Type = FilterTreeNode.FilterType.Folder
-                CmsFiltersAddFolder.Visible = filterNode.Type = FilterTreeNode.FilterType.Folder
-                CmsFiltersAddFilter.Visible = filterNode.Type = FilterTreeNode.FilterType.Folder
-                CmsFilterSep3.Visible = filterNode.Type = FilterTreeNode.FilterType.Filter
-                CmsFilterExport.Visible = filterNode.Type = FilterTreeNode.FilterType.Filter
-                CmsFilterPrint.Visible = filterNode.Type = FilterTreeNode.FilterType.Filter
-                CmsFilterClipboard.Visible = filterNode.Type = FilterTreeNode.FilterType.Filter
+                CmsFilterSep2.Visible = filterNode.Type = Filter.FilterType.Directory
+                CmsFiltersAddFolder.Visible = filterNode.Type = Filter.FilterType.Directory
+                CmsFiltersAddFilter.Visible = filterNode.Type = Filter.FilterType.Directory
+                CmsFilterSep3.Visible = filterNode.Type = Filter.FilterType.Filter
+                CmsFilterExport.Visible = filterNode.Type = Filter.FilterType.Filter
+                CmsFilterPrint.Visible = filterNode.Type = Filter.FilterType.Filter
+                CmsFilterClipboard.Visible = filterNode.Type = Filter.FilterType.Filter
 
-                If filterNode.Type = FilterTreeNode.FilterType.Filter Then
+                If filterNode.Type = Filter.FilterType.Filter Then
                     Dim filterRepo As IEntityFilterRepository = Factory.GetEntityFilterRepositoryInstance(Manifest)
                     Dim ex As Exception = Nothing
                     ' The repository lookup decides whether a query can still be opened, exported,
@@ -537,7 +537,7 @@ Public Class FilterTree
     End Sub
 
     Public Sub AddNewFolderAtRoot()
-        AddNewTreeNode(rootNode, Filter.FilterType.Folder)
+        AddNewTreeNode(rootNode, Filter.FilterType.Directory)
     End Sub
 
     Public Sub AddNewFilterAtRoot()
@@ -546,7 +546,7 @@ Public Class FilterTree
 
     Private Sub CmsFiltersAddFolder_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CmsFiltersAddFolder.Click
         Dim treeNode As TreeNode = TreFilters.SelectedNode
-        AddNewTreeNode(treeNode, Filter.FilterType.Folder)
+        AddNewTreeNode(treeNode, Filter.FilterType.Directory)
     End Sub
 
     Private Sub CmsFiltersAddFilter_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CmsFiltersAddFilter.Click
@@ -565,13 +565,13 @@ Public Class FilterTree
             ' The root's Tag holds no FilterTreeNode, so filterNode is Nothing there; OrElse below
             ' keeps its Type from being read in that case.
             filterNode = CType(treeNode.Tag, FilterTreeNode)
-            If isRootNode OrElse (filterNode.Type = Filter.FilterType.Folder) Then
+            If isRootNode OrElse (filterNode.Type = Filter.FilterType.Directory) Then
                 Dim name As String = Nothing
 
                 Dim conditionContainer As ConditionContainer = Nothing
 
                 Select Case type
-                    Case Filter.FilterType.Folder
+                    Case Filter.FilterType.Directory
                         ' InputBox returns an empty string when cancelled, which the name check
                         ' below treats as cancellation.
                         name = InputBox(LangResource.EnterNameOfNewFolder, LangResource.NewFolderTitle, LangResource.NewFolderDefaultName)
@@ -701,7 +701,7 @@ Public Class FilterTree
         If (Not IsReadOnly) AndAlso (node.Parent IsNot Nothing) AndAlso (TypeOf node.Tag Is FilterTreeNode) Then
             'also only update expanded state, if the filter is a directory
             Dim filterNode As FilterTreeNode = CType(node.Tag, FilterTreeNode)
-            If filterNode.Type = Filter.FilterType.Folder Then
+            If filterNode.Type = Filter.FilterType.Directory Then
                 filterNode.IsExpanded = isExpanded
                 Factory.GetFilterTreeNodeRepositoryInstance(Manifest).Save(filterNode)
             End If
@@ -719,7 +719,7 @@ Public Class FilterTree
             Dim filterNode As FilterTreeNode = CType(treeNode.Tag, FilterTreeNode)
 
             Dim filter As Filter = Nothing
-            If filterNode.Type = Filter.FilterType.Folder Then
+            If filterNode.Type = Filter.FilterType.Directory Then
                 filter = Factory.GetFilterDirectoryRepositoryInstance(Manifest).GetBy(filterNode.Id)
             ElseIf filterNode.Type = Filter.FilterType.Filter Then
                 Dim filterRepo As IEntityFilterRepository = Factory.GetEntityFilterRepositoryInstance(Manifest)
@@ -744,7 +744,7 @@ Public Class FilterTree
         If (filterNode IsNot Nothing) Then
 
             Dim filter As Filter = Nothing
-            If filterNode.Type = Filter.FilterType.Folder Then
+            If filterNode.Type = Filter.FilterType.Directory Then
                 filter = Factory.GetFilterDirectoryRepositoryInstance(Manifest).GetBy(filterNode.Id)
             ElseIf filterNode.Type = Filter.FilterType.Filter Then
                 Dim filterRepo As IEntityFilterRepository = Factory.GetEntityFilterRepositoryInstance(Manifest)

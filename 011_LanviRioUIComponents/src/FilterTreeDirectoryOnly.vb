@@ -119,7 +119,7 @@ Public Class FilterTreeDirectoryOnly
         If childNodes IsNot Nothing AndAlso childNodes.Any Then
             For Each child In childNodes
                 'Add the exception here to avoid error loop condition in filter
-                If Not (child.Id = MoveFilterNodeId Or (Not child.Type = FilterTreeNodeType.Directory)) Then
+                If Not (child.Id = MoveFilterNodeId Or (Not child.Type = Domain.Filter.Filter.FilterType.Directory)) Then
                     Dim node As New TreeNode(child.Name)
                     node.SelectedImageIndex = 2
                     node.ImageIndex = 2
@@ -187,7 +187,7 @@ Public Class FilterTreeDirectoryOnly
         If e.Node.Parent IsNot Nothing Then
             If TypeOf e.Node.Tag Is FilterTreeNode Then
                 Dim nodeFilterTree As FilterTreeNode = CType(e.Node.Tag, FilterTreeNode)
-                If nodeFilterTree.Type = FilterTreeNodeType.Directory Then
+                If nodeFilterTree.Type = Domain.Filter.Filter.FilterType.Directory Then
                     OnAfterFilterTreeNodeSelect(CType(e.Node.Tag, FilterTreeNode))
                 End If
             End If

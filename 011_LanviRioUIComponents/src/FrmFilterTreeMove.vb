@@ -19,7 +19,7 @@ Public Class FrmFilterTreeMove
 
 #Region "Ctor"
 
-    Public Sub New(manifest As Domain.Manifest.IManifest, node As FilterTree.FilterTreeNode)
+    Public Sub New(manifest As Domain.Manifest.IManifest, node As Domain.FilterTree.FilterTreeNode)
         ' This call is required by the Windows Form Designer.
         MyBase.Font = FontSizePercentageHelper.AdjustFont(MyBase.Font)
         InitializeComponent()
@@ -54,9 +54,9 @@ Public Class FrmFilterTreeMove
         End Get
     End Property
 
-    Private _FilterNode As FilterTree.FilterTreeNode
+    Private _FilterNode As Domain.FilterTree.FilterTreeNode
 
-    Public ReadOnly Property FilterNode As FilterTree.FilterTreeNode
+    Public ReadOnly Property FilterNode As Domain.FilterTree.FilterTreeNode
         Get
             Return _FilterNode
         End Get

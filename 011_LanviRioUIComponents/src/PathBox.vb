@@ -192,7 +192,7 @@ Public Class PathBox
         Dim dialog As New FolderBrowserDialog()
         dialog.Description = BrowseDescription
         If Not String.IsNullOrWhiteSpace(InitialDirectory) Then
-            dialog.InitialDirectory = InitialDirectory
+            dialog.SelectedPath = InitialDirectory
         End If
 
         ' The dialog result is not checked, so SelectedPath is returned as it stands and the blank

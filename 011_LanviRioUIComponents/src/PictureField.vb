@@ -202,7 +202,7 @@ Public Class PictureField
 
     Private Sub BtnPictureCopy_Click(sender As Object, e As EventArgs) Handles BtnPictureCopy.Click
         If Picture IsNot Nothing Then
-            Clipboard.SetImage(Picture)
+            Windows.Forms.Clipboard.SetImage(Picture)
         End If
     End Sub
 
@@ -211,9 +211,9 @@ Public Class PictureField
     ''' the clipboard.
     ''' </summary>
     Private Sub PastePicture() Handles BtnPicturePaste.Click
-        If Clipboard.ContainsImage Then
+        If Windows.Forms.Clipboard.ContainsImage Then
             Try
-                Dim pasteImg = Clipboard.GetImage
+                Dim pasteImg = Windows.Forms.Clipboard.GetImage
                 If TypeOf (pasteImg) Is Bitmap Then
                     Dim pasteBitmap As Bitmap = pasteImg
                     UpdatePicture(pasteBitmap)

@@ -15,7 +15,8 @@ Public Class TabControlEx
         ' each time the handle is recreated.
         MyBase.OnHandleCreated(e)
 
-        If ThemeHelper.IsDarkMode = True Then
+        ' uxtheme is not at hand under Mono on Linux; there the tabs keep their own look.
+        If ThemeHelper.IsDarkMode = True AndAlso Environment.OSVersion.Platform <> PlatformID.Unix Then
             SetWindowTheme(Me.Handle, Nothing, "DarkMode::FileExplorerBannerContainer")
         End If
     End Sub

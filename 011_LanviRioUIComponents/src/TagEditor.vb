@@ -86,7 +86,7 @@ Public Class TagEditor
             If searchActive Then
                 LstAvailableTags.BackColor = SystemColors.Info
                 'Visible tags list is subset by applying the filter
-                visibleAvailableTags = visibleAvailableTags.Select(Function(t) t).Where(Function(t) t.Name.Contains(TxtSearch.Text, StringComparison.OrdinalIgnoreCase))
+                visibleAvailableTags = visibleAvailableTags.Select(Function(t) t).Where(Function(t) t.Name.IndexOf(TxtSearch.Text, StringComparison.OrdinalIgnoreCase) >= 0)
             Else
                 LstAvailableTags.BackColor = SystemColors.Window
             End If

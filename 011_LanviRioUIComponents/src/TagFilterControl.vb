@@ -103,7 +103,7 @@ Public Class TagFilterControl
 
             Dim tList = From t As Tag
                 In tagList
-                Where t.Name.Contains(TxtSearch.Text, StringComparison.OrdinalIgnoreCase)
+                Where t.Name.IndexOf(TxtSearch.Text, StringComparison.OrdinalIgnoreCase) >= 0
 
             tagList = tList
         Else
@@ -228,7 +228,7 @@ Public Class TagFilterControl
         Dim first = True
         If checkedTags.Any() Then
 
-            For Each tag In checkedTags
+            For Each tag As Tag In checkedTags
                 If Not first Then
                     filterName.Append(","c)
                 End If
