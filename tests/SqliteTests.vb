@@ -1,6 +1,5 @@
 Imports System.Data.SQLite
 Imports System.IO
-Imports System.Reflection.Emit
 Imports System.Xml
 Imports LanviRio.Common
 Imports LanviRio.Common.Helpers
@@ -11,308 +10,273 @@ Imports LanviRio.Domain.Conditions.Operators
 Imports LanviRio.Domain.Conditions.Properties
 Imports LanviRio.Domain.Entity
 Imports LanviRio.Domain.FieldDefinition
+Imports LanviRio.Domain.Filter
 Imports LanviRio.Domain.FilterTree
 Imports LanviRio.Domain.Manifest
-Imports LanviRio.Domain.Toolbar
-Imports LanviRio.Loader.Entity
+Imports LanviRio.Loader.Manifest
+Imports LanviRio.UI.Templates
 Imports Xunit
 
 ''' <summary>
-''' The SQLite engine (028) as the programs join it through LanviRio.DAL.Factory, on real .dbx1
-''' files in a temporary folder: a database is created from a manifest, opened again (connection,
-''' manifest checksum and scheme checks), records are saved, tagged, filtered and deleted, a filter
-''' is saved and read back, the file is backed up, and an older database is migrated.
+''' The SQLite engine (028) as the Viewer joins it: DatabaseController (017) creates a .dbx1 file
+''' from a manifest and opens it again (file, checksum, schema and database checks), the records,
+''' tags and filters are kept through LanviRio.DAL.Factory as the Viewer's forms do, the file is
+''' backed up, and an older database is migrated when it is opened.
 ''' </summary>
 Public Class SqliteTests
     Implements IDisposable
 
     Private ReadOnly TempDir As String = Path.Combine(Path.GetTempPath(), "LanviRioSqliteTests_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly Controllers As New List(Of DatabaseController)
+    Private ReadOnly BackupDirs As New List(Of String)
 
-    Private Const EntityXml As String =
-        "<entity name=""Person"" nameplural=""Persons"" databasetable=""tbl_persons"" displaynamefieldid=""3"">" &
-        "<category id=""1"" name=""General"" order=""1""/>" &
-        "<list id=""1"" name=""Colors"" databasetable=""tbl_enum_colors""><item key=""1"" value=""Red""/><item key=""2"" value=""Blue""/></list>" &
+    Private Const ManifestXml As String =
+        "<?xml version=""1.0"" encoding=""utf-16""?>" &
+        "<manifest id=""6f1d3a52-2f0e-4a8e-9a55-6c1c2d3e4f50"" schemeversion=""11"">" &
+        "<information allowdatabaseoverwrite=""true""/>" &
+        "<enumfieldlists><list id=""1"" name=""Colors"" databasetable=""tbl_enum_colors""><item key=""1"" value=""Red""/><item key=""2"" value=""Blue""/></list></enumfieldlists>" &
+        "<entities><entity name=""Person"" nameplural=""Persons"" databasetable=""tbl_persons"" displaynamefieldid=""3"">" &
+        "<fieldcategories><category id=""1"" order=""1"" name=""General""/></fieldcategories>" &
         "<fields>" &
-        "<idfielddefinition id=""1"" name=""Id"" databasecolumn=""id"" order=""1"" categoryid=""1"" defaultcolumnwidth=""50""/>" &
-        "<modifiedfielddefinition id=""2"" name=""Modified"" databasecolumn=""modified"" order=""2"" categoryid=""1"" defaultcolumnwidth=""90""/>" &
-        "<stringfielddefinition id=""3"" name=""Name"" databasecolumn=""name"" order=""3"" categoryid=""1"" defaultcolumnwidth=""90"" maxlenght=""50""/>" &
-        "<integerfielddefinition id=""4"" name=""Age"" databasecolumn=""age"" order=""4"" categoryid=""1"" defaultcolumnwidth=""90""/>" &
-        "<datefielddefinition id=""5"" name=""Birthday"" databasecolumn=""birthday"" order=""5"" categoryid=""1"" defaultcolumnwidth=""90""/>" &
-        "<enumfielddefinition id=""6"" name=""Color"" databasecolumn=""color"" order=""6"" categoryid=""1"" defaultcolumnwidth=""90"" defaultvaluekey=""1"" enumlistid=""1""/>" &
-        "</fields></entity>"
+        "<idfielddefinition id=""1"" name=""Id"" databasecolumn=""id"" categoryid=""1"" order=""1"" defaultcolumnwidth=""50""/>" &
+        "<modifiedfielddefinition id=""2"" name=""Modified"" databasecolumn=""modified"" categoryid=""1"" order=""2"" defaultcolumnwidth=""120""/>" &
+        "<stringfielddefinition id=""3"" name=""Name"" databasecolumn=""name"" categoryid=""1"" order=""3"" defaultcolumnwidth=""150"" maxlenght=""100""/>" &
+        "<integerfielddefinition id=""4"" name=""Age"" databasecolumn=""age"" categoryid=""1"" order=""4"" defaultcolumnwidth=""50""/>" &
+        "<datefielddefinition id=""5"" name=""Birthday"" databasecolumn=""birthday"" categoryid=""1"" order=""5"" defaultcolumnwidth=""90""/>" &
+        "<enumfielddefinition id=""6"" name=""Color"" databasecolumn=""color"" categoryid=""1"" order=""6"" defaultcolumnwidth=""80"" defaultvaluekey=""1"" enumlistid=""1""/>" &
+        "</fields>" &
+        "<defaultcolumns sortcolumnindex=""0"" sortorder=""0"" rowheight=""20""><column order=""1"" fieldid=""3"" width=""150""/><column order=""2"" fieldid=""4"" width=""50""/></defaultcolumns>" &
+        "<summarycontrols><summarytabcontrol id=""1"" order=""1""><fieldcategorysummarytab id=""1"" order=""1"" fieldcategoryid=""1""/><tagssummarytab id=""2"" order=""2""/></summarytabcontrol></summarycontrols>" &
+        "</entity></entities>" &
+        "<mainformtoolbaritems><mainformtoolbar id=""1"" order=""1"" name=""Person""><newentitytoolbaritemdefinition id=""1"" order=""1""/><searchtoolbaritemdefinition id=""2"" order=""2""/></mainformtoolbar></mainformtoolbaritems>" &
+        "</manifest>"
 
     Public Sub New()
         Directory.CreateDirectory(TempDir)
+        DataDirectoryHelper.SetOrIgnore(Path.Combine(TempDir, "Data"))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        For Each controller In Controllers
+            controller.CloseDatabase(True)
+        Next
         SQLiteConnection.ClearAllPools()
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
+        GCHelper.CollectAndWaitForPendingFinalizers()
+        For Each backupDir In BackupDirs.Where(Function(d) Directory.Exists(d))
+            Directory.Delete(backupDir, True)
+        Next
         Directory.Delete(TempDir, True)
     End Sub
+
+    ''' <summary>
+    ''' Answers the controller's dialogs as the Viewer's handlers do once the user has chosen: the
+    ''' new-database dialog (template, name, the SQLite engine), the engine dialog (the file the
+    ''' user picked, as SqliteDataAccesCreator.Create returns it), the migration question (yes),
+    ''' and the loading dialog, which runs the work it is given.
+    ''' </summary>
+    Private Function NewController(newDatabasePath As String) As DatabaseController
+        Dim controller As New DatabaseController
+        AddHandler controller.ShowLoadingDialog, Sub(sender, work) work.Invoke()
+        AddHandler controller.ShowNewDatabaseTemplateDialog,
+            Sub(sender, e)
+                e.ManifestTemplate = New TestTemplate()
+                e.ManifestInfo = New ManifestInfo() With {.Name = "Persons", .Description = "People we know", .Administrator = "Tester"}
+                e.DatabaseType = Factory.GetDataConnectionFileExtensions().First(Function(t) t.Extension = ".dbx1")
+                e.Cancel = False
+            End Sub
+        AddHandler controller.ShowNewDatabaseEngineDialog,
+            Sub(sender, e)
+                e.DatabaseAccess = New DAL.SQLite.DatabaseConnection(New DAL.SQLite.DatabaseConnectionInfo(newDatabasePath))
+                e.Cancel = (e.DatabaseAccess Is Nothing)
+            End Sub
+        AddHandler controller.ShowMigrationRequiredDialog, Sub(sender, e) e.Cancel = False
+        Controllers.Add(controller)
+        Return controller
+    End Function
 
     Private Shared Sub AssertValid(result As ValidationResult)
         Dim failed = result.Rules.Where(Function(r) TypeOf r Is ValidationRuleFailed).Select(Function(r) r.ToString())
         Assert.True(result.Valid, String.Join(Environment.NewLine, failed))
     End Sub
 
-    Private Shared Function RawManifest(schemeVersion As Integer) As String
-        Return "<?xml version=""1.0"" encoding=""utf-16""?>" &
-            $"<manifest id=""6f1d3a52-2f0e-4a8e-9a55-6c1c2d3e4f50"" schemeversion=""{schemeVersion}""><mainformtoolbaritems/><entities>" &
-            EntityXml & "</entities></manifest>"
-    End Function
-
-    ''' <summary>
-    ''' Creates a new .dbx1 database for the manifest as DatabaseController does: the connection
-    ''' the new-database dialog builds, then the engine's creator.
-    ''' </summary>
-    Private Function CreateDatabase(fileName As String) As SmallManifest
+    Private Function CreateDatabase(fileName As String) As String
         Dim path As String = IO.Path.Combine(TempDir, fileName)
-        Dim connection As New DAL.SQLite.DatabaseConnection(New DAL.SQLite.DatabaseConnectionInfo(path))
-        Dim manifest As New SmallManifest(connection, RawManifest(11), 11)
-        Dim result As New ValidationResult
-        Factory.GetDatabaseCreatorInstance(manifest).CreateDatabase(result)
-        AssertValid(result)
+        Dim controller As DatabaseController = NewController(path)
+        controller.CreateDatabase()
+        AssertValid(controller.ValidationResult)
+        Assert.True(controller.IsDatabaseOpen)
         Assert.True(File.Exists(path))
-        Return manifest
+        Assert.Equal("Persons", controller.Manifest.Info.Name)
+        controller.CloseDatabase(False)
+        Assert.False(controller.IsDatabaseOpen)
+        Return path
     End Function
 
-    ''' <summary>
-    ''' Opens an existing file as DatabaseController.OpenDatabase and the manifest loader do: file
-    ''' checks, stored manifest with its checksum, then the database checks against the manifest.
-    ''' </summary>
-    Private Function OpenDatabase(path As String) As SmallManifest
-        Dim result As New ValidationResult
-        Dim loader As IDatabaseConnectionLoader = Factory.GetDatabaseConnectionLoaderInstance(path)
-        loader.TryGetDatabaseConnection(result)
-        AssertValid(result)
-        Dim manifestLoader As IDatabaseManifestLoader = Factory.GetDatabaseManifestLoaderInstance(loader.DatabaseConnection)
-        manifestLoader.TryGetManifestXml(result)
-        AssertValid(result)
-        Dim version As Integer = CInt(LoadXml(manifestLoader.ManifestXml).SelectSingleNode("/manifest/@schemeversion").Value)
-        Dim manifest As New SmallManifest(loader.DatabaseConnection, manifestLoader.ManifestXml, version)
-        If version = 11 Then
-            Factory.GetDatabaseValidationInstance(manifest).Validate(result)
-            AssertValid(result)
-        End If
-        Return manifest
+    Private Function OpenDatabase(path As String) As DatabaseController
+        Dim controller As DatabaseController = NewController(Nothing)
+        controller.OpenDatabase(path)
+        AssertValid(controller.ValidationResult)
+        Assert.True(controller.IsDatabaseOpen)
+        Return controller
     End Function
 
     Private Shared Function Names(result As EntityDataReaderResult(Of DynamicEntityBase), nameProperty As Reflection.PropertyInfo) As String
         Return String.Join(",", result.Entities.Select(Function(e) CStr(nameProperty.GetValue(e))).OrderBy(Function(n) n))
     End Function
 
-    <Fact>
-    Public Sub CreatesOpensSavesTagsFiltersDeletesAndBacksUp()
-        Dim created As SmallManifest = CreateDatabase("persons.dbx1")
-        Dim manifest As SmallManifest = OpenDatabase(created.DatabaseConnection.Path)
-        Factory.GetDatabaseSessionInstance(manifest).OpenSession()
-        Try
-            Dim props = New EntityPropertiesHelper().GetFieldIdEntityPropertyInfoDict(manifest.EntityType)
-            Dim nameProperty As Reflection.PropertyInfo = props(3).PropertyInfo
-            Dim repository As IEntityRepository = Factory.GetEntityRepositoryInstance(manifest, manifest.EntityType)
-            Dim tags As Tag.ITagRepository = Factory.GetTagRepositoryInstance(manifest)
-
-            ' save records, two of them tagged
-            Dim vip As New Tag.Tag With {.Name = "VIP"}
-            tags.Save(vip)
-            Assert.True(vip.Id > 0)
-            Dim people As New Dictionary(Of String, DynamicEntityBase)
-            For Each person In {("Anna", 25), ("Bert", 40), ("Alice", 35), ("Carl", 50)}
-                Dim ent As DynamicEntityBase = manifest.GetNewEntity()
-                nameProperty.SetValue(ent, person.Item1)
-                props(4).PropertyInfo.SetValue(ent, person.Item2)
-                If person.Item2 >= 40 Then ent.Tags.Add(vip)
-                repository.Save(ent)
-                Assert.True(ent.GetId() > 0)
-                people.Add(person.Item1, ent)
-            Next
-            Assert.Equal("Alice,Anna,Bert,Carl", Names(repository.GetAll(100), nameProperty))
-            Assert.Equal("VIP", tags.GetByEntity(people("Carl")).Single().Name)
-            Assert.Empty(tags.GetByEntity(people("Anna")))
-
-            ' a filter: name like 'A%' and age > 30
-            Dim tree As Filter.IFilterTreeNodeRepository = Factory.GetFilterTreeNodeRepositoryInstance(manifest)
-            Dim filters As Filter.IEntityFilterRepository = Factory.GetEntityFilterRepositoryInstance(manifest)
-            Dim andNode As New FilterTreeNode(Filter.Filter.FilterType.Filter, 0) With {.Name = "A older than 30"}
-            tree.Save(andNode)
-            Dim andFilter As Filter.EntityFilter = filters.GetBy(andNode.Id)
-            andFilter.ConditionRoot = New ConditionContainer With {.ConditionsOperator = ConditionContainer.ConditionsOperatorEnum.And}
-            andFilter.ConditionRoot.Conditions.Add(FieldCondition(manifest, 3, New StringFieldLikeOperator With {.Value = "A%"}))
-            andFilter.ConditionRoot.Conditions.Add(FieldCondition(manifest, 4, New IntegerFieldGreaterThanOperator With {.Value = 30}))
-            filters.Save(andFilter)
-            Assert.Equal("Alice", Names(repository.GetBy(andFilter, 100), nameProperty))
-
-            ' a filter: tagged VIP, or (age between 20 and 30 and name in Anna, Zed)
-            Dim orNode As New FilterTreeNode(Filter.Filter.FilterType.Filter, 0) With {.Name = "VIP or young Anna"}
-            tree.Save(orNode)
-            Dim orFilter As Filter.EntityFilter = filters.GetBy(orNode.Id)
-            orFilter.ConditionRoot = New ConditionContainer With {.ConditionsOperator = ConditionContainer.ConditionsOperatorEnum.Or}
-            Dim tagOperator As New TagContainsOneOperator
-            tagOperator.Tags.Add(vip)
-            orFilter.ConditionRoot.Conditions.Add(New Condition With {.EntityProperty = New TagProperty With {.Operator = tagOperator}})
-            Dim young As New ConditionContainer With {.ConditionsOperator = ConditionContainer.ConditionsOperatorEnum.And}
-            young.Conditions.Add(FieldCondition(manifest, 4, New IntegerFieldBetweenOperator With {.ValueLowerLimit = 20, .ValueUpperLimit = 30}))
-            Dim inOperator As New StringFieldInOperator
-            inOperator.Values.Add("Anna")
-            inOperator.Values.Add("Zed")
-            young.Conditions.Add(FieldCondition(manifest, 3, inOperator))
-            orFilter.ConditionRoot.ConditionContainers.Add(young)
-            filters.Save(orFilter)
-            Assert.Equal("Anna,Bert,Carl", Names(repository.GetBy(orFilter, 100), nameProperty))
-
-            ' the saved filter reads back with its containers, operators and values
-            Dim reloaded As Filter.EntityFilter = filters.GetBy(orNode.Id)
-            Assert.Equal(ConditionContainer.ConditionsOperatorEnum.Or, reloaded.ConditionRoot.ConditionsOperator)
-            Dim reloadedTag = Assert.IsType(Of TagContainsOneOperator)(reloaded.ConditionRoot.Conditions.Single().EntityProperty.Operator)
-            Assert.Equal(vip.Id, reloadedTag.Tags.Single().Id)
-            Dim reloadedYoung As ConditionContainer = reloaded.ConditionRoot.ConditionContainers.Single()
-            Assert.Equal(ConditionContainer.ConditionsOperatorEnum.And, reloadedYoung.ConditionsOperator)
-            Dim between = Assert.IsType(Of IntegerFieldBetweenOperator)(reloadedYoung.Conditions.First().EntityProperty.Operator)
-            Assert.Equal(20, between.ValueLowerLimit)
-            Assert.Equal(30, between.ValueUpperLimit)
-            Dim reloadedIn = Assert.IsType(Of StringFieldInOperator)(reloadedYoung.Conditions.Last().EntityProperty.Operator)
-            Assert.Equal({"Anna", "Zed"}, reloadedIn.Values.ToArray())
-            Assert.Equal("Anna,Bert,Carl", Names(repository.GetBy(reloaded, 100), nameProperty))
-
-            ' untag and delete
-            people("Bert").Tags.Remove(people("Bert").Tags.Single())
-            repository.Save(people("Bert"))
-            repository.Delete(people("Anna"))
-            Assert.False(repository.Exists(people("Anna").GetId()))
-            Assert.Equal("Alice,Bert,Carl", Names(repository.GetAll(100), nameProperty))
-            Assert.Equal("Carl", Names(repository.GetBy(reloaded, 100), nameProperty))
-        Finally
-            Factory.GetDatabaseSessionInstance(manifest).CloseSession()
-        End Try
-
-        ' backup: the engine copies the whole file, which opens as a database of its own
-        Dim backupFolder As String = Path.Combine(TempDir, "backup")
-        Directory.CreateDirectory(backupFolder)
-        Dim backupResult As New ValidationResult
-        Factory.GetDatabaseBackupInstance(manifest.DatabaseConnection).BackupDatabase(backupFolder, backupResult)
-        AssertValid(backupResult)
-        Dim copy As SmallManifest = OpenDatabase(Path.Combine(backupFolder, "DatabaseBackup.dbx1"))
-        Dim copyProps = New EntityPropertiesHelper().GetFieldIdEntityPropertyInfoDict(copy.EntityType)
-        Assert.Equal("Alice,Bert,Carl", Names(Factory.GetEntityRepositoryInstance(copy, copy.EntityType).GetAll(100), copyProps(3).PropertyInfo))
-    End Sub
-
-    <Fact>
-    Public Sub OlderDatabaseMigrates()
-        ' a scheme version 9 database: the two tables of version 10 missing, the manifest saying 9
-        Dim created As SmallManifest = CreateDatabase("old.dbx1")
-        Using connection As New SQLiteConnection(created.DatabaseConnection.ConnectionString)
-            connection.Open()
-            Dim oldManifest As String = RawManifest(9)
-            Using command As New SQLiteCommand("DROP TABLE tbl_export_word_field_merge; DROP TABLE tbl_export_email_smtp; UPDATE tbl_manifest SET Manifest=@manifest, Checksum=@checksum;", connection)
-                command.Parameters.AddWithValue("@manifest", oldManifest)
-                command.Parameters.AddWithValue("@checksum", ChecksumHelper.GetHash(oldManifest))
-                command.ExecuteNonQuery()
-            End Using
-        End Using
-
-        Dim old As SmallManifest = OpenDatabase(created.DatabaseConnection.Path)
-        Assert.Equal(9, old.SchemeVersion)
-        Dim result As New ValidationResult
-        Factory.GetMigrationControllerInstance(old).Migrate(result)
-        AssertValid(result)
-
-        Dim migrated As SmallManifest = OpenDatabase(created.DatabaseConnection.Path)
-        Assert.Equal(11, migrated.SchemeVersion)
-        Dim toolbars As XmlNodeList = LoadXml(migrated.ManifestRawContents).SelectNodes("/manifest/mainformtoolbaritems/mainformtoolbar")
-        Assert.Equal(3, toolbars.Count)
-        Assert.Empty(Factory.GetExportWordFieldMergeRepositoryInstance(migrated).GetAll())
-        Assert.Empty(Factory.GetExportEmailSmtpRepositoryInstance(migrated).GetAll())
-    End Sub
-
-    Private Shared Function LoadXml(text As String) As XmlDocument
-        Dim doc As New XmlDocument
-        doc.LoadXml(text)
-        Return doc
-    End Function
-
     Private Shared Function FieldCondition(manifest As IManifest, fieldId As Integer, op As IOperator) As Condition
         Return New Condition With {.EntityProperty = New FieldProperty With {.Field = manifest.EntityDefinition.FieldIdDict(fieldId), .Operator = op}}
     End Function
 
+    <Fact>
+    Public Sub CreatesOpensSavesTagsFiltersDeletesAndBacksUp()
+        Dim path As String = CreateDatabase($"persons_{Guid.NewGuid():N}.dbx1")
+        Dim controller As DatabaseController = OpenDatabase(path)
+        Dim manifest As EntityManifest = controller.Manifest
+        Assert.Equal("Persons", manifest.Info.Name)
+
+        Dim props = New EntityPropertiesHelper().GetFieldIdEntityPropertyInfoDict(manifest.EntityType)
+        Dim nameProperty As Reflection.PropertyInfo = props(3).PropertyInfo
+        Dim repository As IEntityRepository = Factory.GetEntityRepositoryInstance(manifest, manifest.EntityType)
+        Dim tags As Tag.ITagRepository = Factory.GetTagRepositoryInstance(manifest)
+
+        ' save records, the two oldest tagged
+        Dim vip As New Tag.Tag With {.Name = "VIP"}
+        tags.Save(vip)
+        Assert.True(vip.Id > 0)
+        Dim people As New Dictionary(Of String, DynamicEntityBase)
+        For Each person In {("Anna", 25), ("Bert", 40), ("Alice", 35), ("Carl", 50)}
+            Dim ent As DynamicEntityBase = manifest.GetNewEntity()
+            nameProperty.SetValue(ent, person.Item1)
+            props(4).PropertyInfo.SetValue(ent, person.Item2)
+            If person.Item2 >= 40 Then ent.Tags.Add(vip)
+            repository.Save(ent)
+            Assert.True(ent.GetId() > 0)
+            people.Add(person.Item1, ent)
+        Next
+        Assert.Equal("Alice,Anna,Bert,Carl", Names(repository.GetAll(100), nameProperty))
+        Assert.Equal("VIP", tags.GetByEntity(people("Carl")).Single().Name)
+        Assert.Empty(tags.GetByEntity(people("Anna")))
+
+        ' a filter: name like 'A%' and age > 30
+        Dim tree As IFilterTreeNodeRepository = Factory.GetFilterTreeNodeRepositoryInstance(manifest)
+        Dim filters As IEntityFilterRepository = Factory.GetEntityFilterRepositoryInstance(manifest)
+        Dim andNode As New FilterTreeNode(Domain.Filter.Filter.FilterType.Filter, 0) With {.Name = "A older than 30"}
+        tree.Save(andNode)
+        Dim andFilter As EntityFilter = filters.GetBy(andNode.Id)
+        andFilter.ConditionRoot = New ConditionContainer With {.ConditionsOperator = ConditionContainer.ConditionsOperatorEnum.And}
+        andFilter.ConditionRoot.Conditions.Add(FieldCondition(manifest, 3, New StringFieldLikeOperator With {.Value = "A%"}))
+        andFilter.ConditionRoot.Conditions.Add(FieldCondition(manifest, 4, New IntegerFieldGreaterThanOperator With {.Value = 30}))
+        filters.Save(andFilter)
+        Assert.Equal("Alice", Names(repository.GetBy(andFilter, 100), nameProperty))
+
+        ' a filter: tagged VIP, or (age between 20 and 30 and name in Anna, Zed)
+        Dim orNode As New FilterTreeNode(Domain.Filter.Filter.FilterType.Filter, 0) With {.Name = "VIP or young Anna"}
+        tree.Save(orNode)
+        Dim orFilter As EntityFilter = filters.GetBy(orNode.Id)
+        orFilter.ConditionRoot = New ConditionContainer With {.ConditionsOperator = ConditionContainer.ConditionsOperatorEnum.Or}
+        Dim tagOperator As New TagContainsOneOperator
+        tagOperator.Tags.Add(vip)
+        orFilter.ConditionRoot.Conditions.Add(New Condition With {.EntityProperty = New TagProperty With {.Operator = tagOperator}})
+        Dim young As New ConditionContainer With {.ConditionsOperator = ConditionContainer.ConditionsOperatorEnum.And}
+        young.Conditions.Add(FieldCondition(manifest, 4, New IntegerFieldBetweenOperator With {.ValueLowerLimit = 20, .ValueUpperLimit = 30}))
+        Dim inOperator As New StringFieldInOperator
+        inOperator.Values.Add("Anna")
+        inOperator.Values.Add("Zed")
+        young.Conditions.Add(FieldCondition(manifest, 3, inOperator))
+        orFilter.ConditionRoot.ConditionContainers.Add(young)
+        filters.Save(orFilter)
+        Assert.Equal("Anna,Bert,Carl", Names(repository.GetBy(orFilter, 100), nameProperty))
+
+        ' the saved filter reads back with its containers, operators and values
+        Dim reloaded As EntityFilter = filters.GetBy(orNode.Id)
+        Assert.Equal(ConditionContainer.ConditionsOperatorEnum.Or, reloaded.ConditionRoot.ConditionsOperator)
+        Dim reloadedTag = Assert.IsType(Of TagContainsOneOperator)(reloaded.ConditionRoot.Conditions.Single().EntityProperty.Operator)
+        Assert.Equal(vip.Id, reloadedTag.Tags.Single().Id)
+        Dim reloadedYoung As ConditionContainer = reloaded.ConditionRoot.ConditionContainers.Single()
+        Assert.Equal(ConditionContainer.ConditionsOperatorEnum.And, reloadedYoung.ConditionsOperator)
+        Dim between = Assert.IsType(Of IntegerFieldBetweenOperator)(reloadedYoung.Conditions.First().EntityProperty.Operator)
+        Assert.Equal(20, between.ValueLowerLimit)
+        Assert.Equal(30, between.ValueUpperLimit)
+        Dim reloadedIn = Assert.IsType(Of StringFieldInOperator)(reloadedYoung.Conditions.Last().EntityProperty.Operator)
+        Assert.Equal({"Anna", "Zed"}, reloadedIn.Values.ToArray())
+        Assert.Equal("Anna,Bert,Carl", Names(repository.GetBy(reloaded, 100), nameProperty))
+
+        ' untag and delete
+        people("Bert").Tags.Remove(people("Bert").Tags.Single())
+        repository.Save(people("Bert"))
+        repository.Delete(people("Anna"))
+        Assert.False(repository.Exists(people("Anna").GetId()))
+        Assert.Equal("Alice,Bert,Carl", Names(repository.GetAll(100), nameProperty))
+        Assert.Equal("Carl", Names(repository.GetBy(reloaded, 100), nameProperty))
+
+        ' backup as the Viewer's menu makes it; the copy opens as a database of its own
+        Dim backup As New DatabaseBackup(manifest)
+        BackupDirs.Add(backup.ComputeDatabaseBackupDirectory(DataDirectoryHelper.GetViewerBackupsDir()))
+        Dim backupResult As New ValidationResult
+        controller.BackupDatabase(backup, backupResult)
+        AssertValid(backupResult)
+        Assert.Equal(1, backup.BackupCount(DataDirectoryHelper.GetViewerBackupsDir()))
+        Assert.True(backup.BackupSize(DataDirectoryHelper.GetViewerBackupsDir()) > 0)
+        controller.CloseDatabase(False)
+
+        Dim copyPath As String = Directory.GetFiles(backup.ComputeDatabaseBackupDirectory(DataDirectoryHelper.GetViewerBackupsDir()), "*.dbx1", SearchOption.AllDirectories).Single()
+        Dim copy As EntityManifest = OpenDatabase(copyPath).Manifest
+        Dim copyProps = New EntityPropertiesHelper().GetFieldIdEntityPropertyInfoDict(copy.EntityType)
+        Assert.Equal("Alice,Bert,Carl", Names(Factory.GetEntityRepositoryInstance(copy, copy.EntityType).GetAll(100), copyProps(3).PropertyInfo))
+        Assert.Equal("Carl", Names(Factory.GetEntityRepositoryInstance(copy, copy.EntityType).GetBy(Factory.GetEntityFilterRepositoryInstance(copy).GetBy(orNode.Id), 100), copyProps(3).PropertyInfo))
+    End Sub
+
+    <Fact>
+    Public Sub OlderDatabaseMigratesWhenOpened()
+        ' a scheme version 9 database: the two tables of version 10 missing, the manifest saying 9
+        Dim path As String = CreateDatabase($"old_{Guid.NewGuid():N}.dbx1")
+        Using connection As New SQLiteConnection(New DAL.SQLite.DatabaseConnection(New DAL.SQLite.DatabaseConnectionInfo(path)).ConnectionString)
+            connection.Open()
+            Dim manifest As String
+            Using command As New SQLiteCommand("SELECT Manifest FROM tbl_manifest", connection)
+                manifest = CStr(command.ExecuteScalar())
+            End Using
+            manifest = manifest.Replace("schemeversion=""11""", "schemeversion=""9""")
+            Using command As New SQLiteCommand("DROP TABLE tbl_export_word_field_merge; DROP TABLE tbl_export_email_smtp; UPDATE tbl_manifest SET Manifest=@manifest, Checksum=@checksum;", connection)
+                command.Parameters.AddWithValue("@manifest", manifest)
+                command.Parameters.AddWithValue("@checksum", ChecksumHelper.GetHash(manifest))
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+        SQLiteConnection.ClearAllPools()
+
+        Dim controller As DatabaseController = OpenDatabase(path)
+        Dim migrated As EntityManifest = controller.Manifest
+        BackupDirs.Add(New DatabaseBackup(migrated).ComputeDatabaseBackupDirectory(DataDirectoryHelper.GetMigrationBackupsDir()))
+        Assert.Equal(11, migrated.SchemeVersion)
+        Assert.Equal(3, migrated.MainFormToolbarItems.Count())
+        Assert.Empty(Factory.GetExportWordFieldMergeRepositoryInstance(migrated).GetAll())
+        Assert.Empty(Factory.GetExportEmailSmtpRepositoryInstance(migrated).GetAll())
+        ' the file was backed up before it was migrated
+        Assert.Equal(1, New DatabaseBackup(migrated).BackupCount(DataDirectoryHelper.GetMigrationBackupsDir()))
+    End Sub
+
     ''' <summary>
-    ''' The manifest of one entity as the manifest loader (017) builds it from the entity element,
-    ''' with the record type made by 005.
+    ''' A template of the new-database dialog holding the manifest above.
     ''' </summary>
-    Private Class SmallManifest
-        Implements IManifest
+    Private Class TestTemplate
+        Implements IManifestTemplate
 
-        Private _EntityType As Type
-        Private _EntityCreator As IEntityCreator
+        Public ReadOnly Property Name As String = "Persons" Implements IManifestTemplate.Name
+        Public ReadOnly Property Description As String = "People" Implements IManifestTemplate.Description
+        Public ReadOnly Property Image As System.Drawing.Image Implements IManifestTemplate.Image
+        Public ReadOnly Property Category As String = "Tests" Implements IManifestTemplate.Category
+        Public ReadOnly Property Order As Integer = 1 Implements IManifestTemplate.Order
 
-        Public Sub New(connection As IDatabaseConnection, rawContents As String, schemeVersion As Integer)
-            _DatabaseConnection = connection
-            _ManifestRawContents = rawContents
-            _SchemeVersion = schemeVersion
-            Dim doc As New XmlDocument
-            doc.LoadXml(EntityXml)
-            Dim root As XmlNode = doc.DocumentElement
-            Dim cats As New Dictionary(Of Integer, IFieldCategoryDefinition)
-            Dim category As New FieldCategoryDefinition(root.SelectSingleNode("category"))
-            cats.Add(category.Id, category)
-            Dim listNode As XmlNode = root.SelectSingleNode("list")
-            Dim items = From n As XmlNode In listNode.SelectNodes("item") Select New EnumFieldItem(n)
-            Dim list As New EnumFieldList(listNode, items.ToList())
-            Dim lists As New Dictionary(Of Integer, EnumFieldList) From {{list.Id, list}}
-            Dim fields As New Dictionary(Of String, IBaseFieldDefinition)
-            For Each n As XmlNode In root.SelectSingleNode("fields").ChildNodes
-                Dim f As IBaseFieldDefinition
-                Select Case n.Name
-                    Case "idfielddefinition" : f = New IdFieldDefinition(n, cats)
-                    Case "modifiedfielddefinition" : f = New ModifiedFieldDefinition(n, cats)
-                    Case "stringfielddefinition" : f = New StringFieldDefinition(n, cats)
-                    Case "integerfielddefinition" : f = New IntegerFieldDefinition(n, cats)
-                    Case "datefielddefinition" : f = New DateFieldDefinition(n, cats)
-                    Case Else : f = New EnumFieldDefinition(n, cats, lists)
-                End Select
-                fields.Add(f.Name, f)
-            Next
-            Dim columns As New XmlDocument
-            columns.LoadXml("<defaultcolumns sortcolumnindex=""0"" sortorder=""0"" rowheight=""20""><column order=""1"" fieldid=""3"" width=""150""/></defaultcolumns>")
-            Dim defaultColumns As New EntityListColumnCollectionStatic(columns.DocumentElement, columns.DocumentElement.SelectNodes("*"), fields.Values)
-            _EntityDefinition = New EntityDefinition.EntityDefinition(root, fields.Values.ToList(), cats.Values.ToList(), defaultColumns,
-                                                                     New List(Of EntityAction.IEntityActionDefinition), New List(Of Summary.ISummaryControl))
-            _EnumLists = lists.Values
-            GetNewEntity().Dispose()
-        End Sub
-
-        Public Function GetNewEntity() As DynamicEntityBase Implements IManifest.GetNewEntity
-            If _EntityType Is Nothing Then
-                _EntityType = New EntityLoader(Me).GetEntityType()
-                Dim creatorType As Type = New EntityCreatorLoader(Me, _EntityType).GetEntityCreatorType()
-                _EntityCreator = CType(Activator.CreateInstance(creatorType), IEntityCreator)
-            End If
-            Return _EntityCreator.GetNew()
+        Public Function GetManifestText() As String Implements IManifestTemplate.GetManifestText
+            Return ManifestXml
         End Function
 
-        Public ReadOnly Property EntityDefinition As EntityDefinition.EntityDefinition Implements IManifest.EntityDefinition
-        Public ReadOnly Property ModuleBuilder As ModuleBuilder = New ModuleBuilderHelper().GetModuleBuilder() Implements IManifest.ModuleBuilder
-        Public ReadOnly Property EnumLists As IEnumerable(Of EnumFieldList) Implements IManifest.EnumLists
-        Public ReadOnly Property EntityType As Type Implements IManifest.EntityType
-            Get
-                Return _EntityType
-            End Get
-        End Property
-        Public ReadOnly Property DynamicObjectCache As New Dictionary(Of String, Object) Implements IManifest.DynamicObjectCache
-        Public ReadOnly Property Info As IManifestInfo = New ManifestInfo() Implements IManifest.Info
-        Public ReadOnly Property MaximumEntitiesView As Integer = 10000 Implements IManifest.MaximumEntitiesView
-        Public ReadOnly Property MaximumEntitiesNonView As Integer = 50000 Implements IManifest.MaximumEntitiesNonView
-        Public ReadOnly Property EntityFormType As Type Implements IManifest.EntityFormType
-        Public ReadOnly Property MainFormToolbarItems As IEnumerable(Of IToolbarControlDefinition) = New List(Of IToolbarControlDefinition) Implements IManifest.MainFormToolbarItems
-        Public ReadOnly Property DatabaseConnection As IDatabaseConnection Implements IManifestBase.DatabaseConnection
-        Public ReadOnly Property Id As Guid = Guid.NewGuid() Implements IManifestBase.Id
-        Public ReadOnly Property SchemeVersionRequiredByApp As Integer = 11 Implements IManifestBase.SchemeVersionRequiredByApp
-        Public ReadOnly Property SchemeVersion As Integer Implements IManifestBase.SchemeVersion
-        Public ReadOnly Property ManifestRawContents As String Implements IManifestBase.ManifestRawContents
+        Public Sub PreDatabaseCreation(validationResult As ValidationResult) Implements IManifestTemplate.PreDatabaseCreation
+        End Sub
 
-        Public Sub Validate(validationresult As ValidationResult) Implements IManifest.Validate
-            EntityDefinition.Validate(validationresult)
+        Public Sub PostDatabaseCreation(validationResult As ValidationResult, manifest As IManifest) Implements IManifestTemplate.PostDatabaseCreation
         End Sub
     End Class
 
