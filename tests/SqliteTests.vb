@@ -53,7 +53,8 @@ Public Class SqliteTests
 
     Public Sub New()
         Directory.CreateDirectory(TempDir)
-        DataDirectoryHelper.SetOrIgnore(Path.Combine(TempDir, "Data"))
+        ' The data directory is set once per process and stays; only this test's backups are removed.
+        DataDirectoryHelper.SetOrIgnore(Path.Combine(Path.GetTempPath(), "LanviRioTestsData"))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
