@@ -194,7 +194,7 @@ Public Class FrmEmailAppBrowser
 
     Private Sub FrmTableBrowser_Shown(sender As Object, e As EventArgs) Handles Me.Shown
 
-        ClampSizeWithinCurrentScreen(Me)
+        Me.ClampSizeWithinCurrentScreen()
 
         ' An empty list opens the designer for a new setup at once.
         If LstExports.Items.Count = 0 Then

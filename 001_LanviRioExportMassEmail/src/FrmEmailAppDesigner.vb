@@ -381,7 +381,7 @@ Public Class FrmEmailAppDesigner
 
     Private Sub FrmTabletDesigner_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         'ensure the dialog window is within screen bounds
-        ClampSizeWithinCurrentScreen(Me)
+        Me.ClampSizeWithinCurrentScreen()
     End Sub
 
     ''' <summary>

@@ -148,7 +148,7 @@ Public Class FrmEmailSmtpBrowser
         ' Keyed by Id; two configurations with the same Id make Add throw an ArgumentException.
         Dim items As New Dictionary(Of Integer, ListViewItem)
 
-        For Each Export In emailApps
+        For Each Export As ExportEmailSmtp In emailApps
             Dim lvi = New ListViewItem(Export.Name)
             lvi.SubItems.Add(Export.Description)
             lvi.SubItems.Add(Export.ToEmailAddressField.Name)

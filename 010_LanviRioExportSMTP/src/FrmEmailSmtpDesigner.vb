@@ -478,11 +478,11 @@ Public Class FrmEmailSmtpDesigner
         ' value falls back to To. The reverse handler casts the index straight to the enum, so
         ' that order must match the enum's underlying values.
         Select Case Export.ToMailToType
-            Case ExportEmailSmtp.EmailAddressTypeEnum.EmailTo
+            Case ExportEmailSmtp.EmailAddressTypeEnum.ToEmail
                 CmbToAddressType.SelectedIndex = 0
-            Case ExportEmailSmtp.EmailAddressTypeEnum.EmailCC
+            Case ExportEmailSmtp.EmailAddressTypeEnum.CcEmail
                 CmbToAddressType.SelectedIndex = 1
-            Case ExportEmailSmtp.EmailAddressTypeEnum.EmailBCC
+            Case ExportEmailSmtp.EmailAddressTypeEnum.BccEmail
                 CmbToAddressType.SelectedIndex = 2
             Case Else
                 CmbToAddressType.SelectedIndex = 0
@@ -585,7 +585,7 @@ Public Class FrmEmailSmtpDesigner
         LstSupportedFields.Items.Add(New ListViewItem(My.Resources.LangResource.CurrentDateTimeBrackets)).SubItems.Add("{{CurrentDateTime}}")
 
         ''Dynamic content:
-        For Each fieldDefinition In Manifest.EntityDefinition.Fields
+        For Each fieldDefinition As FieldDefinition.IBaseFieldDefinition In Manifest.EntityDefinition.Fields
             Dim lsi As New ListViewItem(fieldDefinition.Name)
 
             lsi.SubItems.Add(EntityToSmtpEmailLoader.FormatPlaceholder(fieldDefinition.Id))

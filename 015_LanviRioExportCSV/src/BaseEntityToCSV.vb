@@ -189,7 +189,7 @@ Public MustInherit Class BaseEntityToCsv
         End If
     End Sub
 
-    Public Sub AppendTime(sb As StringBuilder, value As Date)
+    Public Sub AppendTime(sb As StringBuilder, value As TimeOnly)
         If value = Nothing Then
             FormatAndAppend(sb, Nothing)
         Else

@@ -1,0 +1,140 @@
+Imports System.Reflection
+Imports System.Reflection.Emit
+Imports System.Text
+Imports LanviRio.Common.Exceptions
+Imports LanviRio.Common.Helpers
+Imports LanviRio.Domain.Entity
+Imports LanviRio.Domain.ExportCsv
+Imports LanviRio.Domain.FieldAttribute
+Imports LanviRio.Domain.FieldDefinition
+Imports LanviRio.Domain.FieldDefinition.EntityPropertiesHelper
+Imports LanviRio.Domain.Manifest
+
+''' <summary>
+''' Builds, per record type and column set, a subclass of BaseEntityToCsv (of the shape
+''' TestEntityToCsv shows) whose InsertHeader writes one header per column and whose InsertRow is
+''' emitted as IL that reads the record's properties directly, in the columns' order.
+''' </summary>
+Public Class EntityToCsvLoader
+
+    Public ReadOnly Property Manifest As IManifest
+    Public ReadOnly Property EntityType As Type
+    Public ReadOnly Property Table As ExportCsvEntityTable
+
+    Public Sub New(manifest As IManifest, entityType As Type, table As ExportCsvEntityTable)
+        _Manifest = manifest
+        _EntityType = entityType
+        _Table = table
+    End Sub
+
+    ''' <summary>
+    ''' The type name, which is also the cache key, holds the entity type, the ordered field ids
+    ''' and the header texts, so a changed table gets a type of its own.
+    ''' </summary>
+    Public Function GetEntityToCsvType() As Type
+        Dim columns = (From x In Table.Columns Order By x.Order).ToList()
+        Dim headers As List(Of String) = columns.Select(Function(c) If(String.IsNullOrWhiteSpace(c.CustomHeaderText), c.Field.Name, c.CustomHeaderText)).ToList()
+        Dim key As String = String.Format("{0}_{1}_{2}_EntityToCsv", EntityType.Name,
+                                          String.Join(".", columns.Select(Function(c) CStr(c.Field.Id))),
+                                          String.Join("|", headers).GetHashCode().ToString("X8"))
+
+        If Manifest.DynamicObjectCache.ContainsKey(key) Then
+            Return DirectCast(Manifest.DynamicObjectCache(key), Type)
+        End If
+        Dim objType As Type = GetEntityToCsvTypeWork(key, columns, headers)
+        Manifest.DynamicObjectCache(key) = objType
+        Return objType
+    End Function
+
+    Private Function GetEntityToCsvTypeWork(tbName As String, columns As IList(Of ExportCsvEntityTableColumn), headers As IList(Of String)) As Type
+        Dim baseType As Type = GetType(BaseEntityToCsv)
+        Dim params = {GetType(IManifest), GetType(IEnumerable(Of DynamicEntityBase)), GetType(ExportCsvEntityTable), GetType(String)}
+        Dim baseCtor = baseType.GetConstructor(BindingFlags.Instance Or BindingFlags.Public, Nothing, params, Nothing)
+
+        Dim tb As TypeBuilder = Manifest.ModuleBuilder.DefineType(tbName, TypeAttributes.Public, baseType)
+
+        Dim ctor As ConstructorBuilder = tb.DefineConstructor(MethodAttributes.Public, CallingConventions.Standard, params)
+        Dim cHelper As New ConstructorHelper
+        cHelper.EmitMyBaseNewCtor(ctor.GetILGenerator, params, baseCtor)
+
+        Dim fields As Dictionary(Of Integer, EntityPropertyInfo) = New EntityPropertiesHelper().GetFieldIdEntityPropertyInfoDict(EntityType)
+        Dim appendString As MethodInfo = baseType.GetMethod("AppendString")
+
+        ' InsertHeader(sb): AppendString(sb, "<header>") per column
+        Dim baseHeader As MethodInfo = baseType.GetMethod("InsertHeader")
+        Dim headerBuilder As MethodBuilder = tb.DefineMethod("InsertHeader", MethodAttributes.Public Or MethodAttributes.Virtual,
+                                                             baseHeader.ReturnType, MethodHelper.GetMethodParameters(baseHeader).ToArray)
+        Dim headerIL As ILGenerator = headerBuilder.GetILGenerator()
+        For i As Integer = 0 To columns.Count - 1
+            If Not fields.ContainsKey(columns(i).Field.Id) Then Continue For
+            headerIL.Emit(OpCodes.Ldarg_0)
+            headerIL.Emit(OpCodes.Ldarg_1)
+            headerIL.Emit(OpCodes.Ldstr, headers(i))
+            headerIL.Emit(OpCodes.Call, appendString)
+        Next
+        headerIL.Emit(OpCodes.Ret)
+        tb.DefineMethodOverride(headerBuilder, baseHeader)
+
+        ' InsertRow(sb, ent): AppendX(sb, ent.Field_n) per column
+        Dim baseRow As MethodInfo = baseType.GetMethod("InsertRow")
+        Dim rowBuilder As MethodBuilder = tb.DefineMethod("InsertRow", MethodAttributes.Public Or MethodAttributes.Virtual,
+                                                          baseRow.ReturnType, MethodHelper.GetMethodParameters(baseRow).ToArray)
+        Dim rowIL As ILGenerator = rowBuilder.GetILGenerator()
+        For Each col As ExportCsvEntityTableColumn In columns
+            If Not fields.ContainsKey(col.Field.Id) Then Continue For
+            Dim propInfo As EntityPropertyInfo = fields(col.Field.Id)
+            Dim att As BaseFieldAttribute = propInfo.PropertyInfo.GetCustomAttribute(Of BaseFieldAttribute)
+            rowIL.Emit(OpCodes.Ldarg_0)
+            rowIL.Emit(OpCodes.Ldarg_1)
+            rowIL.Emit(OpCodes.Ldarg_2)
+            rowIL.Emit(OpCodes.Castclass, EntityType)
+            rowIL.Emit(OpCodes.Callvirt, propInfo.PropertyInfo.GetMethod)
+            rowIL.Emit(OpCodes.Call, baseType.GetMethod(SwitchGetAppendMethodName(att.GetType)))
+        Next
+        rowIL.Emit(OpCodes.Ret)
+        tb.DefineMethodOverride(rowBuilder, baseRow)
+
+        Return tb.CreateType()
+    End Function
+
+    ''' <summary>
+    ''' Maps an attribute type to the BaseEntityToCsv method that writes its value.
+    ''' </summary>
+    Public Shared Function SwitchGetAppendMethodName(attType As Type) As String
+        Select Case attType
+            Case GetType(IdFieldAttribute)
+                Return "AppendInteger"
+            Case GetType(ModifiedFieldAttribute)
+                Return "AppendDateTime"
+            Case GetType(StringFieldAttribute)
+                Return "AppendString"
+            Case GetType(IntegerFieldAttribute)
+                Return "AppendInteger"
+            Case GetType(DoubleFieldAttribute)
+                Return "AppendDouble"
+            Case GetType(DateFieldAttribute)
+                Return "AppendDate"
+            Case GetType(TimeFieldAttribute)
+                Return "AppendTime"
+            Case GetType(ColorFieldAttribute)
+                Return "AppendColor"
+            Case GetType(BooleanFieldAttribute)
+                Return "AppendBoolean"
+            Case GetType(PictureFieldAttribute)
+                Return "AppendPicture"
+            Case GetType(EnumFieldAttribute)
+                Return "AppendEnum"
+            Case GetType(TextFieldAttribute)
+                Return "AppendString"
+            Case GetType(AgeFieldAttribute)
+                Return "AppendInteger"
+            Case GetType(ConcatFieldAttribute)
+                Return "AppendString"
+            Case GetType(AnniversaryFieldAttribute)
+                Return "AppendDate"
+            Case Else
+                Throw New SelectCaseNotImplementedException(String.Format("Type '{0}' is not implemented", attType.Name))
+        End Select
+    End Function
+
+End Class
