@@ -56,7 +56,7 @@ Public MustInherit Class BaseEntityToPrintEntityReport
         AddColumns()
 
         ' With no visible columns, no rows are added, but the event below is still raised.
-        If DataGrid.Columns.GetColumnCount(DataGridViewElementStates.Visible) > 0 Then
+        If DataGrid.Columns.Cast(Of DataGridViewColumn).Any(Function(c) c.Visible) Then
             ' The sorted sequence, not Entities, decides the printed row order.
             Dim sortedEntities As IEnumerable(Of DynamicEntityBase) = DynamicEntitySorter.SortOrDefault(Manifest.EntityType, Entities, Report.SortField, Report.SortOrder)
 

@@ -208,7 +208,7 @@ Public Class DataGridViewPrint
             ValidationResult.Rules.Add(New ValidationRuleFailed(My.Resources.LangResource.Printing, My.Resources.LangResource.NoRowsPresent))
             e.Cancel = True
             Exit Sub
-        ElseIf Columns.GetColumnCount(DataGridViewElementStates.Visible) <= 0 Then
+        ElseIf Not Columns.Cast(Of DataGridViewColumn).Any(Function(c) c.Visible) Then
             ValidationResult.Rules.Add(New ValidationRuleFailed(My.Resources.LangResource.Printing, My.Resources.LangResource.NoColumnsPresent))
             e.Cancel = True
             Exit Sub
