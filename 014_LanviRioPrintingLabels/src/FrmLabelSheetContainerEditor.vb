@@ -2,6 +2,7 @@ Imports LanviRio.Common
 Imports LanviRio.Printing.Common
 Imports LanviRio.Domain
 Imports LanviRio.Domain.PrintEntityLabelsheet
+Imports PrintEntityLabelsheet = LanviRio.Domain.PrintEntityLabelsheet
 Imports LanviRio.UI.Components
 Imports LanviRio.Printing.Labels.Library.IO
 Imports LanviRio.Printing.Common.Scaling
@@ -24,7 +25,7 @@ Public Class FrmLabelSheetContainerEditor
 
 #Region "Fields"
 
-    Private ReadOnly FormHelp As New Common.FormHelpHelper(Me, Common.FormHelpHelper.ApplicationId.LabelEditorLabelSheetContainer)
+    Private ReadOnly FormHelp As New LanviRio.Common.FormHelpHelper(Me, LanviRio.Common.FormHelpHelper.ApplicationId.LabelEditorLabelSheetContainer)
 
     ''' <summary>
     ''' Untouched copy of the designer title, used as the format string in FormatFormText; keeping
@@ -39,11 +40,11 @@ Public Class FrmLabelSheetContainerEditor
 
         'Controls
         'Changing the font before InitializeComponent() has no effect other wise, so this should stay here.
-        Me.Font = Common.Helpers.FontSizePercentageHelper.AdjustFont(Me.Font)
+        Me.Font = LanviRio.Common.Helpers.FontSizePercentageHelper.AdjustFont(Me.Font)
         InitializeComponent()
 
         'Special coloring for darkmode
-        If Common.Theme.ThemeHelper.IsDarkMode Then
+        If LanviRio.Common.Theme.ThemeHelper.IsDarkMode Then
             Me.LstLabelSheets.GridLines = False 'Disable gridlines, they mess up the coloring
         End If
 
@@ -52,15 +53,15 @@ Public Class FrmLabelSheetContainerEditor
         ' The tool strip and its hosted combo boxes are adjusted one by one after
         ' InitializeComponent, each through the same percentage helper used for the form font
         ' above.
-        Me.TlbMain.Font = Common.Helpers.FontSizePercentageHelper.AdjustFont(Me.TlbMain.Font)
-        Me.TlbMainPreviewZoom.Font = Common.Helpers.FontSizePercentageHelper.AdjustFont(Me.TlbMainPreviewZoom.Font)
-        Me.TlbMainPreviewPrinter.Font = Common.Helpers.FontSizePercentageHelper.AdjustFont(Me.TlbMainPreviewPrinter.Font)
-        Me.TlbMainPreviewPaper.Font = Common.Helpers.FontSizePercentageHelper.AdjustFont(Me.TlbMainPreviewPaper.Font)
+        Me.TlbMain.Font = LanviRio.Common.Helpers.FontSizePercentageHelper.AdjustFont(Me.TlbMain.Font)
+        Me.TlbMainPreviewZoom.Font = LanviRio.Common.Helpers.FontSizePercentageHelper.AdjustFont(Me.TlbMainPreviewZoom.Font)
+        Me.TlbMainPreviewPrinter.Font = LanviRio.Common.Helpers.FontSizePercentageHelper.AdjustFont(Me.TlbMainPreviewPrinter.Font)
+        Me.TlbMainPreviewPaper.Font = LanviRio.Common.Helpers.FontSizePercentageHelper.AdjustFont(Me.TlbMainPreviewPaper.Font)
 
         ' Tool strip and status strip images are scaled using the form's Graphics created above.
-        Common.Helpers.ImageScalingHelper.ScaleToolStrip(Me.TlbMain, graphics)
-        Common.Helpers.ImageScalingHelper.ScaleToolStrip(Me.TlbLabelSheets, graphics)
-        Common.Helpers.ImageScalingHelper.ScaleStatusStrip(Me.StaMain, graphics)
+        LanviRio.Common.Helpers.ImageScalingHelper.ScaleToolStrip(Me.TlbMain, graphics)
+        LanviRio.Common.Helpers.ImageScalingHelper.ScaleToolStrip(Me.TlbLabelSheets, graphics)
+        LanviRio.Common.Helpers.ImageScalingHelper.ScaleStatusStrip(Me.StaMain, graphics)
 
         'Apply newline placements.
         Me.TlbMain.ApplyNewlines()
@@ -140,7 +141,7 @@ Public Class FrmLabelSheetContainerEditor
     Private Sub NewLabelSheetContainer() Handles TlbMainNew.Click
         If LabelSheetContainer IsNot Nothing Then
             If LabelSheetContainer.IsDirty And LanviRio.Settings.Viewer.Local.KeyValueSettings.Instance.MainForm.ShowDirtyDataConfirmation Then
-                Dim result As DialogResult = Common.Helpers.MessageBoxHelper.ShowMessageboxDirtyData(True)
+                Dim result As DialogResult = LanviRio.Common.Helpers.MessageBoxHelper.ShowMessageboxDirtyData(True)
                 ' AndAlso binds tighter than OrElse, so this reads Cancel, or Yes with a failed
                 ' save; a failed save aborts, and No falls through and discards the changes.
                 If result = DialogResult.Cancel OrElse result = DialogResult.Yes AndAlso SaveLabelSheetContainer() = False Then Exit Sub
@@ -440,7 +441,7 @@ Public Class FrmLabelSheetContainerEditor
     Private Sub FrmLabelSheetEditor_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         'Check if dirty
         If LabelSheetContainer.IsDirty And LanviRio.Settings.Viewer.Local.KeyValueSettings.Instance.MainForm.ShowDirtyDataConfirmation Then
-            Dim formClosingHelper As New Common.Helpers.FormClosingHelper(Me)
+            Dim formClosingHelper As New LanviRio.Common.Helpers.FormClosingHelper(Me)
             AddHandler formClosingHelper.SaveChanges, Sub()
                                                           ' A failed save tells the helper to cancel closing,
                                                           ' so unsaved work is not lost.
@@ -456,7 +457,7 @@ Public Class FrmLabelSheetContainerEditor
         Dim dirLabelsheetContainer As String = LabelBrowser.GetLabelsheetTemplatesDirectory
         ' Nothing happens if the templates directory does not exist.
         If System.IO.Directory.Exists(dirLabelsheetContainer) Then
-            Call New Common.Extern.ProcessStartHelper(False, Nothing, dirLabelsheetContainer).Start()
+            Call New LanviRio.Common.Extern.ProcessStartHelper(False, Nothing, dirLabelsheetContainer).Start()
         End If
     End Sub
 

@@ -15,7 +15,7 @@ Imports LanviRio.Printing.Labels.Library.PrintDocuments
 ''' </summary>
 Public Class FrmLabelSheetEditor
 
-    Private ReadOnly FormHelp As New Common.FormHelpHelper(Me, Common.FormHelpHelper.ApplicationId.DpLabels)
+    Private ReadOnly FormHelp As New LanviRio.Common.FormHelpHelper(Me, LanviRio.Common.FormHelpHelper.ApplicationId.DpLabels)
 
 
     Private WithEvents DocLabel As New LabelDocument
@@ -32,7 +32,7 @@ Public Class FrmLabelSheetEditor
     Public Sub New(labelSheetSource As ILabelSheet)
 
         'Fonts vergroessern
-        Me.Font = Common.Helpers.FontSizePercentageHelper.AdjustFont(Me.Font)
+        Me.Font = LanviRio.Common.Helpers.FontSizePercentageHelper.AdjustFont(Me.Font)
 
 
         ' Der Aufruf ist für den Designer erforderlich.
@@ -41,14 +41,14 @@ Public Class FrmLabelSheetEditor
         Dim g As Graphics
         g = Me.CreateGraphics()
 
-        TlbMain.Font = Common.Helpers.FontSizePercentageHelper.AdjustFont(TlbMain.Font)
-        TlbMainPreviewZoom.Font = Common.Helpers.FontSizePercentageHelper.AdjustFont(TlbMainPreviewZoom.Font)
-        TlbMainPreviewPrinter.Font = Common.Helpers.FontSizePercentageHelper.AdjustFont(TlbMainPreviewPrinter.Font)
-        TlbMainPreviewPaper.Font = Common.Helpers.FontSizePercentageHelper.AdjustFont(TlbMainPreviewPaper.Font)
+        TlbMain.Font = LanviRio.Common.Helpers.FontSizePercentageHelper.AdjustFont(TlbMain.Font)
+        TlbMainPreviewZoom.Font = LanviRio.Common.Helpers.FontSizePercentageHelper.AdjustFont(TlbMainPreviewZoom.Font)
+        TlbMainPreviewPrinter.Font = LanviRio.Common.Helpers.FontSizePercentageHelper.AdjustFont(TlbMainPreviewPrinter.Font)
+        TlbMainPreviewPaper.Font = LanviRio.Common.Helpers.FontSizePercentageHelper.AdjustFont(TlbMainPreviewPaper.Font)
 
 
-        Common.Helpers.ImageScalingHelper.ScaleToolStrip(TlbMain, g)
-        Common.Helpers.ImageScalingHelper.ScaleStatusStrip(StaMain, g)
+        LanviRio.Common.Helpers.ImageScalingHelper.ScaleToolStrip(TlbMain, g)
+        LanviRio.Common.Helpers.ImageScalingHelper.ScaleStatusStrip(StaMain, g)
 
 
         TlbMain.ApplyNewlines()
@@ -217,7 +217,7 @@ Public Class FrmLabelSheetEditor
             Exit Sub
         End If
 
-        Dim _FormClosingHelper As New Common.Helpers.FormClosingHelper(Me)
+        Dim _FormClosingHelper As New LanviRio.Common.Helpers.FormClosingHelper(Me)
 
         ' Saving means accepting the edited sheet: marking it clean and returning OK to the
         ' caller.
@@ -278,16 +278,16 @@ Public Class FrmLabelSheetEditor
     Private Sub HotKeys(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
 
         'Save
-        If e.Shift And Common.Extensions.ControlOnly(e) And e.KeyCode = Keys.S Then 'save
+        If e.Shift And LanviRio.Common.Extensions.ControlOnly(e) And e.KeyCode = Keys.S Then 'save
             TlbAccept_Click(sender, e)
             Me.Close()
-        ElseIf Common.Extensions.ControlOnly(e) And e.KeyCode = Keys.N Then 'new
+        ElseIf LanviRio.Common.Extensions.ControlOnly(e) And e.KeyCode = Keys.N Then 'new
             TlbNew_Click(sender, e)
-        ElseIf Common.Extensions.ControlOnly(e) And e.KeyCode = Keys.O Then
+        ElseIf LanviRio.Common.Extensions.ControlOnly(e) And e.KeyCode = Keys.O Then
             TlbBrowse_Click(sender, e)
-        ElseIf Common.Extensions.ControlOnly(e) And e.KeyCode = Keys.P Then  'printpreview
+        ElseIf LanviRio.Common.Extensions.ControlOnly(e) And e.KeyCode = Keys.P Then  'printpreview
             PrintPreview(TlbMainPrint, New EventArgs)
-        ElseIf Common.Extensions.AltOnly(e) And e.KeyCode = Keys.P Then 'reload preview
+        ElseIf LanviRio.Common.Extensions.AltOnly(e) And e.KeyCode = Keys.P Then 'reload preview
             LoadLabelSheetPreview()
         ElseIf e.KeyCode = Keys.F5 Then 'refresh
             TlbRefresh_Click(sender, e)

@@ -21,7 +21,7 @@ Public Class LabelBrowser
     ''' Return the Data Directory for Label Sheet Templates
     ''' </summary>
     Public Shared Function GetLabelsheetTemplatesDirectory() As String
-        Return System.IO.Path.Combine(Common.Helpers.DataDirectoryHelper.DataDirectory, LABEL_FOLDER)
+        Return System.IO.Path.Combine(LanviRio.Common.Helpers.DataDirectoryHelper.DataDirectory, LABEL_FOLDER)
     End Function
 
     ''' <summary>

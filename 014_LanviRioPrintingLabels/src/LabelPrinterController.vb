@@ -33,10 +33,10 @@ Public Class LabelPrinterController
                     prt.PrinterSettings = pS
                     Return UI.Components.Printing.TryPrint(prt)
                 Else
-                    MessageBox.Show(String.Format(Common.Language.My.Resources.LangResource.PrinterWasFoundOnThisComputer0CouldNotFindPaperWithinThePrinter1CheckPreConfiguredPrinterSettingsInLabelsheet, entityLbl.PrinterName, entityLbl.PaperName), Common.Language.My.Resources.LangResource.Message, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    MessageBox.Show(String.Format(LanviRio.Common.Language.My.Resources.LangResource.PrinterWasFoundOnThisComputer0CouldNotFindPaperWithinThePrinter1CheckPreConfiguredPrinterSettingsInLabelsheet, entityLbl.PrinterName, entityLbl.PaperName), LanviRio.Common.Language.My.Resources.LangResource.Message, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             Else
-                MessageBox.Show(String.Format(Common.Language.My.Resources.LangResource.CouldNotFindPrinterOnThisComputer0CheckPreConfiguredPrinterSettingsInLabelsheet, entityLbl.PrinterName), Common.Language.My.Resources.LangResource.Message, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                MessageBox.Show(String.Format(LanviRio.Common.Language.My.Resources.LangResource.CouldNotFindPrinterOnThisComputer0CheckPreConfiguredPrinterSettingsInLabelsheet, entityLbl.PrinterName), LanviRio.Common.Language.My.Resources.LangResource.Message, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
         End If
 

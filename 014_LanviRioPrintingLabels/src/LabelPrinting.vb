@@ -6,13 +6,13 @@ Public Class LabelPrinting
     Implements Printing.Interfaces.IPrintDynamicEntities
     Public ReadOnly Property Category As String Implements Printing.Interfaces.IPrintDynamicEntities.Category
         Get
-            Return Common.Language.My.Resources.LangResource.Reporting
+            Return LanviRio.Common.Language.My.Resources.LangResource.Reporting
         End Get
     End Property
 
     Public ReadOnly Property Description As String Implements Printing.Interfaces.IPrintDynamicEntities.Description
         Get
-            Return Common.Language.My.Resources.LangResource.PrintMultipleEntitiesOnLabelSheets
+            Return LanviRio.Common.Language.My.Resources.LangResource.PrintMultipleEntitiesOnLabelSheets
         End Get
     End Property
 
@@ -24,7 +24,7 @@ Public Class LabelPrinting
 
     Public ReadOnly Property Name As String Implements Printing.Interfaces.IPrintDynamicEntities.Name
         Get
-            Return Common.Language.My.Resources.LangResource.LabelSheet
+            Return LanviRio.Common.Language.My.Resources.LangResource.LabelSheet
         End Get
     End Property
 
@@ -42,7 +42,7 @@ Public Class LabelPrinting
             Try
                 IO.Directory.CreateDirectory(directory)
             Catch ex As Exception
-                MessageBox.Show(Common.Language.My.Resources.LangResource.UnableToCreateDirectoryForCustomLabelsheetTemplates & Environment.NewLine & directory & Environment.NewLine & Environment.NewLine & ex.Message, Common.Language.My.Resources.LangResource._Error, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(LanviRio.Common.Language.My.Resources.LangResource.UnableToCreateDirectoryForCustomLabelsheetTemplates & Environment.NewLine & directory & Environment.NewLine & Environment.NewLine & ex.Message, LanviRio.Common.Language.My.Resources.LangResource._Error, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
         ' Loading must finish before entsProvider.Entities is read, because both the preset path
@@ -61,7 +61,7 @@ Public Class LabelPrinting
                 FrmEntityLabelSheetBrowser.PrintEntityLabelSheet(manifest, entsProvider.Entities, preset, False)
                 Return
             Else
-                MessageBox.Show(String.Format(Common.Language.My.Resources.LangResource.CouldNotFindEntitylabelsheetWithId0, presetId), Common.Language.My.Resources.LangResource.EntitylabelsheetNotFound, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(String.Format(LanviRio.Common.Language.My.Resources.LangResource.CouldNotFindEntitylabelsheetWithId0, presetId), LanviRio.Common.Language.My.Resources.LangResource.EntitylabelsheetNotFound, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
         End If
         ' The Using block disposes the browser form after its modal dialog closes.

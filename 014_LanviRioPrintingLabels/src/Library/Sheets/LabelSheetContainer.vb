@@ -43,10 +43,10 @@ Public Class LabelSheetContainer
     End Sub
 
     ''' <summary>
-    ''' This is wired to the collection's EndInit and ListChanged events, so any change to the sheet
-    ''' list marks the container dirty.
+    ''' This is wired to the collection's CollectionChanged and ItemPropertyChanged events, so any
+    ''' change to the sheet list or to a sheet marks the container dirty.
     ''' </summary>
-    Public Overrides Sub MarkDirty() Handles _LabelSheets.EndInit, _LabelSheets.ListChanged
+    Public Overrides Sub MarkDirty() Handles _LabelSheets.CollectionChanged, _LabelSheets.ItemPropertyChanged
         MyBase.MarkDirty()
 
     End Sub
