@@ -133,6 +133,15 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to No e-mail address supplied for {0}.
+        '''</summary>
+        Friend ReadOnly Property NoEmailAddressSuppliedFor0() As String
+            Get
+                Return ResourceManager.GetString("NoEmailAddressSuppliedFor0", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to No entities provided. Export will be aborted.
         '''</summary>
         Friend ReadOnly Property NoEntitiesProvidedExportWillBeAborted() As String
@@ -160,11 +169,29 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to Started the e-mail application for {0} addresses.
+        '''</summary>
+        Friend ReadOnly Property StartedEmailApplicationFor0Addresses() As String
+            Get
+                Return ResourceManager.GetString("StartedEmailApplicationFor0Addresses", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to The e-mail application is no longer present in the database.
         '''</summary>
         Friend ReadOnly Property TheEmailApplicationIsNoLongerPresentInTheDatabase() As String
             Get
                 Return ResourceManager.GetString("TheEmailApplicationIsNoLongerPresentInTheDatabase", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Unable to start the e-mail application.
+        '''</summary>
+        Friend ReadOnly Property UnableToStartEmailApplication() As String
+            Get
+                Return ResourceManager.GetString("UnableToStartEmailApplication", resourceCulture)
             End Get
         End Property
         

@@ -61,6 +61,24 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to Could not find table with id {0}.
+        '''</summary>
+        Friend ReadOnly Property CouldNotFindTableWithId0() As String
+            Get
+                Return ResourceManager.GetString("CouldNotFindTableWithId0", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to CSV file.
+        '''</summary>
+        Friend ReadOnly Property CsvFile() As String
+            Get
+                Return ResourceManager.GetString("CsvFile", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to Error when trying to delete existing CSV file.
         '''</summary>
         Friend ReadOnly Property ErrorWhenTryingToDeleteExistingCSVFile() As String
@@ -75,6 +93,33 @@ Namespace My.Resources
         Friend ReadOnly Property ErrorWhenTryingToSaveCSVFileToDisk() As String
             Get
                 Return ResourceManager.GetString("ErrorWhenTryingToSaveCSVFileToDisk", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Export multiple entities to one CSV file.
+        '''</summary>
+        Friend ReadOnly Property ExportMultipleEntitiesToOneCsvFile() As String
+            Get
+                Return ResourceManager.GetString("ExportMultipleEntitiesToOneCsvFile", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Report not found.
+        '''</summary>
+        Friend ReadOnly Property ReportNotFound() As String
+            Get
+                Return ResourceManager.GetString("ReportNotFound", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Spreadsheet.
+        '''</summary>
+        Friend ReadOnly Property Spreadsheet() As String
+            Get
+                Return ResourceManager.GetString("Spreadsheet", resourceCulture)
             End Get
         End Property
         
