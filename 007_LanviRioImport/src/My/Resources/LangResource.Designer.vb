@@ -61,6 +61,15 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to Import data.
+        '''</summary>
+        Friend ReadOnly Property ImportData() As String
+            Get
+                Return ResourceManager.GetString("ImportData", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to The primary key column of the imported data is mapped to no field; every row is imported as a new entity.
         '''</summary>
         Friend ReadOnly Property ImportPKMessage1() As String
@@ -102,6 +111,15 @@ Namespace My.Resources
         Friend ReadOnly Property Validating() As String
             Get
                 Return ResourceManager.GetString("Validating", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to View data.
+        '''</summary>
+        Friend ReadOnly Property ViewData() As String
+            Get
+                Return ResourceManager.GetString("ViewData", resourceCulture)
             End Get
         End Property
         
