@@ -52,6 +52,24 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to Adressen Programma Pro 7.
+        '''</summary>
+        Friend ReadOnly Property APPro7Import() As String
+            Get
+                Return ResourceManager.GetString("APPro7Import", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to APPro7 import error.
+        '''</summary>
+        Friend ReadOnly Property APPro7ImportError() As String
+            Get
+                Return ResourceManager.GetString("APPro7ImportError", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to APPro7 addresses.
         '''</summary>
         Friend ReadOnly Property Appro7Addresses() As String
@@ -93,6 +111,24 @@ Namespace My.Resources
         Friend ReadOnly Property Appro7Pictures() As String
             Get
                 Return ResourceManager.GetString("Appro7Pictures", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Database.
+        '''</summary>
+        Friend ReadOnly Property Database() As String
+            Get
+                Return ResourceManager.GetString("Database", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Import data from an Adressen Programma Pro 7 address book (.agg).
+        '''</summary>
+        Friend ReadOnly Property ImportDataFromAnAPPro7Database() As String
+            Get
+                Return ResourceManager.GetString("ImportDataFromAnAPPro7Database", resourceCulture)
             End Get
         End Property
     End Module
