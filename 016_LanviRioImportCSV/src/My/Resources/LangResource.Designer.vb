@@ -52,6 +52,60 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to CSV file.
+        '''</summary>
+        Friend ReadOnly Property CSVFileImport() As String
+            Get
+                Return ResourceManager.GetString("CSVFileImport", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Column {0}.
+        '''</summary>
+        Friend ReadOnly Property Column0() As String
+            Get
+                Return ResourceManager.GetString("Column0", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to CSV import.
+        '''</summary>
+        Friend ReadOnly Property CsvImport() As String
+            Get
+                Return ResourceManager.GetString("CsvImport", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Error when reading the file: {0}.
+        '''</summary>
+        Friend ReadOnly Property ErrorWhenReadingFile0() As String
+            Get
+                Return ResourceManager.GetString("ErrorWhenReadingFile0", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to File.
+        '''</summary>
+        Friend ReadOnly Property File() As String
+            Get
+                Return ResourceManager.GetString("File", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Import data from a CSV file (values separated by a delimiter).
+        '''</summary>
+        Friend ReadOnly Property ImportDataFromACSVFile() As String
+            Get
+                Return ResourceManager.GetString("ImportDataFromACSVFile", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to No delimiter specified.
         '''</summary>
         Friend ReadOnly Property NoDelimiterSpecified() As String
@@ -66,6 +120,15 @@ Namespace My.Resources
         Friend ReadOnly Property NoPathSelected() As String
             Get
                 Return ResourceManager.GetString("NoPathSelected", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Successfully read {0} rows from file {1}.
+        '''</summary>
+        Friend ReadOnly Property SuccesfullyRead0RowsFromFile1() As String
+            Get
+                Return ResourceManager.GetString("SuccesfullyRead0RowsFromFile1", resourceCulture)
             End Get
         End Property
         
