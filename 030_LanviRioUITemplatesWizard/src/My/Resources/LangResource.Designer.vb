@@ -52,6 +52,33 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to &lt; Back.
+        '''</summary>
+        Friend ReadOnly Property Back() As String
+            Get
+                Return ResourceManager.GetString("Back", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Cancel.
+        '''</summary>
+        Friend ReadOnly Property Cancel() As String
+            Get
+                Return ResourceManager.GetString("Cancel", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Enter at least one field.
+        '''</summary>
+        Friend ReadOnly Property EnterAtLeastOneField() As String
+            Get
+                Return ResourceManager.GetString("EnterAtLeastOneField", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to Field name already present in list field names must be unique.
         '''</summary>
         Friend ReadOnly Property FieldNameAlreadyPresentInListFieldNamesMustBeUnique() As String
@@ -66,6 +93,15 @@ Namespace My.Resources
         Friend ReadOnly Property FieldNameCannotBeEmpty() As String
             Get
                 Return ResourceManager.GetString("FieldNameCannotBeEmpty", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Finish.
+        '''</summary>
+        Friend ReadOnly Property Finish() As String
+            Get
+                Return ResourceManager.GetString("Finish", resourceCulture)
             End Get
         End Property
         
@@ -97,6 +133,15 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to Next &gt;.
+        '''</summary>
+        Friend ReadOnly Property [Next]() As String
+            Get
+                Return ResourceManager.GetString("Next", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to Successfully added dummy data.
         '''</summary>
         Friend ReadOnly Property SuccesfullyAddedDummyData() As String
@@ -111,6 +156,15 @@ Namespace My.Resources
         Friend ReadOnly Property UnableToAddDummyData() As String
             Get
                 Return ResourceManager.GetString("UnableToAddDummyData", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Validation of the new database.
+        '''</summary>
+        Friend ReadOnly Property ValidationOfTheNewDatabase() As String
+            Get
+                Return ResourceManager.GetString("ValidationOfTheNewDatabase", resourceCulture)
             End Get
         End Property
         
@@ -138,6 +192,60 @@ Namespace My.Resources
         Friend ReadOnly Property WizardStarted() As String
             Get
                 Return ResourceManager.GetString("WizardStarted", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Configure the fields.
+        '''</summary>
+        Friend ReadOnly Property WizardStepConfigureFields() As String
+            Get
+                Return ResourceManager.GetString("WizardStepConfigureFields", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Default columns.
+        '''</summary>
+        Friend ReadOnly Property WizardStepDefaultColumns() As String
+            Get
+                Return ResourceManager.GetString("WizardStepDefaultColumns", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Name the entity.
+        '''</summary>
+        Friend ReadOnly Property WizardStepEntity() As String
+            Get
+                Return ResourceManager.GetString("WizardStepEntity", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Enumerations.
+        '''</summary>
+        Friend ReadOnly Property WizardStepEnumerations() As String
+            Get
+                Return ResourceManager.GetString("WizardStepEnumerations", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Enter the fields.
+        '''</summary>
+        Friend ReadOnly Property WizardStepFields() As String
+            Get
+                Return ResourceManager.GetString("WizardStepFields", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Summary.
+        '''</summary>
+        Friend ReadOnly Property WizardStepSummary() As String
+            Get
+                Return ResourceManager.GetString("WizardStepSummary", resourceCulture)
             End Get
         End Property
         
