@@ -96,7 +96,7 @@ Public Class SqliteTests
     End Function
 
     Private Shared Sub AssertValid(result As ValidationResult)
-        Dim failed = result.Rules.Where(Function(r) TypeOf r Is ValidationRuleFailed).Select(Function(r) r.ToString())
+        Dim failed = result.Rules.Where(Function(r) TypeOf r Is ValidationRuleFailed).Select(Function(r) r.MessageLocalized & If(CType(r, ValidationRuleFailed).InnerException IsNot Nothing, ": " & CType(r, ValidationRuleFailed).InnerException.Message, ""))
         Assert.True(result.Valid, String.Join(Environment.NewLine, failed))
     End Sub
 
