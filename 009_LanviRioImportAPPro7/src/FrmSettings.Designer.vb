@@ -91,7 +91,7 @@ Partial Class FrmSettings
         '
         resources.ApplyResources(Me.TxtPath, "TxtPath")
         Me.TxtPath.BrowseFilter = "*.agg|*.agg"
-        Me.TxtPath.BrowseMethod = LanviRio.UI.Components.PathBox.BrowseMethodEnum.OpenFile
+        Me.TxtPath.BrowseMethod = LanviRio.UI.Components.PathBox.BrowseMethodEnum.BrowseFile
         Me.TxtPath.EnableManualInput = False
         Me.TxtPath.InitialDirectory = Nothing
         Me.TxtPath.Name = "TxtPath"

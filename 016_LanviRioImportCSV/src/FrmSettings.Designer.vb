@@ -145,7 +145,7 @@ Partial Class FrmSettings
         ' 
         resources.ApplyResources(TxtPath, "TxtPath")
         TxtPath.BrowseFilter = "*.CSV|*.CSV"
-        TxtPath.BrowseMethod = UI.Components.PathBox.BrowseMethodEnum.LoadFile
+        TxtPath.BrowseMethod = UI.Components.PathBox.BrowseMethodEnum.BrowseFile
         TxtPath.EnableManualInput = True
         TxtPath.InitialDirectory = Nothing
         TxtPath.Name = "TxtPath"

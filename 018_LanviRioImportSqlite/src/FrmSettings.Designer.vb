@@ -91,7 +91,7 @@ Partial Class FrmSettings
         ' 
         resources.ApplyResources(TxtPath, "TxtPath")
         TxtPath.BrowseFilter = "*.*|*.*"
-        TxtPath.BrowseMethod = UI.Components.PathBox.BrowseMethodEnum.OpenFile
+        TxtPath.BrowseMethod = UI.Components.PathBox.BrowseMethodEnum.BrowseFile
         TxtPath.EnableManualInput = False
         TxtPath.InitialDirectory = Nothing
         TxtPath.Name = "TxtPath"

@@ -23,7 +23,7 @@ Public Class SqliteImport
         End Get
     End Property
 
-    Public ReadOnly Property Category As String
+    Public ReadOnly Property Category As String Implements Interfaces.IImportBase.Category
         Get
             Return LangResource.Database
         End Get
@@ -42,7 +42,7 @@ Public Class SqliteImport
             ' Nothing means the user cancelled the settings dialog or loading produced no table,
             ' so no import screen opens.
             If dt IsNot Nothing Then
-                Using frm As New UI.Components.FrmImport(manifest, dt, importer.Info)
+                Using frm As New FrmImport(manifest, dt, importer.Info.Path)
                     frm.ShowDialog()
                 End Using
                 ' The rows are cleared once the import screen closes, and the Using block then
