@@ -30,13 +30,13 @@ Public Class PluginTests
             Dim manifest = controller.Manifest
 
             Using factory As New ExportFactory(manifest)
-                AssertPlugins(factory.GetPlugins(), "LanviRio.Export.MassEmail.MassMailExport", "LanviRio.Export.SMTP.SmtpExport", "LanviRio.Export.Excel.ExcelExport", "LanviRio.Export.Word.FieldMergeExport")
+                AssertPlugins(factory.GetPlugins(), "LanviRio.Export.MassEmail.MassMailExport", "LanviRio.Export.SMTP.SmtpExport", "LanviRio.Export.CSV.CsvExport", "LanviRio.Export.Excel.ExcelExport", "LanviRio.Export.Word.FieldMergeExport")
             End Using
             Using factory As New PrintFactory(manifest)
                 AssertPlugins(factory.GetPlugins(), "LanviRio.Printing.Summary.SummaryPrinting", "LanviRio.Printing.Labels.LabelPrinting", "LanviRio.Printing.Reporting.ReportPrinting")
             End Using
             Using factory As New ImportFactory(manifest)
-                AssertPlugins(factory.GetPlugins(), "LanviRio.Import.Sqlite.SqliteImport")
+                AssertPlugins(factory.GetPlugins(), "LanviRio.Import.CSV.CsvImport", "LanviRio.Import.Sqlite.SqliteImport", "LanviRio.Import.APPro7.APPro7Import")
             End Using
 
             ' A toolbar button keeps the plug-in's type name and looks it up in a new factory.
