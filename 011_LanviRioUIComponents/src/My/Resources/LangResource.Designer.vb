@@ -259,7 +259,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to My database without spaces.
+        '''  Looks up a localized string similar to MyDatabase.
         '''</summary>
         Friend ReadOnly Property MyDatabaseWithoutSpaces() As String
             Get
