@@ -99,6 +99,7 @@ Public Class PathBox
         BrowseFile = 1
         BrowseFolder = 2
         SaveFile = 3
+        BetterFolderBrowser = 4
     End Enum
 
 #End Region
@@ -132,7 +133,7 @@ Public Class PathBox
         Dim selectedFilePath As String
         If BrowseMethod = BrowseMethodEnum.BrowseFile Then
             selectedFilePath = BrowseFilePath()
-        ElseIf BrowseMethod = BrowseMethodEnum.BrowseFolder Then
+        ElseIf BrowseMethod = BrowseMethodEnum.BrowseFolder OrElse BrowseMethod = BrowseMethodEnum.BetterFolderBrowser Then
             selectedFilePath = BrowseFolderPath()
         Else
             selectedFilePath = SaveFilePath()

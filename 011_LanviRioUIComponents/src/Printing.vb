@@ -13,6 +13,8 @@ Public Class Printing
         Dim result As ValidationResult = New ValidationResult
 
         Try
+            ' Mono's printer Graphics misplace text; there each page is printed as an image of the page.
+            If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso TypeOf p.PrintController IsNot Common.Helpers.RasterPrintController Then p.PrintController = New Common.Helpers.RasterPrintController(p.PrintController)
             p.Print()
             Return True
         Catch ex As Exception
