@@ -28,7 +28,14 @@ class Handler(socketserver.StreamRequestHandler):
                 continue
             verb = cmd[:4].upper()
             if verb == "EHLO":
-                self.reply("250-localhost"); self.reply("250 8BITMIME")
+                self.reply("250-localhost"); self.reply("250-AUTH PLAIN LOGIN"); self.reply("250 8BITMIME")
+            elif verb == "AUTH":
+                # Any credentials pass; PLAIN may carry them on the same line, LOGIN asks for both.
+                args = cmd.split()[1:]
+                prompts = ["VXNlcm5hbWU6", "UGFzc3dvcmQ6"] if args[:1] == ["LOGIN"] else ([] if len(args) > 1 else [""])
+                for prompt in prompts:
+                    self.reply("334 " + prompt); self.rfile.readline()
+                self.reply("235 OK")
             elif verb == "DATA":
                 data = []; self.reply("354 go ahead")
             elif verb == "QUIT":
