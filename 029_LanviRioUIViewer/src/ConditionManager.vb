@@ -206,9 +206,9 @@ Public Class ConditionManager
     End Function
 
     Private Function SortByConditionContainer(ByVal cc As ConditionContainer) As Integer
-        If cc.ConditionsOperator = ConditionContainer.ConditionsOperatorEnum.OrOperator Then
+        If cc.ConditionsOperator = ConditionContainer.ConditionsOperatorEnum.Or Then
             Return 2
-        ElseIf cc.ConditionsOperator = ConditionContainer.ConditionsOperatorEnum.AndOperator Then
+        ElseIf cc.ConditionsOperator = ConditionContainer.ConditionsOperatorEnum.And Then
             Return 1
         Else
             Return 0
@@ -337,11 +337,11 @@ Public Class ConditionManager
         Dim itemIdxAnd = TlbMainOperator.Items.Add("AND")
         Dim itemIdxOr = TlbMainOperator.Items.Add("OR")
 
-        conditionOperatorItemIdxDict.Add(ConditionContainer.ConditionsOperatorEnum.AndOperator, itemIdxAnd)
-        conditionOperatorItemIdxDict.Add(ConditionContainer.ConditionsOperatorEnum.OrOperator, itemIdxOr)
+        conditionOperatorItemIdxDict.Add(ConditionContainer.ConditionsOperatorEnum.And, itemIdxAnd)
+        conditionOperatorItemIdxDict.Add(ConditionContainer.ConditionsOperatorEnum.Or, itemIdxOr)
 
-        itemIdxConditionOperatorDict.Add(itemIdxAnd, ConditionContainer.ConditionsOperatorEnum.AndOperator)
-        itemIdxConditionOperatorDict.Add(itemIdxOr, ConditionContainer.ConditionsOperatorEnum.OrOperator)
+        itemIdxConditionOperatorDict.Add(itemIdxAnd, ConditionContainer.ConditionsOperatorEnum.And)
+        itemIdxConditionOperatorDict.Add(itemIdxOr, ConditionContainer.ConditionsOperatorEnum.Or)
 
     End Sub
 

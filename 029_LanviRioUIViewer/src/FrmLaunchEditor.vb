@@ -149,10 +149,11 @@ Public Class FrmLaunchEditor
         commandlineParams = My.Application.CommandLineParameters
 
         ' Create internal launcher and launch editor
-        Dim launcher As New Editor.InternalLauncher
+        ' TODO(viewer): back in once 023 (the Editor) compiles and 029 references it.
+        'Dim launcher As New Editor.InternalLauncher
         ' ManifestPath is passed as it stands, including Nothing, together with the viewer's
         ' command-line settings.
-        launcher.LaunchEditor(ManifestPath, commandlineParams.DataDirectory, commandlineParams.SingleDirectory, commandlineParams.Debug)
+        'launcher.LaunchEditor(ManifestPath, commandlineParams.DataDirectory, commandlineParams.SingleDirectory, commandlineParams.Debug)
     End Sub
 
 #End Region

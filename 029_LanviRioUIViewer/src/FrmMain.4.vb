@@ -508,6 +508,17 @@ Partial Public Class FrmMain
         End If
     End Sub
 
+    ''' <summary>
+    ''' Queued by OpenDatabase for a database opened during construction whose result is not
+    ''' valid (or when Shift was held): once the form is shown, the results dialog it could not
+    ''' show then is shown for that path.
+    ''' </summary>
+    Private Sub DatabaseState_CheckForMigration(path As String)
+        Using validationResultsForm = New FrmValidationResults(Me.DatabaseState.ValidationResult, path, My.Resources.LangResource.ReadManifestFromDatabaseResults)
+            validationResultsForm.ShowDialog()
+        End Using
+    End Sub
+
     Private Sub DatabaseState_ShowNewDatabaseTemplateDialog(sender As Object, e As NewDatabaseTemplateEventArgs) Handles DatabaseState.ShowNewDatabaseTemplateDialog
         ' The type, template and info are copied back even when the user cancels, so callers must
         ' check Cancel first. The shortcut choice is kept in a field for use after the database

@@ -69,7 +69,7 @@ Public Class FrmQuickSearch
     Private Sub InitializeFilter()
         Filter.Name = TxtSearchFor.Text
         Filter.Columns = Manifest.EntityDefinition.GetNewDefaultEntityColumnCollection
-        Filter.ConditionRoot.ConditionsOperator = Conditions.ConditionContainer.ConditionsOperatorEnum.Or
+        Filter.ConditionRoot.ConditionsOperator = ConditionContainer.ConditionsOperatorEnum.Or
 
         If Not String.IsNullOrEmpty(TxtSearchFor.Text) Then
 
@@ -216,7 +216,7 @@ Public Class FrmQuickSearch
     Private Sub FrmSearch_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         ' The text box gets focus after the form is on screen, because focusing it earlier in the
         ' constructor would have no effect.
-        ClampSizeWithinCurrentScreen(Me)
+        Me.ClampSizeWithinCurrentScreen()
         TxtSearchFor.Focus()
         ' The text is pre-filled with two wildcards, and the caret is placed between them, so
         ' typed text becomes "%term%", which text fields match anywhere within their value.

@@ -98,7 +98,7 @@ Public Class PanFilters
 	End Sub
 
 	Private Sub TreFilters_AfterFilterTreeNodeAdded(ByVal sender As Object, ByVal e As FilterTreeNodeEventArgs) Handles TreFilters.AfterFilterTreeNodeAdded
-		If e.Node.Type = FilterTreeNodeType.EntityFilter Then
+		If e.Node.Type = Domain.Filter.Filter.FilterType.Filter Then
 			' The filter is reloaded from the repository by the node's Id before it is shown,
 			' so the document gets the stored filter; new folders open nothing.
 			Dim filter As Domain.Filter.EntityFilter = DAL.Factory.GetEntityFilterRepositoryInstance(Me.Manifest).GetBy(CType(e.Node, Domain.Entity.StaticEntityBase).Id)
@@ -107,7 +107,7 @@ Public Class PanFilters
 	End Sub
 
 	Private Sub TreFilters_AfterFilterTreeNodeRename(ByVal sender As Object, ByVal e As FilterTreeNodeEventArgs) Handles TreFilters.AfterFilterTreeNodeRename
-		If e.Node.Type = FilterTreeNodeType.EntityFilter Then
+		If e.Node.Type = Domain.Filter.Filter.FilterType.Filter Then
 			' Same reload as for an added node, so an open document picks up the new name.
 			Dim filter As Domain.Filter.EntityFilter = DAL.Factory.GetEntityFilterRepositoryInstance(Me.Manifest).GetBy(CType(e.Node, Domain.Entity.StaticEntityBase).Id)
 			Me.DocumentPanelManager.RefreshFilter(filter)

@@ -16,6 +16,13 @@ Public Class PanSummary
     Private Const CACHE_UI_ENTITY_SUMMARY_CONTROL As String = "UI_EntitySummaryControl"
 
     ''' <summary>
+    ''' Whether the pane's caption offers the auto-hide (pin) button. DockPanelSuite 3.1.1's
+    ''' DockContent has no such member; the theme in use (stubs/DockPanelTheme) draws captions
+    ''' with a close button only, so False is what the pane shows.
+    ''' </summary>
+    Public Property AutoHideButtonVisible As Boolean = True
+
+    ''' <summary>
     ''' Init PanSummary
     ''' </summary>
     Public Sub New(ByVal manifest As IManifest)
