@@ -8,7 +8,7 @@ Imports System.Reflection
 ''' CntActionArgumentsList in column 1, bound to the given action object and the manifest editor.
 ''' </summary>
 Public Class ActionArgumentDynamicEditor
-    Inherits Settings.DynamicEditor.BaseDynamicEditor
+    Inherits BaseDynamicEditor
 
     Private cntArguments As CntActionArgumentsList
 

@@ -5,7 +5,7 @@ Imports LanviRio.UI.Editor.Attributes
 ''' its label and description.
 ''' </summary>
 Public Class ActionArgumentDynamicEditorAttribute
-    Inherits Settings.DynamicEditor.BaseDynamicEditorAttribute
+    Inherits BaseDynamicEditorAttribute
 
     Sub New(ByVal className As String, ByVal propertyName As String)
         MyBase.New(className, propertyName)

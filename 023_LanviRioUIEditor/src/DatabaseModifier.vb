@@ -152,7 +152,7 @@ Public Class DatabaseModifier
             ' fills placeholder 0 of the All0 text with the plural entity name, e.g. "Persons".
             If filter.ConditionRoot.ConditionContainers.Count = 0 And filter.ConditionRoot.Conditions.Count = 0 Then
                 'blank database
-                filter.Columns = EntityDefinition.GetNewDefaultEntityColumnCollection(Me.ModifiedManifestMutable.EntityDefinition)
+                filter.Columns = Domain.EntityDefinition.EntityDefinition.GetNewDefaultEntityColumnCollection(Me.ModifiedManifestMutable.EntityDefinition)
                 filter.Name = String.Format(My.Resources.LangResource.All0, Me.ModifiedManifestMutable.EntityDefinition.NamePlural)
                 repFilter.Save(filter)
                 validationResult.Rules.Add(New ValidationRuleSucces(My.Resources.LangResource.Saving, My.Resources.LangResource.BlankDatabaseDetectedUpdatedNameAndColumnsOfInitialFilter))

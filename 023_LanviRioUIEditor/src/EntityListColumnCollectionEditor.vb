@@ -122,7 +122,7 @@ Public Class EntityListColumnCollectionEditor
         End Set
     End Property
 
-    Public Sub Validate(validationresult As ValidationResult)
+    Public Sub Validate(validationresult As ValidationResult) Implements IEntityListColumnCollectionStaticData.Validate
         ' Passes this editor, through its static-data interface, to the shared column-set
         ' rules, which add any problems to validationresult.
         EntityListColumnCollectionStatic.Validate(Me, validationresult)

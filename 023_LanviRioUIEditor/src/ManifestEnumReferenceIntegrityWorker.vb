@@ -26,7 +26,7 @@ Public Class ManifestEnumReferenceIntegrityWorker
 		Dim enumFieldListEnumerable = ManifestEditor.EnumFieldLists
 
 		Dim allEnumFieldEditorDefinitions = ManifestEditor.EntityDefinition.Fields.ToList()
-		For Each fieldDefinition In allEnumFieldEditorDefinitions
+		For Each fieldDefinition As Domain.FieldDefinition.IBaseFieldDefinition In allEnumFieldEditorDefinitions
 			If (TypeOf (fieldDefinition) Is EnumFieldDefinitionEditor) Then
 				Dim enumFieldDefinition = CType(fieldDefinition, EnumFieldDefinitionEditor)
 				If (not enumFieldListEnumerable.Contains(enumFieldDefinition.EnumList)) Then

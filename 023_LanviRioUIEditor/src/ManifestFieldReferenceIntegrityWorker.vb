@@ -85,7 +85,7 @@ Public Class ManifestFieldReferenceIntegrityWorker
         ' too.
         Dim removeSummaryControl As New List(Of ISummaryControlEditor)
         For Each summaryForm In ManifestEditor.EntityDefinition.SummaryControlsMutable
-            For Each tab In summaryForm.SummaryTabListMutable.ToArray
+            For Each tab As IBaseSummaryTabEditor In summaryForm.SummaryTabListMutable.ToArray
                 ' Category tabs are checked against the category snapshot, and picture and text
                 ' tabs against the field snapshot. Other tab kinds are never removed.
                 If TypeOf tab Is FieldCategorySummaryTabEditor Then

@@ -82,7 +82,7 @@ Public Class ManifestWriter
         ' Lists are written sorted by Id, and their items sorted by Key. The output therefore
         ' does not depend on the order the editor holds them in: lists with ids 3 and 1 come
         ' out as 1 then 3.
-        For Each editor In Manifest.EnumFieldListsMutable.OrderBy(Function(x) x.Id)
+        For Each editor As EnumFieldListEditor In Manifest.EnumFieldListsMutable.OrderBy(Function(x) x.Id)
 
             Dim enumFieldListElement As XmlElement = xmlDoc.CreateElement("list")
             enumFieldListElement.SetAttribute("Id".ToLower, editor.Id.ToString)

@@ -27,7 +27,7 @@ Public Class PathDynamicEditor
         txt.Dock = DockStyle.Fill
         txt.Margin = New System.Windows.Forms.Padding(2, 4, 2, 5)
         ' Browsing opens a folder chooser rather than a file chooser.
-        txt.BrowseMethod = LanviRio.UI.Components.PathBox.BrowseMethodEnum.SelectFolder
+        txt.BrowseMethod = LanviRio.UI.Components.PathBox.BrowseMethodEnum.BrowseFolder
         tbl.Controls.Add(lbl, 0, rowIndex)
         tbl.Controls.Add(Me.txt, 1, rowIndex)
         AddControlDescription(Me.txt, easeAtt.ClassName, easeAtt.PropertyName)

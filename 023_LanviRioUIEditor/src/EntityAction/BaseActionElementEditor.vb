@@ -36,7 +36,7 @@ Public Class BaseActionElementEditor
   End Sub
 
 
-  Public Property Order() As Integer Implements IBaseActionElement.Order
+  Public Property Order() As Integer Implements IBaseActionElement.Order, IBaseActionElementEditor.Order
     Get
       Return _order
     End Get

@@ -144,7 +144,7 @@ Public Class EntityDefinitionEditor
 	End Property
 	Private _DisplayNameField As IBaseFieldDefinition
 
-   Public ReadOnly Property DisplayNameFieldId As Integer
+   Public ReadOnly Property DisplayNameFieldId As Integer Implements IEntityDefinitionData.DisplayNameFieldId
       Get
          If Me.DisplayNameField Is Nothing Then
             ' Nothing in an Integer function gives 0, so a missing display field and a field whose
@@ -259,7 +259,7 @@ Public Class EntityDefinitionEditor
 #End Region
 
 #Region "Methods"
-	Public Sub Validate(validationresult As Common.ValidationResult)
+	Public Sub Validate(validationresult As Common.ValidationResult) Implements IEntityDefinitionData.Validate
 		' Checks entity-level rules first, then each converted category, field, action and summary
 		' control, and the default columns last; every check writes into the same validation
 		' result.

@@ -15,7 +15,7 @@ Namespace FieldDefinition
 #Region "Custom Property"
         Private _defaultValue As Date
         <EditorOrder(10)>
-        <DefaultDateDynamicEditorAttribute("DateFieldDefinitionEditor", "DefaultValue")>
+        <DateDynamicEditorAttribute("DateFieldDefinitionEditor", "DefaultValue")>
         Public Property DefaultValue As Date Implements IDateFieldDefinition.DefaultValue
             Get
                 Return Me._defaultValue

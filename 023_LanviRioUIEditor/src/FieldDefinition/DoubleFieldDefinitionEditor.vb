@@ -15,11 +15,11 @@ Namespace FieldDefinition
 #Region "Custom Property"
         Private _defaultValue As Double
         ''' <summary>
-        ''' The attribute gets Double.MaxValue and Double.MinValue. Double.MinValue is the most
+        ''' The attribute gets Double.MinValue and Double.MaxValue. Double.MinValue is the most
         ''' negative finite Double (about -1.8E308), not the smallest positive one.
         ''' </summary>
         <EditorOrder(10)>
-        <DoubleDynamicEditorAttribute("DoubleFieldDefinitionEditor", "DefaultValue", Double.MaxValue, Double.MinValue)>
+        <DoubleDynamicEditorAttribute("DoubleFieldDefinitionEditor", "DefaultValue", Double.MinValue, Double.MaxValue)>
         Public Property DefaultValue As Double Implements IDoubleFieldDefinition.DefaultValue
             Get
                 Return Me._defaultValue
@@ -35,7 +35,7 @@ Namespace FieldDefinition
 
         Private _min As Double
         <EditorOrder(20)>
-        <DoubleDynamicEditorAttribute("DoubleFieldDefinitionEditor", "Min", Double.MaxValue, Double.MinValue)>
+        <DoubleDynamicEditorAttribute("DoubleFieldDefinitionEditor", "Min", Double.MinValue, Double.MaxValue)>
         Public Property Min As Double Implements IDoubleFieldDefinition.Min
             Get
                 Return Me._min
@@ -50,7 +50,7 @@ Namespace FieldDefinition
 
         Private _max As Double
         <EditorOrder(30)>
-        <DoubleDynamicEditorAttribute("DoubleFieldDefinitionEditor", "Max", Double.MaxValue, Double.MinValue)>
+        <DoubleDynamicEditorAttribute("DoubleFieldDefinitionEditor", "Max", Double.MinValue, Double.MaxValue)>
         Public Property Max As Double Implements IDoubleFieldDefinition.Max
             Get
                 Return Me._max

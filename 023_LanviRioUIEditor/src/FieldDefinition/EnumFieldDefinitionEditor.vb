@@ -18,10 +18,10 @@ Namespace FieldDefinition
         ''' </summary>
         Private _defaultValue As Integer
         ''' <summary>
-        ''' Editor order 20 places this after EnumList (10), even though it is declared first.
+        ''' Editor order 20 places this after EnumList (10), even though it is declared first; its
+        ''' drop-down is the second one of EnumList's editor.
         ''' </summary>
         <EditorOrder(20)>
-        <EnumValueDynamicEditorAttribute("EnumFieldDefinitionEditor", "DefaultValueKey")>
         Public Property DefaultValueKey As Integer Implements IEnumFieldDefinition.DefaultValueKey
             Get
                 Return Me._defaultValue
@@ -54,7 +54,7 @@ Namespace FieldDefinition
 
         Private _enumList As IEnumFieldList
         <EditorOrder(10)>
-        <EnumListDynamicEditorAttribute("EnumFieldDefinitionEditor", "EnumList")>
+        <EnumListDynamicEditorAttribute("EnumFieldDefinitionEditor", "EnumList", "DefaultValueKey")>
         Public Property EnumList As IEnumFieldList Implements IEnumFieldDefinition.EnumList
             Get
                 Return Me._enumList

@@ -15,11 +15,11 @@ Namespace FieldDefinition
 #Region "Custom Property"
         Private _defaultValue As Integer
         ''' <summary>
-        ''' The attribute gets the full Int32 range, larger end first. DefaultValue, Min and Max all
+        ''' The attribute gets the full Int32 range, minimum first. DefaultValue, Min and Max all
         ''' use the same range.
         ''' </summary>
         <EditorOrder(10)>
-        <IntegerDynamicEditorAttribute("IntegerFieldDefinitionEditor", "DefaultValue", Integer.MaxValue, Integer.MinValue)>
+        <IntegerDynamicEditorAttribute("IntegerFieldDefinitionEditor", "DefaultValue", Integer.MinValue, Integer.MaxValue)>
         Public Property DefaultValue As Integer Implements IIntegerFieldDefinition.DefaultValue
             Get
                 Return Me._defaultValue
@@ -36,7 +36,7 @@ Namespace FieldDefinition
 
         Private _min As Integer
         <EditorOrder(20)>
-        <IntegerDynamicEditorAttribute("IntegerFieldDefinitionEditor", "Min", Integer.MaxValue, Integer.MinValue)>
+        <IntegerDynamicEditorAttribute("IntegerFieldDefinitionEditor", "Min", Integer.MinValue, Integer.MaxValue)>
         Public Property Min As Integer Implements IIntegerFieldDefinition.Min
             Get
                 Return Me._min
@@ -51,7 +51,7 @@ Namespace FieldDefinition
 
         Private _max As Integer
         <EditorOrder(30)>
-        <IntegerDynamicEditorAttribute("IntegerFieldDefinitionEditor", "Max", Integer.MaxValue, Integer.MinValue)>
+        <IntegerDynamicEditorAttribute("IntegerFieldDefinitionEditor", "Max", Integer.MinValue, Integer.MaxValue)>
         Public Property Max As Integer Implements IIntegerFieldDefinition.Max
             Get
                 Return Me._max

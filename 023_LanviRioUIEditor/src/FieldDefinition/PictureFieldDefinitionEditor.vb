@@ -18,7 +18,7 @@ Namespace FieldDefinition
         ''' Editor orders 10, 20 and 30 put AutoResize first, then width, then height.
         ''' </summary>
         <EditorOrder(10)>
-        <CheckboxDynamicEditor("PictureFieldDefinitionEditor", "AutoResize")>
+        <BooleanDynamicEditorAttribute("PictureFieldDefinitionEditor", "AutoResize")>
         Public Property AutoResize As Boolean Implements IPictureFieldDefinition.AutoResize
             Get
                 Return Me._autoResize
@@ -32,11 +32,11 @@ Namespace FieldDefinition
 
         Private _maximumWidth As Integer
         ''' <summary>
-        ''' The attribute receives 10000 and -10000, larger end first, as in the other numeric
+        ''' The attribute receives -10000 and 10000, minimum first, as in the other numeric
         ''' attributes.
         ''' </summary>
         <EditorOrder(20)>
-        <IntegerDynamicEditorAttribute("PictureFieldDefinitionEditor", "MaximumWidth", 10000, -10000)>
+        <IntegerDynamicEditorAttribute("PictureFieldDefinitionEditor", "MaximumWidth", -10000, 10000)>
         Public Property MaximumWidth As Integer Implements IPictureFieldDefinition.MaximumWidth
             Get
                 Return Me._maximumWidth
@@ -55,7 +55,7 @@ Namespace FieldDefinition
         ''' Height mirrors MaximumWidth, including the attribute's 10000 and -10000 bounds.
         ''' </summary>
         <EditorOrder(30)>
-        <IntegerDynamicEditorAttribute("PictureFieldDefinitionEditor", "MaximumHeight", 10000, -10000)>
+        <IntegerDynamicEditorAttribute("PictureFieldDefinitionEditor", "MaximumHeight", -10000, 10000)>
         Public Property MaximumHeight As Integer Implements IPictureFieldDefinition.MaximumHeight
             Get
                 Return Me._maximumHeight

@@ -15,11 +15,11 @@ Namespace FieldDefinition
 #Region "Custom Property"
         Private _defaultText As String
         ''' <summary>
-        ''' The textbox attribute gets 100 and False. The 100 matches the MaxLenght that the
+        ''' The textbox attribute gets 100, False and height 0. The 100 matches the MaxLenght that the
         ''' parameterless constructor sets.
         ''' </summary>
         <EditorOrder(10)>
-        <TextboxDynamicEditorAttribute("StringFieldDefinitionEditor", "DefaultText", 100, False)>
+        <TextboxDynamicEditorAttribute("StringFieldDefinitionEditor", "DefaultText", 100, False, 0)>
         Public Property DefaultText As String Implements IStringFieldDefinition.DefaultText
             Get
                 Return Me._defaultText
@@ -38,7 +38,7 @@ Namespace FieldDefinition
         ''' Unlike the number types, this attribute's lower end is 0 rather than Integer.MinValue.
         ''' </summary>
         <EditorOrder(20)>
-        <IntegerDynamicEditorAttribute("StringFieldDefinitionEditor", "MaxLenght", Integer.MaxValue, 0)>
+        <IntegerDynamicEditorAttribute("StringFieldDefinitionEditor", "MaxLenght", 0, Integer.MaxValue)>
         Public Property MaxLenght As Integer Implements IStringFieldDefinition.MaxLenght
             Get
                 Return Me._maxLenght

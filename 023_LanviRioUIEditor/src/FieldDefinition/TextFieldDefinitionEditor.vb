@@ -35,10 +35,10 @@ Namespace FieldDefinition
 
         Private _editorHeight As Integer
         ''' <summary>
-        ''' The attribute range is 2000 to 10, larger end first.
+        ''' The attribute range is 10 to 2000, minimum first.
         ''' </summary>
         <EditorOrder(20)>
-        <IntegerDynamicEditorAttribute("TextFieldDefinitionEditor", "EditorHeight", 2000, 10)>
+        <IntegerDynamicEditorAttribute("TextFieldDefinitionEditor", "EditorHeight", 10, 2000)>
         Public Property EditorHeight As Integer Implements ITextFieldDefinition.EditorHeight
             Get
                 Return Me._editorHeight

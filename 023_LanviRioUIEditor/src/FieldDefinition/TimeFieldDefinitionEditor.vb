@@ -15,7 +15,7 @@ Namespace FieldDefinition
 #Region "Custom Property"
         Private _defaultValue As TimeOnly
         <EditorOrder(10)>
-        <DefaultTimeDynamicEditorAttribute("TimeFieldDefinitionEditor", "DefaultValue")>
+        <TimeDynamicEditorAttribute("TimeFieldDefinitionEditor", "DefaultValue")>
         Public Property DefaultValue As TimeOnly Implements ITimeFieldDefinition.DefaultValue
             Get
                 Return Me._defaultValue

@@ -24,7 +24,6 @@ Namespace My
             Me.EnableVisualStyles = True
             Me.SaveMySettingsOnExit = True
             Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
-            Me.HighDpiMode = Windows.Forms.HighDpiMode.PerMonitorV2
         End Sub
         
         Public WithEvents LocalSettingsManager As XmlSettingsController
@@ -52,25 +51,25 @@ Namespace My
             LoadLocalSettings()
         End Sub
         
-        Private Sub MyApplication_ApplyApplicationDefaults(sender As Object, e As ApplyApplicationDefaultsEventArgs) Handles Me.ApplyApplicationDefaults
-            IntializeApplication()
+        Private Sub MyApplication_ApplyApplicationDefaults()
             Select Case KeyValueSettings.Instance.MainForm.ColorScheme
                 Case DarkModeOption.Dark
-                    ActivateDarkTheme(e)
+                    ActivateDarkTheme()
                 Case DarkModeOption.FollowWindows
-                    If Windows.Forms.Application.SystemColorMode = SystemColorMode.Dark Then
-                        ActivateDarkTheme(e)
+                    If Object.Equals(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Themes\Personalize", "AppsUseLightTheme", 1), 0) Then
+                        ActivateDarkTheme()
                     End If
                 Case DarkModeOption.Normal
             End Select
         End Sub
 
-        Private Sub ActivateDarkTheme(e As ApplyApplicationDefaultsEventArgs)
-            e.ColorMode = SystemColorMode.Dark
+        Private Sub ActivateDarkTheme()
             ThemeHelper.IsDarkMode = True
         End Sub
         
         Private Sub MyApplication_Startup(sender As Object, e As StartupEventArgs) Handles Me.Startup
+            IntializeApplication()
+            MyApplication_ApplyApplicationDefaults()
             If KeyValueSettings.Instance.MainForm.AppLanguage <> [String].Empty Then
                 Dim availableLanguages As IEnumerable(Of Globalization.CultureInfo) = LanguageHelper.GetAllAvailableLanguages()
                 Try

@@ -124,7 +124,7 @@ Namespace Toolbar
         Protected Function StripFullName(ByVal str As String) As String
             If str.Contains("|") Then
                 'Only display the name, not the full name
-                Return str.Split("|", StringSplitOptions.None).First.Trim
+                Return str.Split({"|"}, StringSplitOptions.None).First.Trim
             Else
                 Return str
             End If

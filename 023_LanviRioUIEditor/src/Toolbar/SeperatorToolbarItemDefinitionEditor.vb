@@ -118,7 +118,7 @@ Public Class SeperatorToolbarItemDefinitionEditor
 	''' <summary>
 	''' Passes this item to SeperatorToolbarItemDefinition's shared rules.
 	''' </summary>
-	Public Sub Validate(validationresult As ValidationResult) Implements IValidatable.Validate
+	Public Sub Validate(validationresult As ValidationResult) Implements IBaseToolbarItemDefinition.Validate
 		SeperatorToolbarItemDefinition.Validate(Me, validationresult)
 	End Sub
 

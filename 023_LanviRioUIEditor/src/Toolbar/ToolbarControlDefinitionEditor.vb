@@ -23,6 +23,21 @@ Namespace Toolbar
             MyBase.New()
         End Sub
 
+        ''' <summary>
+        ''' Copies the toolbar's values and wraps each of its items in its editor; actionList lets an
+        ''' action item point at the editor of its action. MarkClean leaves the copy unchanged.
+        ''' </summary>
+        Sub New(ByVal ref As IToolbarControlDefinition, ByVal actionList As EntityCollection(Of EntityAction.IEntityActionDefinitionEditor))
+            MyBase.New()
+            _id = ref.Id
+            _order = ref.Order
+            _name = ref.Name
+            For Each item As IBaseToolbarItemDefinition In ref.ToolbarItemList
+                _toolbarItemListMutable.Add(MutableToolbarItemDefinitonFactory.SwitchGetMutable(item.GetType, item, actionList))
+            Next
+            MarkClean()
+        End Sub
+
         Private WithEvents _toolbarItemListMutable As EntityCollection(Of IBaseToolbarItemDefinitionEditor) = New EntityCollection(Of IBaseToolbarItemDefinitionEditor)
         Private _id As Integer
         Private _order As Integer
