@@ -132,7 +132,7 @@ Public MustInherit Class BaseEntityToExcel
                 If Not col.AutoWidth Then
                     ' Fixed widths are set before any data is written, clamped to the range
                     ' Excel accepts, e.g. 300 becomes 255 and -5 becomes 0.
-                    oExcelColumn.Columns.ColumnWidth = Math.Clamp(col.Width, 0, 255)
+                    oExcelColumn.Columns.ColumnWidth = Math.Min(Math.Max(col.Width, 0), 255)
                 End If
                 columnIndex += 1
             Next
@@ -163,7 +163,7 @@ Public MustInherit Class BaseEntityToExcel
                 oExcelColumn = Me.oExcelWorksheet.Cells(1, columnIndex)
                 If col.AutoWidth Then
                     oExcelColumn.EntireColumn.AutoFit()
-                    oExcelColumn.Columns.ColumnWidth = Math.Clamp(CDbl(oExcelColumn.Columns.ColumnWidth) + 0.5, 0, 255)
+                    oExcelColumn.Columns.ColumnWidth = Math.Min(Math.Max(CDbl(oExcelColumn.Columns.ColumnWidth) + 0.5, 0), 255)
                 End If
                 columnIndex += 1
             Next
@@ -359,7 +359,7 @@ Public MustInherit Class BaseEntityToExcel
             ' references below are dropped.
             If Me.DisposeExcel Then
 
-                If Me.oExcelWorksheet IsNot Nothing Then
+                If Me.oExcelWorksheet IsNot Nothing AndAlso Marshal.IsComObject(Me.oExcelWorksheet) Then
                     Marshal.FinalReleaseComObject(Me.oExcelWorksheet)
                 End If
 
@@ -367,11 +367,11 @@ Public MustInherit Class BaseEntityToExcel
                     Me.oExcelBook.Close(False, Me.oMissing, Me.oMissing)
                 End If
 
-                If Me.oExcelBook IsNot Nothing Then
+                If Me.oExcelBook IsNot Nothing AndAlso Marshal.IsComObject(Me.oExcelBook) Then
                     Marshal.FinalReleaseComObject(Me.oExcelBook)
                 End If
 
-                If Me.oExcelBooks IsNot Nothing Then
+                If Me.oExcelBooks IsNot Nothing AndAlso Marshal.IsComObject(Me.oExcelBooks) Then
                     Marshal.FinalReleaseComObject(Me.oExcelBooks)
                 End If
 
@@ -379,19 +379,19 @@ Public MustInherit Class BaseEntityToExcel
                     Me.oExcel.Application.Quit()
                 End If
 
-                If oExcelWorksheet IsNot Nothing Then
+                If oExcelWorksheet IsNot Nothing AndAlso Marshal.IsComObject(oExcelWorksheet) Then
                     Marshal.FinalReleaseComObject(oExcelWorksheet)
                 End If
 
-                If oExcelRange IsNot Nothing Then
+                If oExcelRange IsNot Nothing AndAlso Marshal.IsComObject(oExcelRange) Then
                     Marshal.FinalReleaseComObject(oExcelRange)
                 End If
 
-                If oExcelColumn IsNot Nothing Then
+                If oExcelColumn IsNot Nothing AndAlso Marshal.IsComObject(oExcelColumn) Then
                     Marshal.FinalReleaseComObject(oExcelColumn)
                 End If
 
-                If oExcel IsNot Nothing Then
+                If oExcel IsNot Nothing AndAlso Marshal.IsComObject(oExcel) Then
                     Marshal.FinalReleaseComObject(oExcel)
                 End If
 

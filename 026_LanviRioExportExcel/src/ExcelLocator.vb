@@ -15,9 +15,9 @@ Public Class ExcelLocator
             ' Any failure gives False, including an unknown ProgID, where GetTypeFromProgID
             ' returns Nothing and CreateInstance throws. Quitting, releasing the instance and
             ' forcing collection keep the test instance from staying alive.
-            Dim oExcel As Microsoft.Office.Interop.Excel.Application = CType(Activator.CreateInstance(Type.GetTypeFromProgID("Excel.Application")), Microsoft.Office.Interop.Excel.Application)
+            Dim oExcel As Microsoft.Office.Interop.Excel.Application = CType(Activator.CreateInstance(If(Type.GetType("Microsoft.Office.Interop.Excel.Application, Microsoft.Office.Interop"), Type.GetTypeFromProgID("Excel.Application"))), Microsoft.Office.Interop.Excel.Application)
             oExcel.Quit()
-            Marshal.ReleaseComObject(oExcel)
+            If Marshal.IsComObject(oExcel) Then Marshal.ReleaseComObject(oExcel)
             GCHelper.CollectAndWaitForPendingFinalizers()
             Return True
         Catch ex As Exception

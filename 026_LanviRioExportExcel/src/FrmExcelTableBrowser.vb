@@ -230,7 +230,7 @@ Public Class FrmExcelTableBrowser
     ''' focus so the keyboard shortcuts work at once.
     ''' </summary>
     Private Sub FrmTableBrowser_Shown(sender As Object, e As EventArgs) Handles Me.Shown
-        Call ClampSizeWithinCurrentScreen(Me)
+        Call Me.ClampSizeWithinCurrentScreen()
         If LstExports.Items.Count = 0 Then
             NewExport()
         Else

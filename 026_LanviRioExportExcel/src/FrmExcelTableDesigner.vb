@@ -441,6 +441,6 @@ Public Class FrmExcelTableDesigner
 	''' Runs once the form is displayed, keeping its bounds on the current screen.
 	''' </summary>
 	Private Sub FrmTabletDesigner_Shown(sender As Object, e As EventArgs) Handles Me.Shown
-		ClampSizeWithinCurrentScreen(Me)
+		Me.ClampSizeWithinCurrentScreen()
 	End Sub
 End Class
