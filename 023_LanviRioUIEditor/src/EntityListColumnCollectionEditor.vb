@@ -144,11 +144,11 @@ Public Class EntityListColumnCollectionEditor
     ''' <summary>
     ''' When a column is added or removed, or one column changes, the whole set is marked dirty.
     ''' </summary>
-    Private Sub ColumnsMutable_Changed(sender As Object, e As EventArgs)
+    Private Sub ColumnsMutable_Changed(sender As Object, e As EventArgs) Handles _columnsMutable.CollectionChanged
         Me.MarkDirty()
     End Sub
 
-    Private Sub ColumnsMutable_ItemChanged(sender As Object, e As EventArgs)
+    Private Sub ColumnsMutable_ItemChanged(sender As Object, e As EventArgs) Handles _columnsMutable.ItemMarkedDirty
         Me.MarkDirty()
     End Sub
 End class

@@ -11,7 +11,8 @@ Public Class NativeTreeView
     ''' </summary>
     Protected Overrides Sub CreateHandle()
         MyBase.CreateHandle()
-        SetWindowTheme(Me.Handle, "Explorer", Nothing)
+        ' uxtheme is not at hand under Mono on Linux; there the tree keeps its own look.
+        If Environment.OSVersion.Platform <> PlatformID.Unix Then SetWindowTheme(Me.Handle, "Explorer", Nothing)
     End Sub
 
 

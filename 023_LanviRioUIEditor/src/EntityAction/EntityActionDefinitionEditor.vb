@@ -183,11 +183,11 @@ Public Class EntityActionDefinitionEditor
   ''' Both handlers only flag the definition dirty: a change to the list or to one of its elements
   ''' counts as a change to the action.
   ''' </summary>
-  Private Sub OnArgumentListChanged(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnArgumentListChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _argumentListMutable.CollectionChanged
     MarkDirty()
   End Sub
 
-  Private Sub OnArgumentListItemChanged(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnArgumentListItemChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _argumentListMutable.ItemMarkedDirty
     MarkDirty()
   End Sub
 #End Region

@@ -316,9 +316,17 @@ Public Class EntityDefinitionEditor
 
 #Region "Persistence"
    Public Overrides Sub MarkDirty()
-      ' Adds nothing to the base behaviour; a child's change does not mark this object dirty here.
+      ' Adds nothing to the base behaviour; a child's change reaches it through Children_Changed.
       MyBase.MarkDirty()
    End Sub
+
+	''' <summary>
+	''' Adding or removing a category, field, action or summary control, or a change in one of
+	''' them or in the default columns, marks the definition dirty.
+	''' </summary>
+	Private Sub Children_Changed(sender As Object, e As EventArgs) Handles _CategoriesMutable.CollectionChanged, _CategoriesMutable.ItemMarkedDirty, _FieldsMutable.CollectionChanged, _FieldsMutable.ItemMarkedDirty, _ActionsMutable.CollectionChanged, _ActionsMutable.ItemMarkedDirty, _SummaryControlsMutable.CollectionChanged, _SummaryControlsMutable.ItemMarkedDirty, _DefaultColumnsEntityTableMutable.MarkedDirty
+		Me.MarkDirty()
+	End Sub
 
    Public Overrides Sub MarkClean()
       MyBase.MarkClean()

@@ -191,11 +191,11 @@ Public Class EnumFieldListEditor
   ''' <summary>
   ''' A change to the collection or to one of its items counts as a change to the list.
   ''' </summary>
-  Private Sub OnItemsChanged(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnItemsChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _itemsMutable.CollectionChanged
     MarkDirty()
   End Sub
 
-  Private Sub OnItemChanged(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnItemChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _itemsMutable.ItemMarkedDirty
     MarkDirty()
   End Sub
 #End Region

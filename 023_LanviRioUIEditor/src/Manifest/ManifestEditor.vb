@@ -156,27 +156,27 @@ Namespace Manifest
         ''' A change in any child part, or in a child collection or one of its items, marks the
         ''' whole definition dirty.
         ''' </summary>
-        Private Sub Info_Changed(sender As Object, e As EventArgs)
+        Private Sub Info_Changed(sender As Object, e As EventArgs) Handles _info.MarkedDirty
             Me.MarkDirty()
         End Sub
 
-        Private Sub EnumFieldLists_Changed(sender As Object, e As EventArgs)
+        Private Sub EnumFieldLists_Changed(sender As Object, e As EventArgs) Handles _enumFieldLists.CollectionChanged
             Me.MarkDirty()
         End Sub
 
-        Private Sub EnumFieldLists_ItemChanged(sender As Object, e As EventArgs)
+        Private Sub EnumFieldLists_ItemChanged(sender As Object, e As EventArgs) Handles _enumFieldLists.ItemMarkedDirty
             Me.MarkDirty()
         End Sub
 
-        Private Sub MainFormToolbarItems_Changed(sender As Object, e As EventArgs)
+        Private Sub MainFormToolbarItems_Changed(sender As Object, e As EventArgs) Handles _mainFormToolbarItems.CollectionChanged
             Me.MarkDirty()
         End Sub
 
-        Private Sub MainFormToolbarItems_ItemChanged(sender As Object, e As EventArgs)
+        Private Sub MainFormToolbarItems_ItemChanged(sender As Object, e As EventArgs) Handles _mainFormToolbarItems.ItemMarkedDirty
             Me.MarkDirty()
         End Sub
 
-        Private Sub EntityDefinition_Changed(sender As Object, e As EventArgs)
+        Private Sub EntityDefinition_Changed(sender As Object, e As EventArgs) Handles _entityDefinition.MarkedDirty
             Me.MarkDirty()
         End Sub
 

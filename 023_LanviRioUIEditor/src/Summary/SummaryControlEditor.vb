@@ -109,11 +109,11 @@ Namespace Summary
 		''' <summary>
 		''' Adding, removing or changing a tab marks the control dirty.
 		''' </summary>
-		Private Sub SummaryTabListMutable_Changed(sender As Object, e As EventArgs)
+		Private Sub SummaryTabListMutable_Changed(sender As Object, e As EventArgs) Handles _summaryTabListMutable.CollectionChanged
 			Me.MarkDirty()
 		End Sub
 
-		Private Sub SummaryTabListMutable_ItemChanged(sender As Object, e As EventArgs)
+		Private Sub SummaryTabListMutable_ItemChanged(sender As Object, e As EventArgs) Handles _summaryTabListMutable.ItemMarkedDirty
 			Me.MarkDirty()
 		End Sub
 	End Class

@@ -62,6 +62,13 @@ Namespace Toolbar
         End Sub
 
         ''' <summary>
+        ''' Adding or removing an item, or a change in one of them, marks the toolbar dirty.
+        ''' </summary>
+        Private Sub ToolbarItemListMutable_Changed(sender As Object, e As EventArgs) Handles _toolbarItemListMutable.CollectionChanged, _toolbarItemListMutable.ItemMarkedDirty
+            MarkDirty()
+        End Sub
+
+        ''' <summary>
         ''' Converts this mutable interface to its read-only variant.
         ''' </summary>
         Public Function ToToolbarControl() As IToolbarControlDefinition Implements IToolbarControlDefinitionEditor.ToToolbarControl
