@@ -120,7 +120,7 @@ Public MustInherit Class BaseEntityToWordFieldMerge
         '01. Template validityCheck
         If String.IsNullOrWhiteSpace(WordFieldMerge.TemplatePath) Then
             v.Rules.Add(New ValidationRuleFailed(LangResource.FieldMerge, LangResource.PathToWordTemplateFileCannotBeEmpty))
-        ElseIf Not IO.Path.Exists(WordFieldMerge.TemplatePath) Then
+        ElseIf Not IO.File.Exists(WordFieldMerge.TemplatePath) Then
             v.Rules.Add(New ValidationRuleFailed(LangResource.FieldMerge, LangResource.WordTemplateFileDoesNotExist))
         Else
             ' The whole path is lowercased and only its ending is checked. For example,

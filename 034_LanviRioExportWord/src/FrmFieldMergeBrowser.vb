@@ -172,7 +172,7 @@ Public Class FrmFieldMergeBrowser
     ''' </summary>
     Private Sub FrmTableBrowser_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         'Resize form
-        ClampSizeWithinCurrentScreen(Me)
+        Me.ClampSizeWithinCurrentScreen()
 
         If LstExports.Items.Count = 0 Then
             NewExport()

@@ -268,7 +268,7 @@ Partial Class FrmFieldMergeDesigner
         '
         resources.ApplyResources(Me.CntInputTemplate, "CntInputTemplate")
         Me.CntInputTemplate.BrowseFilter = "Word Files|*.doc;*.docx;*.docm"
-        Me.CntInputTemplate.BrowseMethod = LanviRio.UI.Components.PathBox.BrowseMethodEnum.OpenFileDialog
+        Me.CntInputTemplate.BrowseMethod = LanviRio.UI.Components.PathBox.BrowseMethodEnum.BrowseFile
         Me.CntInputTemplate.EnableManualInput = True
         Me.CntInputTemplate.InitialDirectory = Nothing
         Me.CntInputTemplate.MaxLength = 32767

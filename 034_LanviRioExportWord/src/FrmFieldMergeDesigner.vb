@@ -204,7 +204,7 @@ Partial Public Class FrmFieldMergeDesigner
     Private Sub SaveExport() Handles TlbMainSave.Click
 
         '// Get repository
-        Dim repo As LanviRio.DAL.IExportWordFieldMergeRepository = DAL.Factory.GetExportWordFieldMergeRepositoryInstance(Me.Manifest)
+        Dim repo As LanviRio.Domain.ExportWordFieldMerge.IExportWordFieldMergeRepository = DAL.Factory.GetExportWordFieldMergeRepositoryInstance(Me.Manifest)
 
         '// Save
         repo.Save(Me._export)
