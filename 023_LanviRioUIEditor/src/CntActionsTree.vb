@@ -64,6 +64,9 @@ Public Class CntActionsTree
 
         ' The tree is cleared before the manifest check, so a call with no manifest still leaves
         ' it empty.
+        ' Under Mono, clearing the nodes while one is selected selects another one and raises
+        ' AfterSelect on the maps being rebuilt; no selection, no event.
+        Me.TreMain.SelectedNode = Nothing
         Me.TreMain.Nodes.Clear()
 
         If ManifestMutable IsNot Nothing Then

@@ -43,6 +43,9 @@ Public Class CntEnumsTree
     Public Sub LoadItems()
         ' The tree is cleared before the null check, so with no manifest it stays empty;
         ' ClearObject relies on this.
+        ' Under Mono, clearing the nodes while one is selected selects another one and raises
+        ' AfterSelect on the maps being rebuilt; no selection, no event.
+        TreMain.SelectedNode = Nothing
         TreMain.Nodes.Clear()
 
         If ManifestMutable Is Nothing Then

@@ -93,6 +93,9 @@ Partial Public Class CntFieldsTree
     ''' AddFieldToTree finds each field's parent node through categoryTreenodeDict.
     ''' </summary>
     Public Sub LoadItems()
+        ' Under Mono, clearing the nodes while one is selected selects another one and raises
+        ' AfterSelect on the maps being rebuilt; no selection, no event.
+        Me.TreMain.SelectedNode = Nothing
         Me.TreMain.Nodes.Clear()
 
         If Not Me.ManifestMutable Is Nothing Then

@@ -75,6 +75,9 @@ Public Class CntMainFormToolbarItems
     ''' </summary>
     Public Sub LoadItems()
         'Clear
+        ' Under Mono, clearing the nodes while one is selected selects another one and raises
+        ' AfterSelect on the maps being rebuilt; no selection, no event.
+        TreMain.SelectedNode = Nothing
         TreMain.Nodes.Clear()
         ' With no manifest the tree stays empty and the maps keep their previous value, which is
         ' Nothing after ClearObject.

@@ -77,6 +77,9 @@ Public Class CntSummaryTree
     Public Sub LoadItems()
 
         ' Tree leeren
+        ' Under Mono, clearing the nodes while one is selected selects another one and raises
+        ' AfterSelect on the maps being rebuilt; no selection, no event.
+        TreMain.SelectedNode = Nothing
         TreMain.Nodes.Clear()
 
         ' Laden alles SummaryControls

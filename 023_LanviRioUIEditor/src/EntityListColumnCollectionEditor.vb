@@ -99,6 +99,7 @@ Public Class EntityListColumnCollectionEditor
     end property
 
     Private _sortOrder As ListSortDirection
+    <EditorOrder(20), SortOrderDynamicEditor("EntityListColumnCollectionEditor", "SortOrder")>
     Public Property SortOrder As ListSortDirection Implements IEntityListColumnCollectionStaticData.SortOrder
         Get
             Return Me._sortOrder
@@ -111,6 +112,7 @@ Public Class EntityListColumnCollectionEditor
     End Property
 	
     Private _rowHeight As Integer
+    <EditorOrder(30), IntegerDynamicEditor("EntityListColumnCollectionEditor", "RowHeight", 15, 500)>
     Public Property RowHeight As Integer Implements IEntityListColumnCollectionStaticData.RowHeight
         Get
             Return Me._rowHeight

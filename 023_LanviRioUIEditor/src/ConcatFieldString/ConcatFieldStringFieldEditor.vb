@@ -1,6 +1,7 @@
 Imports LanviRio.Domain
 Imports LanviRio.Domain.ConcatFieldString
 Imports LanviRio.Domain.FieldDefinition
+Imports LanviRio.UI.Editor.Attributes
 
 Namespace ConcatFieldString
 ''' <summary>
@@ -40,6 +41,7 @@ Public Class ConcatFieldStringFieldEditor
 	''' <summary>
 	''' The field to concenate.
 	''' </summary>
+	<EditorOrder(10), BaseFieldDynamicEditor("ConcatFieldStringFieldEditor", "Field", Nothing)>
 	Public Property Field As IBaseFieldDefinition Implements IConcatFieldStringField.Field
 		Get
 			Return _Field
@@ -54,6 +56,7 @@ Public Class ConcatFieldStringFieldEditor
 	End Property
 	Private _Field As IBaseFieldDefinition
 
+	<EditorOrder(20), TextboxDynamicEditor("ConcatFieldStringFieldEditor", "Prefix", 255, False, 0)>
 	Public Property Prefix As String Implements IConcatFieldStringField.Prefix
 		Get
 			Return _Prefix
@@ -66,6 +69,7 @@ Public Class ConcatFieldStringFieldEditor
 	End Property
 	Private _Prefix As String
 
+	<EditorOrder(30), TextboxDynamicEditor("ConcatFieldStringFieldEditor", "Postfix", 255, False, 0)>
 	Public Property Postfix As String Implements IConcatFieldStringField.Postfix
 		Get
 			Return _Postfix

@@ -1,4 +1,5 @@
 Imports LanviRio.Domain.ConcatFieldString
+Imports LanviRio.UI.Editor.Attributes
 
 Namespace ConcatFieldString
 ''' <summary>
@@ -29,6 +30,7 @@ Public Class ConcatFieldStringStaticEditor
    ''' <summary>
    ''' The static text.
    ''' </summary>
+   <EditorOrder(10), TextboxDynamicEditor("ConcatFieldStringStaticEditor", "Text", 255, False, 0)>
    Public Property Text As String Implements IConcatFieldStringStatic.Text
       Get
          Return _Text

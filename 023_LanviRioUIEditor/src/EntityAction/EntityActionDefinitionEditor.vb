@@ -62,6 +62,7 @@ Public Class EntityActionDefinitionEditor
 #Region " IEntityActionDefinitionEditor Members "
 
 
+  <EditorOrder(10), ReadonlyDynamicEditor("EntityActionDefinitionEditor", "Id")> _
   Public Property Id() As Integer Implements IEntityActionDefinition.Id
     Get
       Return _id
@@ -73,6 +74,7 @@ Public Class EntityActionDefinitionEditor
     End Set
   End Property
 
+  <EditorOrder(20), TextboxDynamicEditor("EntityActionDefinitionEditor", "Name", 255, False, 0)> _
   Public Property Name() As String Implements IEntityActionDefinition.Name
     Get
       Return _name
@@ -84,6 +86,7 @@ Public Class EntityActionDefinitionEditor
     End Set
   End Property
 
+  <EditorOrder(30), TextboxDynamicEditor("EntityActionDefinitionEditor", "Filename", 1000, False, 0)> _
   Public Property Filename() As String Implements IEntityActionDefinition.Filename
     Get
       Return _filename
@@ -95,6 +98,7 @@ Public Class EntityActionDefinitionEditor
     End Set
   End Property
 
+  <EditorOrder(40), BooleanDynamicEditor("EntityActionDefinitionEditor", "AskConfirmation")> _
   Public Property AskConfirmation() As Boolean Implements IEntityActionDefinition.AskConfirmation
     Get
       Return _askConfirmation

@@ -13,6 +13,7 @@ Imports LanviRio.Domain.FieldDefinition
 Imports LanviRio.Export
 Imports LanviRio.MyUtilities
 Imports LanviRio.UI.Editor.FieldDefinition
+Imports LanviRio.UI.Editor.Attributes
 
 Namespace EntityAction
 ''' <summary>
@@ -42,6 +43,7 @@ Public Class FieldActionElementEditor
 
 #Region " IFieldActionElement Members "
 
+  <EditorOrder(10), BaseFieldDynamicEditor("FieldActionElementEditor", "Field", Nothing)>
   Public Property Field() As IBaseFieldDefinition Implements IFieldActionElement.Field
     Get
       Return _field
@@ -52,6 +54,7 @@ Public Class FieldActionElementEditor
       OnPropertyChanged("Field")
     End Set
   End Property
+  <EditorOrder(20), TextboxDynamicEditor("FieldActionElementEditor", "Prefix", 255, False, 0)>
   Public Property Prefix() As String Implements IFieldActionElement.Prefix
     Get
       Return _prefix
@@ -62,6 +65,7 @@ Public Class FieldActionElementEditor
       OnPropertyChanged("Prefix")
     End Set
   End Property
+  <EditorOrder(30), TextboxDynamicEditor("FieldActionElementEditor", "Postfix", 255, False, 0)>
   Public Property Postfix() As String Implements IFieldActionElement.Postfix
     Get
       Return _postfix

@@ -13,6 +13,7 @@ Imports LanviRio.Domain.FieldDefinition
 Imports LanviRio.Export
 Imports LanviRio.MyUtilities
 Imports LanviRio.UI.Editor.FieldDefinition
+Imports LanviRio.UI.Editor.Attributes
 
 Namespace EntityAction
 ''' <summary>
@@ -33,6 +34,7 @@ Public Class StaticActionElementEditor
   End Sub
 
 
+  <EditorOrder(10), TextboxDynamicEditor("StaticActionElementEditor", "Text", 1000, False, 0)>
   Public Property Text() As String Implements IStaticActionElement.Text
     Get
       Return _text

@@ -8,6 +8,7 @@ Imports LanviRio.Domain.Summary
 Imports LanviRio.UI.Editor.EntityAction
 Imports LanviRio.UI.Editor.FieldDefinition
 Imports LanviRio.UI.Editor.Summary
+Imports LanviRio.UI.Editor.Attributes
 
 Namespace EntityDefinition
 ''' <summary>
@@ -92,6 +93,7 @@ Public Class EntityDefinitionEditor
 
 #Region "Properties"
 
+   <EditorOrder(10), TextboxDynamicEditor("EntityDefinitionEditor", "Name", 255, False, 0)>
    Public Property Name As String Implements IEntityDefinitionData.Name
       Get
          Return _Name
@@ -104,6 +106,7 @@ Public Class EntityDefinitionEditor
    End Property
    Private _Name As String
 
+   <EditorOrder(20), TextboxDynamicEditor("EntityDefinitionEditor", "NamePlural", 255, False, 0)>
    Public Property NamePlural As String Implements IEntityDefinitionData.NamePlural
       Get
          Return _NamePlural
@@ -116,6 +119,7 @@ Public Class EntityDefinitionEditor
    End Property
    Private _NamePlural As String
 
+   <EditorOrder(30), TextboxDynamicEditor("EntityDefinitionEditor", "DatabaseTable", 255, False, 0)>
    Public Property DatabaseTable As String Implements IEntityDefinitionData.DatabaseTable
       Get
          Return _DatabaseTable
@@ -131,6 +135,7 @@ Public Class EntityDefinitionEditor
 	''' <summary>
 	''' Feltet som brukes for navn i listen og kombobokser.
 	''' </summary>
+	<EditorOrder(40), BaseFieldDynamicEditor("EntityDefinitionEditor", "DisplayNameField", Nothing)>
 	Public Property DisplayNameField As IBaseFieldDefinition Implements IEntityDefinitionData.DisplayNameField
 		Get
 			Return _DisplayNameField

@@ -40,6 +40,7 @@ Public Class AgeFieldDefinitionEditor
 
 #Region " IAgeFieldDefinition Members "
 
+  <EditorOrder(10), BaseFieldDynamicEditor("AgeFieldDefinitionEditor", "AgeSourceFieldDefinition", New Type() {GetType(IAgeFieldSource)})> _
   Public Property AgeSourceFieldDefinition() As IAgeFieldSource Implements IAgeFieldDefinition.AgeSourceFieldDefinition
     Get
       Return _ageSourceFieldDefinition
@@ -55,6 +56,7 @@ Public Class AgeFieldDefinitionEditor
       Return _ageSourceFieldDefinition.Id
     End Get
   End Property
+  <EditorOrder(20), BaseFieldDynamicEditor("AgeFieldDefinitionEditor", "AgeEndFieldDefinition", New Type() {GetType(IAgeFieldSource)})> _
   Public Property AgeEndFieldDefinition() As IAgeFieldSource Implements IAgeFieldDefinition.AgeEndFieldDefinition
     Get
       Return _ageEndFieldDefinition

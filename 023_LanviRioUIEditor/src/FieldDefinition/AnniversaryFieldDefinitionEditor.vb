@@ -36,6 +36,7 @@ Public Class AnniversaryFieldDefinitionEditor
 
 #Region " IAnniversaryFieldDefinition Members "
 
+  <EditorOrder(10), BaseFieldDynamicEditor("AnniversaryFieldDefinitionEditor", "AnniversarySourceFieldDefinition", New Type() {GetType(IDateFieldDefinition)})> _
   Public Property AnniversarySourceFieldDefinition() As IDateFieldDefinition Implements IAnniversaryFieldDefinition.AnniversarySourceFieldDefinition
     Get
       Return _anniversarySourceFieldDefinition

@@ -41,6 +41,7 @@ Public MustInherit Class BaseFieldDefinitionEditor
 
 
 #Region " IFieldDefinitionEditor Members "
+  <EditorOrder(1), ReadonlyDynamicEditor("BaseFieldDefinitionEditor", "Id")> _
   Public Property Id() As Integer Implements IBaseFieldDefinition.id
     Get
       Return _id
@@ -64,6 +65,7 @@ Public MustInherit Class BaseFieldDefinitionEditor
     End Get
   End Property
 
+  <EditorOrder(2), TextboxDynamicEditor("BaseFieldDefinitionEditor", "Name", 255, False, 0)> _
   Public Property Name() As String Implements IBaseFieldDefinition.name
     Get
       Return _name
@@ -75,6 +77,7 @@ Public MustInherit Class BaseFieldDefinitionEditor
     End Set
   End Property
 
+  <EditorOrder(3), ReadonlyDynamicEditor("BaseFieldDefinitionEditor", "DatabaseColumn")> _
   Public Property DatabaseColumn() As String Implements IBaseFieldDefinition.DatabaseColumn
     Get
       Return _databaseColumn
@@ -86,6 +89,7 @@ Public MustInherit Class BaseFieldDefinitionEditor
     End Set
   End Property
 
+  <EditorOrder(4), TextboxDynamicEditor("BaseFieldDefinitionEditor", "EntityListHeaderText", 255, False, 0)> _
   Public Property EntityListHeaderText() As String Implements IBaseFieldDefinition.EntityListHeaderText
     Get
       Return _entityListHeaderText
@@ -97,6 +101,7 @@ Public MustInherit Class BaseFieldDefinitionEditor
     End Set
   End Property
 
+  <EditorOrder(5), ColumnWidthDynamicEditor("BaseFieldDefinitionEditor", "DefaultColumnWidth", 0, 2000)> _
   Public Property DefaultColumnWidth() As Integer Implements IBaseFieldDefinition.DefaultColumnWidth
     Get
       Return _defaultColumnWidth

@@ -28,6 +28,7 @@ Public Class BooleanFieldDefinitionEditor
   End Sub
 
 
+  <EditorOrder(10), BooleanDynamicEditor("BooleanFieldDefinitionEditor", "DefaultValue")> _
   Public Property DefaultValue() As Boolean Implements IBooleanFieldDefinition.DefaultValue
     Get
       Return _defaultValue

@@ -41,6 +41,7 @@ Public Class EnumFieldItemEditor
 
 #Region " IEnumItem Members "
 
+  <EditorOrder(10), ReadonlyDynamicEditor("EnumFieldItemEditor", "Key")> _
   Public Property Key() As Integer Implements IEnumFieldItem.Key
     Get
       Return _key
@@ -51,6 +52,7 @@ Public Class EnumFieldItemEditor
       OnPropertyChanged("Key")
     End Set
   End Property
+  <EditorOrder(20), TextboxDynamicEditor("EnumFieldItemEditor", "Value", 255, False, 0)> _
   Public Property Value() As String Implements IEnumFieldItem.Value
     Get
       Return _value
@@ -131,6 +133,7 @@ Public Class EnumFieldListEditor
 
 
 #Region " IEnumList Members "
+  <EditorOrder(10), ReadonlyDynamicEditor("EnumFieldListEditor", "Id")> _
   Public Property Id() As Integer Implements IEnumFieldList.Id
     Get
       Return _id
@@ -141,6 +144,7 @@ Public Class EnumFieldListEditor
       OnPropertyChanged("Id")
     End Set
   End Property
+  <EditorOrder(20), TextboxDynamicEditor("EnumFieldListEditor", "Name", 255, False, 0)> _
   Public Property Name() As String Implements IEnumFieldList.Name
     Get
       Return _name
@@ -151,6 +155,7 @@ Public Class EnumFieldListEditor
       OnPropertyChanged("Name")
     End Set
   End Property
+  <EditorOrder(30), ReadonlyDynamicEditor("EnumFieldListEditor", "DatabaseTable")> _
   Public Property DatabaseTable() As String Implements IEnumFieldList.DatabaseTable
     Get
       Return _databaseTable

@@ -6,6 +6,7 @@ Imports LanviRio.Common.Language
 Imports LanviRio.UI.Editor.My.Resources
 Imports LanviRio.Domain.Dirty
 Imports LanviRio.Domain.FieldDefinition
+Imports LanviRio.UI.Editor.Attributes
 
 Namespace FieldDefinition
 ''' <summary>
@@ -36,6 +37,7 @@ Public Class FieldCategoryDefinitionEditor
 
 #Region " IFieldCategoryDefinitionEditor Members "
 
+  <EditorOrder(5), ReadonlyDynamicEditor("FieldCategoryDefinitionEditor", "Id")>
   Public Property Id() As Integer Implements IFieldCategoryDefinitionEditor.Id
     Get
       Return _id
@@ -46,6 +48,7 @@ Public Class FieldCategoryDefinitionEditor
       OnPropertyChanged("Id")
     End Set
   End Property
+  <EditorOrder(10), TextboxDynamicEditor("FieldCategoryDefinitionEditor", "Name", 255, False, 0)>
   Public Property Name() As String Implements IFieldCategoryDefinitionEditor.Name
     Get
       Return _name

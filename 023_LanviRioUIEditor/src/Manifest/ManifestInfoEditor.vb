@@ -44,6 +44,7 @@ Namespace Manifest
 		Public ReadOnly Property Id As Guid
 
 		Private _name As String
+		<EditorOrder(10), TextboxDynamicEditor("ManifestInfoEditor", "Name", 255, False, 0)>
 		Public Property Name As String Implements IManifestInfo.Name
 			Get
 				Return Me._name
@@ -56,6 +57,7 @@ Namespace Manifest
 		End Property
 
 		Private _description As String
+		<EditorOrder(20), TextboxDynamicEditor("ManifestInfoEditor", "Description", 1000, True, 100)>
 		Public Property Description As String Implements IManifestInfo.Description
 			Get
 				Return Me._description
@@ -68,6 +70,7 @@ Namespace Manifest
 		End Property
 
 		Private _administrator As String
+		<EditorOrder(30), TextboxDynamicEditor("ManifestInfoEditor", "Administrator", 255, False, 0)>
 		Public Property Administrator As String Implements IManifestInfo.Administrator
 			Get
 				Return Me._administrator
@@ -80,6 +83,7 @@ Namespace Manifest
 		End Property
 
 		Private _allowDatabaseOverwrite As Boolean
+		<EditorOrder(40), BooleanDynamicEditor("ManifestInfoEditor", "AllowDatabaseOverwrite")>
 		Public Property AllowDatabaseOverwrite As Boolean Implements IManifestInfo.AllowDatabaseOverwrite
 			Get
 				Return Me._allowDatabaseOverwrite

@@ -2,6 +2,7 @@ Imports LanviRio.Domain.FieldDefinition
 Imports LanviRio.Common
 Imports LanviRio.Domain.Summary
 Imports LanviRio.UI.Editor.My.Resources
+Imports LanviRio.UI.Editor.Attributes
 
 Namespace Summary
     ''' <summary>
@@ -34,6 +35,7 @@ Namespace Summary
 
         Private _fieldCategory As LanviRio.Domain.FieldDefinition.IFieldCategoryDefinition
 
+        <EditorOrder(10), CategoryDynamicEditor("FieldCategorySummaryTabEditor", "FieldCategory")>
         Public Property FieldCategory() As LanviRio.Domain.FieldDefinition.IFieldCategoryDefinition Implements IFieldCategorySummaryTab.FieldCategory
             Get
                 Return _fieldCategory

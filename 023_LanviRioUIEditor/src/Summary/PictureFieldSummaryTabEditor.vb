@@ -2,6 +2,7 @@ Imports LanviRio.Domain.FieldDefinition
 Imports LanviRio.Common
 Imports LanviRio.Domain.Summary
 Imports LanviRio.UI.Editor.My.Resources
+Imports LanviRio.UI.Editor.Attributes
 
 Namespace Summary
     ''' <summary>
@@ -35,6 +36,7 @@ Namespace Summary
 
         Private _pictureField As LanviRio.Domain.FieldDefinition.IPictureFieldDefinition
 
+        <EditorOrder(10), BaseFieldDynamicEditor("PictureFieldSummaryTabEditor", "PictureField", New Type() {GetType(LanviRio.Domain.FieldDefinition.IPictureFieldDefinition)})>
         Public Property PictureField() As LanviRio.Domain.FieldDefinition.IPictureFieldDefinition Implements Domain.Summary.IPictureFieldSummaryTab.PictureField
             Get
                 Return _pictureField

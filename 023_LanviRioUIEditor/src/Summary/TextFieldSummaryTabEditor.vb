@@ -2,6 +2,7 @@ Imports LanviRio.Domain.FieldDefinition
 Imports LanviRio.Common
 Imports LanviRio.Domain.Summary
 Imports LanviRio.UI.Editor.My.Resources
+Imports LanviRio.UI.Editor.Attributes
 
 Namespace Summary
     ''' <summary>
@@ -35,6 +36,7 @@ Namespace Summary
 
         Private _textField As LanviRio.Domain.FieldDefinition.ITextFieldDefinition
 
+        <EditorOrder(10), BaseFieldDynamicEditor("TextFieldSummaryTabEditor", "TextField", New Type() {GetType(LanviRio.Domain.FieldDefinition.ITextFieldDefinition)})>
         Public Property TextField() As LanviRio.Domain.FieldDefinition.ITextFieldDefinition Implements Domain.Summary.ITextFieldSummaryTab.TextField
             Get
                 Return _textField

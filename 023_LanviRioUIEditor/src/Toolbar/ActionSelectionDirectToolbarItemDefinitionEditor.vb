@@ -42,6 +42,7 @@ Namespace Toolbar
 
 #Region "IActionSelectionDirectToolbarItemDefinitionEditor Members"
 
+        <EditorOrder(30), BaseActionDynamicEditor("ActionSelectionDirectToolbarItemDefinitionEditor", "Action")>
         Public Property Action() As LanviRio.Domain.EntityAction.IEntityActionDefinition Implements IActionSelectionDirectToolbarItemDefinition.Action
             Get
                 Return _Action

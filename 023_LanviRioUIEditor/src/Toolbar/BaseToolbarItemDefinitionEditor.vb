@@ -3,6 +3,7 @@ Imports LanviRio.Domain.Toolbar
 Imports LanviRio.Common
 Imports LanviRio.UI.Editor.My.Resources
 Imports LanviRio.Common.Language
+Imports LanviRio.UI.Editor.Attributes
 
 Namespace Toolbar
     ''' <summary>
@@ -58,6 +59,7 @@ Namespace Toolbar
             End Get
         End Property
 
+        <EditorOrder(10), TextboxDynamicEditor("BaseToolbarItemDefinitionEditor", "CustomName", 255, False, 0)>
         Public Overridable Property CustomName() As String Implements IBaseToolbarItemDefinitionEditor.CustomName
             Get
                 Return _customName
@@ -69,6 +71,7 @@ Namespace Toolbar
             End Set
         End Property
 
+        <EditorOrder(20), TextboxDynamicEditor("BaseToolbarItemDefinitionEditor", "CustomToolTip", 255, False, 0)>
         Public Overridable Property CustomToolTip() As String Implements IBaseToolbarItemDefinitionEditor.CustomToolTip
             Get
                 Return _customToolTip

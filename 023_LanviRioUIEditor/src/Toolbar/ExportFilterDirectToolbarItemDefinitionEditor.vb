@@ -41,6 +41,7 @@ Namespace Toolbar
 
 #Region "IExportFilterDirectToolbarItemDefinitionEditor Members"
 
+        <EditorOrder(30), PluginDynamicEditor("ExportFilterDirectToolbarItemDefinitionEditor", "PluginName", PluginDynamicEditor.PluginType.Export)>
         Public Property PluginName() As String Implements IExportFilterDirectToolbarItemDefinition.PluginName
             Get
                 Return _pluginName
@@ -52,6 +53,7 @@ Namespace Toolbar
             End Set
         End Property
 
+        <EditorOrder(40), IntegerDynamicEditor("ExportFilterDirectToolbarItemDefinitionEditor", "PresetId", 0, Integer.MaxValue)>
         Public Property PresetId() As Integer Implements IExportFilterDirectToolbarItemDefinition.PresetId
             Get
                 Return _presetId

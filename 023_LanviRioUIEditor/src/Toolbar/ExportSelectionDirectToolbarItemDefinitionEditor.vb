@@ -41,6 +41,7 @@ Namespace Toolbar
 
 #Region "IExportSelectionDirectToolbarItemDefinitionEditor Members"
 
+        <EditorOrder(30), PluginDynamicEditor("ExportSelectionDirectToolbarItemDefinitionEditor", "PluginName", PluginDynamicEditor.PluginType.Export)>
         Public Property PluginName() As String Implements IExportSelectionDirectToolbarItemDefinition.PluginName
             Get
                 Return _pluginName
@@ -52,6 +53,7 @@ Namespace Toolbar
             End Set
         End Property
 
+        <EditorOrder(40), IntegerDynamicEditor("ExportSelectionDirectToolbarItemDefinitionEditor", "PresetId", 0, Integer.MaxValue)>
         Public Property PresetId() As Integer Implements IExportSelectionDirectToolbarItemDefinition.PresetId
             Get
                 Return _presetId

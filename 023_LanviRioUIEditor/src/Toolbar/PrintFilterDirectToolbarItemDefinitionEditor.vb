@@ -37,6 +37,7 @@ Public Class PrintFilterDirectToolbarItemDefinitionEditor
 	''' Every assignment marks the item dirty and notifies listeners, with no equality check against
 	''' the current value.
 	''' </summary>
+	<EditorOrder(30), PluginDynamicEditor("PrintFilterDirectToolbarItemDefinitionEditor", "PluginName", PluginDynamicEditor.PluginType.Printing)>
 	Public Property PluginName As String Implements IPrintFilterDirectToolbarItemDefinition.PluginName
 		Get
 			Return _pluginName
@@ -49,6 +50,7 @@ Public Class PrintFilterDirectToolbarItemDefinitionEditor
 	End Property
 
 	Protected _presetId As Integer
+	<EditorOrder(40), IntegerDynamicEditor("PrintFilterDirectToolbarItemDefinitionEditor", "PresetId", 0, Integer.MaxValue)>
 	Public Property PresetId As Integer Implements IPrintFilterDirectToolbarItemDefinition.PresetId
 		Get
 			Return _presetId

@@ -36,6 +36,7 @@ Public Class PrintSelectionDirectToolbarItemDefinitionEditor
 	''' The setter marks the item dirty and raises PropertyChanged even when the new value equals
 	''' the old one.
 	''' </summary>
+	<EditorOrder(30), PluginDynamicEditor("PrintSelectionDirectToolbarItemDefinitionEditor", "PluginName", PluginDynamicEditor.PluginType.Printing)>
 	Public Property PluginName As String Implements IPrintSelectionDirectToolbarItemDefinition.PluginName
 	Get
 		Return _pluginName
@@ -52,6 +53,7 @@ Public Class PrintSelectionDirectToolbarItemDefinitionEditor
 	''' Only values above zero are shown in the display text. A setting of 0 or below is stored and
 	''' marks the item dirty, but shows no number.
 	''' </summary>
+	<EditorOrder(40), IntegerDynamicEditor("PrintSelectionDirectToolbarItemDefinitionEditor", "PresetId", 0, Integer.MaxValue)>
 	Public Property PresetId As Integer Implements IPrintSelectionDirectToolbarItemDefinition.PresetId
 	Get
 		Return _presetId

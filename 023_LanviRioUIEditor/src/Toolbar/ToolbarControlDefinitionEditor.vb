@@ -3,6 +3,7 @@ Imports LanviRio.Domain
 Imports LanviRio.Domain.Dirty
 Imports LanviRio.Domain.Toolbar
 Imports LanviRio.UI.Editor.My.Resources
+Imports LanviRio.UI.Editor.Attributes
 
 Namespace Toolbar
 
@@ -81,6 +82,7 @@ Namespace Toolbar
 
 #Region "IToolbarControlDefinition Members"
 
+        <EditorOrder(5), ReadonlyDynamicEditor("ToolbarControlDefinitionEditor", "Id")>
         Public Property Id() As Integer Implements IToolbarControlDefinitionEditor.Id
             Get
                 Return _id
@@ -92,6 +94,7 @@ Namespace Toolbar
             End Set
         End Property
 
+        <EditorOrder(10), TextboxDynamicEditor("ToolbarControlDefinitionEditor", "Name", 255, False, 0)>
         Public Property Name() As String Implements IToolbarControlDefinitionEditor.Name
             Get
                 Return _name
