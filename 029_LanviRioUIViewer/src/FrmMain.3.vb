@@ -167,6 +167,12 @@ Partial Public Class FrmMain
                 Next
             End If
         Next
+        ' Mono's ToolStripPanel keeps a strip at its padding height instead of sizing it to its
+        ' items, so each strip is given the height of its tallest item now that the captions are
+        ' final (where AutoSize works this is the height it has already; see ToolStripEx).
+        For Each strip In Me.toolStripList
+            strip.Height = strip.Items.Cast(Of ToolStripItem).Select(Function(i) i.GetPreferredSize(Size.Empty).Height + i.Margin.Vertical).DefaultIfEmpty(0).Max() + strip.Padding.Vertical
+        Next
     End Sub
 
     ''' <summary>

@@ -108,7 +108,6 @@ Partial Class FrmMain
         Me.TlcMain = New System.Windows.Forms.ToolStripPanel()
         Me.StaMain.SuspendLayout()
         Me.MnuMain.SuspendLayout()
-        CType(Me.DocMain, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'StaMain
@@ -938,7 +937,6 @@ Partial Class FrmMain
         Me.StaMain.PerformLayout()
         Me.MnuMain.ResumeLayout(False)
         Me.MnuMain.PerformLayout()
-        CType(Me.DocMain, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

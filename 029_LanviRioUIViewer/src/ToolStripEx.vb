@@ -28,6 +28,23 @@ Public Class ToolStripEx : Inherits ToolStrip
 
 #End Region
 
+#Region " Protected Overrides Sub OnHandleCreated(e As EventArgs) "
+
+    ''' <summary>
+    ''' Mono's ToolStripPanel keeps a strip at its padding height instead of sizing it to its items,
+    ''' and places strips added before the form was shown only when one of them changes bounds.
+    ''' Once its handle exists the strip takes the height of its tallest item (where AutoSize works
+    ''' this is the height it already has).
+    ''' </summary>
+    Protected Overrides Sub OnHandleCreated(e As EventArgs)
+        MyBase.OnHandleCreated(e)
+        Dim itemsHeight As Integer = Me.Items.Cast(Of ToolStripItem).Select(Function(i) i.GetPreferredSize(Size.Empty).Height + i.Margin.Vertical).DefaultIfEmpty(0).Max() + Me.Padding.Vertical
+        Me.Height = itemsHeight - 1
+        Me.Height = itemsHeight
+    End Sub
+
+#End Region
+
 #Region " Properties "
 
     ''' <summary>
