@@ -246,15 +246,11 @@ Partial Public Class FrmMain
         ' Keep a container of opened databases
         If KeyValueSettings.Instance.MainForm.RecentlyOpenedEnabled Then
 
-            ' Paths are lower-cased, so different casings of the same file count as one entry. An
-            ' existing entry is moved to the front; for example, [b, a] becomes [a, b] when a is
-            ' opened.
-            If Not KeyValueSettings.Instance.MainForm.RecentlyOpenedPaths.Contains(Manifest.DatabaseConnection.Path.ToLower()) Then
-                KeyValueSettings.Instance.MainForm.RecentlyOpenedPaths.Insert(0, Manifest.DatabaseConnection.Path.ToLower())
-            Else
-                KeyValueSettings.Instance.MainForm.RecentlyOpenedPaths.Remove(Manifest.DatabaseConnection.Path.ToLower())
-                KeyValueSettings.Instance.MainForm.RecentlyOpenedPaths.Insert(0, Manifest.DatabaseConnection.Path.ToLower())
-            End If
+            ' Different casings of the same file count as one entry, but the path is kept as it is
+            ' (file names are case-sensitive on Linux). An existing entry is moved to the front; for
+            ' example, [b, a] becomes [a, b] when a is opened.
+            KeyValueSettings.Instance.MainForm.RecentlyOpenedPaths.RemoveAll(Function(p) p.ToLower() = Manifest.DatabaseConnection.Path.ToLower())
+            KeyValueSettings.Instance.MainForm.RecentlyOpenedPaths.Insert(0, Manifest.DatabaseConnection.Path)
 
             ' Take(9) caps the list at the nine most recent paths, dropping the oldest.
             KeyValueSettings.Instance.MainForm.RecentlyOpenedPaths = KeyValueSettings.Instance.MainForm.RecentlyOpenedPaths.Take(9).ToList()
