@@ -74,8 +74,18 @@ Namespace Microsoft.Office.Interop.Excel
                         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "Excel")
                         IO.Directory.CreateDirectory(dir)
                         Dim path As String = IO.Path.Combine(dir, String.Format("Book {0:yyyy-MM-dd HH-mm-ss}.xlsx", Date.Now))
+                        Dim n As Integer = 1
+                        While IO.File.Exists(path)
+                            n += 1
+                            path = IO.Path.Combine(dir, String.Format("Book {0:yyyy-MM-dd HH-mm-ss} ({1}).xlsx", Date.Now, n))
+                        End While
                         book.XLWorkbook.SaveAs(path)
-                        System.Windows.Forms.MessageBox.Show(String.Format("No spreadsheet program is available to show the workbook; it was saved as{0}{1}", Environment.NewLine, path), "Excel", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+                        Dim message As String = String.Format("No spreadsheet program is available to show the workbook; it was saved as{0}{1}", Environment.NewLine, path)
+                        Dim show As Action = Sub() System.Windows.Forms.MessageBox.Show(message, "Excel", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+                        ' Exports run on a worker thread: the message is shown on the thread of the
+                        ' program's windows.
+                        Dim owner As System.Windows.Forms.Form = System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().FirstOrDefault()
+                        If owner IsNot Nothing AndAlso owner.InvokeRequired Then owner.Invoke(show) Else show()
                     Next
                 End If
             End Set
@@ -228,12 +238,26 @@ Namespace Microsoft.Office.Interop.Excel
 
         ''' <summary>
         ''' Places a copy of the picture file (saved with the workbook) at the given position and
-        ''' size in points.
+        ''' size in points, anchored to the cell under its top left corner (found with the widths
+        ''' and heights that Range.Left and Range.Top add up).
         ''' </summary>
         Public Function AddPicture(Filename As String, LinkToFile As Microsoft.Office.Core.MsoTriState, SaveWithDocument As Microsoft.Office.Core.MsoTriState,
                                    Left As Single, Top As Single, Width As Single, Height As Single) As Object
-            Dim picture = sheet.XLWorksheet.AddPicture(Filename)
-            picture.MoveTo(Range.PointsToPixels(Left), Range.PointsToPixels(Top))
+            Dim ws As IXLWorksheet = sheet.XLWorksheet
+            Dim column As Integer = 1
+            Dim x As Double = Left
+            While x >= Range.ColumnWidthToPoints(ws.Column(column).Width) - 0.01
+                x -= Range.ColumnWidthToPoints(ws.Column(column).Width)
+                column += 1
+            End While
+            Dim row As Integer = 1
+            Dim y As Double = Top
+            While y >= ws.Row(row).Height - 0.01
+                y -= ws.Row(row).Height
+                row += 1
+            End While
+            Dim picture = ws.AddPicture(Filename)
+            picture.MoveTo(ws.Cell(row, column), Range.PointsToPixels(Math.Max(0, x)), Range.PointsToPixels(Math.Max(0, y)))
             picture.WithSize(Math.Max(1, Range.PointsToPixels(Width)), Math.Max(1, Range.PointsToPixels(Height)))
             Return picture
         End Function
@@ -543,7 +567,7 @@ Namespace Microsoft.Office.Interop.Excel
         ''' A column width counts characters of the default font, about 7 pixels each plus 5 of
         ''' padding.
         ''' </summary>
-        Private Shared Function ColumnWidthToPoints(width As Double) As Double
+        Friend Shared Function ColumnWidthToPoints(width As Double) As Double
             Return (width * 7 + 5) * 72 / 96
         End Function
 
