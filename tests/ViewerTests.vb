@@ -122,7 +122,8 @@ Public Class ViewerTests
             SQLiteConnection.ClearAllPools()
             madeDatabase = made
         End If
-        Dim copy = Path.Combine(TempDir, "Contacts.dbx1")
+        ' Backups go to a folder named after the file: each test's copy has its own name.
+        Dim copy = Path.Combine(TempDir, "Contacts" & Path.GetFileName(TempDir).Substring(0, 8) & ".dbx1")
         File.Copy(madeDatabase, copy, True)
         ShowMain()
         Invoke(main, "OpenDatabase", copy)
@@ -249,6 +250,121 @@ Public Class ViewerTests
         Pump()
     End Sub
 
+
+    Private ReadOnly Property Panels As DocumentPanelManager
+        Get
+            Return CType(GetField(main, "DocumentPanelManager"), DocumentPanelManager)
+        End Get
+    End Property
+
+    ''' <summary>The visible entity list, once its background load is done.</summary>
+    Private Function EntityPanel() As PanEntity
+        Dim panel = Panels.GetVisibleEntityPanelOrDefault()
+        Assert.NotNull(panel)
+        WaitLoaded(panel)
+        Return panel
+    End Function
+
+    Private Shared Sub WaitLoaded(panel As PanEntity)
+        Dim table = ListOf(panel)
+        Dim until = Date.Now.AddSeconds(30)
+        Do
+            Pump()
+            Threading.Thread.Sleep(20)
+        Loop Until (table.Enabled AndAlso Not CType(GetField(panel, "PrgProgress"), ProgressBar).Visible) OrElse Date.Now > until
+        Pump()
+    End Sub
+
+    Private Shared Function ListOf(panel As PanEntity) As UI.EntityTable.EntityTable.DynamicEntityTable
+        Return CType(GetField(panel, "LstEntities"), UI.EntityTable.EntityTable.DynamicEntityTable)
+    End Function
+
+    Private Shared Function Status(panel As PanEntity, name As String) As ToolStripItem
+        Return CType(GetField(panel, name), ToolStripItem)
+    End Function
+
+    Private Shared Sub SelectRows(panel As PanEntity, ParamArray rows As Integer())
+        Dim table = ListOf(panel)
+        table.TableModel.Selections.Clear()
+        For Each r In rows
+            table.TableModel.Selections.AddCell(r, 0)
+        Next
+        Pump()
+    End Sub
+
+    ''' <summary>A key pressed in the main window (KeyPreview hands it to FrmMain's KeyDown).</summary>
+    Private Sub PressKey(keyData As Keys)
+        Invoke(main, "OnKeyDown", New KeyEventArgs(keyData))
+        Invoke(main, "OnKeyUp", New KeyEventArgs(keyData))
+        Pump()
+    End Sub
+
+    Private Function ToolbarItem(Of T As ToolStripItem)() As T
+        Dim strips = CType(GetField(main, "toolStripList"), List(Of ToolStrip))
+        Return strips.SelectMany(Function(s) s.Items.OfType(Of T)()).First()
+    End Function
+
+    Private Function Contacts() As List(Of Domain.Entity.DynamicEntityBase)
+        Return DAL.Factory.GetEntityRepositoryInstance(Controller.Manifest, Controller.Manifest.EntityType).GetAll(100000).Entities.ToList()
+    End Function
+
+    ''' <summary>Adds contacts straight into the database file, as another program would.</summary>
+    Private Sub AddContactsBySql(count As Integer)
+        Using connection As New SQLiteConnection("Data Source=" & Controller.Manifest.DatabaseConnection.Path)
+            connection.Open()
+            Using command = connection.CreateCommand()
+                command.CommandText = "WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM n WHERE i < @count) " &
+                                      "INSERT INTO tbl_contacts (lastname, firstname, modified) SELECT 'Person' || i, 'Test', CURRENT_TIMESTAMP FROM n"
+                command.Parameters.AddWithValue("@count", count)
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Private Function Scalar(sql As String) As Object
+        Using connection As New SQLiteConnection("Data Source=" & Controller.Manifest.DatabaseConnection.Path)
+            connection.Open()
+            Using command = connection.CreateCommand()
+                command.CommandText = sql
+                Return command.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>The edit control beside each caption on the entity form's tabs.</summary>
+    Private Shared Function EditControls(form As Form) As Dictionary(Of String, Control)
+        Dim result As New Dictionary(Of String, Control)
+        For Each page As TabPage In Find(Of TabControl)(form, "TabMain").TabPages
+            For Each table In page.Controls.OfType(Of TableLayoutPanel)()
+                For Each caption In table.Controls.OfType(Of Label)()
+                    result(caption.Text) = table.GetControlFromPosition(1, table.GetRow(caption))
+                Next
+            Next
+        Next
+        Return result
+    End Function
+
+    Private Shared Function EntityForms() As List(Of Loader.EntityForm.EntityForm.FrmEntityBase)
+        Return System.Windows.Forms.Application.OpenForms.OfType(Of Loader.EntityForm.EntityForm.FrmEntityBase)().ToList()
+    End Function
+
+    Private Shared Sub ClickFormToolbar(form As Form, item As String)
+        Find(Of ToolStrip)(form, "TlbMain").Items(item).PerformClick()
+        Pump()
+    End Sub
+
+    Private Shared Function AllNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
+        Return nodes.Cast(Of TreeNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
+    End Function
+
+    ''' <summary>Opens a filter as a click in the filter pane's tree does.</summary>
+    Private Sub ClickFilterNode(name As String)
+        Dim filters = CType(GetField(main, "docFilters"), PanFilters)
+        Dim tree = Find(Of TreeView)(Find(Of FilterTree)(filters, "TreFilters"), "TreFilters")
+        tree.SelectedNode = Nothing
+        tree.SelectedNode = AllNodes(tree.Nodes).First(Function(n) n.Text = name)
+        Pump()
+    End Sub
 #End Region
 
     ''' <summary>Job 1: File &gt; New makes a database from a template and opens it.</summary>
@@ -318,6 +434,150 @@ Public Class ViewerTests
         Dim saved = File.ReadAllText(IO.Path.Combine(DataDirectoryHelper.DataDirectory, "settingsViewer.xml"))
         Assert.Contains(path, saved)
         Assert.Contains("<item key=""mainform.width"" type=""Int32"">1111</item>", saved)
+        AssertNoUnexpectedDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Job 3: a backup is made on open (database setting), by File &gt; Backups &gt; Make, the
+    ''' backups folder opens, and more than 100 backups bring the warning.
+    ''' </summary>
+    <Fact>
+    Public Sub Job03_Backups()
+        ShowMainWithDatabase()
+        Dim backup As New Loader.Manifest.DatabaseBackup(Controller.Manifest)
+        Dim root = DataDirectoryHelper.GetViewerBackupsDir()
+        Assert.Equal(1, backup.BackupCount(root))
+
+        Menu("MnuMainFileBackupsMake").PerformClick()
+        Pump()
+        Assert.Equal(2, backup.BackupCount(root))
+        Dim folder = backup.ComputeDatabaseBackupDirectory(root)
+        Assert.True(Directory.GetFiles(folder, "*", SearchOption.AllDirectories).Length >= 2)
+
+        ' View: the folder is handed to the desktop's opener (xdg-open); a stand-in on PATH records it.
+        Dim bin = Path.Combine(TempDir, "bin")
+        Directory.CreateDirectory(bin)
+        Dim opened = Path.Combine(TempDir, "opened.txt")
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > '" & opened & "'" & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(bin, "xdg-open")).WaitForExit()
+        Dim oldPath = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & oldPath)
+        Try
+            Menu("MnuMainFileBackupsView").PerformClick()
+            Dim until = Date.Now.AddSeconds(10)
+            While Not File.Exists(opened) AndAlso Date.Now < until
+                Threading.Thread.Sleep(50)
+            End While
+        Finally
+            Environment.SetEnvironmentVariable("PATH", oldPath)
+        End Try
+        Assert.Equal(folder, File.ReadAllText(opened).Trim())
+
+        ' Too many: the warning asks to view them; "No" leaves it at that.
+        For i = 1 To 100
+            Directory.CreateDirectory(Path.Combine(folder, "old" & i))
+        Next
+        Dim messages As New List(Of String)
+        AnswerMessage("No", messages)
+        Menu("MnuMainFileBackupsMake").PerformClick()
+        Pump()
+        Assert.Equal(1, messages.Count)
+        Assert.Equal(103, backup.BackupCount(root))
+        AssertNoUnexpectedDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Job 4: a filter of the filter pane opens its list with the counts in the status bar;
+    ''' select all and reverse selection; more than MaximumEntitiesView results show the notice.
+    ''' </summary>
+    <Fact>
+    Public Sub Job04_BrowseEntities()
+        ShowMainWithDatabase()
+        AddContactsBySql(4)
+        Dim panel = EntityPanel()
+        Dim name = panel.Text
+        panel.Close(True)
+        Pump()
+        Assert.Null(Panels.GetVisibleEntityPanelOrDefault())
+        ClickFilterNode(name)
+        panel = EntityPanel()
+        Assert.Equal(name, panel.Text)
+        Assert.Equal(5, ListOf(panel).TableModel.Rows.Count)
+        Assert.Equal("5 total, 0 selected", Status(panel, "StaMainTotalSelected").Text)
+        Assert.False(Status(panel, "StaMainResultTooLarge").Visible)
+
+        Menu("MnuMainSelectionSelectAll").PerformClick()
+        Assert.Equal("5 total, 5 selected", Status(panel, "StaMainTotalSelected").Text)
+        SelectRows(panel, 0, 1)
+        Menu("MnuMainSelectionReverseSelection").PerformClick()
+        Assert.Equal(3, ListOf(panel).SelectedEntities.Count())
+        Assert.Equal("5 total, 3 selected", Status(panel, "StaMainTotalSelected").Text)
+
+        AddContactsBySql(10000)
+        panel.RefreshEntities()
+        WaitLoaded(panel)
+        Assert.True(Status(panel, "StaMainResultTooLarge").Visible)
+        Assert.Equal("10005 total, 0 selected", Status(panel, "StaMainTotalSelected").Text)
+        AssertNoUnexpectedDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Job 5: new contact by Ctrl+N, the menu and the toolbar; edit by double-click and the
+    ''' context menu; delete by Ctrl+Delete and the toolbar, through FrmDeleteEntities.
+    ''' </summary>
+    <Fact>
+    Public Sub Job05_NewEditDeleteEntities()
+        ShowMainWithDatabase()
+        Dim panel = EntityPanel()
+        Dim before = Contacts().Count
+
+        For Each way As Action In {Sub() PressKey(Keys.Control Or Keys.N),
+                                   Sub() Menu("MnuMainDatabaseNewEntity").PerformClick(),
+                                   Sub() ToolbarItem(Of Toolbar.TlbNewEntity)().PerformClick()}
+            way()
+            Pump()
+            Dim form = EntityForms().Single()
+            CType(EditControls(form)("Last name"), TextBox).Text = "Smith" & Contacts().Count
+            ClickFormToolbar(form, "TlbMainSave")
+            form.Close()
+            Pump()
+        Next
+        Assert.Equal(before + 3, Contacts().Count)
+        WaitLoaded(panel)
+        Assert.Equal(before + 3, ListOf(panel).TableModel.Rows.Count)
+
+        ' Edit: double-click on a row, then the context menu for two rows.
+        SelectRows(panel, 0)
+        Invoke(ListOf(panel), "OnDoubleClick", EventArgs.Empty)
+        Pump()
+        Dim edited = EntityForms().Single()
+        CType(EditControls(edited)("First name"), TextBox).Text = "Edited"
+        ClickFormToolbar(edited, "TlbMainSave")
+        edited.Close()
+        Pump()
+        Assert.Equal(1L, Scalar("SELECT COUNT(*) FROM tbl_contacts WHERE firstname = 'Edited'"))
+        WaitLoaded(panel)
+        SelectRows(panel, 0, 1)
+        CType(GetField(panel, "CmsEntityMultipleOpen"), ToolStripItem).PerformClick()
+        Pump()
+        Assert.Equal(2, EntityForms().Count)
+        For Each f In EntityForms()
+            f.Close()
+        Next
+        Pump()
+
+        ' Delete: Ctrl+Delete asks in FrmDeleteEntities (Yes), then the toolbar button.
+        WaitLoaded(panel)
+        SelectRows(panel, 0)
+        Answer(Of FrmDeleteEntities)(Sub(f) Find(Of Button)(f, "BtnYes").PerformClick())
+        PressKey(Keys.Control Or Keys.Delete)
+        Assert.Equal(before + 2, Contacts().Count)
+        WaitLoaded(panel)
+        SelectRows(panel, 0, 1)
+        Answer(Of FrmDeleteEntities)(Sub(f) Find(Of Button)(f, "BtnYes").PerformClick())
+        ToolbarItem(Of Toolbar.TlbDeleteSelection)().PerformClick()
+        Pump()
+        Assert.Equal(before, Contacts().Count)
         AssertNoUnexpectedDialog()
     End Sub
 
