@@ -29,7 +29,7 @@ Public Class UiComponentsTests
 
     Public Sub New()
         Directory.CreateDirectory(TempDir)
-        DataDirectoryHelper.SetOrIgnore(Path.Combine(TempDir, "Data"))
+        DataDirectoryHelper.SetOrIgnore(Path.Combine(Path.GetTempPath(), "LanviRioTestsData"))
         ' As the Viewer's FrmMain: the work runs behind the modal loading dialog.
         AddHandler Controller.ShowLoadingDialog, Sub(sender, work)
                                                      Using loading As New FrmLoading(work)
