@@ -1,0 +1,491 @@
+Imports System.Data.SQLite
+Imports System.IO
+Imports System.Reflection
+Imports LanviRio.Common
+Imports LanviRio.Common.Helpers
+Imports LanviRio.UI.Components
+Imports LanviRio.UI.Editor
+Imports LanviRio.UI.Editor.Manifest
+Imports Xunit
+
+''' <summary>
+''' The Editor (023) as a user works it: the program's own start-up steps (command line with a
+''' private -datadir, data directory, settings file that holds the accepted licence), then FrmMain,
+''' its menu items, keys and toolbar buttons and the lists and property rows of its panes, with
+''' every dialog they open answered as a user would. One test per job of the Editor's issue; each
+''' works on a copy of a database that job 1 made through File &gt; New.
+''' </summary>
+Public Class EditorTests
+    Implements IDisposable
+
+    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public
+
+    Private Shared ReadOnly RunDir As String = Path.Combine(Path.GetTempPath(), "LanviRioEditorTests_" & Guid.NewGuid().ToString("N"))
+    Private Shared application As Object
+    Private Shared madeDatabase As String
+
+    Private ReadOnly TempDir As String = Path.Combine(RunDir, Guid.NewGuid().ToString("N"))
+    Private ReadOnly unexpected As New List(Of String)
+    Private ReadOnly answered As New HashSet(Of Form)
+    Private ReadOnly watchdog As New Timer With {.Interval = 250}
+    Private main As FrmMain
+
+    Public Sub New()
+        Directory.CreateDirectory(TempDir)
+        StartApplication()
+        ' A dialog nobody answers would hang the run: after a few seconds it is closed and the test
+        ' fails with its title.
+        Dim seen As New Dictionary(Of Form, Date)
+        AddHandler watchdog.Tick, Sub()
+                                      For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
+                                          If Not f.Modal OrElse answered.Contains(f) Then Continue For
+                                          If Not seen.ContainsKey(f) Then seen(f) = Date.Now
+                                          If (Date.Now - seen(f)).TotalSeconds > 10 Then
+                                              unexpected.Add(f.GetType().Name & " '" & f.Text & "'")
+                                              f.DialogResult = DialogResult.Cancel
+                                              f.Close()
+                                          End If
+                                      Next
+                                  End Sub
+        watchdog.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        watchdog.Stop()
+        If main IsNot Nothing AndAlso Not main.IsDisposed Then
+            If Controller.IsDatabaseOpen Then Controller.CloseDatabase(True)
+            main.Dispose()
+        End If
+        SQLiteConnection.ClearAllPools()
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Try
+            Directory.Delete(TempDir, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+
+#Region "The program's start"
+
+    ''' <summary>
+    ''' What MyApplication's Startup does before FrmMain is made, with the command line
+    ''' "-datadir &lt;temp&gt;": the data directory and the settings file in it, where the licence
+    ''' was accepted earlier (as the EULA dialog's Accept stores it).
+    ''' </summary>
+    Private Shared Sub StartApplication()
+        If application IsNot Nothing Then Return
+        Dim editor = GetType(FrmMain).Assembly
+        application = editor.GetType("LanviRio.UI.Editor.My.MyProject").GetProperty("Application", Flags).GetValue(Nothing)
+        Dim dataDir = Path.Combine(RunDir, "Data")
+        SetField(application, "_CommandLineParameters", New CommandlineParser({"-datadir", dataDir}).Parse())
+        Invoke(application, "InitializeDataDirectory")
+        ' Another test class may have chosen the process's data directory first; the settings
+        ' file goes where the program reads it.
+        File.WriteAllText(Path.Combine(DataDirectoryHelper.DataDirectory, "settingsEditor.xml"),
+            "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbCrLf &
+            "<settings version=""1"">" & vbCrLf &
+            "  <item key=""mainform.licenseagreementaccepted"" type=""Boolean"">true</item>" & vbCrLf &
+            "  <item key=""mainform.showsplashscreen"" type=""Boolean"">false</item>" & vbCrLf &
+            "  <item key=""mainform.checkforupdatesatstartup"" type=""Boolean"">false</item>" & vbCrLf &
+            "  <item key=""mainform.showappexitconfirmation"" type=""Boolean"">false</item>" & vbCrLf &
+            "</settings>")
+        Invoke(application, "LoadLocalSettings")
+        Directory.CreateDirectory(DataDirectoryHelper.GetEditorBackupsDir())
+    End Sub
+
+    Private Shared Function LocalSettings() As LanviRio.Settings.Editor.Local.RootKeyValueContainer
+        Return LanviRio.Settings.Editor.Local.KeyValueSettings.Instance
+    End Function
+
+    ''' <summary>FrmMain as the program shows it.</summary>
+    Private Function ShowMain() As FrmMain
+        main = New FrmMain()
+        main.WindowState = FormWindowState.Normal
+        main.Size = New Size(1250, 950)
+        main.Show()
+        Pump()
+        Return main
+    End Function
+
+    Private ReadOnly Property Controller As Loader.Manifest.DatabaseController
+        Get
+            Return CType(GetField(main, "DatabaseState"), Loader.Manifest.DatabaseController)
+        End Get
+    End Property
+
+    Private ReadOnly Property Design As ManifestEditor
+        Get
+            Return CType(GetField(main, "manifestMutable"), ManifestEditor)
+        End Get
+    End Property
+
+    Private ReadOnly Property IsDirty As Boolean
+        Get
+            Return CBool(GetField(main, "isDirty"))
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A copy of the database job 1 made (made once, through File &gt; New), opened as File &gt;
+    ''' Open does.
+    ''' </summary>
+    Private Function ShowMainWithDatabase() As FrmMain
+        If madeDatabase Is Nothing Then
+            ShowMain()
+            Dim made = Path.Combine(RunDir, "Contacts.dbx1")
+            NewDatabaseThroughFileNew(made, "Addressbook")
+            Controller.CloseDatabase(False)
+            main.Dispose()
+            SQLiteConnection.ClearAllPools()
+            madeDatabase = made
+        End If
+        Dim copy = Path.Combine(TempDir, "Contacts.dbx1")
+        File.Copy(madeDatabase, copy, True)
+        ShowMain()
+        Invoke(main, "OpenDatabase", copy)
+        Pump()
+        Assert.True(Controller.IsDatabaseOpen)
+        Assert.NotNull(Design)
+        Return main
+    End Function
+
+#End Region
+
+#Region "Helpers"
+
+    Private Shared Function FindField(type As Type, name As String) As FieldInfo
+        While type IsNot Nothing
+            ' A WithEvents field keeps its value in "_" & name.
+            Dim f = If(type.GetField(name, Flags Or BindingFlags.DeclaredOnly), type.GetField("_" & name, Flags Or BindingFlags.DeclaredOnly))
+            If f IsNot Nothing Then Return f
+            type = type.BaseType
+        End While
+        Throw New MissingFieldException(name)
+    End Function
+
+    Private Shared Function GetField(target As Object, name As String) As Object
+        Return FindField(target.GetType(), name).GetValue(target)
+    End Function
+
+    Private Shared Sub SetField(target As Object, name As String, value As Object)
+        FindField(target.GetType(), name).SetValue(target, value)
+    End Sub
+
+    Private Shared Function Invoke(target As Object, name As String, ParamArray args As Object()) As Object
+        Dim type = target.GetType()
+        While type IsNot Nothing
+            Dim m = type.GetMethods(Flags Or BindingFlags.DeclaredOnly).FirstOrDefault(Function(x) x.Name = name AndAlso x.GetParameters().Length = args.Length)
+            If m IsNot Nothing Then
+                Try
+                    Return m.Invoke(target, args)
+                Catch ex As TargetInvocationException
+                    Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
+                End Try
+            End If
+            type = type.BaseType
+        End While
+        Throw New MissingMethodException(name)
+    End Function
+
+    ''' <summary>A menu item or toolbar button of a form or control, by its designer name.</summary>
+    Private Shared Function Item(owner As Object, name As String) As ToolStripItem
+        Return CType(GetField(owner, name), ToolStripItem)
+    End Function
+
+    Private Shared Function Part(Of T)(owner As Object, name As String) As T
+        Return CType(GetField(owner, name), T)
+    End Function
+
+    Private Shared Sub Pump(Optional times As Integer = 5)
+        For i = 1 To times
+            System.Windows.Forms.Application.DoEvents()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next open form that matches, once, on the message loop of the modal dialog that
+    ''' is about to open.
+    ''' </summary>
+    Private Sub Answer(matches As Func(Of Form, Boolean), act As Action(Of Form))
+        Dim timer As New Timer With {.Interval = 150}
+        AddHandler timer.Tick, Sub()
+                                   Dim form = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso Not answered.Contains(f) AndAlso matches(f))
+                                   If form Is Nothing Then Return
+                                   timer.Stop()
+                                   answered.Add(form)
+                                   act(form)
+                               End Sub
+        timer.Start()
+    End Sub
+
+    ''' <summary>Answers the next form of type T.</summary>
+    Private Sub Answer(Of T As Form)(act As Action(Of T))
+        Answer(Function(f) TypeOf f Is T, Sub(f) act(CType(f, T)))
+    End Sub
+
+    ''' <summary>Answers the next message box (Mono's MessageBoxForm) with the button of that text.</summary>
+    Private Sub AnswerMessage(button As String, Optional seen As List(Of String) = Nothing)
+        Answer(Function(f) f.GetType().Name = "MessageBoxForm",
+               Sub(f)
+                   seen?.Add(AllControls(f).Where(Function(c) TypeOf c IsNot Button).Select(Function(c) c.Text).FirstOrDefault() & f.Text)
+                   ClickButton(f, button)
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next FrmEditObject (the Editor's property dialog): fill sets its rows, then OK.
+    ''' </summary>
+    Private Sub AnswerEditObject(fill As Action(Of CntDynamicEditor))
+        Answer(Of FrmEditObject)(Sub(f)
+                                     fill(Find(Of CntDynamicEditor)(f, "CntDynamicEditor"))
+                                     Find(Of Button)(f, "BtnOk").PerformClick()
+                                 End Sub)
+    End Sub
+
+    Private Shared Sub ClickButton(root As Control, text As String)
+        Dim b = AllControls(root).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = text)
+        b.PerformClick()
+    End Sub
+
+    Private Shared Function Find(Of T As Control)(root As Control, name As String) As T
+        Return CType(root.Controls.Find(name, True).First(), T)
+    End Function
+
+    Private Shared Function AllControls(root As Control) As IEnumerable(Of Control)
+        Return root.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+    ''' <summary>
+    ''' The editing control of a property row of a CntDynamicEditor, found by its label (the
+    ''' translated name, or the property's name with an asterisk where no translation exists).
+    ''' </summary>
+    Private Shared Function Row(Of T As Control)(editor As CntDynamicEditor, label As String, Optional propertyName As String = Nothing) As T
+        Dim tlp = Find(Of TableLayoutPanel)(editor, "TlpMain")
+        Dim caption = tlp.Controls.OfType(Of Label)().FirstOrDefault(Function(l) l.Text = label OrElse (propertyName IsNot Nothing AndAlso l.Text = propertyName & "*"))
+        Assert.True(caption IsNot Nothing, "No row '" & label & "' among: " & String.Join(", ", tlp.Controls.OfType(Of Label)().Select(Function(l) l.Text)))
+        Dim control = tlp.GetControlFromPosition(1, tlp.GetRow(caption))
+        Return CType(control, T)
+    End Function
+
+    Private Shared Sub SelectItem(combo As ComboBox, text As String)
+        Dim index = combo.FindStringExact(text)
+        Assert.True(index >= 0, "'" & text & "' not offered: " & String.Join(", ", combo.Items.Cast(Of Object)()))
+        combo.SelectedIndex = index
+    End Sub
+
+    Private Sub AssertNoUnexpectedDialog()
+        Pump()
+        Assert.True(unexpected.Count = 0, "Unanswered dialogs: " & String.Join(", ", unexpected))
+    End Sub
+
+    Private Shared Sub AssertValid(result As ValidationResult)
+        Dim failed = result.Rules.Where(Function(r) TypeOf r Is ValidationRuleFailed).Select(Function(r) r.MessageLocalized)
+        Assert.True(result.Valid, String.Join(Environment.NewLine, failed))
+    End Sub
+
+    ''' <summary>Selects a node of the organizer tree (left) as a click does.</summary>
+    Private Sub ShowPane(node As String)
+        Dim tree = Part(Of TreeView)(main, "TreGeneral")
+        tree.SelectedNode = CType(GetField(main, node), TreeNode)
+        Pump()
+    End Sub
+
+    Private ReadOnly Property Properties As CntDynamicEditor
+        Get
+            Return Part(Of CntDynamicEditor)(main, "CntProperties")
+        End Get
+    End Property
+
+    ''' <summary>Selects the node of a pane's tree that shows the given text.</summary>
+    Private Shared Sub SelectNode(tree As TreeView, text As String)
+        Dim node = AllNodes(tree.Nodes).First(Function(n) n.Text = text)
+        tree.SelectedNode = node
+        Pump()
+    End Sub
+
+    Private Shared Function AllNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
+        Return nodes.Cast(Of TreeNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
+    End Function
+
+    ''' <summary>File &gt; New: the template dialog, then the save dialog.</summary>
+    Private Sub NewDatabaseThroughFileNew(path As String, template As String)
+        Answer(Of FrmNewDatabaseEditor)(
+            Sub(f)
+                Dim templates = Find(Of TemplateList)(f, "CntTemplateList")
+                Dim table = Find(Of XPTable.Models.Table)(templates, "LstDatabases")
+                Dim row = table.TableModel.Rows.Cast(Of XPTable.Models.Row)().Single(Function(r) CStr(r.Cells(1).Text) = template)
+                table.TableModel.Selections.SelectCells(row.Index, 0, row.Index, 0)
+                Assert.Equal(template, templates.SelectedTemplate.Name)
+                Find(Of Button)(f, "BtnCreateDatabase").PerformClick()
+            End Sub)
+        Answer(Function(f) TypeOf f.AcceptButton Is Button AndAlso AllControls(f).OfType(Of ComboBox)().Any(Function(c) c.Text.EndsWith(".dbx1")),
+               Sub(f)
+                   AllControls(f).OfType(Of ComboBox)().First(Function(c) c.Text.EndsWith(".dbx1")).Text = path
+                   CType(f.AcceptButton, Button).PerformClick()
+               End Sub)
+        Item(main, "MnuMainFileNew").PerformClick()
+        Pump()
+    End Sub
+
+    ''' <summary>Save (Ctrl+S) as the toolbar button runs it; the save runs behind FrmLoading.</summary>
+    Private Sub Save()
+        Assert.True(Item(main, "TlbMainSave").Enabled, "Save is not enabled")
+        Item(main, "TlbMainSave").PerformClick()
+        Pump()
+        AssertValid(Part(Of ValidationResultList)(main, "CntValidationResultList").ValidationResult)
+    End Sub
+
+#End Region
+
+    ''' <summary>
+    ''' Job 1: File &gt; New makes a database from a template (the blank one here, a named one in the
+    ''' databases the other jobs copy), Ctrl+N asks the same; DatabaseController creates and opens it.
+    ''' </summary>
+    <Fact>
+    Public Sub Job01_NewDatabaseFromATemplate()
+        ShowMain()
+        Dim path = IO.Path.Combine(TempDir, "Blank.dbx1")
+        NewDatabaseThroughFileNew(path, "Blank")
+
+        Assert.True(File.Exists(path), "no file " & path)
+        Assert.True(Controller.IsDatabaseOpen, "not open")
+        AssertValid(Controller.ValidationResult)
+        Assert.EndsWith(path, main.Text)
+        Assert.NotNull(Design)
+        Assert.Contains(Design.EntityDefinition.FieldsMutable, Function(f) f.IsSystem)
+
+        ' Ctrl+N: the open database is closed and a new one made from another template.
+        Dim second = IO.Path.Combine(TempDir, "Phones.dbx1")
+        Answer(Of FrmNewDatabaseEditor)(
+            Sub(f)
+                Dim table = Find(Of XPTable.Models.Table)(f, "LstDatabases")
+                Dim row = table.TableModel.Rows.Cast(Of XPTable.Models.Row)().Single(Function(r) CStr(r.Cells(1).Text) = "Telephonelist")
+                table.TableModel.Selections.SelectCells(row.Index, 0, row.Index, 0)
+                Find(Of Button)(f, "BtnCreateDatabase").PerformClick()
+            End Sub)
+        Answer(Function(f) TypeOf f.AcceptButton Is Button AndAlso AllControls(f).OfType(Of ComboBox)().Any(Function(c) c.Text.EndsWith(".dbx1")),
+               Sub(f)
+                   AllControls(f).OfType(Of ComboBox)().First(Function(c) c.Text.EndsWith(".dbx1")).Text = second
+                   CType(f.AcceptButton, Button).PerformClick()
+               End Sub)
+        Invoke(main, "FrmMain_KeyDown", main, New KeyEventArgs(Keys.Control Or Keys.N))
+        Pump()
+        Assert.True(Controller.IsDatabaseOpen)
+        Assert.Equal(second, Controller.Manifest.DatabaseConnection.Path)
+        Assert.Contains(Design.EntityDefinition.FieldsMutable, Function(f) f.Name = "Phone")
+        AssertNoUnexpectedDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Job 2: open (File &gt; Open's path), reload (F5), close with the unsaved-changes prompt: No
+    ''' keeps the database open, Yes closes it.
+    ''' </summary>
+    <Fact>
+    Public Sub Job02_OpenReloadClose()
+        ShowMainWithDatabase()
+        Dim before = Design
+        Design.Info.Name = "Changed"
+        Assert.True(IsDirty)
+
+        Invoke(main, "FrmMain_KeyDown", main, New KeyEventArgs(Keys.F5))
+        Pump()
+        Assert.True(Controller.IsDatabaseOpen)
+        Assert.NotSame(before, Design)
+        Assert.False(IsDirty)
+        Assert.NotEqual("Changed", Design.Info.Name)
+
+        Design.EntityDefinition.NamePlural = "People"
+        Assert.True(IsDirty)
+        Dim prompts As New List(Of String)
+        AnswerMessage("No", prompts)
+        Item(main, "MnuMainFileClose").PerformClick()
+        Pump()
+        Assert.Single(prompts)
+        Assert.True(Controller.IsDatabaseOpen)
+
+        AnswerMessage("Yes", prompts)
+        Item(main, "MnuMainFileClose").PerformClick()
+        Pump()
+        Assert.Equal(2, prompts.Count)
+        Assert.False(Controller.IsDatabaseOpen)
+        Assert.Null(Design)
+        AssertNoUnexpectedDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Job 3: Validate (toolbar) checks the design alone; Save validates, backs the database up
+    ''' into the editor backups folder, changes the database, copies the manifest info into it
+    ''' (AllowDatabaseOverwrite) and reloads; a design that does not validate is not saved.
+    ''' </summary>
+    <Fact>
+    Public Sub Job03_ValidateAndSave()
+        ShowMainWithDatabase()
+        Dim results = Part(Of ValidationResultList)(main, "CntValidationResultList")
+        Item(main, "TlbManifestValidate").PerformClick()
+        Pump()
+        AssertValid(results.ValidationResult)
+
+        Dim path = Controller.Manifest.DatabaseConnection.Path
+        Design.Info.Name = "Saved contacts"
+        Design.Info.AllowDatabaseOverwrite = True
+        Design.EntityDefinition.NamePlural = "People"
+        Dim backups = Directory.GetDirectories(DataDirectoryHelper.GetEditorBackupsDir(), "*", SearchOption.AllDirectories).Length
+        Invoke(main, "FrmMain_KeyDown", main, New KeyEventArgs(Keys.Control Or Keys.S))
+        Pump()
+        AssertValid(results.ValidationResult)
+        Assert.True(Controller.IsDatabaseOpen)
+        Assert.False(IsDirty)
+        Assert.Equal("People", Controller.Manifest.EntityDefinition.NamePlural)
+        Assert.Equal("Saved contacts", LanviRio.Settings.Viewer.Database.KeyValueSettings.Instance.ManifestInfo.Name)
+        Assert.True(Directory.GetFiles(DataDirectoryHelper.GetEditorBackupsDir(), "*.dbx1", SearchOption.AllDirectories).Length > 0)
+        Assert.True(Directory.GetDirectories(DataDirectoryHelper.GetEditorBackupsDir(), "*", SearchOption.AllDirectories).Length > backups)
+
+        ' A plural left empty does not validate: the save stops before the database is touched,
+        ' the failed save offers to close the database (No keeps it open with the change).
+        Design.EntityDefinition.NamePlural = String.Empty
+        Item(main, "TlbManifestValidate").PerformClick()
+        Pump()
+        Assert.False(results.ValidationResult.Valid)
+        AnswerMessage("No")
+        Item(main, "TlbMainSave").PerformClick()
+        Pump()
+        Assert.False(results.ValidationResult.Valid)
+        Assert.True(Controller.IsDatabaseOpen)
+        Assert.True(IsDirty)
+        Assert.Equal("People", Controller.Manifest.EntityDefinition.NamePlural)
+        AssertNoUnexpectedDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Job 4: the manifest information and the entity definition (name, plural, table, display
+    ''' field) edited in the property rows (CntDynamicEditor), then saved.
+    ''' </summary>
+    <Fact>
+    Public Sub Job04_EditManifestInfoAndEntityDefinition()
+        ShowMainWithDatabase()
+        ShowPane("treOrganizerInfo")
+        Row(Of TextBox)(Properties, "Name").Text = "My contacts"
+        Row(Of TextBox)(Properties, "Description").Text = "People I know"
+        Row(Of TextBox)(Properties, "Administrator").Text = "Tester"
+        Assert.Equal("My contacts", Design.Info.Name)
+        Assert.Equal("Tester", Design.Info.Administrator)
+        Assert.True(IsDirty)
+
+        ShowPane("treOrganizerEntityDefinition")
+        Row(Of TextBox)(Properties, "Name").Text = "Person"
+        Row(Of TextBox)(Properties, "Name plural").Text = "Persons"
+        ' The table is shown; the database keeps its table (the SQLite part does not rename it).
+        Assert.Equal("tbl_contacts", Row(Of TextBox)(Properties, "Database table").Text)
+        SelectItem(Row(Of ComboBox)(Properties, "Display name field"), "Last name")
+        Assert.Equal("Person", Design.EntityDefinition.Name)
+        Assert.Equal("Last name", Design.EntityDefinition.DisplayNameField.Name)
+
+        Save()
+        Dim entity = Controller.Manifest.EntityDefinition
+        Assert.Equal("Persons", entity.NamePlural)
+        Assert.Equal("Last name", entity.DisplayNameField.Name)
+        Assert.Equal("My contacts", Controller.Manifest.Info.Name)
+        AssertNoUnexpectedDialog()
+    End Sub
+
+End Class
