@@ -9,10 +9,11 @@ Imports LanviRio.UI.Components
 Imports LanviRio.UI.Templates
 Imports LanviRio.UI.Templates.APPro7
 Imports LanviRio.UI.Templates.Simple
+Imports LanviRio.UI.Templates.Wizard
 Imports Xunit
 
 ''' <summary>
-''' The new-database templates (020, 025) as the Viewer uses them: the new-database dialog's list
+''' The new-database templates (020, 025, 030) as the Viewer uses them: the new-database dialog's list
 ''' (011 TemplateList over ManifestTemplateFactory), then for each template DatabaseController
 ''' (017) creates a real .dbx1 file from its manifest behind the loading dialog, the template's
 ''' PostDatabaseCreation adds its filters, presets and sample data, and the database is opened
@@ -43,7 +44,7 @@ Public Class TemplateTests
     End Sub
 
     Private Shared Sub AssertValid(result As ValidationResult)
-        Dim failed = result.Rules.Where(Function(r) TypeOf r Is ValidationRuleFailed).Select(Function(r) r.ToString())
+        Dim failed = result.Rules.OfType(Of ValidationRuleFailed)().Select(Function(r) r.MessageLocalized & " " & r.ObjectLocalized & " " & If(r.InnerException?.ToString(), ""))
         Assert.True(result.Valid, String.Join(Environment.NewLine, failed))
     End Sub
 
@@ -114,11 +115,11 @@ Public Class TemplateTests
         Assert.Contains(GetType(TelephonelistManifestTemplate), viewer)
         Assert.Contains(GetType(CoinCollectionManifestTemplate), viewer)
         Assert.Contains(GetType(Appro7ManifestTemplate), viewer)
+        Assert.Contains(GetType(WizardManifestTemplate), viewer)
         Assert.DoesNotContain(GetType(BlankManifestTemplate), viewer)
 
         Dim editor As List(Of Type) = listed(True)
-        Assert.Equal(GetType(BlankManifestTemplate), editor(0))
-        Assert.Equal(viewer.Count + 1, editor.Count)
+        Assert.Equal(viewer.Prepend(GetType(BlankManifestTemplate)).Select(Function(t) t.Name).OrderBy(Function(n) n), editor.Select(Function(t) t.Name).OrderBy(Function(n) n))
     End Sub
 
     <Fact>
@@ -265,6 +266,62 @@ INSERT INTO CriteriaValues VALUES (1, 'Jansen');
         ' the static groups hold the contacts with their tag or category
         Assert.Equal({"Jansen"}, repository.GetBy(filters.GetBy(friends.Id), 1000).Entities.Select(Function(c) CStr(Value(manifest, c, "lastname"))))
         Assert.Equal({"Pietersen"}, repository.GetBy(filters.GetBy(privatePeople.Id), 1000).Entities.Select(Function(c) CStr(Value(manifest, c, "lastname"))))
+    End Sub
+
+    ''' <summary>
+    ''' The new-database wizard as a user goes through it: in the fields grid (which starts with the
+    ''' blank template's Name field) a number and an enumeration field are added, then Next through
+    ''' the entity, enumerations, fields, default columns and summary steps, and Finish.
+    ''' </summary>
+    <Fact>
+    Public Sub WizardMakesADatabaseFromTheEnteredFields()
+        Dim stage As Integer = 0
+        Dim user As New Timer With {.Interval = 200}
+        AddHandler user.Tick, Sub()
+                                  Dim open = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList()
+                                  Dim wizard = open.FirstOrDefault(Function(f) f.GetType().Name = "FrmWizard")
+                                  If wizard Is Nothing Then Return
+                                  ' a message or the validation results over the wizard: close it, then give up
+                                  For Each other In open.Where(Function(f) f IsNot wizard)
+                                      other.Close()
+                                      stage = 99
+                                  Next
+                                  Dim button = Function(name As String) CType(wizard.Controls.Find(name, True).Single(), Button)
+                                  If stage = 0 Then
+                                      Dim grid = CType(wizard.Controls.Find("DgvFields", True).Single(), DataGridView)
+                                      Dim types = LanviRio.UI.Editor.CntNewField.GetFieldTypes()
+                                      grid.Rows.Add("Pages", types(GetType(LanviRio.UI.Editor.FieldDefinition.IntegerFieldDefinitionEditor)).LocalizedFieldName)
+                                      grid.Rows.Add("Genre", types(GetType(LanviRio.UI.Editor.FieldDefinition.EnumFieldDefinitionEditor)).LocalizedFieldName)
+                                  ElseIf stage <= 6 Then
+                                      button("BtnNext").PerformClick()
+                                  Else
+                                      button("BtnCancel").PerformClick()
+                                  End If
+                                  stage += 1
+                              End Sub
+        user.Start()
+        Dim manifest As EntityManifest
+        Try
+            manifest = CreateAndReopen(New WizardManifestTemplate, "wizard.dbx1")
+        Finally
+            user.Dispose()
+        End Try
+
+        Dim field = Function(name As String) manifest.EntityDefinition.Fields.Single(Function(f) f.Name = name)
+        Assert.IsType(Of Domain.FieldDefinition.StringFieldDefinition)(field("Name"))
+        Assert.IsType(Of Domain.FieldDefinition.IntegerFieldDefinition)(field("Pages"))
+        Dim genre = Assert.IsType(Of Domain.FieldDefinition.EnumFieldDefinition)(field("Genre"))
+        Assert.Equal("Genre", genre.EnumList.Name)
+        Assert.Single(genre.EnumList.Items)
+        Assert.Equal(5, manifest.EntityDefinition.Fields.Count)
+        Assert.Equal(field("Name"), manifest.EntityDefinition.DisplayNameField)
+        Assert.Equal({"Name", "Modified", "Pages", "Genre"}, manifest.EntityDefinition.DefaultColumnsEntityTable.Columns.Select(Function(c) c.Field.Name))
+        Assert.NotEmpty(manifest.MainFormToolbarItems)
+
+        ' the defaults and the one empty sample entity
+        AssertDefaults(manifest, 1, True)
+        Dim entity = Entities(manifest).Single()
+        Assert.Equal(genre.DefaultValue.Value, CType(entity.GetType().GetProperty("Genre").GetValue(entity), Domain.FieldDefinition.EnumFieldItem).Value)
     End Sub
 
 End Class

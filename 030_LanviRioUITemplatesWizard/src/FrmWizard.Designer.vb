@@ -47,14 +47,14 @@ Partial Class FrmWizard
         Me.LstSteps.HeaderStyle = System.Windows.Forms.ColumnHeaderStyle.None
         Me.LstSteps.MultiSelect = False
         Me.LstSteps.Name = "LstSteps"
-        Me.LstSteps.Size = New System.Drawing.Size(220, 655)
+        Me.LstSteps.Size = New System.Drawing.Size(190, 556)
         Me.LstSteps.TabIndex = 0
         Me.LstSteps.UseCompatibleStateImageBehavior = False
         Me.LstSteps.View = System.Windows.Forms.View.Details
         '
         'ClnStep
         '
-        Me.ClnStep.Width = 210
+        Me.ClnStep.Width = 180
         '
         'PanButtons
         '
@@ -63,32 +63,32 @@ Partial Class FrmWizard
         Me.PanButtons.Controls.Add(Me.BtnCancel)
         Me.PanButtons.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.PanButtons.Name = "PanButtons"
-        Me.PanButtons.Size = New System.Drawing.Size(1100, 45)
+        Me.PanButtons.Size = New System.Drawing.Size(940, 44)
         Me.PanButtons.TabIndex = 2
         '
         'BtnBack
         '
         Me.BtnBack.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.BtnBack.Location = New System.Drawing.Point(758, 8)
+        Me.BtnBack.Location = New System.Drawing.Point(598, 8)
         Me.BtnBack.Name = "BtnBack"
-        Me.BtnBack.Size = New System.Drawing.Size(105, 30)
+        Me.BtnBack.Size = New System.Drawing.Size(105, 28)
         Me.BtnBack.TabIndex = 0
         '
         'BtnNext
         '
         Me.BtnNext.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.BtnNext.Location = New System.Drawing.Point(869, 8)
+        Me.BtnNext.Location = New System.Drawing.Point(709, 8)
         Me.BtnNext.Name = "BtnNext"
-        Me.BtnNext.Size = New System.Drawing.Size(105, 30)
+        Me.BtnNext.Size = New System.Drawing.Size(105, 28)
         Me.BtnNext.TabIndex = 1
         '
         'BtnCancel
         '
         Me.BtnCancel.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.BtnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.BtnCancel.Location = New System.Drawing.Point(986, 8)
+        Me.BtnCancel.Location = New System.Drawing.Point(826, 8)
         Me.BtnCancel.Name = "BtnCancel"
-        Me.BtnCancel.Size = New System.Drawing.Size(105, 30)
+        Me.BtnCancel.Size = New System.Drawing.Size(105, 28)
         Me.BtnCancel.TabIndex = 2
         '
         'PanStep
@@ -145,15 +145,15 @@ Partial Class FrmWizard
         'FrmWizard
         '
         Me.AcceptButton = Me.BtnNext
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 20.0!)
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.BtnCancel
-        Me.ClientSize = New System.Drawing.Size(1100, 700)
+        Me.ClientSize = New System.Drawing.Size(940, 600)
         Me.Controls.Add(Me.PanStep)
         Me.Controls.Add(Me.LstSteps)
         Me.Controls.Add(Me.PanButtons)
         Me.MinimizeBox = False
-        Me.MinimumSize = New System.Drawing.Size(900, 600)
+        Me.MinimumSize = New System.Drawing.Size(760, 480)
         Me.Name = "FrmWizard"
         Me.ShowIcon = False
         Me.ShowInTaskbar = False
