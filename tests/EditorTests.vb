@@ -206,7 +206,7 @@ Public Class EditorTests
     ''' Answers the next open form that matches, once, on the message loop of the modal dialog that
     ''' is about to open.
     ''' </summary>
-    Private Sub Answer(matches As Func(Of Form, Boolean), act As Action(Of Form))
+    Private Function Answer(matches As Func(Of Form, Boolean), act As Action(Of Form)) As Timer
         Dim timer As New Timer With {.Interval = 150}
         AddHandler timer.Tick, Sub()
                                    Dim form = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso Not answered.Contains(f) AndAlso matches(f))
@@ -216,7 +216,8 @@ Public Class EditorTests
                                    act(form)
                                End Sub
         timer.Start()
-    End Sub
+        Return timer
+    End Function
 
     ''' <summary>Answers the next form of type T.</summary>
     Private Sub Answer(Of T As Form)(act As Action(Of T))
@@ -327,13 +328,40 @@ Public Class EditorTests
         Pump()
     End Sub
 
-    ''' <summary>Save (Ctrl+S) as the toolbar button runs it; the save runs behind FrmLoading.</summary>
+    ''' <summary>
+    ''' Save as the toolbar button runs it; the save runs behind FrmLoading. Should it fail, its
+    ''' log is read before the Editor closes the database, and the test fails with it.
+    ''' </summary>
     Private Sub Save()
-        Assert.True(Item(main, "TlbMainSave").Enabled, "Save is not enabled")
+        Dim results = Part(Of ValidationResultList)(main, "CntValidationResultList")
+        Dim failure As String = Nothing
+        Dim onFailure = Answer(Function(f) f.GetType().Name = "MessageBoxForm",
+               Sub(f)
+                   failure = String.Join(Environment.NewLine, results.ValidationResult.Rules.OfType(Of ValidationRuleFailed)().Select(Function(r) r.MessageLocalized & " " & r.ObjectLocalized & " " & r.InnerException?.Message))
+                   ClickButton(f, "No")
+               End Sub)
         Item(main, "TlbMainSave").PerformClick()
         Pump()
-        AssertValid(Part(Of ValidationResultList)(main, "CntValidationResultList").ValidationResult)
+        onFailure.Stop()
+        Assert.True(failure Is Nothing, failure)
+        answered.UnionWith(System.Windows.Forms.Application.OpenForms.Cast(Of Form)())
+        AssertValid(results.ValidationResult)
     End Sub
+
+    Private Shared Function TableColumns(path As String, table As String) As List(Of String)
+        Dim result As New List(Of String)
+        Using connection As New SQLiteConnection("Data Source=" & path)
+            connection.Open()
+            Using command As New SQLiteCommand("PRAGMA table_info(" & table & ")", connection)
+                Using reader = command.ExecuteReader()
+                    While reader.Read()
+                        result.Add(CStr(reader("name")))
+                    End While
+                End Using
+            End Using
+        End Using
+        Return result
+    End Function
 
 #End Region
 
@@ -485,6 +513,184 @@ Public Class EditorTests
         Assert.Equal("Persons", entity.NamePlural)
         Assert.Equal("Last name", entity.DisplayNameField.Name)
         Assert.Equal("My contacts", Controller.Manifest.Info.Name)
+        AssertNoUnexpectedDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Job 5: enumerations - add one and fill its items (one by one and in bulk), add the country
+    ''' list, delete an unused one; saved, the database has the list's table. Deleting a list that
+    ''' fields use clears it from those fields (reference check).
+    ''' </summary>
+    <Fact>
+    Public Sub Job05_Enumerations()
+        ShowMainWithDatabase()
+        ShowPane("treOrganizerEnums")
+        Dim enums = Part(Of CntEnumsTree)(main, "CntEnumsTree")
+        Dim tree = Part(Of TreeView)(enums, "TreMain")
+        Item(enums, "TlbMainAddEnumAddEnum").PerformClick()
+        Pump()
+        Dim colours = Design.EnumFieldListsMutable.Last()
+        Assert.Same(colours, Properties.EditObject)
+        Row(Of TextBox)(Properties, "Name").Text = "Colours"
+
+        Dim items = Row(Of CntEnumItems)(Properties, "Items mutable")
+        AnswerEditObject(Sub(ed) Row(Of TextBox)(ed, "Value").Text = "Red")
+        Item(items, "TlbMainAdd").PerformClick()
+        Pump()
+        AnswerEditObject(Sub(ed) Row(Of TextBox)(ed, "Items raw").Text = "Green" & Environment.NewLine & Environment.NewLine & "Blue")
+        Item(items, "TlbMainAddBulk").PerformClick()
+        Pump()
+        Assert.Equal({"Red", "Green", "Blue"}, colours.ItemsMutable.OrderBy(Function(x) x.Key).Select(Function(x) x.Value).ToArray())
+        Assert.Equal({1, 2, 3}, colours.ItemsMutable.OrderBy(Function(x) x.Key).Select(Function(x) x.Key).ToArray())
+        Assert.Equal(3, Part(Of ListView)(items, "LstMain").Items.Count)
+
+        Item(enums, "TlbMainAddEnumAddCountryList").PerformClick()
+        Pump()
+        Dim countries = Design.EnumFieldListsMutable.Last()
+        Assert.True(countries.ItemsMutable.Count > 200)
+        Assert.Same(countries, Properties.EditObject)
+        AnswerMessage("Yes")
+        Item(enums, "TlbMainDelete").PerformClick()
+        Pump()
+        Assert.DoesNotContain(countries, Design.EnumFieldListsMutable)
+
+        Save()
+        Dim saved = Controller.Manifest.EnumLists.Single(Function(x) x.Name = "Colours")
+        Assert.Equal(3, saved.Items.Count())
+        Using connection As New SQLiteConnection("Data Source=" & Controller.Manifest.DatabaseConnection.Path)
+            connection.Open()
+            Using command As New SQLiteCommand("SELECT COUNT(*) FROM " & saved.DatabaseTable, connection)
+                Assert.Equal(3L, CLng(command.ExecuteScalar()))
+            End Using
+        End Using
+
+        ' The template's country list is used by its country fields: deleting it clears them.
+        ShowPane("treOrganizerEnums")
+        tree = Part(Of TreeView)(enums, "TreMain")
+        Dim used = Design.EnumFieldListsMutable.First(Function(x) x.Name <> "Colours")
+        Dim users = Design.EntityDefinition.FieldsMutable.OfType(Of LanviRio.UI.Editor.FieldDefinition.EnumFieldDefinitionEditor)().Where(Function(f) f.EnumList Is used).ToList()
+        Assert.NotEmpty(users)
+        SelectNode(tree, used.Name)
+        AnswerMessage("Yes")
+        Item(enums, "TlbMainDelete").PerformClick()
+        Pump()
+        Assert.All(users, Sub(f) Assert.Null(f.EnumList))
+        AssertNoUnexpectedDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Job 6: fields - a new category with a field of each type the new-field list offers, their
+    ''' properties edited (a concatenation made of parts), moved and deleted (a system field is
+    ''' refused; deleting a field drops the parts that use it); saved, the database has a column for
+    ''' each new field.
+    ''' </summary>
+    <Fact>
+    Public Sub Job06_Fields()
+        ShowMainWithDatabase()
+        ShowPane("treOrganizerFields")
+        Dim fields = Part(Of CntFieldsTree)(main, "CntFieldsTree")
+        Dim tree = Part(Of TreeView)(fields, "TreMain")
+        Item(fields, "TlbMainAddCategory").PerformClick()
+        Pump()
+        Row(Of TextBox)(Properties, "Name").Text = "Extra"
+        Dim category = Design.EntityDefinition.CategoriesMutable.Last()
+        Assert.Equal("Extra", category.Name)
+
+        Dim made As New List(Of LanviRio.UI.Editor.FieldDefinition.IBaseFieldDefinitionEditor)
+        For Each type In CntNewField.GetFieldTypes()
+            Dim typeName = type.Value.LocalizedFieldName
+            SelectNode(tree, "Extra")
+            AnswerEditObject(Sub(ed)
+                                 Row(Of TextBox)(ed, "Name").Text = "New " & typeName
+                                 Assert.Equal("Extra", Row(Of ComboBox)(ed, "Category").Text)
+                                 Dim list = Find(Of XPTable.Models.Table)(Row(Of CntNewField)(ed, "Field type"), "LstMain")
+                                 Dim r = list.TableModel.Rows.Cast(Of XPTable.Models.Row)().Single(Function(x) CStr(x.Cells(1).Text) = typeName)
+                                 list.TableModel.Selections.SelectCells(r.Index, 0, r.Index, 0)
+                             End Sub)
+            Item(fields, "TlbMainAddField").PerformClick()
+            Pump()
+            Dim field = Design.EntityDefinition.FieldsMutable.Last()
+            Assert.Equal("New " & typeName, field.Name)
+            Assert.Equal(type.Key, field.GetType())
+            Assert.Same(field, Properties.EditObject)
+            made.Add(field)
+        Next
+        Assert.Equal(13, made.Count)
+
+        ' Their own properties, in the property rows.
+        Dim birth = Design.EntityDefinition.FieldsMutable.First(Function(f) f.Name = "Date of birth")
+        For Each field In made
+            SelectNode(tree, field.Name)
+            Select Case field.GetType().Name
+                Case "StringFieldDefinitionEditor"
+                    Row(Of NumericUpDown)(Properties, "Max lenght").Value = 40
+                    Row(Of TextBox)(Properties, "Default text").Text = "none"
+                Case "IntegerFieldDefinitionEditor"
+                    Row(Of NumericUpDown)(Properties, "Max").Value = 99
+                Case "EnumFieldDefinitionEditor"
+                    SelectItem(Row(Of ComboBox)(Properties, "Enum list"), Design.EnumFieldListsMutable.First().Name)
+                    SelectItem(Row(Of ComboBox)(Properties, "Default value key"), Design.EnumFieldListsMutable.First().ItemsMutable.OrderBy(Function(x) x.Key).Last().Value)
+                Case "AgeFieldDefinitionEditor"
+                    SelectItem(Row(Of ComboBox)(Properties, "Age source field definition"), "Date of birth")
+                Case "AnniversaryFieldDefinitionEditor"
+                    SelectItem(Row(Of ComboBox)(Properties, "Anniversary source field definition"), "Date of birth")
+                Case "BooleanFieldDefinitionEditor"
+                    Row(Of CheckBox)(Properties, "Default value").Checked = True
+                Case "ConcatFieldDefinitionEditor"
+                    Dim parts = Row(Of CntConcatList)(Properties, "Concat string elements mutable")
+                    AnswerEditObject(Sub(ed)
+                                         SelectItem(Row(Of ComboBox)(ed, "Field"), made.First().Name)
+                                         Row(Of TextBox)(ed, "Postfix").Text = ", "
+                                     End Sub)
+                    Item(parts, "TlbMainAddField").PerformClick()
+                    Pump()
+                    AnswerEditObject(Sub(ed) Row(Of TextBox)(ed, "Text").Text = "!")
+                    Item(parts, "TlbMainAddStaticText").PerformClick()
+                    Pump()
+                    Assert.Equal(2, Part(Of ListView)(parts, "LstMain").Items.Count)
+            End Select
+        Next
+        Assert.Equal(40, made.OfType(Of LanviRio.UI.Editor.FieldDefinition.StringFieldDefinitionEditor)().Single().MaxLenght)
+        Assert.Same(birth, made.OfType(Of LanviRio.UI.Editor.FieldDefinition.AgeFieldDefinitionEditor)().Single().AgeSourceFieldDefinition)
+
+        ' Move: the last field of the category goes up one place.
+        Dim last = made.Last()
+        Dim order = last.Order
+        SelectNode(tree, last.Name)
+        Item(fields, "TlbMainMoveUp").PerformClick()
+        Pump()
+        Assert.Equal(order - 1, last.Order)
+
+        ' A system field is not deleted.
+        Dim seen As New List(Of String)
+        SelectNode(tree, Design.EntityDefinition.FieldsMutable.First(Function(f) f.IsSystem).Name)
+        AnswerMessage("OK", seen)
+        Item(fields, "TlbMainDelete").PerformClick()
+        Pump()
+        Assert.Single(seen)
+        Assert.Equal(made.Count, Design.EntityDefinition.FieldsMutable.Where(Function(f) f.Category Is category).Count())
+
+        Save()
+        Dim columns = TableColumns(Controller.Manifest.DatabaseConnection.Path, Controller.Manifest.EntityDefinition.DatabaseTable)
+        Dim newFields = Controller.Manifest.EntityDefinition.Fields.Where(Function(f) f.Name.StartsWith("New ")).ToList()
+        Assert.Equal(13, newFields.Count)
+        ' Calculated fields (age, anniversary, concatenation) have no column of their own.
+        For Each field In newFields.Where(Function(f) Not f.IsFormula)
+            Assert.Contains(field.DatabaseColumn, columns)
+        Next
+
+        ' Deleting the string field drops the concatenation's part that used it.
+        ShowPane("treOrganizerFields")
+        tree = Part(Of TreeView)(fields, "TreMain")
+        Dim concat = Design.EntityDefinition.FieldsMutable.OfType(Of LanviRio.UI.Editor.FieldDefinition.ConcatFieldDefinitionEditor)().Single(Function(f) f.Name.StartsWith("New "))
+        Assert.Equal(2, concat.ConcatStringElementsMutable.Count)
+        Dim deleted = made.First().Name
+        SelectNode(tree, deleted)
+        AnswerMessage("Yes")
+        Item(fields, "TlbMainDelete").PerformClick()
+        Pump()
+        Assert.DoesNotContain(Design.EntityDefinition.FieldsMutable, Function(f) f.Name = deleted)
+        Assert.Equal(1, concat.ConcatStringElementsMutable.Count)
         AssertNoUnexpectedDialog()
     End Sub
 
