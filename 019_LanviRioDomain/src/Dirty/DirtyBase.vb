@@ -49,7 +49,7 @@ Namespace Dirty
 		''' Gets a value indicating whether this instance is dirty.
 		''' </summary>
 		''' <value><c>true</c> if this instance is dirty; otherwise, <c>false</c>.</value>
-		<System.ComponentModel.Browsable(False)> Public Property IsDirty As Boolean
+		<System.ComponentModel.Browsable(False)> Public Property IsDirty As Boolean Implements IDirtyBase.IsDirty
 			Get
 				Return _isDirty
 			End Get

@@ -11,5 +11,6 @@ Namespace Dirty
 
 		Sub MarkClean()
 		Sub MarkDirty()
+		ReadOnly Property IsDirty As Boolean
 	End Interface
 End Namespace
