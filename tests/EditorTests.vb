@@ -694,4 +694,119 @@ Public Class EditorTests
         AssertNoUnexpectedDialog()
     End Sub
 
+    ''' <summary>
+    ''' Job 7: default columns - add, edit, move, sort column, delete, and a width set in the
+    ''' column width designer (FrmColumnWidthDesigner); saved.
+    ''' </summary>
+    <Fact>
+    Public Sub Job07_DefaultColumns()
+        ShowMainWithDatabase()
+        ShowPane("treOrganizerDefaultColumns")
+        Dim table = Design.EntityDefinition.DefaultColumnsEntityTableMutable
+        Dim list = Row(Of CntDefaultColumnsList)(Properties, "Columns mutable")
+        Dim rows = Part(Of ListView)(list, "LstMain")
+        Dim count = table.ColumnsMutable.Count
+        AnswerEditObject(Sub(ed)
+                             SelectItem(Row(Of ComboBox)(ed, "Field"), "Nationality")
+                             Find(Of NumericUpDown)(Row(Of ColumnWidthBox)(ed, "Width"), "NupUpDown").Value = 180
+                         End Sub)
+        Item(list, "TlbMainAddColumn").PerformClick()
+        Pump()
+        Dim added = table.ColumnsMutable.OrderBy(Function(c) c.Id).Last()
+        Assert.Equal("Nationality", added.Field.Name)
+        Assert.Equal(count + 1, table.ColumnsMutable.Count)
+        Assert.Equal(180, added.Width)
+        Assert.Equal("Nationality", rows.Items(rows.Items.Count - 1).Text)
+
+        ' Edit it, then move it up one place.
+        rows.Items(rows.Items.Count - 1).Selected = True
+        Pump()
+        AnswerEditObject(Sub(ed) Find(Of NumericUpDown)(Row(Of ColumnWidthBox)(ed, "Width"), "NupUpDown").Value = 190)
+        Item(list, "TlbMainEdit").PerformClick()
+        Pump()
+        Assert.Equal(190, added.Width)
+        Dim id = added.Id
+        Item(list, "TlbMainMoveUp").PerformClick()
+        Pump()
+        Assert.Equal(id - 1, added.Id)
+        Assert.Equal("Nationality", rows.Items(rows.Items.Count - 2).Text)
+
+        ' It becomes the sort column; the sort order and the row height are rows of their own.
+        SelectItem(Row(Of ComboBox)(Properties, "Sort column mutable"), "Nationality")
+        Assert.Same(added, table.SortColumnMutable)
+        Row(Of NumericUpDown)(Properties, "Row height").Value = 30
+
+        ' The width designer: the first column dragged to 123 pixels.
+        Answer(Of FrmColumnWidthDesigner)(Sub(f)
+                                                 Find(Of XPTable.Models.Table)(f, "LstMain").ColumnModel.Columns(0).Width = 123
+                                                 Find(Of Button)(f, "BtnOk").PerformClick()
+                                             End Sub)
+        Item(list, "TlbMainOpenWidthEditor").PerformClick()
+        Pump()
+        Assert.Equal(123, table.ColumnsMutable.OrderBy(Function(c) c.Id).First().Width)
+
+        ' The last column goes.
+        Dim lastName = rows.Items(rows.Items.Count - 1).Text
+        rows.Items(rows.Items.Count - 1).Selected = True
+        Pump()
+        AnswerMessage("Yes")
+        Item(list, "TlbMainDelete").PerformClick()
+        Pump()
+        Assert.Equal(count, table.ColumnsMutable.Count)
+
+        Save()
+        Dim saved = Controller.Manifest.EntityDefinition.DefaultColumnsEntityTable
+        Assert.Equal("Nationality", saved.SortColumn.Field.Name)
+        Assert.Equal(30, saved.RowHeight)
+        Assert.Equal(123, saved.Columns.OrderBy(Function(c) c.Id).First().Width)
+        Assert.DoesNotContain(saved.Columns, Function(c) c.Field.Name = lastName)
+        AssertNoUnexpectedDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Job 8: an entity action with its arguments (a field and a static text), moved; saved.
+    ''' </summary>
+    <Fact>
+    Public Sub Job08_EntityActions()
+        ShowMainWithDatabase()
+        ShowPane("treOrganizerActions")
+        Dim actions = Part(Of CntActionsTree)(main, "CntActionsTree")
+        Item(actions, "TlbMainAddAction").PerformClick()
+        Pump()
+        Dim action = CType(Design.EntityDefinition.ActionsMutable.Last(), LanviRio.UI.Editor.EntityAction.EntityActionDefinitionEditor)
+        Assert.Same(action, Properties.EditObject)
+        Row(Of TextBox)(Properties, "Name").Text = "Mail to"
+        Row(Of TextBox)(Properties, "Filename").Text = "mailto:"
+        Row(Of CheckBox)(Properties, "Ask confirmation").Checked = True
+
+        Dim arguments = Row(Of CntActionArgumentsList)(Properties, "Argument list mutable")
+        AnswerEditObject(Sub(ed) Row(Of TextBox)(ed, "Text").Text = "?subject=Hello")
+        Item(arguments, "TlbMainAddStaticText").PerformClick()
+        Pump()
+        AnswerEditObject(Sub(ed)
+                             SelectItem(Row(Of ComboBox)(ed, "Field"), "Email")
+                             Row(Of TextBox)(ed, "Prefix").Text = "<"
+                             Row(Of TextBox)(ed, "Postfix").Text = ">"
+                         End Sub)
+        Item(arguments, "TlbMainAddField").PerformClick()
+        Pump()
+        Assert.Equal(2, action.ArgumentListMutable.Count)
+        ' The field argument (selected, last) moves before the text.
+        Item(arguments, "TlbMainMoveUp").PerformClick()
+        Pump()
+        Dim ordered = action.ArgumentListMutable.OrderBy(Function(a) a.Order).ToList()
+        Assert.IsType(Of LanviRio.UI.Editor.EntityAction.FieldActionElementEditor)(ordered(0))
+        Assert.IsType(Of LanviRio.UI.Editor.EntityAction.StaticActionElementEditor)(ordered(1))
+
+        Save()
+        Dim saved = Controller.Manifest.EntityDefinition.Actions.Single(Function(a) a.Name = "Mail to")
+        Assert.Equal("mailto:", saved.Filename)
+        Assert.True(saved.AskConfirmation)
+        Dim args = saved.ArgumentList.OrderBy(Function(a) a.Order).ToList()
+        Assert.Equal("Email", CType(args(0), LanviRio.Domain.EntityAction.IFieldActionElement).Field.Name)
+        Assert.Equal("<", CType(args(0), LanviRio.Domain.EntityAction.IFieldActionElement).Prefix)
+        Assert.Equal("?subject=Hello", CType(args(1), LanviRio.Domain.EntityAction.IStaticActionElement).Text)
+        AssertNoUnexpectedDialog()
+    End Sub
+
 End Class

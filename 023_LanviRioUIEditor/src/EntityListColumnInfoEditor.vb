@@ -44,7 +44,7 @@ Public Class EntityListColumnInfoEditor
 	End Property
 
 	Private _field As IBaseFieldDefinition
-	<EditorOrder(10)> _
+	<EditorOrder(10), BaseFieldDynamicEditor("EntityListColumnInfoEditor", "Field", Nothing)> _
 	Public Property Field As IBaseFieldDefinition Implements IEntityListColumnInfoData.Field
 		Get
 			Return Me._field
@@ -57,7 +57,7 @@ Public Class EntityListColumnInfoEditor
 	End Property
 
 	Private _width As Integer
-	<EditorOrder(20)> _
+	<EditorOrder(20), ColumnWidthDynamicEditor("EntityListColumnInfoEditor", "Width", 0, 2000)> _
 	Public Property Width As Integer Implements IEntityListColumnInfoData.Width
 		Get
 			Return Me._width
