@@ -809,4 +809,112 @@ Public Class EditorTests
         AssertNoUnexpectedDialog()
     End Sub
 
+    ''' <summary>
+    ''' Job 9: a summary tab control with a tab of each of the four kinds, and a main-form toolbar
+    ''' with items picked from the new-item list (all 21 kinds offered), one of them an export on the
+    ''' filter whose plug-in comes from the list of export plug-ins; saved.
+    ''' </summary>
+    <Fact>
+    Public Sub Job09_SummaryAndToolbars()
+        ShowMainWithDatabase()
+        ShowPane("treOrganizerSummary")
+        Dim summary = Part(Of CntSummaryTree)(main, "CntSummaryTree")
+        Dim controls = Design.EntityDefinition.SummaryControlsMutable.Count
+        Item(summary, "TlbMainAddTabControl").PerformClick()
+        Pump()
+        Dim control = Design.EntityDefinition.SummaryControlsMutable.Last()
+        Assert.Equal(controls + 1, Design.EntityDefinition.SummaryControlsMutable.Count)
+        For Each kind In {"TlbMainAddTabPageFieldCategory", "TlbMainAddTabPagePictureField", "TlbMainAddTabPageTextField", "TlbMainAddTabPageTags"}
+            Part(Of TreeView)(summary, "TreMain").SelectedNode = Part(Of TreeView)(summary, "TreMain").Nodes(Part(Of TreeView)(summary, "TreMain").Nodes.Count - 1)
+            Pump()
+            Item(summary, kind).PerformClick()
+            Pump()
+            Dim tab = control.SummaryTabListMutable.Last()
+            Assert.Same(tab, Properties.EditObject)
+            Select Case kind
+                Case "TlbMainAddTabPageFieldCategory"
+                    SelectItem(Row(Of ComboBox)(Properties, "Field category", "FieldCategory"), "Work")
+                Case "TlbMainAddTabPagePictureField"
+                    SelectItem(Row(Of ComboBox)(Properties, "Picture field", "PictureField"), "Photo")
+                Case "TlbMainAddTabPageTextField"
+                    SelectItem(Row(Of ComboBox)(Properties, "Text field", "TextField"), "Comment")
+            End Select
+        Next
+        Assert.Equal(4, control.SummaryTabListMutable.Count)
+
+        ' A toolbar with an export-on-filter item and a separator.
+        ShowPane("treOrganizerMainFormToolBar")
+        Dim toolbars = Part(Of CntMainFormToolbarItems)(main, "CntMainFormToolbarItems")
+        Item(toolbars, "TlbMainAddControl").PerformClick()
+        Pump()
+        Dim toolbar = Design.MainFormToolbarItemsMutable.Last()
+        Row(Of TextBox)(Properties, "Name", "Name").Text = "Exports"
+        Dim offered As Integer
+        For Each kind In {GetType(LanviRio.UI.Editor.Toolbar.ExportFilterDirectToolbarItemDefinitionEditor), GetType(LanviRio.UI.Editor.Toolbar.SeperatorToolbarItemDefinitionEditor)}
+            AnswerEditObject(Sub(ed)
+                                 Dim list = Find(Of TreeView)(Row(Of CntNewMainFormToolbarItem)(ed, "Toolbar item", "ToolbarItem"), "TreMain")
+                                 offered = AllNodes(list.Nodes).Count()
+                                 list.SelectedNode = AllNodes(list.Nodes).First(Function(n) n.Tag.GetType() Is kind)
+                             End Sub)
+            Item(toolbars, "TlbMainAddItem").PerformClick()
+            Pump()
+        Next
+        Assert.Equal(21, offered)
+        Assert.Equal(2, toolbar.ToolbarItemListMutable.Count)
+        Dim export = CType(toolbar.ToolbarItemListMutable.First(), LanviRio.UI.Editor.Toolbar.ExportFilterDirectToolbarItemDefinitionEditor)
+        SelectNode(Part(Of TreeView)(toolbars, "TreMain"), export.ToDisplayString())
+        Dim plugins = Row(Of ComboBox)(Properties, "Plugin name", "PluginName")
+        Assert.Contains(plugins.Items.Cast(Of String)(), Function(x) x.Contains("|LanviRio.Export.CSV"))
+        plugins.SelectedItem = plugins.Items.Cast(Of String)().First(Function(x) x.Contains("|LanviRio.Export.CSV"))
+        Assert.Contains("LanviRio.Export.CSV", export.PluginName)
+
+        Save()
+        Dim savedToolbar = Controller.Manifest.MainFormToolbarItems.Single(Function(t) t.Name = "Exports")
+        Assert.Equal(2, savedToolbar.ToolbarItemList.Count())
+        Assert.Contains("LanviRio.Export.CSV", CType(savedToolbar.ToolbarItemList.First(), LanviRio.Domain.Toolbar.IExportFilterDirectToolbarItemDefinition).PluginName)
+        Assert.Equal(4, Controller.Manifest.EntityDefinition.SummaryControls.OrderBy(Function(c) c.Order).Last().SummaryTabList.Count())
+        AssertNoUnexpectedDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Job 10: the local settings dialog (FrmLocalSettings) stores what is changed in it; Help
+    ''' shows About; the Debug menu shows only with -debug, as in the Viewer.
+    ''' </summary>
+    <Fact>
+    Public Sub Job10_LocalSettingsHelpDebug()
+        ShowMain()
+        Dim before = LocalSettings().MainForm.ShowDirtyDataConfirmation
+        Answer(Of FrmLocalSettings)(Sub(f)
+                                         Dim check = Find(Of CheckBox)(f, "ChkMessageUnsavedChanges")
+                                         Assert.Equal(before, check.Checked)
+                                         check.Checked = Not before
+                                         Find(Of Button)(f, "BtnOk").PerformClick()
+                                     End Sub)
+        Item(main, "TlbMainToolsAppSettings").PerformClick()
+        Pump()
+        Assert.Equal(Not before, LocalSettings().MainForm.ShowDirtyDataConfirmation)
+        LocalSettings().MainForm.ShowDirtyDataConfirmation = before
+
+        Dim about As String = Nothing
+        Answer(Function(f) f.GetType().Name = "FrmAbout", Sub(f)
+                                                              about = f.Text
+                                                              f.Close()
+                                                          End Sub)
+        Item(main, "MnuMainHelpAbout").PerformClick()
+        Pump()
+        Assert.NotNull(about)
+
+        Assert.False(Item(main, "MnuMainDebug").Visible)
+        main.Dispose()
+        Dim parameters = GetField(application, "_CommandLineParameters")
+        SetField(application, "_CommandLineParameters", New CommandlineParser({"-datadir", DataDirectoryHelper.DataDirectory, "-debug"}).Parse())
+        Try
+            ShowMain()
+        Finally
+            SetField(application, "_CommandLineParameters", parameters)
+        End Try
+        Assert.True(Item(main, "MnuMainDebug").Visible)
+        AssertNoUnexpectedDialog()
+    End Sub
+
 End Class
