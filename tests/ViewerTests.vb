@@ -192,7 +192,13 @@ Public Class ViewerTests
                                    If form Is Nothing Then Return
                                    timer.Stop()
                                    answered.Add(form)
-                                   act(form)
+                                   Try
+                                       act(form)
+                                   Catch ex As Exception
+                                       ' A failed answer must not leave the dialog open.
+                                       unexpected.Add("answering " & form.GetType().Name & ": " & ex.ToString())
+                                       If form.Modal AndAlso Not form.IsDisposed Then form.Close()
+                                   End Try
                                End Sub
         timer.Start()
     End Sub
@@ -578,6 +584,284 @@ Public Class ViewerTests
         ToolbarItem(Of Toolbar.TlbDeleteSelection)().PerformClick()
         Pump()
         Assert.Equal(before, Contacts().Count)
+        AssertNoUnexpectedDialog()
+    End Sub
+
+    ''' <summary>Contacts for the search jobs: five people, Jones tagged VIP, Smith born in 1980.</summary>
+    Private Sub AddPeople()
+        Using connection As New SQLiteConnection("Data Source=" & Controller.Manifest.DatabaseConnection.Path)
+            connection.Open()
+            Using command = connection.CreateCommand()
+                command.CommandText =
+                    "INSERT INTO tbl_contacts (lastname, firstname, birthdate, modified) VALUES ('Smith', 'Alice', '1980-05-06 00:00:00', CURRENT_TIMESTAMP), ('Jones', 'Bob', NULL, CURRENT_TIMESTAMP), ('Brown', 'Carl', NULL, CURRENT_TIMESTAMP), ('White', 'Dan', NULL, CURRENT_TIMESTAMP), ('Black', 'Eve', NULL, CURRENT_TIMESTAMP);" &
+                    "INSERT INTO tbl_tags (Name, Modified) VALUES ('VIP', CURRENT_TIMESTAMP);" &
+                    "INSERT INTO tbl_contacts_tag_map (EntityId, tagId) SELECT c.id, t.Id FROM tbl_contacts c, tbl_tags t WHERE c.lastname = 'Jones' AND t.Name = 'VIP'"
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Private Shared Function LastNames(panel As PanEntity) As List(Of String)
+        Return ListOf(panel).TableModel.Rows.Cast(Of XPTable.Models.Row)().Select(Function(r) CStr(r.Cells(0).Text)).OrderBy(Function(n) n).ToList()
+    End Function
+
+    ''' <summary>
+    ''' In a field-condition dialog: the field, the operator of the given type, its value (what
+    ''' the operator's property grid edits), then closing it, which hands the condition back.
+    ''' </summary>
+    Private Sub AnswerFieldCondition(field As String, operatorType As Type, value As Object)
+        Answer(Of FrmFieldCondition)(
+            Sub(f)
+                Dim editor = Find(Of FieldConditionEditor)(f, "CntConditionEditor")
+                Find(Of ComboBox)(editor, "CmbField").SelectedItem = field
+                Dim operators = Find(Of ComboBox)(editor, "CmbOperator")
+                For i = 0 To operators.Items.Count - 1
+                    operators.SelectedIndex = i
+                    If f.FieldProperty.Operator.GetType() Is operatorType Then Exit For
+                Next
+                Assert.IsType(operatorType, f.FieldProperty.Operator)
+                operatorType.GetProperty("Value").SetValue(f.FieldProperty.Operator, value)
+                f.Close()
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Job 6: Ctrl+F opens FrmSearch; its ConditionManager gets a field condition, a tag
+    ''' condition and an AND container of two field conditions, joined by OR; Ctrl+Shift+F opens
+    ''' FrmQuickSearch over the text and date fields.
+    ''' </summary>
+    <Fact>
+    Public Sub Job06_SearchAndQuickSearch()
+        ShowMainWithDatabase()
+        AddPeople()
+        Dim opened = Panels.Panels.Count()
+
+        Answer(Of FrmSearch)(
+            Sub(f)
+                Find(Of TextBox)(f, "TxtDisplayName").Text = "People"
+                Dim conditions = Find(Of ConditionManager)(f, "CntConditions")
+                Dim toolbar = Find(Of ToolStrip)(conditions, "TlbMain")
+
+                AnswerFieldCondition("Last name", GetType(Domain.Conditions.Operators.StringFieldEqualsOperator), "Smith")
+                toolbar.Items("TlbMainNewField").PerformClick()
+
+                Answer(Of FrmTagCondition)(
+                    Sub(t)
+                        Dim tags = Find(Of TagEditor)(t, "CntTagEditor")
+                        Dim available = Find(Of ListView)(tags, "LstAvailableTags")
+                        available.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = "VIP").Selected = True
+                        Find(Of Button)(tags, "BtnAdd").PerformClick()
+                        t.Close()
+                    End Sub)
+                toolbar.Items("TlbMainNewTag").PerformClick()
+
+                Answer(Of FrmConditionContainer)(
+                    Sub(c)
+                        Dim inner = Find(Of ConditionManager)(c, "CntConditionManager")
+                        Dim innerToolbar = Find(Of ToolStrip)(inner, "TlbMain")
+                        CType(innerToolbar.Items("TlbMainOperator"), ToolStripComboBox).SelectedIndex = 0 ' AND
+                        AnswerFieldCondition("Last name", GetType(Domain.Conditions.Operators.StringFieldLikeOperator), "B%")
+                        innerToolbar.Items("TlbMainNewField").PerformClick()
+                        AnswerFieldCondition("First name", GetType(Domain.Conditions.Operators.StringFieldEqualsOperator), "Carl")
+                        innerToolbar.Items("TlbMainNewField").PerformClick()
+                        c.Close()
+                    End Sub)
+                toolbar.Items("TlbMainNewContainer").PerformClick()
+
+                CType(toolbar.Items("TlbMainOperator"), ToolStripComboBox).SelectedIndex = 1 ' OR
+                Assert.Equal(3, Find(Of ListView)(conditions, "LstConditions").Items.Count)
+                Find(Of Button)(f, "BtnOk").PerformClick()
+            End Sub)
+        PressKey(Keys.Control Or Keys.F)
+        Dim panel = EntityPanel()
+        Assert.Equal("People", panel.Text)
+        Assert.Equal({"Brown", "Jones", "Smith"}, LastNames(panel))
+
+        ' Quick search: a text and a year.
+        For Each search In {"%mit%", "1980"}
+            Answer(Of FrmQuickSearch)(
+                Sub(f)
+                    Find(Of TextBox)(f, "TxtSearchFor").Text = search
+                    Find(Of Button)(f, "BtnOk").PerformClick()
+                End Sub)
+            PressKey(Keys.Control Or Keys.Shift Or Keys.F)
+            panel = EntityPanel()
+            Assert.Equal(search, panel.Text)
+            Assert.Equal({"Smith"}, LastNames(panel))
+        Next
+        Assert.Equal(opened + 3, Panels.Panels.Count())
+        AssertNoUnexpectedDialog()
+    End Sub
+
+    Private Function FilterTreeView() As TreeView
+        Dim filters = CType(GetField(main, "docFilters"), PanFilters)
+        Return Find(Of TreeView)(Find(Of FilterTree)(filters, "TreFilters"), "TreFilters")
+    End Function
+
+    Private Function FilterNode(name As String) As TreeNode
+        FilterTreeView().ExpandAll()
+        Pump()
+        Return AllNodes(FilterTreeView().Nodes).FirstOrDefault(Function(n) n.Text = name)
+    End Function
+
+    ''' <summary>Right-click on a node: the filter tree's menu opens for it, and its item is clicked.</summary>
+    Private Sub FilterTreeMenu(node As TreeNode, item As String)
+        Dim tree = CType(FilterTreeView().Parent, FilterTree)
+        FilterTreeView().SelectedNode = node
+        Pump()
+        Dim menu = CType(GetField(tree, "CmsFilter"), ContextMenuStrip)
+        Invoke(menu, "OnOpening", New System.ComponentModel.CancelEventArgs())
+        CType(GetField(tree, item), ToolStripItem).PerformClick()
+        Pump()
+    End Sub
+
+    Private Sub AnswerEntityFilterProperties(act As Action(Of FrmEntityFilterProperties))
+        Answer(Of FrmEntityFilterProperties)(
+            Sub(f)
+                act(f)
+                CType(GetField(f, "TlbMainSaveClose"), ToolStripItem).PerformClick()
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Job 7: the filter pane adds a folder and a filter, renames and deletes; filter properties
+    ''' (general, conditions, columns), folder properties, edit columns, show conditions, F5,
+    ''' startup filters, and a column width that is kept.
+    ''' </summary>
+    <Fact>
+    Public Sub Job07_Filters()
+        ShowMainWithDatabase()
+        AddPeople()
+        Dim filters = CType(GetField(main, "docFilters"), PanFilters)
+
+        ' Add a folder (the name is asked in an input box) and in it a filter (FrmNewFilter).
+        Answer(Function(f) AllControls(f).OfType(Of TextBox)().Any() AndAlso AllControls(f).OfType(Of Button)().Any(Function(b) b.Text.Replace("&", "") = "OK"),
+               Sub(f)
+                   AllControls(f).OfType(Of TextBox)().First().Text = "Family"
+                   ClickButton(f, "OK")
+               End Sub)
+        CType(GetField(filters, "CmsFiltersRootAddFolder"), ToolStripItem).PerformClick()
+        Pump()
+        Assert.NotNull(FilterNode("Family"))
+
+        Answer(Of FrmNewFilter)(
+            Sub(f)
+                Find(Of TextBox)(f, "TxtDisplayName").Text = "Friends"
+                AnswerFieldCondition("Last name", GetType(Domain.Conditions.Operators.StringFieldLikeOperator), "B%")
+                Find(Of ToolStrip)(Find(Of ConditionManager)(f, "CntConditions"), "TlbMain").Items("TlbMainNewField").PerformClick()
+                Find(Of Button)(f, "BtnOk").PerformClick()
+            End Sub)
+        FilterTreeMenu(FilterNode("Family"), "CmsFiltersAddFilter")
+        Dim panel = EntityPanel()
+        Assert.Equal("Friends", panel.Text)
+        Assert.Equal({"Black", "Brown"}, LastNames(panel))
+
+        ' Rename in the tree: the open list takes the new name.
+        Dim tree = FilterTreeView()
+        FilterNode("Friends").EnsureVisible()
+        Invoke(tree, "OnAfterLabelEdit", New NodeLabelEditEventArgs(FilterNode("Friends"), "Close friends"))
+        Pump()
+        Assert.Equal("Close friends", EntityPanel().Text)
+
+        ' Filter properties (Filter menu): name, one more condition (AND), one more column.
+        Dim columnsBefore = ListOf(panel).ColumnModel.Columns.Count
+        AnswerEntityFilterProperties(
+            Sub(f)
+                Find(Of TextBox)(Find(Of UserControl)(f, "CntGeneral"), "TxtName").Text = "Best friends"
+                AnswerFieldCondition("First name", GetType(Domain.Conditions.Operators.StringFieldEqualsOperator), "Carl")
+                Dim conditionsBar = Find(Of ToolStrip)(Find(Of ConditionManager)(f, "CntConditionManager"), "TlbMain")
+                conditionsBar.Items("TlbMainNewField").PerformClick()
+                Find(Of TabControl)(f, "TabMain").SelectedTab = CType(GetField(f, "TabMainView"), TabPage)
+                Dim columns = Find(Of ColumnEditor)(f, "CntColumnEditor")
+                Dim available = Find(Of ListView)(columns, "LstAvailable")
+                Dim shown = Find(Of ListView)(columns, "LstSelected").Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToList()
+                available.Items.Cast(Of ListViewItem)().First(Function(i) Not shown.Contains(i.Text)).Selected = True
+                Find(Of Button)(columns, "BtnAdd").PerformClick()
+            End Sub)
+        Menu("MnuMainFilterOpenProperties").PerformClick()
+        panel = EntityPanel()
+        Assert.Equal("Best friends", panel.Text)
+        Assert.Equal({"Brown"}, LastNames(panel))
+        Assert.Equal(columnsBefore + 1, ListOf(panel).ColumnModel.Columns.Count)
+
+        ' Edit columns (Filter menu): the dialog opens on its view tab; one column less.
+        AnswerEntityFilterProperties(
+            Sub(f)
+                Assert.Equal("TabMainView", Find(Of TabControl)(f, "TabMain").SelectedTab.Name)
+                Dim columns = Find(Of ColumnEditor)(f, "CntColumnEditor")
+                Find(Of ListView)(columns, "LstSelected").Items(1).Selected = True
+                Find(Of Button)(columns, "BtnRemove").PerformClick()
+            End Sub)
+        Menu("MnuMainFilterColumns").PerformClick()
+        panel = EntityPanel()
+        Assert.Equal(columnsBefore, ListOf(panel).ColumnModel.Columns.Count)
+
+        ' Show conditions (the list header's menu): read-only list of the two conditions.
+        Answer(Of FrmSearchConditions)(
+            Sub(f)
+                Assert.Equal(2, Find(Of ListView)(f, "LstConditions").Items.Count)
+                f.Close()
+            End Sub)
+        CType(GetField(panel, "CmsEntityHeaderShowConditions"), ToolStripItem).PerformClick()
+        Pump()
+
+        ' F5 reloads the list.
+        Using connection As New SQLiteConnection("Data Source=" & Controller.Manifest.DatabaseConnection.Path)
+            connection.Open()
+            Using command = connection.CreateCommand()
+                command.CommandText = "INSERT INTO tbl_contacts (lastname, firstname, modified) VALUES ('Brown', 'Carl', CURRENT_TIMESTAMP)"
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+        PressKey(Keys.F5)
+        panel = EntityPanel()
+        Assert.Equal({"Brown", "Brown"}, LastNames(panel))
+
+        ' A column width the user sets is kept with the filter.
+        Dim column = ListOf(panel).ColumnModel.Columns(0)
+        column.Width = 177
+        Pump()
+        Dim stored = DAL.Factory.GetEntityFilterRepositoryInstance(Controller.Manifest).GetBy(panel.Filter.Id)
+        Assert.Equal(177, stored.Columns.ColumnsList.First().Width)
+
+        ' Startup filters (Filter menu): "Best friends" is added; it opens with the database.
+        Answer(Of FrmStartupFilters)(
+            Sub(f)
+                Dim editor = Find(Of DefaultFiltersEditor)(f, "CntDefaultFiltersEditor")
+                Dim available = Find(Of TreeView)(Find(Of FilterTree)(editor, "CntFilterTree"), "TreFilters")
+                available.ExpandAll()
+                available.SelectedNode = AllNodes(available.Nodes).First(Function(n) n.Text = "Best friends")
+                Find(Of Button)(editor, "BtnAdd").PerformClick()
+                Find(Of Button)(f, "BtnOk").PerformClick()
+            End Sub)
+        Menu("MnuMainFilterStartupFilters").PerformClick()
+        Pump()
+        Assert.Contains("Best friends", DAL.Factory.GetEntityFilterRepositoryInstance(Controller.Manifest).GetByIsStartup().Select(Function(x) x.Name))
+        Dim path = Controller.Manifest.DatabaseConnection.Path
+        Menu("MnuMainFileClose").PerformClick()
+        Pump()
+        Invoke(main, "OpenDatabase", path)
+        Pump()
+        Assert.Contains("Best friends", Panels.Panels.Select(Function(p) p.Text))
+        Assert.Equal(177, ListOf(Panels.Panels.OfType(Of PanEntity)().First(Function(p) p.Text = "Best friends")).ColumnModel.Columns(0).Width)
+
+        ' Delete the filter from the tree (confirmed).
+        AnswerMessage("Yes")
+        FilterTreeView().ExpandAll()
+        FilterTreeMenu(FilterNode("Best friends"), "CmsFilterDelete")
+        Assert.Null(FilterNode("Best friends"))
+
+        ' Folder properties (double-click on the folder): its name.
+        Answer(Of FrmFilterDirectoryProperties)(
+            Sub(f)
+                Find(Of TextBox)(Find(Of UserControl)(f, "CntGeneral"), "TxtName").Text = "Relatives"
+                CType(GetField(f, "TlbMainSaveClose"), ToolStripItem).PerformClick()
+            End Sub)
+        FilterTreeView().SelectedNode = FilterNode("Family")
+        Invoke(FilterTreeView(), "OnDoubleClick", EventArgs.Empty)
+        Pump()
+        Assert.NotNull(FilterNode("Relatives"))
+
         AssertNoUnexpectedDialog()
     End Sub
 

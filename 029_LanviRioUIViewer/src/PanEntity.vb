@@ -41,6 +41,8 @@ Public Class PanEntity
 	Dim cachedEntitiesDateTime As Date
 	''' <summary>When an entity is modified and this property change, the filter is re-queried and the columns are re-created.</summary>
 	Dim currentColumnsHash As String
+	''' <summary>True while LoadEntities runs; a load asked for meanwhile is dropped.</summary>
+	Dim isLoadingEntities As Boolean
 	''' <summary>This holds the actions shown for the selected entities.</summary>
 	Private actionsContextMenu As Components.EntityActionContextMenu
 	''' <summary>Holds the Printing all the menus of the selected entities.</summary>
@@ -262,10 +264,10 @@ Public Class PanEntity
     ''' Query the entities in a background task and show them in the table.
     ''' </summary>
     Private Async Sub LoadEntities()
-        ' LstEntities.Enabled doubles as a busy flag. It is cleared below before the query and set
-        ' again when the load finishes, so a call made during a load returns here and is not
-        ' queued.
-        If Not Me.LstEntities.Enabled Then Exit Sub
+        ' isLoadingEntities is set below before the query and cleared when the load finishes, so
+        ' a call made during a load returns here and is not queued. (LstEntities.Enabled can't
+        ' serve: Mono disables every other form while a modal dialog is open.)
+        If Me.isLoadingEntities Then Exit Sub
 
         Dim result As EntityDataReaderResult(Of DynamicEntityBase) = Nothing
         ' The marquee progress bar takes the status strip's height and is shown in its place while
@@ -274,6 +276,7 @@ Public Class PanEntity
         Me.StaMain.Visible = False
         Me.PrgProgress.Visible = True
         Me.LstEntities.Enabled = False
+        Me.isLoadingEntities = True
 
         ' The query runs on a thread-pool thread. There it reads Filter and, on a cache miss,
         ' writes cachedEntities and cachedEntitiesDateTime. On a cache hit it returns the cached
@@ -319,11 +322,12 @@ Public Class PanEntity
             Me.StaMainResultTooLarge.Visible = result.Overflow
             Me.StaMainResultTooLarge.Text = String.Format(Me.StaMainResultTooLargeTextRaw, Me.Manifest.MaximumEntitiesView)
 
-            ' Restores the status strip and re-enables the table, which also clears the busy flag
-            ' tested at the top of this method.
+            ' Restores the status strip, re-enables the table and clears the busy flag tested at
+            ' the top of this method.
             Me.StaMain.Visible = True
             Me.PrgProgress.Visible = False
             Me.LstEntities.Enabled = True
+            Me.isLoadingEntities = False
         End If
     End Sub
 
