@@ -149,11 +149,10 @@ Public Class FrmLaunchEditor
         commandlineParams = My.Application.CommandLineParameters
 
         ' Create internal launcher and launch editor
-        ' TODO(viewer): back in once 023 (the Editor) compiles and 029 references it.
-        'Dim launcher As New Editor.InternalLauncher
+        Dim launcher As New Editor.InternalLauncher
         ' ManifestPath is passed as it stands, including Nothing, together with the viewer's
         ' command-line settings.
-        'launcher.LaunchEditor(ManifestPath, commandlineParams.DataDirectory, commandlineParams.SingleDirectory, commandlineParams.Debug)
+        launcher.LaunchEditor(ManifestPath, commandlineParams.DataDirectory, commandlineParams.SingleDirectory, commandlineParams.Debug)
     End Sub
 
 #End Region
