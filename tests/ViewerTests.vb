@@ -865,4 +865,26 @@ Public Class ViewerTests
         AssertNoUnexpectedDialog()
     End Sub
 
+    ''' <summary>
+    ''' Job 13 (part): Tools opens the app settings and the database settings, Help opens About;
+    ''' the Debug menu stays hidden without -debug.
+    ''' </summary>
+    <Fact>
+    Public Sub Job13_SettingsAndAbout()
+        ShowMainWithDatabase()
+        Assert.False(Menu("MnuMainDebug").Visible)
+        Dim seen As New List(Of String)
+        For Each item In {"TlbMainToolsAppSettings", "TlbMainToolsDatabaseSettings", "MnuMainHelpAbout"}
+            Answer(Function(f) TypeOf f Is FrmLocalSettings OrElse TypeOf f Is FrmDatabaseSettings OrElse TypeOf f Is FrmAbout,
+                   Sub(f)
+                       seen.Add(f.GetType().Name)
+                       f.Close()
+                   End Sub)
+            Menu(item).PerformClick()
+            Pump()
+        Next
+        Assert.Equal({"FrmLocalSettings", "FrmDatabaseSettings", "FrmAbout"}, seen)
+        AssertNoUnexpectedDialog()
+    End Sub
+
 End Class
