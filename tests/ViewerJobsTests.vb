@@ -486,6 +486,77 @@ Public Class ViewerJobsTests
         AssertNoUnexpectedDialog()
     End Sub
 
+    ''' <summary>A menu item's drop-down opens, as a click on it would open it.</summary>
+    Private Shared Sub OpenDropDown(item As ToolStripDropDownItem)
+        item.ShowDropDown()
+        Pump()
+        item.HideDropDown()
+    End Sub
+
+    ''' <summary>
+    ''' Job 12: a selected contact shows in the summary pane; the View menu hides and shows the
+    ''' summary pane and switches the navigation pane between docked and auto-hide; the open
+    ''' documents menu lists the lists and the info pane, shows one and closes the others.
+    ''' </summary>
+    <Fact>
+    Public Sub Job12_PanesAndOpenDocuments()
+        ShowMainWithDatabase()
+        AddPeople()
+        Dim panel = EntityPanel()
+        panel.RefreshEntities()
+        WaitLoaded(panel)
+        Dim summary = CType(GetField(main, "docSummary"), PanSummary)
+        Dim smith = ListOf(panel).TableModel.Rows.Cast(Of XPTable.Models.Row)().First(Function(r) CStr(r.Cells(0).Text) = "Smith").Index
+        SelectRows(panel, smith)
+        Assert.NotNull(summary.Entity)
+        Assert.Contains("Smith", summary.Text)
+        Assert.True(summary.Controls.Cast(Of Control)().Any(Function(c) TypeOf c Is UI.SummaryTab.BaseSummaryControl))
+
+        ' View > Summary pane > Show: off hides the pane and stores it, on shows it again.
+        Dim summaryMenu = CType(Menu("TlbMainViewSummaryPane"), SummaryPaneSettingsToolStripMenuItem)
+        Dim summaryShow = CType(GetField(summaryMenu, "MnuSummaryShow"), ToolStripMenuItem)
+        OpenDropDown(summaryMenu)
+        Assert.True(summaryShow.Checked)
+        summaryShow.PerformClick()
+        Pump()
+        Assert.False(summary.Visible)
+        Assert.False(LanviRio.Settings.Viewer.Database.KeyValueSettings.Instance.SummaryPane.Visible)
+        OpenDropDown(summaryMenu)
+        summaryShow.PerformClick()
+        Pump()
+        Assert.True(summary.Visible)
+        Assert.True(LanviRio.Settings.Viewer.Database.KeyValueSettings.Instance.SummaryPane.Visible)
+
+        ' View > Navigation pane > Show: auto-hide, then docked again.
+        Dim filters = CType(GetField(main, "docFilters"), PanFilters)
+        Dim navigationMenu = CType(Menu("TlbMainViewNavigationPane"), NavigationPaneSettingsToolStripMenuItem)
+        Dim navigationShow = CType(GetField(navigationMenu, "MnuNavigationShow"), ToolStripMenuItem)
+        OpenDropDown(navigationMenu)
+        Assert.True(navigationShow.Checked)
+        navigationShow.PerformClick()
+        Pump()
+        Assert.Equal(WeifenLuo.WinFormsUI.Docking.DockState.DockLeftAutoHide, filters.Pane.DockState)
+        OpenDropDown(navigationMenu)
+        navigationShow.PerformClick()
+        Pump()
+        Assert.Equal(WeifenLuo.WinFormsUI.Docking.DockState.DockLeft, filters.Pane.DockState)
+
+        ' The info pane is one of the open documents and shows the database's name.
+        Dim info = Panels.Panels.OfType(Of PanInfo)().Single()
+        Assert.Equal(Controller.Manifest.Info.Name, Find(Of TextBox)(info, "TxtName").Text)
+        Dim documents = CType(Menu("MnuMainEntityLists"), EntityListsToolStripMenuItem)
+        OpenDropDown(documents)
+        Dim listed = documents.DropDownItems.OfType(Of ToolStripMenuItem)().Where(Function(i) i.Text.Contains(" - ")).ToList()
+        Assert.Equal(Panels.Panels.Count(), listed.Count)
+        listed.Single(Function(i) i.Text.EndsWith(" - " & info.Text)).PerformClick()
+        Pump()
+        Assert.Same(info, Panels.GetVisibleDocumentPanel())
+        CType(GetField(documents, "MnuCloseAllButCurrent"), ToolStripItem).PerformClick()
+        Pump()
+        Assert.Equal({CType(info, PanBase)}, Panels.Panels.ToArray())
+        AssertNoUnexpectedDialog()
+    End Sub
+
     'JOBS
 
 End Class
