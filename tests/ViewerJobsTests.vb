@@ -557,6 +557,39 @@ Public Class ViewerJobsTests
         AssertNoUnexpectedDialog()
     End Sub
 
+    ''' <summary>
+    ''' Job 10: Database &gt; Import opens 007's plug-in browser with the import plug-ins found
+    ''' beside the program; the CSV import is chosen and its settings dialog cancelled; the open
+    ''' list and the tags pane are refreshed afterwards (contacts and a tag added meanwhile show up).
+    ''' </summary>
+    <Fact>
+    Public Sub Job10_Import()
+        ShowMainWithDatabase()
+        Dim panel = EntityPanel()
+        Dim before = ListOf(panel).TableModel.Rows.Count
+        AddPeople()
+        Dim plugins As New List(Of String)
+        Answer(Function(f) f.GetType().Name = "FrmPluginBrowser",
+               Sub(f)
+                   Dim list = Find(Of ListView)(f, "LstTemplates")
+                   Dim items = list.Items.Cast(Of ListViewItem)().ToList()
+                   plugins.AddRange(items.Select(Function(i) CObj(i.Tag).Tag.GetType().Name))
+                   Answer(Function(x) x.GetType().Name = "FrmSettings" AndAlso x.GetType().Namespace.Contains("CSV"), Sub(x) x.Close())
+                   items.First(Function(i) CObj(i.Tag).Tag.GetType().Name = "CsvImport").Selected = True
+                   Find(Of Button)(f, "BtnOk").PerformClick()
+               End Sub)
+        Menu("MnuMainDatabaseImportEntities").PerformClick()
+        Pump()
+        Assert.Contains("CsvImport", plugins)
+        Assert.Contains("SqliteImport", plugins)
+        WaitLoaded(panel)
+        Assert.Equal(before + 5, ListOf(panel).TableModel.Rows.Count)
+        Dim tags = CType(GetField(main, "docTags"), PanTags)
+        Dim tagList = Find(Of ListView)(Find(Of TagFilterControl)(tags, "CntTagFilter"), "LstTags")
+        Assert.Contains("VIP", tagList.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+        AssertNoUnexpectedDialog()
+    End Sub
+
     'JOBS
 
 End Class
