@@ -590,6 +590,75 @@ Public Class ViewerJobsTests
         AssertNoUnexpectedDialog()
     End Sub
 
+    Private Shared Function ClipboardHtml() As String
+        Return CStr(System.Windows.Forms.Clipboard.GetData(DataFormats.Html))
+    End Function
+
+    ''' <summary>
+    ''' Job 9: Ctrl+C copies the view of the selected contacts, Ctrl+Shift+C the details of one,
+    ''' the Selection menu's clipboard item copies the view; the Selection menu's export runs the
+    ''' CSV export with a stored preset into a file.
+    ''' </summary>
+    <Fact>
+    Public Sub Job09_CopyAndExport()
+        ShowMainWithDatabase()
+        AddPeople()
+        Dim panel = EntityPanel()
+        panel.RefreshEntities()
+        WaitLoaded(panel)
+        Dim rows = ListOf(panel).TableModel.Rows.Cast(Of XPTable.Models.Row)().ToList()
+        Dim smith = rows.First(Function(r) CStr(r.Cells(0).Text) = "Smith").Index
+        Dim jones = rows.First(Function(r) CStr(r.Cells(0).Text) = "Jones").Index
+
+        SelectRows(panel, smith, jones)
+        System.Windows.Forms.Clipboard.Clear()
+        PressKey(Keys.Control Or Keys.C)
+        Assert.Contains("Smith", ClipboardHtml())
+        Assert.Contains("Jones", ClipboardHtml())
+        Assert.DoesNotContain("White", ClipboardHtml())
+
+        SelectRows(panel, smith)
+        System.Windows.Forms.Clipboard.Clear()
+        PressKey(Keys.Control Or Keys.Shift Or Keys.C)
+        Assert.Contains("Alice", ClipboardHtml())
+        Assert.Contains("1980", ClipboardHtml())
+
+        ' Selection > Copy > Copy view.
+        SelectRows(panel, jones)
+        System.Windows.Forms.Clipboard.Clear()
+        Dim selection = CType(Menu("MnuMainSelection"), ToolStripMenuItem)
+        OpenDropDown(selection)
+        CType(Menu("MnuMainSelectionClipboard"), ToolStripMenuItem).DropDownItems(0).PerformClick()
+        Pump()
+        Assert.Contains("Jones", ClipboardHtml())
+        Assert.DoesNotContain("Smith", ClipboardHtml())
+
+        ' Selection > Export > CSV file: the stored preset, saved to a file; the file is not opened.
+        Dim preset As New Domain.ExportCsv.ExportCsvEntityTable(panel.Filter.Columns.ColumnsList.First().Field) With {.Name = "Contacts CSV", .Delimiter = ";"c}
+        DAL.Factory.GetExportCsvEntityTableRepositoryInstance(Controller.Manifest).Save(preset)
+        Dim target = Path.Combine(TempDir, "export.csv")
+        SelectRows(panel, smith, jones)
+        OpenDropDown(selection)
+        Answer(Function(f) f.GetType().Name = "FrmCsvTableBrowser",
+               Sub(f)
+                   Find(Of ListView)(f, "LstTables").Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = "Contacts CSV").Selected = True
+                   Answer(Function(x) TypeOf x.AcceptButton Is Button AndAlso AllControls(x).OfType(Of ComboBox)().Any(),
+                          Sub(x)
+                              AllControls(x).OfType(Of ComboBox)().First(Function(c) c.Text.Contains("xport") OrElse c.DropDownStyle = ComboBoxStyle.DropDown).Text = target
+                              CType(x.AcceptButton, Button).PerformClick()
+                          End Sub)
+                   AnswerMessage("No")
+                   CType(GetField(f, "TlbMainExport"), ToolStripItem).PerformClick()
+               End Sub)
+        CType(Menu("MnuMainSelectionExport"), ToolStripMenuItem).DropDownItems.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Tag IsNot Nothing AndAlso i.Tag.GetType().Name = "CsvExport").PerformClick()
+        Pump()
+        Dim csv = File.ReadAllText(Path.Combine(TempDir, "export.csv"))
+        Assert.Contains("Smith", csv)
+        Assert.Contains("Jones", csv)
+        Assert.DoesNotContain("White", csv)
+        AssertNoUnexpectedDialog()
+    End Sub
+
     'JOBS
 
 End Class

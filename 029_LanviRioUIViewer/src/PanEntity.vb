@@ -560,7 +560,7 @@ Public Class PanEntity
 			LstEntities.SelectAllTable()
 		ElseIf e.ControlOnly And (e.KeyCode = Keys.R) Then
 			LstEntities.ReverseSelection()
-		ElseIf e.ControlOnly And e.Shift And (e.KeyCode = Keys.C) Then
+		ElseIf e.ControlShiftOnly And (e.KeyCode = Keys.C) Then
 			Me.CopyToClipboardSummaryShortcutPressed()
 		ElseIf e.ControlOnly And (e.KeyCode = Keys.C) Then
 			Me.CopyToClipboardShortcutPressed()
