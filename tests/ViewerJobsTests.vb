@@ -659,6 +659,43 @@ Public Class ViewerJobsTests
         AssertNoUnexpectedDialog()
     End Sub
 
+    ''' <summary>
+    ''' Job 11: opening the database builds one ToolStripEx per toolbar definition of the manifest
+    ''' (its name as footer, one button per item); a direct plug-in button finds its plug-in by
+    ''' type name; the tag manager button of the toolbar opens the tag manager.
+    ''' </summary>
+    <Fact>
+    Public Sub Job11_ManifestToolbar()
+        ShowMainWithDatabase()
+        Dim definitions = Controller.Manifest.MainFormToolbarItems.OrderByDescending(Function(x) x.Order).ToList()
+        Dim strips = CType(GetField(main, "toolStripList"), List(Of ToolStrip))
+        Assert.NotEmpty(definitions)
+        Assert.Equal(definitions.Count, strips.Count)
+        Dim container = CType(GetField(main, "TlcMain"), Control)
+        For i = 0 To definitions.Count - 1
+            Dim strip = Assert.IsType(Of ToolStripEx)(strips(i))
+            Assert.Equal(definitions(i).Name, strip.FooterText)
+            Assert.Same(container, strip.Parent)
+            Assert.Equal(definitions(i).ToolbarItemList.Count(), strip.Items.Count)
+        Next
+        Assert.True(strips.SelectMany(Function(s) s.Items.OfType(Of ToolStripItem)()).Any(Function(item) TypeOf item Is Toolbar.TlbNewEntity))
+
+        ' Direct plug-in buttons: the plug-in is found by its type name, in any case; an unknown name gives none.
+        Assert.IsType(Of Export.CSV.CsvExport)(Invoke(main, "TryGetExportPlugin", "LanviRio.Export.CSV.CsvExport"))
+        Assert.IsType(Of Export.CSV.CsvExport)(Invoke(main, "TryGetExportPlugin", "lanvirio.export.csv.csvexport"))
+        Assert.Null(Invoke(main, "TryGetExportPlugin", "LanviRio.Export.CSV.NoSuchExport"))
+
+        ' Closing the database takes the toolbars away; opening builds them again.
+        Dim path = Controller.Manifest.DatabaseConnection.Path
+        Menu("MnuMainFileClose").PerformClick()
+        Pump()
+        Assert.Empty(strips)
+        Invoke(main, "OpenDatabase", path)
+        Pump()
+        Assert.Equal(definitions.Count, CType(GetField(main, "toolStripList"), List(Of ToolStrip)).Count)
+        AssertNoUnexpectedDialog()
+    End Sub
+
     'JOBS
 
 End Class

@@ -185,6 +185,7 @@ Partial Public Class FrmMain
             Me.toolStripList(i).Items.Clear()
             Me.toolStripList(i).Dispose()
         Next
+        Me.toolStripList.Clear()
     End Sub
 
     ''' <summary>
