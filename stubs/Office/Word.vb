@@ -99,6 +99,9 @@ Namespace Microsoft.Office.Interop.Word
         Friend Sub New(app As Application, docs As Documents, templatePath As String)
             Me.app = app
             Me.docs = docs
+            If IO.Path.GetExtension(templatePath).ToLowerInvariant() = ".doc" Then
+                Throw New NotSupportedException("Word 97-2003 templates (.doc) need Microsoft Word, which is not available on this computer; save the template as a Word document (.docx) instead.")
+            End If
             stream = New MemoryStream()
             Using file As FileStream = IO.File.OpenRead(templatePath)
                 file.CopyTo(stream)
@@ -365,11 +368,18 @@ Namespace Microsoft.Office.Interop.Word
 
         Public ReadOnly Property InlineShapes As InlineShapes
 
+        ''' <summary>
+        ''' Each line break of the text (CR, LF or both) becomes a line break in the run.
+        ''' </summary>
         Public Sub TypeText(Text As String)
             Dim run As New W.Run()
             Dim props = Field.ResultRunProperties()
             If props IsNot Nothing Then run.Append(props)
-            run.Append(New W.Text(Text) With {.Space = SpaceProcessingModeValues.Preserve})
+            Dim lines As String() = Text.Replace(vbCrLf, vbLf).Replace(vbCr, vbLf).Split(CChar(vbLf))
+            For i As Integer = 0 To lines.Length - 1
+                If i > 0 Then run.Append(New W.Break())
+                run.Append(New W.Text(lines(i)) With {.Space = SpaceProcessingModeValues.Preserve})
+            Next
             Field.ReplaceWith(run)
             Field = Nothing
         End Sub
@@ -414,7 +424,10 @@ Namespace Microsoft.Office.Interop.Word
             Dim relId As String = field.Part.GetIdOfPart(imagePart)
             Dim cx As Long = widthPx * 9525L
             Dim cy As Long = heightPx * 9525L
-            Dim id As UInt32 = CUInt(field.Part.RootElement.Descendants(Of DW.DocProperties)().Count() + 1)
+            ' Drawing ids are unique across the text, headers and footers.
+            Dim main As MainDocumentPart = DirectCast(field.Part.OpenXmlPackage, WordprocessingDocument).MainDocumentPart
+            Dim roots = {main.RootElement}.Concat(main.HeaderParts.Select(Function(h) h.RootElement)).Concat(main.FooterParts.Select(Function(f) f.RootElement))
+            Dim id As UInt32 = roots.SelectMany(Function(r) r.Descendants(Of DW.DocProperties)()).Select(Function(d) d.Id.Value).DefaultIfEmpty(0UI).Max() + 1UI
             Dim name As String = Path.GetFileName(FileName)
 
             Dim drawing As New W.Drawing(
