@@ -76,6 +76,9 @@ Public Class EntityFormTests
     ''' </summary>
     Public Sub New()
         Directory.CreateDirectory(TempDir)
+        ' As the Viewer at start: a data directory with its picture cache (pictures are saved there).
+        Common.Helpers.DataDirectoryHelper.SetOrIgnore(IO.Path.Combine(IO.Path.GetTempPath(), "LanviRioTestsData"))
+        Directory.CreateDirectory(Common.Helpers.DataDirectoryHelper.GetImageCacheDir())
         AddHandler Controller.ShowLoadingDialog, Sub(sender, work)
                                                      Using loading As New FrmLoading(work)
                                                          loading.ShowDialog()

@@ -131,7 +131,8 @@ Public Class SqliteTests
 
     <Fact>
     Public Sub CreatesOpensSavesTagsFiltersDeletesAndBacksUp()
-        Dim path As String = CreateDatabase($"persons_{Guid.NewGuid():N}.dbx1")
+        ' A short name: the backup copy's path, under a data directory that another test may have set, keeps the connection string within 255.
+        Dim path As String = CreateDatabase($"persons_{Guid.NewGuid().ToString("N").Substring(0, 8)}.dbx1")
         Dim controller As DatabaseController = OpenDatabase(path)
         Dim manifest As EntityManifest = controller.Manifest
         Assert.Equal("Persons", manifest.Info.Name)
@@ -231,7 +232,7 @@ Public Class SqliteTests
     <Fact>
     Public Sub OlderDatabaseMigratesWhenOpened()
         ' a scheme version 9 database: the two tables of version 10 missing, the manifest saying 9
-        Dim path As String = CreateDatabase($"old_{Guid.NewGuid():N}.dbx1")
+        Dim path As String = CreateDatabase($"old_{Guid.NewGuid().ToString("N").Substring(0, 8)}.dbx1")
         Using connection As New SQLiteConnection(New DAL.SQLite.DatabaseConnection(New DAL.SQLite.DatabaseConnectionInfo(path)).ConnectionString)
             connection.Open()
             Dim manifest As String
