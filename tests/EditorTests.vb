@@ -16,38 +16,19 @@ Imports Xunit
 ''' works on a copy of a database that job 1 made through File &gt; New.
 ''' </summary>
 Public Class EditorTests
+    Inherits UiTestBase
     Implements IDisposable
-
-    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public
 
     Private Shared ReadOnly RunDir As String = Path.Combine(Path.GetTempPath(), "LanviRioEditorTests_" & Guid.NewGuid().ToString("N"))
     Private Shared application As Object
     Private Shared madeDatabase As String
 
     Private ReadOnly TempDir As String = Path.Combine(RunDir, Guid.NewGuid().ToString("N"))
-    Private ReadOnly unexpected As New List(Of String)
-    Private ReadOnly answered As New HashSet(Of Form)
-    Private ReadOnly watchdog As New Timer With {.Interval = 250}
     Private main As FrmMain
 
     Public Sub New()
         Directory.CreateDirectory(TempDir)
         StartApplication()
-        ' A dialog nobody answers would hang the run: after a few seconds it is closed and the test
-        ' fails with its title.
-        Dim seen As New Dictionary(Of Form, Date)
-        AddHandler watchdog.Tick, Sub()
-                                      For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
-                                          If Not f.Modal OrElse answered.Contains(f) Then Continue For
-                                          If Not seen.ContainsKey(f) Then seen(f) = Date.Now
-                                          If (Date.Now - seen(f)).TotalSeconds > 10 Then
-                                              unexpected.Add(f.GetType().Name & " '" & f.Text & "'")
-                                              f.DialogResult = DialogResult.Cancel
-                                              f.Close()
-                                          End If
-                                      Next
-                                  End Sub
-        watchdog.Start()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -153,40 +134,6 @@ Public Class EditorTests
 
 #Region "Helpers"
 
-    Private Shared Function FindField(type As Type, name As String) As FieldInfo
-        While type IsNot Nothing
-            ' A WithEvents field keeps its value in "_" & name.
-            Dim f = If(type.GetField(name, Flags Or BindingFlags.DeclaredOnly), type.GetField("_" & name, Flags Or BindingFlags.DeclaredOnly))
-            If f IsNot Nothing Then Return f
-            type = type.BaseType
-        End While
-        Throw New MissingFieldException(name)
-    End Function
-
-    Private Shared Function GetField(target As Object, name As String) As Object
-        Return FindField(target.GetType(), name).GetValue(target)
-    End Function
-
-    Private Shared Sub SetField(target As Object, name As String, value As Object)
-        FindField(target.GetType(), name).SetValue(target, value)
-    End Sub
-
-    Private Shared Function Invoke(target As Object, name As String, ParamArray args As Object()) As Object
-        Dim type = target.GetType()
-        While type IsNot Nothing
-            Dim m = type.GetMethods(Flags Or BindingFlags.DeclaredOnly).FirstOrDefault(Function(x) x.Name = name AndAlso x.GetParameters().Length = args.Length)
-            If m IsNot Nothing Then
-                Try
-                    Return m.Invoke(target, args)
-                Catch ex As TargetInvocationException
-                    Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
-                End Try
-            End If
-            type = type.BaseType
-        End While
-        Throw New MissingMethodException(name)
-    End Function
-
     ''' <summary>A menu item or toolbar button of a form or control, by its designer name.</summary>
     Private Shared Function Item(owner As Object, name As String) As ToolStripItem
         Return CType(GetField(owner, name), ToolStripItem)
@@ -195,34 +142,6 @@ Public Class EditorTests
     Private Shared Function Part(Of T)(owner As Object, name As String) As T
         Return CType(GetField(owner, name), T)
     End Function
-
-    Private Shared Sub Pump(Optional times As Integer = 5)
-        For i = 1 To times
-            System.Windows.Forms.Application.DoEvents()
-        Next
-    End Sub
-
-    ''' <summary>
-    ''' Answers the next open form that matches, once, on the message loop of the modal dialog that
-    ''' is about to open.
-    ''' </summary>
-    Private Function Answer(matches As Func(Of Form, Boolean), act As Action(Of Form)) As Timer
-        Dim timer As New Timer With {.Interval = 150}
-        AddHandler timer.Tick, Sub()
-                                   Dim form = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso Not answered.Contains(f) AndAlso matches(f))
-                                   If form Is Nothing Then Return
-                                   timer.Stop()
-                                   answered.Add(form)
-                                   act(form)
-                               End Sub
-        timer.Start()
-        Return timer
-    End Function
-
-    ''' <summary>Answers the next form of type T.</summary>
-    Private Sub Answer(Of T As Form)(act As Action(Of T))
-        Answer(Function(f) TypeOf f Is T, Sub(f) act(CType(f, T)))
-    End Sub
 
     ''' <summary>Answers the next message box (Mono's MessageBoxForm) with the button of that text.</summary>
     Private Sub AnswerMessage(button As String, Optional seen As List(Of String) = Nothing)
@@ -243,19 +162,6 @@ Public Class EditorTests
                                  End Sub)
     End Sub
 
-    Private Shared Sub ClickButton(root As Control, text As String)
-        Dim b = AllControls(root).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = text)
-        b.PerformClick()
-    End Sub
-
-    Private Shared Function Find(Of T As Control)(root As Control, name As String) As T
-        Return CType(root.Controls.Find(name, True).First(), T)
-    End Function
-
-    Private Shared Function AllControls(root As Control) As IEnumerable(Of Control)
-        Return root.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
-    End Function
-
     ''' <summary>
     ''' The editing control of a property row of a CntDynamicEditor, found by its label (the
     ''' translated name, or the property's name with an asterisk where no translation exists).
@@ -272,11 +178,6 @@ Public Class EditorTests
         Dim index = combo.FindStringExact(text)
         Assert.True(index >= 0, "'" & text & "' not offered: " & String.Join(", ", combo.Items.Cast(Of Object)()))
         combo.SelectedIndex = index
-    End Sub
-
-    Private Sub AssertNoUnexpectedDialog()
-        Pump()
-        Assert.True(unexpected.Count = 0, "Unanswered dialogs: " & String.Join(", ", unexpected))
     End Sub
 
     Private Shared Sub AssertValid(result As ValidationResult)
@@ -303,10 +204,6 @@ Public Class EditorTests
         tree.SelectedNode = node
         Pump()
     End Sub
-
-    Private Shared Function AllNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
-        Return nodes.Cast(Of TreeNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
-    End Function
 
     ''' <summary>File &gt; New: the template dialog, then the save dialog.</summary>
     Private Sub NewDatabaseThroughFileNew(path As String, template As String)

@@ -14,38 +14,19 @@ Imports Xunit
 ''' A watchdog fails a test whose dialog nobody answers.
 ''' </summary>
 Public MustInherit Class ViewerTestBase
+    Inherits UiTestBase
     Implements IDisposable
-
-    Protected Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public
 
     Protected Shared ReadOnly RunDir As String = Path.Combine(Path.GetTempPath(), "LanviRioViewerTests_" & Guid.NewGuid().ToString("N"))
     Protected Shared application As Object
     Protected Shared madeDatabase As String
 
     Protected ReadOnly TempDir As String = Path.Combine(RunDir, Guid.NewGuid().ToString("N"))
-    Protected ReadOnly unexpected As New List(Of String)
-    Protected ReadOnly answered As New HashSet(Of Form)
-    Protected ReadOnly watchdog As New Timer With {.Interval = 250}
     Protected main As FrmMain
 
     Public Sub New()
         Directory.CreateDirectory(TempDir)
         StartApplication()
-        ' A dialog nobody answers would hang the run: after a few seconds it is closed and the test
-        ' fails with its title.
-        Dim seen As New Dictionary(Of Form, Date)
-        AddHandler watchdog.Tick, Sub()
-                                      For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
-                                          If Not f.Modal OrElse answered.Contains(f) Then Continue For
-                                          If Not seen.ContainsKey(f) Then seen(f) = Date.Now
-                                          If (Date.Now - seen(f)).TotalSeconds > 8 Then
-                                              unexpected.Add(f.GetType().Name & " '" & f.Text & "'")
-                                              f.DialogResult = DialogResult.Cancel
-                                              f.Close()
-                                          End If
-                                      Next
-                                  End Sub
-        watchdog.Start()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -136,77 +117,9 @@ Public MustInherit Class ViewerTestBase
 
 #Region "Helpers"
 
-    Protected Shared Function FindField(type As Type, name As String) As FieldInfo
-        While type IsNot Nothing
-            ' A WithEvents field keeps its value in "_" & name.
-            Dim f = If(type.GetField(name, Flags Or BindingFlags.DeclaredOnly), type.GetField("_" & name, Flags Or BindingFlags.DeclaredOnly))
-            If f IsNot Nothing Then Return f
-            type = type.BaseType
-        End While
-        Throw New MissingFieldException(name)
-    End Function
-
-    Protected Shared Function GetField(target As Object, name As String) As Object
-        Dim f = FindField(target.GetType(), name)
-        Return f.GetValue(target)
-    End Function
-
-    Protected Shared Sub SetField(target As Object, name As String, value As Object)
-        FindField(target.GetType(), name).SetValue(target, value)
-    End Sub
-
-    Protected Shared Function Invoke(target As Object, name As String, ParamArray args As Object()) As Object
-        Dim type = target.GetType()
-        While type IsNot Nothing
-            Dim m = type.GetMethods(Flags Or BindingFlags.DeclaredOnly).FirstOrDefault(Function(x) x.Name = name AndAlso x.GetParameters().Length = args.Length)
-            If m IsNot Nothing Then
-                Try
-                    Return m.Invoke(target, args)
-                Catch ex As TargetInvocationException
-                    Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
-                End Try
-            End If
-            type = type.BaseType
-        End While
-        Throw New MissingMethodException(name)
-    End Function
-
     Protected Function Menu(name As String) As ToolStripItem
         Return CType(GetField(main, name), ToolStripItem)
     End Function
-
-    Protected Shared Sub Pump(Optional times As Integer = 5)
-        For i = 1 To times
-            System.Windows.Forms.Application.DoEvents()
-        Next
-    End Sub
-
-    ''' <summary>
-    ''' Answers the next open form that matches, once, on the message loop of the modal dialog that
-    ''' is about to open.
-    ''' </summary>
-    Protected Sub Answer(matches As Func(Of Form, Boolean), act As Action(Of Form))
-        Dim timer As New Timer With {.Interval = 150}
-        AddHandler timer.Tick, Sub()
-                                   Dim form = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso Not answered.Contains(f) AndAlso matches(f))
-                                   If form Is Nothing Then Return
-                                   timer.Stop()
-                                   answered.Add(form)
-                                   Try
-                                       act(form)
-                                   Catch ex As Exception
-                                       ' A failed answer must not leave the dialog open.
-                                       unexpected.Add("answering " & form.GetType().Name & ": " & ex.ToString())
-                                       If form.Modal AndAlso Not form.IsDisposed Then form.Close()
-                                   End Try
-                               End Sub
-        timer.Start()
-    End Sub
-
-    ''' <summary>Answers the next form of type T.</summary>
-    Protected Sub Answer(Of T As Form)(act As Action(Of T))
-        Answer(Function(f) TypeOf f Is T, Sub(f) act(CType(f, T)))
-    End Sub
 
     ''' <summary>Answers the next message box (Mono's MessageBoxForm) with the button of that text.</summary>
     Protected Sub AnswerMessage(button As String, Optional seen As List(Of String) = Nothing)
@@ -215,24 +128,6 @@ Public MustInherit Class ViewerTestBase
                    seen?.Add(f.Text)
                    ClickButton(f, button)
                End Sub)
-    End Sub
-
-    Protected Shared Sub ClickButton(root As Control, text As String)
-        Dim b = AllControls(root).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = text)
-        b.PerformClick()
-    End Sub
-
-    Protected Shared Function Find(Of T As Control)(root As Control, name As String) As T
-        Return CType(root.Controls.Find(name, True).First(), T)
-    End Function
-
-    Protected Shared Function AllControls(root As Control) As IEnumerable(Of Control)
-        Return root.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
-    End Function
-
-    Protected Sub AssertNoUnexpectedDialog()
-        Pump()
-        Assert.True(unexpected.Count = 0, "Unanswered dialogs: " & String.Join(", ", unexpected))
     End Sub
 
     ''' <summary>File &gt; New: the template dialog (Addressbook, a name), then the save dialog.</summary>
@@ -358,10 +253,6 @@ Public MustInherit Class ViewerTestBase
         Find(Of ToolStrip)(form, "TlbMain").Items(item).PerformClick()
         Pump()
     End Sub
-
-    Protected Shared Function AllNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
-        Return nodes.Cast(Of TreeNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
-    End Function
 
     ''' <summary>Opens a filter as a click in the filter pane's tree does.</summary>
     Protected Sub ClickFilterNode(name As String)
