@@ -49,15 +49,17 @@ Public MustInherit Class ViewerTestBase
     ''' <summary>
     ''' What MyApplication's Startup does before FrmMain is made, with the command line
     ''' "-datadir &lt;temp&gt;": the data directory and the settings file in it, where the licence
-    ''' was accepted earlier (as the EULA dialog's Accept stores it).
+    ''' was accepted earlier (as the EULA dialog's Accept stores it). Each test starts with that file
+    ''' read again: another test class may have loaded other settings into the settings singleton.
     ''' </summary>
     Protected Shared Sub StartApplication()
-        If application IsNot Nothing Then Return
-        Dim viewer = GetType(FrmMain).Assembly
-        application = viewer.GetType("LanviRio.UI.Viewer.My.MyProject").GetProperty("Application", Flags).GetValue(Nothing)
-        Dim dataDir = Path.Combine(RunDir, "Data")
-        SetField(application, "_CommandLineParameters", New CommandlineParser({"-datadir", dataDir}).Parse())
-        Invoke(application, "InitializeDataDirectory")
+        If application Is Nothing Then
+            Dim viewer = GetType(FrmMain).Assembly
+            application = viewer.GetType("LanviRio.UI.Viewer.My.MyProject").GetProperty("Application", Flags).GetValue(Nothing)
+            Dim dataDir = Path.Combine(RunDir, "Data")
+            SetField(application, "_CommandLineParameters", New CommandlineParser({"-datadir", dataDir}).Parse())
+            Invoke(application, "InitializeDataDirectory")
+        End If
         ' Another test class may have chosen the process's data directory first; the settings
         ' file goes where the program reads it.
         File.WriteAllText(Path.Combine(DataDirectoryHelper.DataDirectory, "settingsViewer.xml"),
