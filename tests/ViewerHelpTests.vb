@@ -131,6 +131,8 @@ Public Class ViewerHelpTests
         Dim editorApp = GetType(UI.Editor.FrmMain).Assembly.GetType("LanviRio.UI.Editor.My.MyProject").GetProperty("Application", Flags).GetValue(Nothing)
         Dim editorParameters = GetField(editorApp, "_CommandLineParameters")
         Dim editorHad As String = Nothing
+        ' Should its licence be asked (another test left it unaccepted), it is accepted as a user would.
+        Dim licence = Answer(Function(f) TypeOf f Is FrmLicenseAgreement, Sub(f) Find(Of Button)(f, "BtnAccept").PerformClick())
         Try
             Answer(Function(f) TypeOf f Is UI.Editor.FrmMain,
                    Sub(f)
@@ -142,6 +144,7 @@ Public Class ViewerHelpTests
             Menu("MnuMainFileOpenEditor").PerformClick()
             Pump()
         Finally
+            licence.Stop()
             If placed Then File.Delete(editorExe)
             SetField(editorApp, "_CommandLineParameters", editorParameters)
         End Try
@@ -181,7 +184,7 @@ Public Class ViewerHelpTests
                 Menu("MnuMainHelpSendFeedback").PerformClick()
                 Pump()
             Next
-            Assert.Equal(2, messages.Count)
+            Assert.Equal({"Message", "Message"}, messages) ' told that nothing was sent, then thanked
             Dim posted = File.ReadAllLines(Path.Combine(root, "posted.txt"))
             Assert.Equal(1, posted.Length)
             Assert.Contains("type=feedback", posted(0))
@@ -233,6 +236,7 @@ Public Class ViewerHelpTests
         Dim server As Process = Nothing
         Dim messages As New List(Of String)
         Dim settings = LocalSettings().MainForm
+        Dim firstStart = settings.FirstStart
         Try
             Dim address = StartServer(root, server)
             SetAppSetting(GetType(AutoUpdate.AutoUpdateController), "VersionInformationUrl", "")
@@ -283,6 +287,7 @@ Public Class ViewerHelpTests
             Assert.NotNull(GetField(updates, "balloon"))
         Finally
             settings.CheckForUpdatesAtStartup = False
+            settings.FirstStart = firstStart
             SetAppSetting(GetType(AutoUpdate.AutoUpdateController), "VersionInformationUrl", "")
             StopServer(server)
         End Try
