@@ -486,7 +486,9 @@ Public Class ViewerTests
         Invoke(main, "OpenDatabase", path)
         Pump()
         Assert.Contains("Best friends", Panels.Panels.Select(Function(p) p.Text))
-        Assert.Equal(177, ListOf(Panels.Panels.OfType(Of PanEntity)().First(Function(p) p.Text = "Best friends")).ColumnModel.Columns(0).Width)
+        Dim reopened = Panels.Panels.OfType(Of PanEntity)().First(Function(p) p.Text = "Best friends")
+        WaitLoaded(reopened)
+        Assert.Equal(177, ListOf(reopened).ColumnModel.Columns(0).Width)
 
         ' Delete the filter from the tree (confirmed).
         AnswerMessage("Yes")
