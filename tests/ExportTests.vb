@@ -47,9 +47,6 @@ Public Class ExportTests
         "</manifest>"
 
     Public Sub New()
-        ' As on the Viewer's UI thread: the plug-ins' progress reports come back to this thread
-        ' (from a thread-pool thread, their dialog updates corrupt libgdiplus's heap under Mono).
-        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         Directory.CreateDirectory(TempDir)
         DataDirectoryHelper.SetOrIgnore(Path.Combine(Path.GetTempPath(), "LanviRioTestsData"))
         Dim dbPath As String = Path.Combine(TempDir, "people.dbx1")

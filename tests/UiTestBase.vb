@@ -1,6 +1,8 @@
 Imports System.Reflection
 Imports Xunit
 
+<Assembly: WinFormsSynchronizationContext>
+
 ''' <summary>
 ''' What the Viewer's and the Editor's tests share: the programs' private members reached by
 ''' reflection, the message pump, answering the dialogs a step opens, and a watchdog that closes a
@@ -120,5 +122,21 @@ Public MustInherit Class UiTestBase
     Protected Shared Function AllNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
         Return nodes.Cast(Of TreeNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
     End Function
+
+End Class
+
+''' <summary>
+''' Every test runs with the synchronization context of a WinForms UI thread, as the programs do, so
+''' that the Progress(Of T) made by FrmLoading's callers reports back on the test's thread. Under
+''' xunit's own context the reports updated controls from the thread pool, which corrupts
+''' libgdiplus's heap under Mono.
+''' </summary>
+<AttributeUsage(AttributeTargets.Assembly)>
+Public Class WinFormsSynchronizationContextAttribute
+    Inherits Sdk.BeforeAfterTestAttribute
+
+    Public Overrides Sub Before(methodUnderTest As MethodInfo)
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+    End Sub
 
 End Class
