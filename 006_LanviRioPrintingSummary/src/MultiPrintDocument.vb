@@ -77,6 +77,8 @@ Public Class MultiPrintDocument
                 Me.PrinterSettings = PrintDialog.PrinterSettings
                 For Each doc As PrintDocument In _documents
                     doc.PrinterSettings = PrintDialog.PrinterSettings
+                    ' A summary document sets its own PrinterName when it begins: the chosen printer.
+                    If TypeOf doc Is SummaryPrintDocument Then DirectCast(doc, SummaryPrintDocument).PrinterName = PrintDialog.PrinterSettings.PrinterName
                 Next
                 ' A dialog that was confirmed but whose print attempt fails is reported as
                 ' Cancel.

@@ -1,0 +1,109 @@
+Imports System.Data.SQLite
+Imports System.IO
+Imports LanviRio.UI.Viewer
+Imports Xunit
+
+''' <summary>
+''' The Viewer's job 9 (print, export, entity actions) and issue 12's export plug-ins as a user
+''' reaches them from FrmMain: the Filter and Selection menus, the keys, the toolbar and the entity
+''' list's context menu, with the plug-ins' browsers and dialogs answered as a user would.
+''' </summary>
+Public Class ViewerExportPrintTests
+    Inherits ViewerTestBase
+
+    ''' <summary>Three contacts with first, last name, city and e-mail; returns their rows by last name.</summary>
+    Private Function AddContacts() As Dictionary(Of String, Integer)
+        Using connection As New SQLiteConnection("Data Source=" & Controller.Manifest.DatabaseConnection.Path)
+            connection.Open()
+            Using command = connection.CreateCommand()
+                command.CommandText = "INSERT INTO tbl_contacts (firstname, lastname, addressCity, email, modified) VALUES " &
+                    "('Anna', 'Berg', 'Oslo', 'anna@example.com', CURRENT_TIMESTAMP), ('Carla', 'Diaz', 'Quito', 'carla@example.com', CURRENT_TIMESTAMP), ('Bert', 'Stone', 'Lyon', 'bert@example.com', CURRENT_TIMESTAMP)"
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim panel = EntityPanel()
+        panel.RefreshEntities()
+        WaitLoaded(panel)
+        Return ListOf(panel).TableModel.Rows.Cast(Of XPTable.Models.Row)().ToDictionary(Function(r) CStr(r.Cells(0).Text), Function(r) r.Index)
+    End Function
+
+    ''' <summary>The plug-in item (by type name) of a menu's export or print drop-down, after its parent menu opened.</summary>
+    Private Function PluginItem(parent As String, submenu As String, plugin As String) As ToolStripItem
+        Dim menuItem = CType(Menu(parent), ToolStripMenuItem)
+        menuItem.ShowDropDown()
+        Pump()
+        menuItem.HideDropDown()
+        Return CType(Menu(submenu), ToolStripMenuItem).DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) i.Tag IsNot Nothing AndAlso i.Tag.GetType().Name = plugin)
+    End Function
+
+    ''' <summary>The plug-in browser the keys open: picks the plug-in of that type name.</summary>
+    Private Sub AnswerPluginBrowser(plugin As String)
+        Answer(Function(f) f.GetType().Name = "FrmPluginBrowser",
+               Sub(f)
+                   Find(Of ListView)(f, "LstTemplates").Items.Cast(Of ListViewItem)().First(Function(i) CObj(i.Tag).Tag.GetType().Name = plugin).Selected = True
+                   Find(Of Button)(f, "BtnOk").PerformClick()
+               End Sub)
+    End Sub
+
+    ''' <summary>A print plug-in's browser: picks the preset and prints it; the print dialog gets OK.</summary>
+    Private Sub AnswerPrintBrowser(browser As String, list As String, preset As String)
+        Answer(Function(f) f.GetType().Name = browser,
+               Sub(f)
+                   Find(Of ListView)(f, list).Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = preset).Selected = True
+                   Answer(Function(x) x.GetType().Name = "DialogForm" AndAlso x.Text = "Print", Sub(x) ClickButton(x, "OK"))
+                   Dim print = CType(GetField(f, "TlbMainPrint"), ToolStripItem)
+                   If TypeOf print Is ToolStripSplitButton Then CType(print, ToolStripSplitButton).PerformButtonClick() Else print.PerformClick()
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Job 9 print: the Filter and Selection menus' print items and Ctrl+P / Ctrl+Shift+P (through
+    ''' the plug-in browser) reach the report, summary and label plug-ins, whose browsers print a
+    ''' stored preset through the print dialog to the default (cups-pdf) printer.
+    ''' </summary>
+    <Fact>
+    Public Sub Job09_Print()
+        ShowMainWithDatabase()
+        Dim rows = AddContacts()
+        Dim manifest = Controller.Manifest
+        Dim fields = manifest.EntityDefinition.FieldIdDict
+        Dim report As New Domain.PrintEntityReport.PrintEntityReport(fields(5)) With {.Name = "List", .Title = "List", .RowHeight = 24}
+        report.Columns.Add(New Domain.PrintEntityReport.PrintEntityReportColumn With {.Field = fields(5), .Order = 1, .Width = 120})
+        DAL.Factory.GetPrintEntityReportRepositoryInstance(manifest).Save(report)
+        Dim summary As New Domain.PrintEntitySummary.PrintEntitySummary(manifest) With {.Name = "Card", .EntityTitleField = fields(5)}
+        summary.Rows.Add(New Domain.PrintEntitySummary.PrintEntitySummaryRow With {.Field = fields(23), .Order = 1, .RowHeight = 30})
+        DAL.Factory.GetPrintEntitySummaryRepositoryInstance(manifest).Save(summary)
+        Dim catalogue As New Xml.XmlDocument
+        catalogue.Load(GetType(LanviRio.Printing.Labels.LabelContentFactory).Assembly.GetManifestResourceStream("LanviRio.Printing.Labels.Avery.XML"))
+        Dim sheet = New LanviRio.Printing.Labels.Library.IO.LabelReader().ReadXML("LanviRio.Printing.Labels.Avery.XML", catalogue).LabelSheets.First(Function(s) s.Name.StartsWith("L7160"))
+        DAL.Factory.GetPrintEntityLabelsheetRepositoryInstance(manifest).Save(New Domain.PrintEntityLabelsheet.PrintEntityLabelSheet(fields(5)) With {
+            .Name = "Envelopes", .LabelSheet = sheet, .CopiesPerLabel = 1, .Text = LanviRio.Printing.Labels.BaseEntityToPlaceholderReplace.FieldToPlaceHolderText(fields(5))})
+        Dim pdfDir = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Directory.CreateDirectory(pdfDir)
+        Dim before = Directory.GetFiles(pdfDir).Length
+
+        ' Filter > Print > report; Ctrl+P > summary; Selection > Print > labels; Ctrl+Shift+P > report.
+        AnswerPrintBrowser("FrmReportBrowser", "LstReports", "List")
+        PluginItem("MnuMainFilter", "MnuMainFilterPrint", "ReportPrinting").PerformClick()
+        Pump()
+        AnswerPluginBrowser("SummaryPrinting")
+        AnswerPrintBrowser("FrmSummaryBrowser", "LstSummary", "Card")
+        PressKey(Keys.Control Or Keys.P)
+        SelectRows(EntityPanel(), rows("Diaz"))
+        AnswerPrintBrowser("FrmEntityLabelSheetBrowser", "LstReports", "Envelopes")
+        PluginItem("MnuMainSelection", "MnuMainSelectionPrint", "LabelPrinting").PerformClick()
+        Pump()
+        AnswerPluginBrowser("ReportPrinting")
+        AnswerPrintBrowser("FrmReportBrowser", "LstReports", "List")
+        PressKey(Keys.Control Or Keys.Shift Or Keys.P)
+        AssertNoUnexpectedDialog()
+
+        ' Each print is one job: a PDF file of the cups-pdf queue.
+        Dim until = Date.Now.AddSeconds(30)
+        While Date.Now < until AndAlso Directory.GetFiles(pdfDir).Length < before + 4
+            Threading.Thread.Sleep(200)
+        End While
+        Assert.True(Directory.GetFiles(pdfDir).Length >= before + 4, "printed PDFs in " & pdfDir)
+    End Sub
+
+End Class
