@@ -258,7 +258,7 @@ Public Class EntityFormTests
             AddHandler answering.Tick, Sub()
                                            For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                                Dim button = open.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = answer)
-                                               If open IsNot form AndAlso button IsNot Nothing Then
+                                               If open.GetType().Name = "MessageBoxForm" AndAlso button IsNot Nothing Then
                                                    asked += 1
                                                    button.PerformClick()
                                                    Return
