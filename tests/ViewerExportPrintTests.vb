@@ -106,4 +106,78 @@ Public Class ViewerExportPrintTests
         Assert.True(Directory.GetFiles(pdfDir).Length >= before + 4, "printed PDFs in " & pdfDir)
     End Sub
 
+    ''' <summary>
+    ''' Job 9 entity actions: a database whose manifest has an action (a script with the last name
+    ''' and a text as its argument, confirmation asked); the entity context menu's action runs it
+    ''' for the selected contact, the Selection menu's action and the toolbar's action drop-down for
+    ''' two selected contacts.
+    ''' </summary>
+    <Fact>
+    Public Sub Job09_EntityActions()
+        ShowMainWithDatabase()
+        Dim path = Controller.Manifest.DatabaseConnection.Path
+        Dim script = IO.Path.Combine(TempDir, "action.sh")
+        Dim output = IO.Path.Combine(TempDir, "action.txt")
+        File.WriteAllText(script, "#!/bin/sh" & vbLf & "echo ""$@"" >> '" & output & "'" & vbLf)
+        Process.Start("chmod", "+x """ & script & """").WaitForExit()
+        Dim action = "<entityactions><entityaction id=""1"" order=""1"" name=""Note"" askconfirmation=""true""><filename>" & script & "</filename>" &
+                     "<argument><fieldaction order=""1"" id=""5"" prefix=""["" postfix=""]""/><staticaction order=""2""> from </staticaction><fieldaction order=""3"" id=""23"" prefix="""" postfix=""""/></argument></entityaction></entityactions>"
+        ' Stored as the Editor stores a changed manifest: the text and its checksum.
+        Dim manifestText = CStr(Scalar("SELECT Manifest FROM tbl_manifest")).Replace("<entityactions />", action)
+        Using connection As New SQLiteConnection("Data Source=" & path)
+            connection.Open()
+            Using command = connection.CreateCommand()
+                command.CommandText = "UPDATE tbl_manifest SET Manifest = @text, Checksum = @checksum"
+                command.Parameters.AddWithValue("@text", manifestText)
+                command.Parameters.AddWithValue("@checksum", Common.Helpers.ChecksumHelper.GetHash(manifestText))
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+        Invoke(main, "OpenDatabase", path)
+        Pump()
+        Dim rows = AddContacts()
+        Dim panel = EntityPanel()
+        Dim lines = Function(count As Integer)
+                        Dim until = Date.Now.AddSeconds(10)
+                        While Date.Now < until AndAlso (Not File.Exists(output) OrElse File.ReadAllLines(output).Length < count)
+                            Threading.Thread.Sleep(100)
+                        End While
+                        Return If(File.Exists(output), File.ReadAllLines(output), {})
+                    End Function
+
+        SelectRows(panel, rows("Diaz"))
+        Invoke(CType(GetField(panel, "CmsEntitySingle"), ContextMenuStrip), "OnOpening", New System.ComponentModel.CancelEventArgs())
+        Dim seen As New List(Of String)
+        AnswerMessage("Yes", seen)
+        CType(GetField(panel, "CmsEntitySingleActions"), ToolStripMenuItem).DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) i.Text = "&Note").PerformClick()
+        Pump()
+        Assert.Equal({"[Diaz] from Quito"}, lines(1))
+
+        SelectRows(panel, rows("Berg"), rows("Stone"))
+        For i = 1 To 2
+            AnswerMessage("Yes", seen)
+        Next
+        Dim selection = CType(Menu("MnuMainSelection"), ToolStripMenuItem)
+        selection.ShowDropDown()
+        Pump()
+        selection.HideDropDown()
+        CType(Menu("MnuMainSelectionAction"), ToolStripMenuItem).DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) i.Text = "&Note").PerformClick()
+        Pump()
+        Assert.Equal({"[Berg] from Oslo", "[Stone] from Lyon"}, lines(3).Skip(1).OrderBy(Function(l) l))
+
+        ' The toolbar's action drop-down, for the same two contacts.
+        Dim toolbar = ToolbarItem(Of Toolbar.TlbActionSelectionDropDown)()
+        toolbar.ShowDropDown()
+        Pump()
+        toolbar.HideDropDown()
+        For i = 1 To 2
+            AnswerMessage("Yes", seen)
+        Next
+        toolbar.DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) i.Text = "&Note").PerformClick()
+        Pump()
+        Assert.Equal(5, lines(5).Length)
+        Assert.Equal(5, seen.Count)
+        AssertNoUnexpectedDialog()
+    End Sub
+
 End Class
