@@ -107,6 +107,91 @@ Public Class ViewerExportPrintTests
     End Sub
 
     ''' <summary>
+    ''' Issue 12 from the Viewer: the five export plug-ins are listed in the Filter and Selection
+    ''' menus' export items and the toolbar's export drop-downs; Ctrl+E (plug-in browser) sends the
+    ''' stored SMTP preset to every contact of the list (mails read from the sink), Ctrl+Shift+E runs
+    ''' the stored mail-app preset for two selected contacts (the mailto: link reaches xdg-open).
+    ''' </summary>
+    <Fact>
+    Public Sub Issue12_ExportPlugins()
+        ShowMainWithDatabase()
+        Dim rows = AddContacts()
+        Dim expected = {"CsvExport", "ExcelExport", "FieldMergeExport", "MassMailExport", "SmtpExport"}
+        Dim names = Function(items As ToolStripItemCollection) items.Cast(Of ToolStripItem)().Where(Function(i) i.Tag IsNot Nothing).Select(Function(i) i.Tag.GetType().Name).OrderBy(Function(n) n).ToArray()
+        PluginItem("MnuMainFilter", "MnuMainFilterExport", "CsvExport")
+        Assert.Equal(expected, names(CType(Menu("MnuMainFilterExport"), ToolStripMenuItem).DropDownItems))
+        SelectRows(EntityPanel(), rows("Berg"), rows("Stone"))
+        PluginItem("MnuMainSelection", "MnuMainSelectionExport", "CsvExport")
+        Assert.Equal(expected, names(CType(Menu("MnuMainSelectionExport"), ToolStripMenuItem).DropDownItems))
+        For Each toolbar As ToolStripDropDownItem In {ToolbarItem(Of Toolbar.TlbExportFilterDropDown)(), ToolbarItem(Of Toolbar.TlbExportSelectionDropDown)()}
+            toolbar.ShowDropDown()
+            Pump()
+            toolbar.HideDropDown()
+            Assert.Equal(expected, names(toolbar.DropDownItems))
+        Next
+
+        ' Ctrl+E > SMTP mail: the preset's server is the local sink; the password prompt and the results are answered.
+        Dim fields = Controller.Manifest.EntityDefinition.FieldIdDict
+        Dim body = Path.Combine(TempDir, "body.txt")
+        File.WriteAllText(body, "Dear " & Export.SMTP.EntityToSmtpEmailLoader.FormatPlaceholder(3))
+        Dim subject = "Viewer " & Guid.NewGuid().ToString("N")
+        DAL.Factory.GetExportEmailSmtpRepositoryInstance(Controller.Manifest).Save(New Domain.ExportEmailSmtp.ExportEmailSmtp(fields(17)) With {
+            .Name = "Greetings", .Subject = subject, .TextBodyTemplatePath = body, .FromEmailAddress = "tester@example.com",
+            .ToDisplayName = fields(5), .ToEmailAddressField = fields(17), .ToMailToType = Domain.ExportEmailSmtp.ExportEmailSmtp.EmailAddressTypeEnum.ToEmail,
+            .SmtpServerAddress = "127.0.0.1", .SmtpServerPort = CInt(If(Environment.GetEnvironmentVariable("LANVIRIO_SMTP_PORT"), "2525")), .SmtpUsername = "tester"})
+        AnswerPluginBrowser("SmtpExport")
+        AnswerExportBrowser("FrmEmailSmtpBrowser", "LstExports", "Greetings")
+        Answer(Of Export.SMTP.FrmSendSmtpEmailsPrompt)(Sub(f)
+                                                           Find(Of TextBox)(f, "TxtPassword").Text = "secret"
+                                                           Find(Of Button)(f, "BtnOk").PerformClick()
+                                                       End Sub)
+        Dim results As UI.Components.FrmValidationResults = Nothing
+        Answer(Of UI.Components.FrmValidationResults)(Sub(f)
+                                                          results = f
+                                                          f.Close()
+                                                      End Sub)
+        PressKey(Keys.Control Or Keys.E)
+        Assert.True(results?.ValidationResult.Valid)
+        Dim sink = Environment.GetEnvironmentVariable("LANVIRIO_SMTP_SINK_DIR")
+        Dim mails = Directory.GetFiles(sink, "*.eml").Select(Function(f) MimeKit.MimeMessage.Load(f)).Where(Function(m) m.Subject = subject).ToList()
+        Assert.Equal({"anna@example.com", "bert@example.com", "carla@example.com"}, mails.Select(Function(m) m.To.Mailboxes.Single().Address).Where(Function(a) a.EndsWith("@example.com")).OrderBy(Function(a) a))
+        Assert.Contains("Dear Carla", mails.Single(Function(m) m.To.Mailboxes.Single().Name = "Diaz").TextBody)
+
+        ' Ctrl+Shift+E > mail application: the desktop's opener (xdg-open) writes down the link.
+        Dim binDir = Path.Combine(TempDir, "bin")
+        Directory.CreateDirectory(binDir)
+        Dim opened = Path.Combine(TempDir, "opened.txt")
+        File.WriteAllText(Path.Combine(binDir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> '" & opened & "'" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(binDir, "xdg-open") & """").WaitForExit()
+        DAL.Factory.GetExportEmailAppRepositoryInstance(Controller.Manifest).Save(New Domain.ExportEmailApp.ExportEmailApp(fields(17)) With {
+            .Name = "Invitation", .AddressType = Domain.ExportEmailApp.ExportEmailApp.EmailAddressTypeEnum.To_, .Subject = "Hi", .Body = "See you", .AddressesPerEmail = 5})
+        Dim oldPath = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", binDir & IO.Path.PathSeparator & oldPath)
+        Try
+            AnswerPluginBrowser("MassMailExport")
+            AnswerExportBrowser("FrmEmailAppBrowser", "LstExports", "Invitation")
+            PressKey(Keys.Control Or Keys.Shift Or Keys.E)
+            Dim until = Date.Now.AddSeconds(10)
+            While Date.Now < until AndAlso Not File.Exists(opened)
+                Threading.Thread.Sleep(100)
+            End While
+        Finally
+            Environment.SetEnvironmentVariable("PATH", oldPath)
+        End Try
+        Assert.Equal({"mailto:anna@example.com,bert@example.com?subject=Hi&body=See%20you"}, File.ReadAllLines(opened))
+        AssertNoUnexpectedDialog()
+    End Sub
+
+    ''' <summary>An export plug-in's browser: picks the preset and runs it.</summary>
+    Private Sub AnswerExportBrowser(browser As String, list As String, preset As String)
+        Answer(Function(f) f.GetType().Name = browser,
+               Sub(f)
+                   Find(Of ListView)(f, list).Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = preset).Selected = True
+                   CType(GetField(f, "TlbMainExport"), ToolStripItem).PerformClick()
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' Job 9 entity actions: a database whose manifest has an action (a script with the last name
     ''' and a text as its argument, confirmation asked); the entity context menu's action runs it
     ''' for the selected contact, the Selection menu's action and the toolbar's action drop-down for
