@@ -63,6 +63,8 @@ Public Class ViewerExportPrintTests
     ''' </summary>
     <Fact>
     Public Sub Job09_Print()
+        ' Without a printer Mono's print dialog would not close on OK.
+        Assert.True(New Drawing.Printing.PrinterSettings().IsValid, "no printer is installed (.ci/test adds a cups-pdf queue)")
         ShowMainWithDatabase()
         Dim rows = AddContacts()
         Dim manifest = Controller.Manifest
