@@ -36,6 +36,14 @@ Public Class ViewerExportPrintTests
         Return CType(Menu(submenu), ToolStripMenuItem).DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) i.Tag IsNot Nothing AndAlso i.Tag.GetType().Name = plugin)
     End Function
 
+    ''' <summary>The plug-ins (type names) a drop-down lists once it opened.</summary>
+    Private Shared Function PluginNames(item As ToolStripDropDownItem) As String()
+        item.ShowDropDown()
+        Pump()
+        item.HideDropDown()
+        Return item.DropDownItems.Cast(Of ToolStripItem)().Where(Function(i) i.Tag IsNot Nothing).Select(Function(i) i.Tag.GetType().Name).OrderBy(Function(n) n).ToArray()
+    End Function
+
     ''' <summary>The plug-in browser the keys open: picks the plug-in of that type name.</summary>
     Private Sub AnswerPluginBrowser(plugin As String)
         Answer(Function(f) f.GetType().Name = "FrmPluginBrowser",
@@ -59,7 +67,8 @@ Public Class ViewerExportPrintTests
     ''' <summary>
     ''' Job 9 print: the Filter and Selection menus' print items and Ctrl+P / Ctrl+Shift+P (through
     ''' the plug-in browser) reach the report, summary and label plug-ins, whose browsers print a
-    ''' stored preset through the print dialog to the default (cups-pdf) printer.
+    ''' stored preset through the print dialog to the default (cups-pdf) printer; the toolbar's
+    ''' print drop-downs list the three plug-ins.
     ''' </summary>
     <Fact>
     Public Sub Job09_Print()
@@ -92,6 +101,9 @@ Public Class ViewerExportPrintTests
         AnswerPrintBrowser("FrmSummaryBrowser", "LstSummary", "Card")
         PressKey(Keys.Control Or Keys.P)
         SelectRows(EntityPanel(), rows("Diaz"))
+        For Each toolbar As ToolStripDropDownItem In {ToolbarItem(Of Toolbar.TlbPrintFilterDropDown)(), ToolbarItem(Of Toolbar.TlbPrintSelectionDropDown)()}
+            Assert.Equal({"LabelPrinting", "ReportPrinting", "SummaryPrinting"}, PluginNames(toolbar))
+        Next
         AnswerPrintBrowser("FrmEntityLabelSheetBrowser", "LstReports", "Envelopes")
         PluginItem("MnuMainSelection", "MnuMainSelectionPrint", "LabelPrinting").PerformClick()
         Pump()
@@ -119,18 +131,13 @@ Public Class ViewerExportPrintTests
         ShowMainWithDatabase()
         Dim rows = AddContacts()
         Dim expected = {"CsvExport", "ExcelExport", "FieldMergeExport", "MassMailExport", "SmtpExport"}
-        Dim names = Function(items As ToolStripItemCollection) items.Cast(Of ToolStripItem)().Where(Function(i) i.Tag IsNot Nothing).Select(Function(i) i.Tag.GetType().Name).OrderBy(Function(n) n).ToArray()
         PluginItem("MnuMainFilter", "MnuMainFilterExport", "CsvExport")
-        Assert.Equal(expected, names(CType(Menu("MnuMainFilterExport"), ToolStripMenuItem).DropDownItems))
+        Assert.Equal(expected, PluginNames(CType(Menu("MnuMainFilterExport"), ToolStripMenuItem)))
         SelectRows(EntityPanel(), rows("Berg"), rows("Stone"))
         PluginItem("MnuMainSelection", "MnuMainSelectionExport", "CsvExport")
-        Assert.Equal(expected, names(CType(Menu("MnuMainSelectionExport"), ToolStripMenuItem).DropDownItems))
-        For Each toolbar As ToolStripDropDownItem In {ToolbarItem(Of Toolbar.TlbExportFilterDropDown)(), ToolbarItem(Of Toolbar.TlbExportSelectionDropDown)()}
-            toolbar.ShowDropDown()
-            Pump()
-            toolbar.HideDropDown()
-            Assert.Equal(expected, names(toolbar.DropDownItems))
-        Next
+        Assert.Equal(expected, PluginNames(CType(Menu("MnuMainSelectionExport"), ToolStripMenuItem)))
+        Assert.Equal(expected, PluginNames(ToolbarItem(Of Toolbar.TlbExportFilterDropDown)()))
+        Assert.Equal(expected, PluginNames(ToolbarItem(Of Toolbar.TlbExportSelectionDropDown)()))
 
         ' Ctrl+E > SMTP mail: the preset's server is the local sink; the password prompt and the results are answered.
         Dim fields = Controller.Manifest.EntityDefinition.FieldIdDict
