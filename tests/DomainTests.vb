@@ -44,7 +44,10 @@ Public Class DomainTests
 
     <Fact>
     Public Sub NewEntitySetsAndReadsEveryFieldType()
-        Dim manifest As New SmallManifest(EntityXml)
+        Dim manifest As New TestManifest(EntityXml)
+        Dim validation As New ValidationResult
+        manifest.Validate(validation)
+        Assert.True(validation.Valid)
         Dim ent As DynamicEntityBase = manifest.GetNewEntity()
         Dim props = New EntityPropertiesHelper().GetFieldIdEntityPropertyInfoDict(ent.GetType())
         Assert.Equal(15, props.Count)
@@ -80,90 +83,5 @@ Public Class DomainTests
         Assert.True(ent.IsNew())
         Assert.Equal(Date.MinValue, ent.GetModifiedDate())
     End Sub
-
-    ''' <summary>
-    ''' The manifest parts the entity loader reads (entity definition and module builder), made
-    ''' from the XML with the domain's own constructors; GetNewEntity is EntityManifest's.
-    ''' </summary>
-    Private Class SmallManifest
-        Implements IManifest
-
-        Private _EntityType As Type
-        Private _EntityCreator As IEntityCreator
-
-        Public Sub New(xml As String)
-            Dim doc As New XmlDocument
-            doc.LoadXml(xml)
-            Dim root As XmlNode = doc.DocumentElement
-            Dim cats As New Dictionary(Of Integer, IFieldCategoryDefinition)
-            Dim category As New FieldCategoryDefinition(root.SelectSingleNode("category"))
-            cats.Add(category.Id, category)
-            Dim listNode As XmlNode = root.SelectSingleNode("list")
-            Dim items = From n As XmlNode In listNode.SelectNodes("item") Select New EnumFieldItem(n)
-            Dim list As New EnumFieldList(listNode, items.ToList())
-            Dim lists As New Dictionary(Of Integer, EnumFieldList) From {{list.Id, list}}
-            Dim fields As New Dictionary(Of String, IBaseFieldDefinition)
-            For Each n As XmlNode In root.SelectSingleNode("fields").ChildNodes
-                Dim f As IBaseFieldDefinition
-                Select Case n.Name
-                    Case "idfielddefinition" : f = New IdFieldDefinition(n, cats)
-                    Case "modifiedfielddefinition" : f = New ModifiedFieldDefinition(n, cats)
-                    Case "stringfielddefinition" : f = New StringFieldDefinition(n, cats)
-                    Case "textfielddefinition" : f = New TextFieldDefinition(n, cats)
-                    Case "integerfielddefinition" : f = New IntegerFieldDefinition(n, cats)
-                    Case "doublefielddefinition" : f = New DoubleFieldDefinition(n, cats)
-                    Case "datefielddefinition" : f = New DateFieldDefinition(n, cats)
-                    Case "timefielddefinition" : f = New TimeFieldDefinition(n, cats)
-                    Case "colorfielddefinition" : f = New ColorFieldDefinition(n, cats)
-                    Case "booleanfielddefinition" : f = New BooleanFieldDefinition(n, cats)
-                    Case "picturefielddefinition" : f = New PictureFieldDefinition(n, cats)
-                    Case "enumfielddefinition" : f = New EnumFieldDefinition(n, cats, lists)
-                    Case "concatfielddefinition" : f = New ConcatFieldDefinition(n, cats, fields, root.SelectNodes("concatfieldstring"))
-                    Case "agefielddefinition" : f = New AgeFieldDefinition(n, cats, fields)
-                    Case Else : f = New AnniversaryFieldDefinition(n, cats, fields)
-                End Select
-                fields.Add(f.Name, f)
-            Next
-            EntityDefinition = New EntityDefinition.EntityDefinition(root, fields.Values.ToList(), cats.Values.ToList(), Nothing,
-                                                                    New List(Of EntityAction.IEntityActionDefinition), New List(Of Summary.ISummaryControl))
-            EnumLists = lists.Values
-            Dim validation As New ValidationResult
-            EntityDefinition.Validate(validation)
-            Assert.True(validation.Valid)
-        End Sub
-
-        Public Function GetNewEntity() As DynamicEntityBase Implements IManifest.GetNewEntity
-            If _EntityType Is Nothing Then
-                _EntityType = New EntityLoader(Me).GetEntityType()
-                Dim creatorType As Type = New EntityCreatorLoader(Me, _EntityType).GetEntityCreatorType()
-                _EntityCreator = CType(Activator.CreateInstance(creatorType), IEntityCreator)
-            End If
-            Return _EntityCreator.GetNew()
-        End Function
-
-        Public ReadOnly Property EntityDefinition As EntityDefinition.EntityDefinition Implements IManifest.EntityDefinition
-        Public ReadOnly Property ModuleBuilder As ModuleBuilder = New ModuleBuilderHelper().GetModuleBuilder() Implements IManifest.ModuleBuilder
-        Public ReadOnly Property EnumLists As IEnumerable(Of EnumFieldList) Implements IManifest.EnumLists
-        Public ReadOnly Property EntityType As Type Implements IManifest.EntityType
-            Get
-                Return _EntityType
-            End Get
-        End Property
-        Public ReadOnly Property DynamicObjectCache As New Dictionary(Of String, Object) Implements IManifest.DynamicObjectCache
-        Public ReadOnly Property Info As IManifestInfo = New ManifestInfo() Implements IManifest.Info
-        Public ReadOnly Property MaximumEntitiesView As Integer = 10000 Implements IManifest.MaximumEntitiesView
-        Public ReadOnly Property MaximumEntitiesNonView As Integer = 50000 Implements IManifest.MaximumEntitiesNonView
-        Public ReadOnly Property EntityFormType As Type Implements IManifest.EntityFormType
-        Public ReadOnly Property MainFormToolbarItems As IEnumerable(Of IToolbarControlDefinition) = New List(Of IToolbarControlDefinition) Implements IManifest.MainFormToolbarItems
-        Public ReadOnly Property DatabaseConnection As IDatabaseConnection Implements IManifestBase.DatabaseConnection
-        Public ReadOnly Property Id As Guid = Guid.NewGuid() Implements IManifestBase.Id
-        Public ReadOnly Property SchemeVersionRequiredByApp As Integer Implements IManifestBase.SchemeVersionRequiredByApp
-        Public ReadOnly Property SchemeVersion As Integer Implements IManifestBase.SchemeVersion
-        Public ReadOnly Property ManifestRawContents As String Implements IManifestBase.ManifestRawContents
-
-        Public Sub Validate(validationresult As ValidationResult) Implements IManifest.Validate
-            EntityDefinition.Validate(validationresult)
-        End Sub
-    End Class
 
 End Class

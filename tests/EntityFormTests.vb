@@ -52,25 +52,6 @@ Public Class EntityFormTests
         "</entity></entities></manifest>"
 
     ''' <summary>
-    ''' The template the new-database dialog would hand over: only its manifest text is used.
-    ''' </summary>
-    Private Class ThingsTemplate
-        Implements IManifestTemplate
-        Public ReadOnly Property Name As String = "Things" Implements IManifestTemplate.Name
-        Public ReadOnly Property Description As String = "" Implements IManifestTemplate.Description
-        Public ReadOnly Property Image As Image Implements IManifestTemplate.Image
-        Public ReadOnly Property Category As String = "" Implements IManifestTemplate.Category
-        Public ReadOnly Property Order As Integer Implements IManifestTemplate.Order
-        Public Function GetManifestText() As String Implements IManifestTemplate.GetManifestText
-            Return ManifestText
-        End Function
-        Public Sub PreDatabaseCreation(validationResult As ValidationResult) Implements IManifestTemplate.PreDatabaseCreation
-        End Sub
-        Public Sub PostDatabaseCreation(validationResult As ValidationResult, manifest As IManifest) Implements IManifestTemplate.PostDatabaseCreation
-        End Sub
-    End Class
-
-    ''' <summary>
     ''' Creates the database as the Viewer does (its loading dialog runs the work), then opens it
     ''' again, and shows the main form the entity forms belong to.
     ''' </summary>
@@ -86,7 +67,7 @@ Public Class EntityFormTests
                                                  End Sub
         Dim path As String = IO.Path.Combine(TempDir, "things.dbx1")
         Dim connection As New DAL.SQLite.DatabaseConnection(New DAL.SQLite.DatabaseConnectionInfo(path))
-        Controller.CreateDatabase(path, connection, New ThingsTemplate, Nothing)
+        Controller.CreateDatabase(path, connection, New TestTemplate("Things", ManifestText), Nothing)
         AssertValid(Controller.ValidationResult)
         Controller.CloseDatabase(False)
         Controller.OpenDatabase(path)

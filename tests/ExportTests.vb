@@ -51,7 +51,7 @@ Public Class ExportTests
         DataDirectoryHelper.SetOrIgnore(Path.Combine(Path.GetTempPath(), "LanviRioTestsData"))
         Dim dbPath As String = Path.Combine(TempDir, "people.dbx1")
         AddHandler Controller.ShowLoadingDialog, Sub(sender, work) work.Invoke()
-        Controller.CreateDatabase(dbPath, New DAL.SQLite.DatabaseConnection(New DAL.SQLite.DatabaseConnectionInfo(dbPath)), New TestTemplate(), Nothing)
+        Controller.CreateDatabase(dbPath, New DAL.SQLite.DatabaseConnection(New DAL.SQLite.DatabaseConnectionInfo(dbPath)), New TestTemplate("People", ManifestXml), Nothing)
         Assert.True(Controller.ValidationResult.Valid, String.Join(Environment.NewLine, Controller.ValidationResult.Rules.Select(Function(r) r.MessageLocalized & If(TypeOf r Is ValidationRuleFailed AndAlso CType(r, ValidationRuleFailed).InnerException IsNot Nothing, ": " & CType(r, ValidationRuleFailed).InnerException.Message, ""))))
         Manifest = Controller.Manifest
 
@@ -227,28 +227,5 @@ Public Class ExportTests
             Environment.SetEnvironmentVariable("PATH", oldPath)
         End Try
     End Sub
-
-    ''' <summary>
-    ''' A template of the new-database dialog holding the manifest above.
-    ''' </summary>
-    Private Class TestTemplate
-        Implements IManifestTemplate
-
-        Public ReadOnly Property Name As String = "People" Implements IManifestTemplate.Name
-        Public ReadOnly Property Description As String = "People" Implements IManifestTemplate.Description
-        Public ReadOnly Property Image As System.Drawing.Image Implements IManifestTemplate.Image
-        Public ReadOnly Property Category As String = "Tests" Implements IManifestTemplate.Category
-        Public ReadOnly Property Order As Integer = 1 Implements IManifestTemplate.Order
-
-        Public Function GetManifestText() As String Implements IManifestTemplate.GetManifestText
-            Return ManifestXml
-        End Function
-
-        Public Sub PreDatabaseCreation(validationResult As ValidationResult) Implements IManifestTemplate.PreDatabaseCreation
-        End Sub
-
-        Public Sub PostDatabaseCreation(validationResult As ValidationResult, manifest As IManifest) Implements IManifestTemplate.PostDatabaseCreation
-        End Sub
-    End Class
 
 End Class

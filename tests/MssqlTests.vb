@@ -115,70 +115,8 @@ Public Class MssqlTests
     ''' </summary>
     Private Function NewManifest() As IManifest
         Dim connection = WriteAndLoad(New DatabaseConnectionInfo(Path.Combine(TempDir, "Contacts.dbx2"), "localhost", "Contacts", True, True, Nothing, Nothing))
-        Return New SmallManifest(EntityXml, connection)
+        Return New TestManifest(EntityXml, connection)
     End Function
-
-    Private Class SmallManifest
-        Implements IManifest
-
-        Private _EntityType As Type
-        Private _EntityCreator As IEntityCreator
-
-        Public Sub New(xml As String, connection As IDatabaseConnection)
-            _DatabaseConnection = connection
-            Dim doc As New XmlDocument
-            doc.LoadXml(xml)
-            Dim root As XmlNode = doc.DocumentElement
-            Dim category As New FieldCategoryDefinition(root.SelectSingleNode("category"))
-            Dim cats As New Dictionary(Of Integer, IFieldCategoryDefinition) From {{category.Id, category}}
-            Dim listNode As XmlNode = root.SelectSingleNode("list")
-            Dim list As New EnumFieldList(listNode, (From n As XmlNode In listNode.SelectNodes("item") Select New EnumFieldItem(n)).ToList())
-            Dim lists As New Dictionary(Of Integer, EnumFieldList) From {{list.Id, list}}
-            Dim fields As New List(Of IBaseFieldDefinition)
-            For Each n As XmlNode In root.SelectSingleNode("fields").ChildNodes
-                Select Case n.Name
-                    Case "idfielddefinition" : fields.Add(New IdFieldDefinition(n, cats))
-                    Case "modifiedfielddefinition" : fields.Add(New ModifiedFieldDefinition(n, cats))
-                    Case "stringfielddefinition" : fields.Add(New StringFieldDefinition(n, cats))
-                    Case "integerfielddefinition" : fields.Add(New IntegerFieldDefinition(n, cats))
-                    Case "enumfielddefinition" : fields.Add(New EnumFieldDefinition(n, cats, lists))
-                End Select
-            Next
-            _EntityDefinition = New EntityDefinition.EntityDefinition(root, fields, cats.Values.ToList(), Nothing,
-                                                                     New List(Of EntityAction.IEntityActionDefinition), New List(Of Summary.ISummaryControl))
-            _EnumLists = lists.Values
-            _EntityType = New EntityLoader(Me).GetEntityType()
-            _EntityCreator = CType(Activator.CreateInstance(New EntityCreatorLoader(Me, _EntityType).GetEntityCreatorType()), IEntityCreator)
-        End Sub
-
-        Public Function GetNewEntity() As DynamicEntityBase Implements IManifest.GetNewEntity
-            Return _EntityCreator.GetNew()
-        End Function
-
-        Public ReadOnly Property EntityDefinition As EntityDefinition.EntityDefinition Implements IManifest.EntityDefinition
-        Public ReadOnly Property ModuleBuilder As ModuleBuilder = New ModuleBuilderHelper().GetModuleBuilder() Implements IManifest.ModuleBuilder
-        Public ReadOnly Property EnumLists As IEnumerable(Of EnumFieldList) Implements IManifest.EnumLists
-        Public ReadOnly Property EntityType As Type Implements IManifest.EntityType
-            Get
-                Return _EntityType
-            End Get
-        End Property
-        Public ReadOnly Property DynamicObjectCache As New Dictionary(Of String, Object) Implements IManifest.DynamicObjectCache
-        Public ReadOnly Property Info As IManifestInfo = New ManifestInfo() Implements IManifest.Info
-        Public ReadOnly Property MaximumEntitiesView As Integer = 10000 Implements IManifest.MaximumEntitiesView
-        Public ReadOnly Property MaximumEntitiesNonView As Integer = 50000 Implements IManifest.MaximumEntitiesNonView
-        Public ReadOnly Property EntityFormType As Type Implements IManifest.EntityFormType
-        Public ReadOnly Property MainFormToolbarItems As IEnumerable(Of IToolbarControlDefinition) = New List(Of IToolbarControlDefinition) Implements IManifest.MainFormToolbarItems
-        Public ReadOnly Property DatabaseConnection As IDatabaseConnection Implements IManifestBase.DatabaseConnection
-        Public ReadOnly Property Id As Guid = Guid.NewGuid() Implements IManifestBase.Id
-        Public ReadOnly Property SchemeVersionRequiredByApp As Integer Implements IManifestBase.SchemeVersionRequiredByApp
-        Public ReadOnly Property SchemeVersion As Integer Implements IManifestBase.SchemeVersion
-        Public ReadOnly Property ManifestRawContents As String Implements IManifestBase.ManifestRawContents
-
-        Public Sub Validate(validationresult As ValidationResult) Implements IManifest.Validate
-            EntityDefinition.Validate(validationresult)
-        End Sub
-    End Class
 
     ''' <summary>
     ''' Parameter names, types and values of a command, in order, e.g. "@id Int 7".

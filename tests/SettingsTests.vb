@@ -27,6 +27,19 @@ Imports Xunit
 Public Class SettingsTests
     Implements IDisposable
 
+    Private Const EntityXml As String =
+        "<entity name=""Stamp"" nameplural=""Stamps"" databasetable=""tbl_stamps"" displaynamefieldid=""3"">" &
+        "<category id=""1"" name=""General"" order=""1""/>" &
+        "<fields>" &
+        "<idfielddefinition id=""1"" name=""Id"" databasecolumn=""id"" order=""1"" categoryid=""1"" defaultcolumnwidth=""50""/>" &
+        "<modifiedfielddefinition id=""2"" name=""Modified"" databasecolumn=""modified"" order=""2"" categoryid=""1"" defaultcolumnwidth=""90""/>" &
+        "<stringfielddefinition id=""3"" name=""Name"" databasecolumn=""name"" order=""3"" categoryid=""1"" defaultcolumnwidth=""90"" maxlenght=""50""/>" &
+        "</fields>" &
+        "<defaultcolumns sortcolumnindex=""0"" sortorder=""0"" rowheight=""20""><column order=""1"" fieldid=""3"" width=""150""/></defaultcolumns></entity>"
+    Private Const RawManifest As String =
+        "<?xml version=""1.0"" encoding=""utf-16""?><manifest id=""0b7e2c1d-5a4f-4e63-9d2a-1f0c3b4a5d6e"" schemeversion=""11""><mainformtoolbaritems/><entities>" &
+        EntityXml & "</entities></manifest>"
+
     Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath(), "lanvirio-settings-" & Guid.NewGuid().ToString("N"))
 
     Public Sub New()
@@ -122,13 +135,13 @@ Public Class SettingsTests
     <Fact>
     Public Sub DatabaseKeyValueSettingsAreSavedAndLoadedAgain()
         Dim file As String = Path.Combine(_dir, "settings.dbx1")
-        Dim created As New KeyValueManifest(New DAL.SQLite.DatabaseConnection(New DAL.SQLite.DatabaseConnectionInfo(file)))
+        Dim created As TestManifest = KeyValueManifest(New DAL.SQLite.DatabaseConnection(New DAL.SQLite.DatabaseConnectionInfo(file)))
         Dim result As New ValidationResult
         Factory.GetDatabaseCreatorInstance(created).CreateDatabase(result)
         Assert.True(result.Valid, String.Join(Environment.NewLine, result.Rules.Select(Function(r) r.ToString())))
 
         ' The Viewer opens the database: defaults first, then what the database holds (nothing yet).
-        Dim manifest As KeyValueManifest = OpenDatabase(file)
+        Dim manifest As TestManifest = OpenDatabase(file)
         Settings.Viewer.Database.KeyValueSettings.ResetInstance()
         Dim dbSettings = Settings.Viewer.Database.KeyValueSettings.Instance
         Factory.GetKeyValueSettingRepositoryInstance(manifest, dbSettings).Load()
@@ -156,7 +169,7 @@ Public Class SettingsTests
         Factory.GetKeyValueSettingRepositoryInstance(manifest, dbSettings).Save()
 
         ' Opened again later: a fresh manifest and fresh defaults, then the stored values.
-        Dim reopened As KeyValueManifest = OpenDatabase(file)
+        Dim reopened As TestManifest = OpenDatabase(file)
         Settings.Viewer.Database.KeyValueSettings.ResetInstance()
         dbSettings = Settings.Viewer.Database.KeyValueSettings.Instance
         Assert.True(dbSettings.SummaryPane.Visible)
@@ -184,85 +197,23 @@ Public Class SettingsTests
     ''' Opens a database file the way the DAL is asked to: connection from the path, manifest text
     ''' from the database.
     ''' </summary>
-    Private Shared Function OpenDatabase(file As String) As KeyValueManifest
+    Private Shared Function OpenDatabase(file As String) As TestManifest
         Dim result As New ValidationResult
         Dim loader As IDatabaseConnectionLoader = Factory.GetDatabaseConnectionLoaderInstance(file)
         loader.TryGetDatabaseConnection(result)
         Dim manifestLoader As IDatabaseManifestLoader = Factory.GetDatabaseManifestLoaderInstance(loader.DatabaseConnection)
         manifestLoader.TryGetManifestXml(result)
         Assert.True(result.Valid, String.Join(Environment.NewLine, result.Rules.Select(Function(r) r.ToString())))
-        Assert.Equal(KeyValueManifest.RawManifest, manifestLoader.ManifestXml)
-        Return New KeyValueManifest(loader.DatabaseConnection)
+        Assert.Equal(RawManifest, manifestLoader.ManifestXml)
+        Return KeyValueManifest(loader.DatabaseConnection)
     End Function
 
     ''' <summary>
     ''' A manifest with one small entity (id, modified, name), enough for the DAL to create the
     ''' database and keep its key/value settings.
     ''' </summary>
-    Private Class KeyValueManifest
-        Implements IManifest
-
-        Public Const EntityXml As String =
-            "<entity name=""Stamp"" nameplural=""Stamps"" databasetable=""tbl_stamps"" displaynamefieldid=""3"">" &
-            "<category id=""1"" name=""General"" order=""1""/>" &
-            "<fields>" &
-            "<idfielddefinition id=""1"" name=""Id"" databasecolumn=""id"" order=""1"" categoryid=""1"" defaultcolumnwidth=""50""/>" &
-            "<modifiedfielddefinition id=""2"" name=""Modified"" databasecolumn=""modified"" order=""2"" categoryid=""1"" defaultcolumnwidth=""90""/>" &
-            "<stringfielddefinition id=""3"" name=""Name"" databasecolumn=""name"" order=""3"" categoryid=""1"" defaultcolumnwidth=""90"" maxlenght=""50""/>" &
-            "</fields></entity>"
-        Public Const RawManifest As String =
-            "<?xml version=""1.0"" encoding=""utf-16""?><manifest id=""0b7e2c1d-5a4f-4e63-9d2a-1f0c3b4a5d6e"" schemeversion=""11""><mainformtoolbaritems/><entities>" &
-            EntityXml & "</entities></manifest>"
-
-        Private ReadOnly _EntityCreator As IEntityCreator
-
-        Public Sub New(connection As IDatabaseConnection)
-            _DatabaseConnection = connection
-            Dim doc As New XmlDocument
-            doc.LoadXml(EntityXml)
-            Dim root As XmlNode = doc.DocumentElement
-            Dim category As New FieldCategoryDefinition(root.SelectSingleNode("category"))
-            Dim cats As New Dictionary(Of Integer, IFieldCategoryDefinition) From {{category.Id, category}}
-            Dim fields As New List(Of IBaseFieldDefinition)
-            For Each n As XmlNode In root.SelectSingleNode("fields").ChildNodes
-                Select Case n.Name
-                    Case "idfielddefinition" : fields.Add(New IdFieldDefinition(n, cats))
-                    Case "modifiedfielddefinition" : fields.Add(New ModifiedFieldDefinition(n, cats))
-                    Case Else : fields.Add(New StringFieldDefinition(n, cats))
-                End Select
-            Next
-            Dim columns As New XmlDocument
-            columns.LoadXml("<defaultcolumns sortcolumnindex=""0"" sortorder=""0"" rowheight=""20""><column order=""1"" fieldid=""3"" width=""150""/></defaultcolumns>")
-            Dim defaultColumns As New EntityListColumnCollectionStatic(columns.DocumentElement, columns.DocumentElement.SelectNodes("*"), fields)
-            _EntityDefinition = New EntityDefinition.EntityDefinition(root, fields, cats.Values.ToList(), defaultColumns,
-                                                                     New List(Of EntityAction.IEntityActionDefinition), New List(Of Summary.ISummaryControl))
-            _EntityType = New EntityLoader(Me).GetEntityType()
-            _EntityCreator = CType(Activator.CreateInstance(New EntityCreatorLoader(Me, _EntityType).GetEntityCreatorType()), IEntityCreator)
-        End Sub
-
-        Public Function GetNewEntity() As DynamicEntityBase Implements IManifest.GetNewEntity
-            Return _EntityCreator.GetNew()
-        End Function
-
-        Public ReadOnly Property EntityDefinition As EntityDefinition.EntityDefinition Implements IManifest.EntityDefinition
-        Public ReadOnly Property ModuleBuilder As ModuleBuilder = New ModuleBuilderHelper().GetModuleBuilder() Implements IManifest.ModuleBuilder
-        Public ReadOnly Property EnumLists As IEnumerable(Of EnumFieldList) = New List(Of EnumFieldList) Implements IManifest.EnumLists
-        Public ReadOnly Property EntityType As Type Implements IManifest.EntityType
-        Public ReadOnly Property DynamicObjectCache As New Dictionary(Of String, Object) Implements IManifest.DynamicObjectCache
-        Public ReadOnly Property Info As IManifestInfo = New ManifestInfo() Implements IManifest.Info
-        Public ReadOnly Property MaximumEntitiesView As Integer = 10000 Implements IManifest.MaximumEntitiesView
-        Public ReadOnly Property MaximumEntitiesNonView As Integer = 50000 Implements IManifest.MaximumEntitiesNonView
-        Public ReadOnly Property EntityFormType As Type Implements IManifest.EntityFormType
-        Public ReadOnly Property MainFormToolbarItems As IEnumerable(Of IToolbarControlDefinition) = New List(Of IToolbarControlDefinition) Implements IManifest.MainFormToolbarItems
-        Public ReadOnly Property DatabaseConnection As IDatabaseConnection Implements IManifestBase.DatabaseConnection
-        Public ReadOnly Property Id As Guid = New Guid("0b7e2c1d-5a4f-4e63-9d2a-1f0c3b4a5d6e") Implements IManifestBase.Id
-        Public ReadOnly Property SchemeVersionRequiredByApp As Integer = 11 Implements IManifestBase.SchemeVersionRequiredByApp
-        Public ReadOnly Property SchemeVersion As Integer = 11 Implements IManifestBase.SchemeVersion
-        Public ReadOnly Property ManifestRawContents As String = RawManifest Implements IManifestBase.ManifestRawContents
-
-        Public Sub Validate(validationresult As ValidationResult) Implements IManifest.Validate
-            EntityDefinition.Validate(validationresult)
-        End Sub
-    End Class
+    Private Shared Function KeyValueManifest(connection As IDatabaseConnection) As TestManifest
+        Return New TestManifest(EntityXml, connection) With {.Id = New Guid("0b7e2c1d-5a4f-4e63-9d2a-1f0c3b4a5d6e"), .SchemeVersionRequiredByApp = 11, .SchemeVersion = 11, .ManifestRawContents = RawManifest}
+    End Function
 
 End Class

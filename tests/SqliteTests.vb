@@ -80,7 +80,7 @@ Public Class SqliteTests
         AddHandler controller.ShowLoadingDialog, Sub(sender, work) work.Invoke()
         AddHandler controller.ShowNewDatabaseTemplateDialog,
             Sub(sender, e)
-                e.ManifestTemplate = New TestTemplate()
+                e.ManifestTemplate = New TestTemplate("Persons", ManifestXml)
                 e.ManifestInfo = New ManifestInfo() With {.Name = "Persons", .Description = "People we know", .Administrator = "Tester"}
                 e.DatabaseType = Factory.GetDataConnectionFileExtensions().First(Function(t) t.Extension = ".dbx1")
                 e.Cancel = False
@@ -258,28 +258,5 @@ Public Class SqliteTests
         ' the file was backed up before it was migrated
         Assert.Equal(1, New DatabaseBackup(migrated).BackupCount(DataDirectoryHelper.GetMigrationBackupsDir()))
     End Sub
-
-    ''' <summary>
-    ''' A template of the new-database dialog holding the manifest above.
-    ''' </summary>
-    Private Class TestTemplate
-        Implements IManifestTemplate
-
-        Public ReadOnly Property Name As String = "Persons" Implements IManifestTemplate.Name
-        Public ReadOnly Property Description As String = "People" Implements IManifestTemplate.Description
-        Public ReadOnly Property Image As System.Drawing.Image Implements IManifestTemplate.Image
-        Public ReadOnly Property Category As String = "Tests" Implements IManifestTemplate.Category
-        Public ReadOnly Property Order As Integer = 1 Implements IManifestTemplate.Order
-
-        Public Function GetManifestText() As String Implements IManifestTemplate.GetManifestText
-            Return ManifestXml
-        End Function
-
-        Public Sub PreDatabaseCreation(validationResult As ValidationResult) Implements IManifestTemplate.PreDatabaseCreation
-        End Sub
-
-        Public Sub PostDatabaseCreation(validationResult As ValidationResult, manifest As IManifest) Implements IManifestTemplate.PostDatabaseCreation
-        End Sub
-    End Class
 
 End Class

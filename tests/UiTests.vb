@@ -35,10 +35,12 @@ Public Class UiTests
         "<colorfielddefinition id=""5"" name=""Colour"" databasecolumn=""colour"" order=""5"" categoryid=""1"" defaultcolumnwidth=""90"" defaultvalue=""-65536""/>" &
         "<booleanfielddefinition id=""6"" name=""Active"" databasecolumn=""active"" order=""6"" categoryid=""1"" defaultcolumnwidth=""90"" defaultvalue=""true""/>" &
         "</fields>" &
+        "<defaultcolumns sortcolumnindex=""1"" sortorder=""0"" rowheight=""0""><column order=""1"" fieldid=""1"" width=""80""/><column order=""2"" fieldid=""3"" width=""80""/>" &
+        "<column order=""3"" fieldid=""4"" width=""80""/><column order=""4"" fieldid=""5"" width=""80""/><column order=""5"" fieldid=""6"" width=""80""/></defaultcolumns>" &
         "<summarycontrol id=""1"" order=""1""><fieldcategorysummarytab id=""1"" order=""1"" fieldcategoryid=""1""/><tagssummarytab id=""2"" order=""2""/></summarycontrol>" &
         "</entity>"
 
-    Private Shared Function NewContacts(manifest As UiManifest) As List(Of DynamicEntityBase)
+    Private Shared Function NewContacts(manifest As TestManifest) As List(Of DynamicEntityBase)
         Dim result As New List(Of DynamicEntityBase)
         For Each c In {("Smith", 1975), ("Adams", 1990), ("Brown", 1960)}
             Dim ent As DynamicEntityBase = manifest.GetNewEntity()
@@ -60,7 +62,7 @@ Public Class UiTests
 
     <Fact>
     Public Sub EntityListLoadsSortsOnHeaderClickAndSelects()
-        Dim manifest As New UiManifest(EntityXml)
+        Dim manifest As New TestManifest(EntityXml)
         Dim contacts As List(Of DynamicEntityBase) = NewContacts(manifest)
         Using form As New Form With {.Width = 700, .Height = 400}
             Dim table As New DynamicEntityTable With {.Dock = DockStyle.Fill, .FullRowSelect = True, .MultiSelect = True}
@@ -107,7 +109,7 @@ Public Class UiTests
 
     <Fact>
     Public Sub ClipboardCopiesViewAndDetailsAsHtml()
-        Dim manifest As New UiManifest(EntityXml)
+        Dim manifest As New TestManifest(EntityXml)
         Dim contacts As List(Of DynamicEntityBase) = NewContacts(manifest)
         Dim columns = manifest.EntityDefinition.DefaultColumnsEntityTable.Columns
 
@@ -133,7 +135,7 @@ Public Class UiTests
 
     <Fact>
     Public Sub SummaryShowsEntityCopiesPageAndClears()
-        Dim manifest As New UiManifest(EntityXml)
+        Dim manifest As New TestManifest(EntityXml)
         Dim contacts As List(Of DynamicEntityBase) = NewContacts(manifest)
         ' As PanSummary does it: the control type emitted from the manifest, then one instance.
         Dim controlType As Type = New SummaryControlLoader(manifest, manifest.EntityType).GetEntitySummaryTabControlType()
@@ -189,84 +191,5 @@ Public Class UiTests
     Private Shared Function CountOf(text As String, part As String) As Integer
         Return (text.Length - text.Replace(part, String.Empty).Length) \ part.Length
     End Function
-
-    ''' <summary>
-    ''' A manifest made from the entity XML with the domain's own constructors (fields, default
-    ''' list columns sorted by Name, summary controls); entities come from 005's loaders as
-    ''' EntityManifest builds them.
-    ''' </summary>
-    Private Class UiManifest
-        Implements IManifest
-
-        Private _EntityType As Type
-        Private _EntityCreator As IEntityCreator
-
-        Public Sub New(xml As String)
-            Dim doc As New XmlDocument
-            doc.LoadXml(xml)
-            Dim root As XmlNode = doc.DocumentElement
-            Dim cats As New Dictionary(Of Integer, IFieldCategoryDefinition)
-            Dim category As New FieldCategoryDefinition(root.SelectSingleNode("category"))
-            cats.Add(category.Id, category)
-            Dim fields As New Dictionary(Of String, IBaseFieldDefinition)
-            For Each n As XmlNode In root.SelectSingleNode("fields").ChildNodes
-                Dim f As IBaseFieldDefinition
-                Select Case n.Name
-                    Case "idfielddefinition" : f = New IdFieldDefinition(n, cats)
-                    Case "modifiedfielddefinition" : f = New ModifiedFieldDefinition(n, cats)
-                    Case "stringfielddefinition" : f = New StringFieldDefinition(n, cats)
-                    Case "integerfielddefinition" : f = New IntegerFieldDefinition(n, cats)
-                    Case "colorfielddefinition" : f = New ColorFieldDefinition(n, cats)
-                    Case Else : f = New BooleanFieldDefinition(n, cats)
-                End Select
-                fields.Add(f.Name, f)
-            Next
-            Dim listColumns As New List(Of EntityListColumnInfo)
-            For Each name In {"Id", "Name", "Born", "Colour", "Active"}
-                listColumns.Add(New EntityListColumnInfo(listColumns.Count + 1, fields(name), 80))
-            Next
-            Dim defaultColumns As New EntityListColumnCollectionStatic(listColumns, listColumns(1), ListSortDirection.Ascending, 0)
-            Dim summaries As New List(Of ISummaryControl)
-            For Each n As XmlNode In root.SelectNodes("summarycontrol")
-                summaries.Add(New SummaryControl(n, cats, fields))
-            Next
-            EntityDefinition = New EntityDefinition.EntityDefinition(root, fields.Values.ToList(), cats.Values.ToList(), defaultColumns,
-                                                                    New List(Of EntityAction.IEntityActionDefinition), summaries)
-            GetNewEntity()
-        End Sub
-
-        Public Function GetNewEntity() As DynamicEntityBase Implements IManifest.GetNewEntity
-            If _EntityType Is Nothing Then
-                _EntityType = New EntityLoader(Me).GetEntityType()
-                Dim creatorType As Type = New EntityCreatorLoader(Me, _EntityType).GetEntityCreatorType()
-                _EntityCreator = CType(Activator.CreateInstance(creatorType), IEntityCreator)
-            End If
-            Return _EntityCreator.GetNew()
-        End Function
-
-        Public ReadOnly Property EntityDefinition As EntityDefinition.EntityDefinition Implements IManifest.EntityDefinition
-        Public ReadOnly Property ModuleBuilder As ModuleBuilder = New ModuleBuilderHelper().GetModuleBuilder() Implements IManifest.ModuleBuilder
-        Public ReadOnly Property EnumLists As IEnumerable(Of EnumFieldList) = New List(Of EnumFieldList) Implements IManifest.EnumLists
-        Public ReadOnly Property EntityType As Type Implements IManifest.EntityType
-            Get
-                Return _EntityType
-            End Get
-        End Property
-        Public ReadOnly Property DynamicObjectCache As New Dictionary(Of String, Object) Implements IManifest.DynamicObjectCache
-        Public ReadOnly Property Info As IManifestInfo = New ManifestInfo() Implements IManifest.Info
-        Public ReadOnly Property MaximumEntitiesView As Integer = 10000 Implements IManifest.MaximumEntitiesView
-        Public ReadOnly Property MaximumEntitiesNonView As Integer = 50000 Implements IManifest.MaximumEntitiesNonView
-        Public ReadOnly Property EntityFormType As Type Implements IManifest.EntityFormType
-        Public ReadOnly Property MainFormToolbarItems As IEnumerable(Of IToolbarControlDefinition) = New List(Of IToolbarControlDefinition) Implements IManifest.MainFormToolbarItems
-        Public ReadOnly Property DatabaseConnection As IDatabaseConnection Implements IManifestBase.DatabaseConnection
-        Public ReadOnly Property Id As Guid = Guid.NewGuid() Implements IManifestBase.Id
-        Public ReadOnly Property SchemeVersionRequiredByApp As Integer Implements IManifestBase.SchemeVersionRequiredByApp
-        Public ReadOnly Property SchemeVersion As Integer Implements IManifestBase.SchemeVersion
-        Public ReadOnly Property ManifestRawContents As String Implements IManifestBase.ManifestRawContents
-
-        Public Sub Validate(validationresult As ValidationResult) Implements IManifest.Validate
-            EntityDefinition.Validate(validationresult)
-        End Sub
-    End Class
 
 End Class
