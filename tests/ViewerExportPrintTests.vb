@@ -203,7 +203,7 @@ Public Class ViewerExportPrintTests
     ''' <summary>
     ''' Job 9 entity actions: a database whose manifest has an action (a script with the last name
     ''' and a text as its argument, confirmation asked); the entity context menu's action runs it
-    ''' for the selected contact, the Selection menu's action and the toolbar's action drop-down for
+    ''' for the selected contact, the Selection menu's action and the toolbar's direct action button for
     ''' two selected contacts.
     ''' </summary>
     <Fact>
@@ -217,7 +217,9 @@ Public Class ViewerExportPrintTests
         Dim action = "<entityactions><entityaction id=""1"" order=""1"" name=""Note"" askconfirmation=""true""><filename>" & script & "</filename>" &
                      "<argument><fieldaction order=""1"" id=""5"" prefix=""["" postfix=""]""/><staticaction order=""2""> from </staticaction><fieldaction order=""3"" id=""23"" prefix="""" postfix=""""/></argument></entityaction></entityactions>"
         ' Stored as the Editor stores a changed manifest: the text and its checksum.
-        Dim manifestText = CStr(Scalar("SELECT Manifest FROM tbl_manifest")).Replace("<entityactions />", action)
+        Dim dropdown = "<actionselectiondropdowntoolbaritemdefinition id=""20"" order=""20"" />"
+        Dim manifestText = CStr(Scalar("SELECT Manifest FROM tbl_manifest")).Replace("<entityactions />", action).
+            Replace(dropdown, dropdown & "<actionselectiondirecttoolbaritemdefinition id=""21"" order=""21"" actionid=""1"" />")
         Using connection As New SQLiteConnection("Data Source=" & path)
             connection.Open()
             Using command = connection.CreateCommand()
@@ -259,17 +261,13 @@ Public Class ViewerExportPrintTests
         Pump()
         Assert.Equal({"[Berg] from Oslo", "[Stone] from Lyon"}, lines(3).Skip(1).OrderBy(Function(l) l))
 
-        ' The toolbar's action drop-down, for the same two contacts.
-        Dim toolbar = ToolbarItem(Of Toolbar.TlbActionSelectionDropDown)()
-        toolbar.ShowDropDown()
-        Pump()
-        toolbar.HideDropDown()
+        ' The toolbar's direct action button, for the same two contacts.
         For i = 1 To 2
             AnswerMessage("Yes", seen)
         Next
-        toolbar.DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) i.Text = "&Note").PerformClick()
+        ToolbarItem(Of Toolbar.TlbActionSelectionDirect)().PerformClick()
         Pump()
-        Assert.Equal(5, lines(5).Length)
+        Assert.Equal({"[Berg] from Oslo", "[Stone] from Lyon"}, lines(5).Skip(3).OrderBy(Function(l) l))
         Assert.Equal(5, seen.Count)
         AssertNoUnexpectedDialog()
     End Sub
