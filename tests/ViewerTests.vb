@@ -230,24 +230,6 @@ Public Class ViewerTests
         AssertNoUnexpectedDialog()
     End Sub
 
-    ''' <summary>Contacts for the search jobs: five people, Jones tagged VIP, Smith born in 1980.</summary>
-    Private Sub AddPeople()
-        Using connection As New SQLiteConnection("Data Source=" & Controller.Manifest.DatabaseConnection.Path)
-            connection.Open()
-            Using command = connection.CreateCommand()
-                command.CommandText =
-                    "INSERT INTO tbl_contacts (lastname, firstname, birthdate, modified) VALUES ('Smith', 'Alice', '1980-05-06 00:00:00', CURRENT_TIMESTAMP), ('Jones', 'Bob', NULL, CURRENT_TIMESTAMP), ('Brown', 'Carl', NULL, CURRENT_TIMESTAMP), ('White', 'Dan', NULL, CURRENT_TIMESTAMP), ('Black', 'Eve', NULL, CURRENT_TIMESTAMP);" &
-                    "INSERT INTO tbl_tags (Name, Modified) VALUES ('VIP', CURRENT_TIMESTAMP);" &
-                    "INSERT INTO tbl_contacts_tag_map (EntityId, tagId) SELECT c.id, t.Id FROM tbl_contacts c, tbl_tags t WHERE c.lastname = 'Jones' AND t.Name = 'VIP'"
-                command.ExecuteNonQuery()
-            End Using
-        End Using
-    End Sub
-
-    Private Shared Function LastNames(panel As PanEntity) As List(Of String)
-        Return ListOf(panel).TableModel.Rows.Cast(Of XPTable.Models.Row)().Select(Function(r) CStr(r.Cells(0).Text)).OrderBy(Function(n) n).ToList()
-    End Function
-
     ''' <summary>
     ''' In a field-condition dialog: the field, the operator of the given type, its value (what
     ''' the operator's property grid edits), then closing it, which hands the condition back.
