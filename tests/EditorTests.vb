@@ -32,7 +32,7 @@ Public Class EditorTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        watchdog.Stop()
+        StopTimers()
         If main IsNot Nothing AndAlso Not main.IsDisposed Then
             If Controller.IsDatabaseOpen Then Controller.CloseDatabase(True)
             main.Dispose()

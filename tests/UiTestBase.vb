@@ -15,6 +15,7 @@ Public MustInherit Class UiTestBase
     Protected ReadOnly unexpected As New List(Of String)
     Protected ReadOnly answered As New HashSet(Of Form)
     Protected ReadOnly watchdog As New Timer With {.Interval = 250}
+    Private ReadOnly answers As New List(Of Timer)
 
     Protected Sub New()
         Dim seen As New Dictionary(Of Form, Date)
@@ -30,6 +31,12 @@ Public MustInherit Class UiTestBase
                                       Next
                                   End Sub
         watchdog.Start()
+    End Sub
+
+    ''' <summary>Stops the watchdog and every answer still waiting, so none acts in a later test.</summary>
+    Protected Sub StopTimers()
+        watchdog.Stop()
+        answers.ForEach(Sub(t) t.Stop())
     End Sub
 
     Protected Shared Function FindField(type As Type, name As String) As FieldInfo
@@ -79,6 +86,7 @@ Public MustInherit Class UiTestBase
     ''' </summary>
     Protected Function Answer(matches As Func(Of Form, Boolean), act As Action(Of Form)) As Timer
         Dim timer As New Timer With {.Interval = 150}
+        answers.Add(timer)
         AddHandler timer.Tick, Sub()
                                    Dim form = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso Not answered.Contains(f) AndAlso matches(f))
                                    If form Is Nothing Then Return

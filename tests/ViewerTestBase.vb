@@ -30,7 +30,7 @@ Public MustInherit Class ViewerTestBase
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        watchdog.Stop()
+        StopTimers()
         If main IsNot Nothing AndAlso Not main.IsDisposed Then
             If Controller.IsDatabaseOpen Then Controller.CloseDatabase(False)
             main.Dispose()
