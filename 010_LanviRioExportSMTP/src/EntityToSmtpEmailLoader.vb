@@ -1,7 +1,6 @@
 Imports System.Net
 Imports System.Reflection
 Imports System.Reflection.Emit
-Imports LanviRio.Common.Exceptions
 Imports LanviRio.Common.Helpers
 Imports LanviRio.Domain.Entity
 Imports LanviRio.Domain.FieldAttribute
@@ -77,7 +76,7 @@ Public Class EntityToSmtpEmailLoader
         il.Emit(OpCodes.Ldarg, entityArgument)
         il.Emit(OpCodes.Castclass, EntityType)
         il.Emit(OpCodes.Callvirt, propInfo.PropertyInfo.GetMethod)
-        il.Emit(OpCodes.Call, GetType(BaseEntityToSmtpEmail).GetMethod(SwitchGetFormatMethodName(att.GetType)))
+        il.Emit(OpCodes.Call, GetType(BaseEntityToSmtpEmail).GetMethod("Format" & FieldValueKind.GetKind(att.GetType)))
     End Sub
 
     ''' <summary>
@@ -112,45 +111,5 @@ Public Class EntityToSmtpEmailLoader
         il.Emit(OpCodes.Ret)
         tb.DefineMethodOverride(mb, baseMethod)
     End Sub
-
-    ''' <summary>
-    ''' Maps an attribute type to the BaseEntityToSmtpEmail method that formats its value.
-    ''' </summary>
-    Public Shared Function SwitchGetFormatMethodName(attType As Type) As String
-        Select Case attType
-            Case GetType(IdFieldAttribute)
-                Return "FormatInteger"
-            Case GetType(ModifiedFieldAttribute)
-                Return "FormatDateTime"
-            Case GetType(StringFieldAttribute)
-                Return "FormatString"
-            Case GetType(IntegerFieldAttribute)
-                Return "FormatInteger"
-            Case GetType(DoubleFieldAttribute)
-                Return "FormatDouble"
-            Case GetType(DateFieldAttribute)
-                Return "FormatDate"
-            Case GetType(TimeFieldAttribute)
-                Return "FormatTime"
-            Case GetType(ColorFieldAttribute)
-                Return "FormatColor"
-            Case GetType(BooleanFieldAttribute)
-                Return "FormatBoolean"
-            Case GetType(PictureFieldAttribute)
-                Return "FormatPicture"
-            Case GetType(EnumFieldAttribute)
-                Return "FormatEnum"
-            Case GetType(TextFieldAttribute)
-                Return "FormatString"
-            Case GetType(AgeFieldAttribute)
-                Return "FormatInteger"
-            Case GetType(ConcatFieldAttribute)
-                Return "FormatString"
-            Case GetType(AnniversaryFieldAttribute)
-                Return "FormatDate"
-            Case Else
-                Throw New SelectCaseNotImplementedException(String.Format("Type '{0}' is not implemented", attType.Name))
-        End Select
-    End Function
 
 End Class

@@ -1,7 +1,6 @@
 Imports System.Reflection
 Imports System.Reflection.Emit
 Imports System.Text
-Imports LanviRio.Common.Exceptions
 Imports LanviRio.Common.Helpers
 Imports LanviRio.Domain.Entity
 Imports LanviRio.Domain.ExportCsv
@@ -89,52 +88,12 @@ Public Class EntityToCsvLoader
             rowIL.Emit(OpCodes.Ldarg_2)
             rowIL.Emit(OpCodes.Castclass, EntityType)
             rowIL.Emit(OpCodes.Callvirt, propInfo.PropertyInfo.GetMethod)
-            rowIL.Emit(OpCodes.Call, baseType.GetMethod(SwitchGetAppendMethodName(att.GetType)))
+            rowIL.Emit(OpCodes.Call, baseType.GetMethod("Append" & FieldValueKind.GetKind(att.GetType)))
         Next
         rowIL.Emit(OpCodes.Ret)
         tb.DefineMethodOverride(rowBuilder, baseRow)
 
         Return tb.CreateType()
-    End Function
-
-    ''' <summary>
-    ''' Maps an attribute type to the BaseEntityToCsv method that writes its value.
-    ''' </summary>
-    Public Shared Function SwitchGetAppendMethodName(attType As Type) As String
-        Select Case attType
-            Case GetType(IdFieldAttribute)
-                Return "AppendInteger"
-            Case GetType(ModifiedFieldAttribute)
-                Return "AppendDateTime"
-            Case GetType(StringFieldAttribute)
-                Return "AppendString"
-            Case GetType(IntegerFieldAttribute)
-                Return "AppendInteger"
-            Case GetType(DoubleFieldAttribute)
-                Return "AppendDouble"
-            Case GetType(DateFieldAttribute)
-                Return "AppendDate"
-            Case GetType(TimeFieldAttribute)
-                Return "AppendTime"
-            Case GetType(ColorFieldAttribute)
-                Return "AppendColor"
-            Case GetType(BooleanFieldAttribute)
-                Return "AppendBoolean"
-            Case GetType(PictureFieldAttribute)
-                Return "AppendPicture"
-            Case GetType(EnumFieldAttribute)
-                Return "AppendEnum"
-            Case GetType(TextFieldAttribute)
-                Return "AppendString"
-            Case GetType(AgeFieldAttribute)
-                Return "AppendInteger"
-            Case GetType(ConcatFieldAttribute)
-                Return "AppendString"
-            Case GetType(AnniversaryFieldAttribute)
-                Return "AppendDate"
-            Case Else
-                Throw New SelectCaseNotImplementedException(String.Format("Type '{0}' is not implemented", attType.Name))
-        End Select
     End Function
 
 End Class

@@ -158,43 +158,7 @@ Public Class EntityToPrintEntityReportLoader
     ''' "FormatDate", while Id, Integer and Age all share FormatInteger.
     ''' </summary>
     Public Shared Function SwitchGetFormatMethodName(attType As Type) As String
-
-        ' Types are compared by equality, so a subclass of a listed attribute falls through to
-        ' the exception.
-        Select Case attType
-            Case GetType(IdFieldAttribute)
-                Return "FormatInteger"
-            Case GetType(ModifiedFieldAttribute)
-                Return "FormatDateTime"
-            Case GetType(StringFieldAttribute)
-                Return "FormatString"
-            Case GetType(IntegerFieldAttribute)
-                Return "FormatInteger"
-            Case GetType(DoubleFieldAttribute)
-                Return "FormatDouble"
-            Case GetType(DateFieldAttribute)
-                Return "FormatDate"
-            Case GetType(TimeFieldAttribute)
-                Return "FormatTime"
-            Case GetType(ColorFieldAttribute)
-                Return "FormatColor"
-            Case GetType(BooleanFieldAttribute)
-                Return "FormatBoolean"
-            Case GetType(PictureFieldAttribute)
-                Return "FormatPicture"
-            Case GetType(EnumFieldAttribute)
-                Return "FormatEnum"
-            Case GetType(TextFieldAttribute)
-                Return "FormatString"
-            Case GetType(AgeFieldAttribute)
-                Return "FormatInteger"
-            Case GetType(ConcatFieldAttribute)
-                Return "FormatString"
-            Case GetType(AnniversaryFieldAttribute) 'Date für Jubiläum
-                Return "FormatDate"
-            Case Else
-                Throw New SelectCaseNotImplementedException(String.Format("Type '{0}' is not implemented", attType.Name))
-        End Select
+        Return "Format" & FieldValueKind.GetKind(attType)
     End Function
 
 

@@ -1,6 +1,5 @@
 Imports System.Reflection
 Imports System.Reflection.Emit
-Imports LanviRio.Common.Exceptions
 Imports LanviRio.Common.Helpers
 Imports LanviRio.Domain.Entity
 Imports LanviRio.Domain.ExportExcel
@@ -97,53 +96,13 @@ Public Class EntityToExcelLoader
             rowIL.Emit(OpCodes.Ldarg_3)
             rowIL.Emit(OpCodes.Castclass, EntityType)
             rowIL.Emit(OpCodes.Callvirt, propInfo.PropertyInfo.GetMethod)
-            rowIL.Emit(OpCodes.Call, baseType.GetMethod(SwitchGetSetCellMethodName(att.GetType)))
+            rowIL.Emit(OpCodes.Call, baseType.GetMethod("SetCell" & FieldValueKind.GetKind(att.GetType)))
             cellNum += 1
         Next
         rowIL.Emit(OpCodes.Ret)
         tb.DefineMethodOverride(rowBuilder, baseRow)
 
         Return tb.CreateType()
-    End Function
-
-    ''' <summary>
-    ''' Maps an attribute type to the BaseEntityToExcel method that writes its value.
-    ''' </summary>
-    Public Shared Function SwitchGetSetCellMethodName(attType As Type) As String
-        Select Case attType
-            Case GetType(IdFieldAttribute)
-                Return "SetCellInteger"
-            Case GetType(ModifiedFieldAttribute)
-                Return "SetCellDateTime"
-            Case GetType(StringFieldAttribute)
-                Return "SetCellString"
-            Case GetType(IntegerFieldAttribute)
-                Return "SetCellInteger"
-            Case GetType(DoubleFieldAttribute)
-                Return "SetCellDouble"
-            Case GetType(DateFieldAttribute)
-                Return "SetCellDate"
-            Case GetType(TimeFieldAttribute)
-                Return "SetCellTime"
-            Case GetType(ColorFieldAttribute)
-                Return "SetCellColor"
-            Case GetType(BooleanFieldAttribute)
-                Return "SetCellBoolean"
-            Case GetType(PictureFieldAttribute)
-                Return "SetCellPicture"
-            Case GetType(EnumFieldAttribute)
-                Return "SetCellEnum"
-            Case GetType(TextFieldAttribute)
-                Return "SetCellString"
-            Case GetType(AgeFieldAttribute)
-                Return "SetCellInteger"
-            Case GetType(ConcatFieldAttribute)
-                Return "SetCellString"
-            Case GetType(AnniversaryFieldAttribute)
-                Return "SetCellDate"
-            Case Else
-                Throw New SelectCaseNotImplementedException(String.Format("Type '{0}' is not implemented", attType.Name))
-        End Select
     End Function
 
 End Class

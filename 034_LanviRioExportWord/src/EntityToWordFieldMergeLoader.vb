@@ -1,6 +1,5 @@
 Imports System.Reflection
 Imports System.Reflection.Emit
-Imports LanviRio.Common.Exceptions
 Imports LanviRio.Common.Helpers
 Imports LanviRio.Domain.Entity
 Imports LanviRio.Domain.ExportWordFieldMerge
@@ -61,7 +60,7 @@ Public Class EntityToWordFieldMergeLoader
             il.Emit(OpCodes.Ldarg_2)
             il.Emit(OpCodes.Castclass, EntityType)
             il.Emit(OpCodes.Callvirt, propInfo.PropertyInfo.GetMethod)
-            il.Emit(OpCodes.Call, baseType.GetMethod(SwitchGetFormatMethodName(propInfo.Attribute.GetType())))
+            il.Emit(OpCodes.Call, baseType.GetMethod("Format" & FieldValueKind.GetKind(propInfo.Attribute.GetType())))
             il.Emit(OpCodes.Ret)
             il.MarkLabel(nextField)
         Next
@@ -70,46 +69,6 @@ Public Class EntityToWordFieldMergeLoader
         tb.DefineMethodOverride(mb, baseMethod)
 
         Return tb.CreateType()
-    End Function
-
-    ''' <summary>
-    ''' Maps an attribute type to the BaseEntityToWordFieldMerge method that formats its value.
-    ''' </summary>
-    Public Shared Function SwitchGetFormatMethodName(attType As Type) As String
-        Select Case attType
-            Case GetType(IdFieldAttribute)
-                Return "FormatInteger"
-            Case GetType(ModifiedFieldAttribute)
-                Return "FormatDateTime"
-            Case GetType(StringFieldAttribute)
-                Return "FormatString"
-            Case GetType(IntegerFieldAttribute)
-                Return "FormatInteger"
-            Case GetType(DoubleFieldAttribute)
-                Return "FormatDouble"
-            Case GetType(DateFieldAttribute)
-                Return "FormatDate"
-            Case GetType(TimeFieldAttribute)
-                Return "FormatTime"
-            Case GetType(ColorFieldAttribute)
-                Return "FormatColor"
-            Case GetType(BooleanFieldAttribute)
-                Return "FormatBoolean"
-            Case GetType(PictureFieldAttribute)
-                Return "FormatPicture"
-            Case GetType(EnumFieldAttribute)
-                Return "FormatEnum"
-            Case GetType(TextFieldAttribute)
-                Return "FormatString"
-            Case GetType(AgeFieldAttribute)
-                Return "FormatInteger"
-            Case GetType(ConcatFieldAttribute)
-                Return "FormatString"
-            Case GetType(AnniversaryFieldAttribute)
-                Return "FormatDate"
-            Case Else
-                Throw New SelectCaseNotImplementedException(String.Format("Type '{0}' is not implemented", attType.Name))
-        End Select
     End Function
 
 End Class
