@@ -194,38 +194,15 @@ Public Class ExportTests
 
     <Fact>
     Public Sub MailAppPluginOpensOneMessagePerGroupOfAddresses()
+        Dim preset As New ExportEmailApp(Field(4)) With {.Name = "Invitation", .MailToType = 0, .AddressType = ExportEmailApp.EmailAddressTypeEnum.To_,
+                                                        .Subject = "Party & fun", .Body = "See you", .AddressesPerEmail = 2}
+        Factory.GetExportEmailAppRepositoryInstance(Manifest).Save(preset)
+        Assert.True(preset.Id > 0)
+
         ' the desktop's opener (xdg-open) writes down what it is asked to open
-        Dim binDir As String = Path.Combine(TempDir, "bin")
-        Directory.CreateDirectory(binDir)
-        Dim opened As String = Path.Combine(TempDir, "opened.txt")
-        Dim opener As String = Path.Combine(binDir, "xdg-open")
-        File.WriteAllText(opener, "#!/bin/sh" & vbLf & "echo ""$1"" >> '" & opened & "'" & vbLf)
-        Process.Start("chmod", "+x """ & opener & """").WaitForExit()
-        Dim oldPath As String = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", binDir & Path.PathSeparator & oldPath)
-        Try
-            Dim preset As New ExportEmailApp(Field(4)) With {.Name = "Invitation", .MailToType = 0, .AddressType = ExportEmailApp.EmailAddressTypeEnum.To_,
-                                                            .Subject = "Party & fun", .Body = "See you", .AddressesPerEmail = 2}
-            Factory.GetExportEmailAppRepositoryInstance(Manifest).Save(preset)
-            Assert.True(preset.Id > 0)
-
-            Call New Export.MassEmail.MassMailExport().Export(Manifest, New EntitiesProvider(People), Manifest.EntityDefinition.DefaultColumnsEntityTable, preset.Id)
-
-            Dim links As String() = {}
-            Dim waited As Integer = 0
-            While waited < 10000
-                If File.Exists(opened) Then
-                    links = File.ReadAllLines(opened)
-                    If links.Length >= 2 Then Exit While
-                End If
-                Threading.Thread.Sleep(100)
-                waited += 100
-            End While
-            Assert.Equal({"mailto:carl@example.com,alice@example.com?subject=Party%20%26%20fun&body=See%20you",
-                          "mailto:bert@example.com?subject=Party%20%26%20fun&body=See%20you"}, links.OrderByDescending(Function(l) l.Length).ToArray())
-        Finally
-            Environment.SetEnvironmentVariable("PATH", oldPath)
-        End Try
+        Dim links = UiTestBase.Opened(TempDir, Sub() Call New Export.MassEmail.MassMailExport().Export(Manifest, New EntitiesProvider(People), Manifest.EntityDefinition.DefaultColumnsEntityTable, preset.Id), 2)
+        Assert.Equal({"mailto:carl@example.com,alice@example.com?subject=Party%20%26%20fun&body=See%20you",
+                      "mailto:bert@example.com?subject=Party%20%26%20fun&body=See%20you"}, links.OrderByDescending(Function(l) l.Length).ToArray())
     End Sub
 
 End Class

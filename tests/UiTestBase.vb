@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Reflection
 Imports Xunit
 
@@ -126,6 +127,30 @@ Public MustInherit Class UiTestBase
         Pump()
         Assert.True(unexpected.Count = 0, "Unanswered dialogs: " & String.Join(", ", unexpected))
     End Sub
+
+    ''' <summary>
+    ''' Runs act with a stand-in xdg-open (the desktop's opener) first on PATH, which writes down
+    ''' each argument in dir; waits for count of them (10 s at most) and returns them.
+    ''' </summary>
+    Protected Friend Shared Function Opened(dir As String, act As Action, count As Integer) As List(Of String)
+        Dim bin = Path.Combine(dir, "bin")
+        Directory.CreateDirectory(bin)
+        Dim record = Path.Combine(dir, "opened.txt")
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> '" & record & "'" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(bin, "xdg-open") & """").WaitForExit()
+        Dim oldPath = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & Path.PathSeparator & oldPath)
+        Try
+            act()
+            Dim until = Date.Now.AddSeconds(10)
+            While (Not File.Exists(record) OrElse File.ReadAllLines(record).Length < count) AndAlso Date.Now < until
+                Threading.Thread.Sleep(50)
+            End While
+        Finally
+            Environment.SetEnvironmentVariable("PATH", oldPath)
+        End Try
+        Return File.ReadAllLines(record).ToList()
+    End Function
 
     Protected Shared Function AllNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
         Return nodes.Cast(Of TreeNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))

@@ -167,27 +167,14 @@ Public Class ViewerExportPrintTests
         Assert.Contains("Dear Carla", mails.Single(Function(m) m.To.Mailboxes.Single().Name = "Diaz").TextBody)
 
         ' Ctrl+Shift+E > mail application: the desktop's opener (xdg-open) writes down the link.
-        Dim binDir = Path.Combine(TempDir, "bin")
-        Directory.CreateDirectory(binDir)
-        Dim opened = Path.Combine(TempDir, "opened.txt")
-        File.WriteAllText(Path.Combine(binDir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> '" & opened & "'" & vbLf)
-        Process.Start("chmod", "+x """ & Path.Combine(binDir, "xdg-open") & """").WaitForExit()
         DAL.Factory.GetExportEmailAppRepositoryInstance(Controller.Manifest).Save(New Domain.ExportEmailApp.ExportEmailApp(fields(17)) With {
             .Name = "Invitation", .AddressType = Domain.ExportEmailApp.ExportEmailApp.EmailAddressTypeEnum.To_, .Subject = "Hi", .Body = "See you", .AddressesPerEmail = 5})
-        Dim oldPath = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", binDir & IO.Path.PathSeparator & oldPath)
-        Try
-            AnswerPluginBrowser("MassMailExport")
-            AnswerExportBrowser("FrmEmailAppBrowser", "LstExports", "Invitation")
-            PressKey(Keys.Control Or Keys.Shift Or Keys.E)
-            Dim until = Date.Now.AddSeconds(10)
-            While Date.Now < until AndAlso Not File.Exists(opened)
-                Threading.Thread.Sleep(100)
-            End While
-        Finally
-            Environment.SetEnvironmentVariable("PATH", oldPath)
-        End Try
-        Assert.Equal({"mailto:anna@example.com,bert@example.com?subject=Hi&body=See%20you"}, File.ReadAllLines(opened))
+        Dim links = Opened(TempDir, Sub()
+                                        AnswerPluginBrowser("MassMailExport")
+                                        AnswerExportBrowser("FrmEmailAppBrowser", "LstExports", "Invitation")
+                                        PressKey(Keys.Control Or Keys.Shift Or Keys.E)
+                                    End Sub, 1)
+        Assert.Equal({"mailto:anna@example.com,bert@example.com?subject=Hi&body=See%20you"}, links)
         AssertNoUnexpectedDialog()
     End Sub
 

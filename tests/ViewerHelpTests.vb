@@ -14,27 +14,6 @@ Imports Xunit
 Public Class ViewerHelpTests
     Inherits ViewerTestBase
 
-    ''' <summary>Runs act with an xdg-open on PATH that records its arguments; returns them.</summary>
-    Private Function Opened(act As Action, count As Integer) As List(Of String)
-        Dim bin = Path.Combine(TempDir, "bin")
-        Directory.CreateDirectory(bin)
-        Dim record = Path.Combine(TempDir, "opened.txt")
-        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> '" & record & "'" & vbLf)
-        Process.Start("chmod", "+x " & Path.Combine(bin, "xdg-open")).WaitForExit()
-        Dim oldPath = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", bin & ":" & oldPath)
-        Try
-            act()
-            Dim until = Date.Now.AddSeconds(10)
-            While (Not File.Exists(record) OrElse File.ReadAllLines(record).Length < count) AndAlso Date.Now < until
-                Threading.Thread.Sleep(50)
-            End While
-        Finally
-            Environment.SetEnvironmentVariable("PATH", oldPath)
-        End Try
-        Return File.ReadAllLines(record).ToList()
-    End Function
-
     ''' <summary>
     ''' A local HTTP server in its own process: GET serves the files of root, POST appends the body
     ''' to root/posted.txt. Returns its address; Dispose of the process stops it.
@@ -106,7 +85,7 @@ Public Class ViewerHelpTests
         Assert.Contains("Name=Contacts", launcher)
         Assert.Contains($"""{System.Windows.Forms.Application.ExecutablePath}"" ""{database}""", launcher)
 
-        Dim folders = Opened(Sub()
+        Dim folders = Opened(TempDir, Sub()
                                  Menu("MnuMainHelpOpenDataDir").PerformClick()
                                  Menu("MnuMainHelpOpenAddressbookDir").PerformClick()
                                  Menu("MnuMainHelpOpenAppDir").PerformClick()

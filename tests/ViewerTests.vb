@@ -104,23 +104,7 @@ Public Class ViewerTests
         Assert.True(Directory.GetFiles(folder, "*", SearchOption.AllDirectories).Length >= 2)
 
         ' View: the folder is handed to the desktop's opener (xdg-open); a stand-in on PATH records it.
-        Dim bin = Path.Combine(TempDir, "bin")
-        Directory.CreateDirectory(bin)
-        Dim opened = Path.Combine(TempDir, "opened.txt")
-        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > '" & opened & "'" & vbLf)
-        Process.Start("chmod", "+x " & Path.Combine(bin, "xdg-open")).WaitForExit()
-        Dim oldPath = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", bin & ":" & oldPath)
-        Try
-            Menu("MnuMainFileBackupsView").PerformClick()
-            Dim until = Date.Now.AddSeconds(10)
-            While Not File.Exists(opened) AndAlso Date.Now < until
-                Threading.Thread.Sleep(50)
-            End While
-        Finally
-            Environment.SetEnvironmentVariable("PATH", oldPath)
-        End Try
-        Assert.Equal(folder, File.ReadAllText(opened).Trim())
+        Assert.Equal(folder, Opened(TempDir, Sub() Menu("MnuMainFileBackupsView").PerformClick(), 1).Last())
 
         ' Too many: the warning asks to view them; "No" leaves it at that.
         For i = 1 To 100
