@@ -862,6 +862,15 @@ Namespace LanviRio.Common.Language.My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to Successfully read manifest XML from database.
+        '''</summary>
+        Public ReadOnly Property SuccesfullyReadManifestXMLFromDatabase() As String
+            Get
+                Return ResourceManager.GetString("SuccesfullyReadManifestXMLFromDatabase", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized string similar to Successfully read SQLite connection info from manifest.
         '''</summary>
         Public ReadOnly Property SuccesfullyReadSqliteConnectionInfoFromManifest() As String
