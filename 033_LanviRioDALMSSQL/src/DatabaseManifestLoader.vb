@@ -1,5 +1,6 @@
 Imports LanviRio.Common
 Imports LanviRio.Domain
+Imports Microsoft.Data.SqlClient
 
 ''' <summary>
 ''' Runs a fixed sequence of validation steps against the database and records each outcome as a
@@ -10,8 +11,8 @@ Public Class DatabaseManifestLoader
     Implements IDatabaseManifestLoader
 
     ''' <summary>
-    ''' Supplied by the constructor and used only by the connection test step, through the
-    ''' DatabaseConnection property.
+    ''' Supplied by the constructor and used by the connection test and the manifest read, through
+    ''' the DatabaseConnection property.
     ''' </summary>
     Private _DatabaseConnection As IDatabaseConnection
     ''' <summary>
@@ -69,7 +70,21 @@ Public Class DatabaseManifestLoader
     End Sub
 
     Private Sub ReadManifestXml(validationResult As ValidationResult)
-        validationResult.Rules.Add(New ValidationRuleFailed(Common.Language.My.Resources.LangResource.MSSQL, Common.Language.My.Resources.LangResource.UnableToReadManifestXMLFromDatabase))
+        Try
+            Using connection As New SqlConnection(DatabaseConnection.ConnectionString)
+                connection.Open()
+                Using command As New SqlCommand("SELECT TOP 1 Id,Manifest,Checksum FROM tbl_manifest", connection)
+                    Using reader As SqlDataReader = command.ExecuteReader
+                        reader.Read()
+                        _ManifestXml = reader.GetString(1)
+                        _ManifestChecksum = reader.GetString(2)
+                    End Using
+                End Using
+            End Using
+            validationResult.Rules.Add(New ValidationRuleSucces(Common.Language.My.Resources.LangResource.MSSQL, Common.Language.My.Resources.LangResource.SuccesfullyReadManifestXMLFromDatabase))
+        Catch ex As Exception
+            validationResult.Rules.Add(New ValidationRuleFailed(Common.Language.My.Resources.LangResource.MSSQL, Common.Language.My.Resources.LangResource.UnableToReadManifestXMLFromDatabase, ex))
+        End Try
     End Sub
 
     Private Sub ValidateChecksum(validationResult As ValidationResult)
