@@ -1,5 +1,7 @@
 Imports System.IO
+Imports System.Reflection
 Imports System.Reflection.Emit
+Imports System.Text.RegularExpressions
 Imports System.Xml
 Imports LanviRio.Common
 Imports LanviRio.Common.Helpers
@@ -22,8 +24,9 @@ Imports Xunit
 ''' <summary>
 ''' The SQL Server engine (033) as the programs join it through LanviRio.DAL.Factory, without a
 ''' server: a .dbx2 file written by Dbx2FileCreator is opened again by the engine's connection
-''' loader, and the SQL its entity and filter query builders produce for a small manifest is
-''' checked as text and parameters.
+''' loader, the SQL its entity and filter query builders produce for a small manifest is checked
+''' as text and parameters, and its creator's refusal of an existing file and its embedded DDL are
+''' checked without a server call.
 ''' </summary>
 Public Class MssqlTests
     Implements IDisposable
@@ -216,6 +219,47 @@ Public Class MssqlTests
                      "INSERT INTO tbl_conditions_values (condition_id,valueIndex,modified,ValueString) VALUES (43,@pIndex_1,GETDATE(),@pValue_1_0);",
                      "INSERT INTO tbl_conditions_values (condition_id,valueIndex,modified,ValueString) VALUES (43,@pIndex_1,GETDATE(),@pValue_1_1);", ""), values.CommandText)
         Assert.Equal({"@pValue_0 Bit False", "@pIndex_0 Int 2", "@pValue_1_0 NVarChar Jones", "@pValue_1_1 NVarChar Brown", "@pIndex_1 Int 1"}, ParametersOf(values))
+    End Sub
+
+    <Fact>
+    Public Sub CreateDatabaseOnAnExistingDbx2PathIsRefusedAndLeavesTheFile()
+        Dim manifest = NewManifest()
+        Dim before As Byte() = IO.File.ReadAllBytes(manifest.DatabaseConnection.Path)
+
+        Dim result As New ValidationResult
+        LanviRio.DAL.Factory.GetDatabaseCreatorInstance(manifest).CreateDatabase(result)
+
+        ' Refused before any server is asked: the one rule is the failed one.
+        Dim rule = Assert.IsType(Of ValidationRuleFailed)(Assert.Single(result.Rules))
+        Assert.Equal(Common.Language.My.Resources.LangResource.DatabaseAlreadyExistsChooseAFileLocationThatDoesNotExistYet, rule.MessageLocalized)
+        Assert.Equal(before, IO.File.ReadAllBytes(manifest.DatabaseConnection.Path))
+    End Sub
+
+    ''' <summary>
+    ''' The static tables are the ones the query builders name in the SQL they build (every builder
+    ''' method that takes nothing or ids), less the manifest's entity, tag mapping and enum tables.
+    ''' </summary>
+    <Fact>
+    Public Sub EmbeddedDdlCreatesEveryStaticTableTheQueryBuildersName()
+        Dim manifest = NewManifest()
+        Dim creator = LanviRio.DAL.Factory.GetDatabaseCreatorInstance(manifest)
+        Dim ddl = CStr(creator.GetType().GetMethod("GetEmbeddedDDL", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(creator, {"_NewDatabaseDDL.txt"}))
+
+        Dim sql As New List(Of String)
+        For Each t In GetType(BaseQueryBuilder).Assembly.GetTypes().Where(Function(x) x.Namespace = GetType(BaseQueryBuilder).Namespace AndAlso Not x.IsAbstract)
+            Dim ctor = t.GetConstructor({GetType(IManifest)})
+            Dim builder = If(ctor IsNot Nothing, ctor.Invoke({manifest}), t.GetConstructor({GetType(IManifest), GetType(Type)})?.Invoke({manifest, manifest.EntityType}))
+            If builder Is Nothing Then Continue For
+            For Each m In t.GetMethods().Where(Function(x) x.ReturnType Is GetType(SqlCommand) AndAlso x.GetParameters().All(Function(p) p.ParameterType Is GetType(Integer)))
+                sql.Add(DirectCast(m.Invoke(builder, m.GetParameters().Select(Function(p) CObj(1)).ToArray()), SqlCommand).CommandText)
+            Next
+        Next
+        Dim dynamicTables = manifest.EnumLists.Select(Function(l) l.DatabaseTable).Concat({manifest.EntityDefinition.DatabaseTable, manifest.EntityDefinition.DatabaseTableTagMapping.TableName})
+        Dim staticTables = sql.SelectMany(Function(text) Regex.Matches(text, "(?:FROM|JOIN|INTO|UPDATE)\s+\[?(tbl_\w+)", RegexOptions.IgnoreCase).Cast(Of Match)().Select(Function(m) m.Groups(1).Value)).
+            Distinct(StringComparer.OrdinalIgnoreCase).Except(dynamicTables, StringComparer.OrdinalIgnoreCase).ToList()
+
+        Assert.NotEmpty(staticTables)
+        Assert.All(staticTables, Sub(table) Assert.Contains($"CREATE TABLE [{table}](", ddl, StringComparison.OrdinalIgnoreCase))
     End Sub
 
 End Class
