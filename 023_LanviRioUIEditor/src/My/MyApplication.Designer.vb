@@ -110,6 +110,7 @@ Namespace My
                 End
             End Try
             DataDirectoryHelper.SetOrIgnore(dataDir)
+            System.IO.Directory.CreateDirectory(DataDirectoryHelper.GetImageCacheDir)
         End Sub
         
         Private Sub LoadLocalSettings()
