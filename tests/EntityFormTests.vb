@@ -216,6 +216,24 @@ Public Class EntityFormTests
     End Sub
 
     <Fact>
+    Public Sub TypedWholeNumberIsSavedAsShown()
+        Dim form As FrmEntityBase = ShowNewForm()
+        Dim count = CType(EditControls(form)("Count"), NumericUpDown)
+        Dim typing As TextBox = count.Controls.OfType(Of TextBox)().Single()
+
+        ' typed key by key over the selected number, then saved with the toolbar at once
+        typing.Focus()
+        typing.SelectAll()
+        For Each key In "999"
+            typing.SelectedText = key
+        Next
+        Click(form, "TlbMainSave")
+
+        Assert.Equal("999", count.Text)
+        Assert.Equal(999, Value(StoredThings().Single(), "Count"))
+    End Sub
+
+    <Fact>
     Public Sub DirtyEntityIsMarkedAndClosingAsksToSave()
         Dim form As FrmEntityBase = ShowNewForm()
         Dim dirtyLabel As ToolStripItem = CType(form.Controls.Find("StaMain", True).Single(), StatusStrip).Items("StaMainIsDirty")

@@ -36,9 +36,7 @@ Namespace EntityFormField
             tbl.Controls.Add(numUpDwn, 1, row)
             tbl.RowCount += 1
             AddHandler numUpDwn.ValueChanged, AddressOf NumericUpDownValueChanged
-            ' TextChanged is routed here too, so typing is reported; the number reported is
-            ' numUpDwn.Value at that moment, which the control only updates once it parses the
-            ' text, so one edit can be reported more than once.
+            ' TextChanged is routed here too, so typing is reported as the number the field shows.
             AddHandler numUpDwn.TextChanged, AddressOf NumericUpDownValueChanged
             AddHandler ValueChanged, changedEvent 'AddHandlerCall
             AddHandler numUpDwn.GotFocus, AddressOf GotFocus
@@ -59,6 +57,10 @@ Namespace EntityFormField
         End Sub
 
         Public Overrides Function GetEntityFieldValue() As Integer
+            ' The shown text, kept inside Minimum..Maximum as Value keeps it: Mono's NumericUpDown
+            ' has not always parsed typed text into Value yet when TextChanged is raised.
+            Dim shown As Decimal
+            If Decimal.TryParse(numUpDwn.Text, shown) Then Return Convert.ToInt32(Math.Min(Math.Max(shown, numUpDwn.Minimum), numUpDwn.Maximum))
             Return Convert.ToInt32(numUpDwn.Value)
         End Function
 
