@@ -27,6 +27,19 @@ Namespace Database
             End If
 
             Try
+                Using cnn As New SqlConnection(connection.ConnectionStringNew)
+                    cnn.Open()
+                    Using cmd As New SqlCommand("DECLARE @sql nvarchar(max) = N'CREATE DATABASE ' + QUOTENAME(@catalog); EXEC(@sql)", cnn)
+                        cmd.Parameters.Add("@catalog", SqlDbType.NVarChar).Value = connection.Info.InitialCatalog
+                        cmd.ExecuteNonQuery()
+                    End Using
+                End Using
+            Catch ex As Exception
+                validationResult.Rules.Add(New ValidationRuleFailed(LangResource.MSSQL, LangResource.UnableToCreateDatabase, ex))
+                Return
+            End Try
+
+            Try
                 Using cnn As New SqlConnection(connection.ConnectionString)
                     cnn.Open()
                     Using cmd As New SqlCommand(GetEmbeddedDDL("_NewDatabaseDDL.txt"), cnn)
