@@ -430,11 +430,11 @@ Public Class EditorTests
         Assert.Same(colours, Properties.EditObject)
         Row(Of TextBox)(Properties, "Name").Text = "Colours"
 
-        Dim items = Row(Of CntEnumItems)(Properties, "Items mutable")
+        Dim items = Row(Of CntEnumItems)(Properties, "Items")
         AnswerEditObject(Sub(ed) Row(Of TextBox)(ed, "Value").Text = "Red")
         Item(items, "TlbMainAdd").PerformClick()
         Pump()
-        AnswerEditObject(Sub(ed) Row(Of TextBox)(ed, "Items raw").Text = "Green" & Environment.NewLine & Environment.NewLine & "Blue")
+        AnswerEditObject(Sub(ed) Row(Of TextBox)(ed, "Items").Text = "Green" & Environment.NewLine & Environment.NewLine & "Blue")
         Item(items, "TlbMainAddBulk").PerformClick()
         Pump()
         Assert.Equal({"Red", "Green", "Blue"}, colours.ItemsMutable.OrderBy(Function(x) x.Key).Select(Function(x) x.Value).ToArray())
@@ -520,21 +520,21 @@ Public Class EditorTests
             SelectNode(tree, field.Name)
             Select Case field.GetType().Name
                 Case "StringFieldDefinitionEditor"
-                    Row(Of NumericUpDown)(Properties, "Max lenght").Value = 40
+                    Row(Of NumericUpDown)(Properties, "Maximum length").Value = 40
                     Row(Of TextBox)(Properties, "Default text").Text = "none"
                 Case "IntegerFieldDefinitionEditor"
                     Row(Of NumericUpDown)(Properties, "Max").Value = 99
                 Case "EnumFieldDefinitionEditor"
                     SelectItem(Row(Of ComboBox)(Properties, "Enum list"), Design.EnumFieldListsMutable.First().Name)
-                    SelectItem(Row(Of ComboBox)(Properties, "Default value key"), Design.EnumFieldListsMutable.First().ItemsMutable.OrderBy(Function(x) x.Key).Last().Value)
+                    SelectItem(Row(Of ComboBox)(Properties, "Default value"), Design.EnumFieldListsMutable.First().ItemsMutable.OrderBy(Function(x) x.Key).Last().Value)
                 Case "AgeFieldDefinitionEditor"
-                    SelectItem(Row(Of ComboBox)(Properties, "Age source field definition"), "Date of birth")
+                    SelectItem(Row(Of ComboBox)(Properties, "Start date field"), "Date of birth")
                 Case "AnniversaryFieldDefinitionEditor"
-                    SelectItem(Row(Of ComboBox)(Properties, "Anniversary source field definition"), "Date of birth")
+                    SelectItem(Row(Of ComboBox)(Properties, "Date field"), "Date of birth")
                 Case "BooleanFieldDefinitionEditor"
                     Row(Of CheckBox)(Properties, "Default value").Checked = True
                 Case "ConcatFieldDefinitionEditor"
-                    Dim parts = Row(Of CntConcatList)(Properties, "Concat string elements mutable")
+                    Dim parts = Row(Of CntConcatList)(Properties, "Parts")
                     AnswerEditObject(Sub(ed)
                                          SelectItem(Row(Of ComboBox)(ed, "Field"), made.First().Name)
                                          Row(Of TextBox)(ed, "Postfix").Text = ", "
@@ -600,7 +600,7 @@ Public Class EditorTests
         ShowMainWithDatabase()
         ShowPane("treOrganizerDefaultColumns")
         Dim table = Design.EntityDefinition.DefaultColumnsEntityTableMutable
-        Dim list = Row(Of CntDefaultColumnsList)(Properties, "Columns mutable")
+        Dim list = Row(Of CntDefaultColumnsList)(Properties, "Columns")
         Dim rows = Part(Of ListView)(list, "LstMain")
         Dim count = table.ColumnsMutable.Count
         AnswerEditObject(Sub(ed)
@@ -629,7 +629,7 @@ Public Class EditorTests
         Assert.Equal("Nationality", rows.Items(rows.Items.Count - 2).Text)
 
         ' It becomes the sort column; the sort order and the row height are rows of their own.
-        SelectItem(Row(Of ComboBox)(Properties, "Sort column mutable"), "Nationality")
+        SelectItem(Row(Of ComboBox)(Properties, "Sort column"), "Nationality")
         Assert.Same(added, table.SortColumnMutable)
         Row(Of NumericUpDown)(Properties, "Row height").Value = 30
 
@@ -676,7 +676,7 @@ Public Class EditorTests
         Row(Of TextBox)(Properties, "Filename").Text = "mailto:"
         Row(Of CheckBox)(Properties, "Ask confirmation").Checked = True
 
-        Dim arguments = Row(Of CntActionArgumentsList)(Properties, "Argument list mutable")
+        Dim arguments = Row(Of CntActionArgumentsList)(Properties, "Arguments")
         AnswerEditObject(Sub(ed) Row(Of TextBox)(ed, "Text").Text = "?subject=Hello")
         Item(arguments, "TlbMainAddStaticText").PerformClick()
         Pump()
@@ -760,7 +760,7 @@ Public Class EditorTests
         Assert.Equal(2, toolbar.ToolbarItemListMutable.Count)
         Dim export = CType(toolbar.ToolbarItemListMutable.First(), LanviRio.UI.Editor.Toolbar.ExportFilterDirectToolbarItemDefinitionEditor)
         SelectNode(Part(Of TreeView)(toolbars, "TreMain"), export.ToDisplayString())
-        Dim plugins = Row(Of ComboBox)(Properties, "Plugin name", "PluginName")
+        Dim plugins = Row(Of ComboBox)(Properties, "Plug-in", "PluginName")
         Assert.Contains(plugins.Items.Cast(Of String)(), Function(x) x.Contains("|LanviRio.Export.CSV"))
         plugins.SelectedItem = plugins.Items.Cast(Of String)().First(Function(x) x.Contains("|LanviRio.Export.CSV"))
         Assert.Contains("LanviRio.Export.CSV", export.PluginName)
