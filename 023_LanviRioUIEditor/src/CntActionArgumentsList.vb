@@ -228,7 +228,7 @@ Public Class CntActionArgumentsList
         Using frm As New FrmEditObject
             frm.ManifestEditor = Me.ManifestEditor
             frm.EditObject = newItem
-            frm.HeaderText = LangResource.NewConcatItem
+            frm.HeaderText = LangResource.NewArgumentItem
             If frm.ShowDialog = DialogResult.OK Then
                 Me.Action.ArgumentListMutable.Add(newItem)
                 Me.AddArgumentItemToListview(newItem).Selected = True

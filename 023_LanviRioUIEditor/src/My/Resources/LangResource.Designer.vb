@@ -52,7 +52,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Action direct on entity selection.
+        '''  Looks up a localized string similar to Action button for the selection.
         '''</summary>
         Friend ReadOnly Property ActionDirectOnEntitySelection() As String
             Get
@@ -61,7 +61,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Action dropdown on entity selection.
+        '''  Looks up a localized string similar to Actions menu for the selection.
         '''</summary>
         Friend ReadOnly Property ActionDropdownOnEntitySelection() As String
             Get
@@ -106,7 +106,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to An error occurred during altering the database the database could be corrupt now.
+        '''  Looks up a localized string similar to An error occurred while altering the database; the database could be corrupt now. Do you want to open the folder with its backup?
         '''</summary>
         Friend ReadOnly Property AnErrorOccuredDuringAlteringTheDatabaseTheDatabaseCouldBeCorruptNow() As String
             Get
@@ -124,7 +124,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Blank database detected updated name and columns of initial filter.
+        '''  Looks up a localized string similar to Blank database detected: updated the name and the columns of the initial filter.
         '''</summary>
         Friend ReadOnly Property BlankDatabaseDetectedUpdatedNameAndColumnsOfInitialFilter() As String
             Get
@@ -133,7 +133,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Cannot delete this category because it contains a system field first move those fields to another category and try again.
+        '''  Looks up a localized string similar to Cannot delete this category because it contains a system field. First move those fields to another category and try again.
         '''</summary>
         Friend ReadOnly Property CannotDeleteThisCategoryBecauseItContainsASystemFieldFirstMoveThoseFieldsToAnotherCategoryAndTryAgain() As String
             Get
@@ -151,7 +151,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Clipboard dropdown on entity filter.
+        '''  Looks up a localized string similar to Clipboard menu for the filter.
         '''</summary>
         Friend ReadOnly Property ClipboardDropdownOnEntityFilter() As String
             Get
@@ -160,7 +160,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Clipboard dropdown on entity selection.
+        '''  Looks up a localized string similar to Clipboard menu for the selection.
         '''</summary>
         Friend ReadOnly Property ClipboardDropdownOnEntitySelection() As String
             Get
@@ -439,7 +439,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Export direct on entity filter.
+        '''  Looks up a localized string similar to Export button for the filter.
         '''</summary>
         Friend ReadOnly Property ExportDirectOnEntityFilter() As String
             Get
@@ -448,7 +448,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Export direct on entity selection.
+        '''  Looks up a localized string similar to Export button for the selection.
         '''</summary>
         Friend ReadOnly Property ExportDirectOnEntitySelection() As String
             Get
@@ -457,7 +457,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Export dropdown on entity filter.
+        '''  Looks up a localized string similar to Export menu for the filter.
         '''</summary>
         Friend ReadOnly Property ExportDropdownOnEntityFilter() As String
             Get
@@ -466,7 +466,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Export dropdown on entity selection.
+        '''  Looks up a localized string similar to Export menu for the selection.
         '''</summary>
         Friend ReadOnly Property ExportDropdownOnEntitySelection() As String
             Get
@@ -538,7 +538,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Mainform toolbar.
+        '''  Looks up a localized string similar to Main form toolbar.
         '''</summary>
         Friend ReadOnly Property MainformToolbar() As String
             Get
@@ -637,7 +637,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Manage mainform toolbar item.
+        '''  Looks up a localized string similar to Manage main form toolbar item.
         '''</summary>
         Friend ReadOnly Property ManageMainformToolbarItem() As String
             Get
@@ -646,7 +646,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Manage mainform toolbar items.
+        '''  Looks up a localized string similar to Manage main form toolbar items.
         '''</summary>
         Friend ReadOnly Property ManageMainformToolbarItems() As String
             Get
@@ -714,6 +714,15 @@ Namespace My.Resources
         Friend ReadOnly Property MyToolbar() As String
             Get
                 Return ResourceManager.GetString("MyToolbar", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to New argument item.
+        '''</summary>
+        Friend ReadOnly Property NewArgumentItem() As String
+            Get
+                Return ResourceManager.GetString("NewArgumentItem", resourceCulture)
             End Get
         End Property
         
@@ -862,7 +871,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Print direct on entity filter.
+        '''  Looks up a localized string similar to Print button for the filter.
         '''</summary>
         Friend ReadOnly Property PrintDirectOnEntityFilter() As String
             Get
@@ -871,7 +880,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Print direct on entity selection.
+        '''  Looks up a localized string similar to Print button for the selection.
         '''</summary>
         Friend ReadOnly Property PrintDirectOnEntitySelection() As String
             Get
@@ -880,7 +889,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Print dropdown on entity filter.
+        '''  Looks up a localized string similar to Print menu for the filter.
         '''</summary>
         Friend ReadOnly Property PrintDropdownOnEntityFilter() As String
             Get
@@ -889,7 +898,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Print dropdown on entity selection.
+        '''  Looks up a localized string similar to Print menu for the selection.
         '''</summary>
         Friend ReadOnly Property PrintDropdownOnEntitySelection() As String
             Get
@@ -1150,7 +1159,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Validation successfull.
+        '''  Looks up a localized string similar to Validation successful.
         '''</summary>
         Friend ReadOnly Property ValidationSuccessfull() As String
             Get
@@ -1159,7 +1168,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Validation successfull no errors.
+        '''  Looks up a localized string similar to Validation successful, no errors.
         '''</summary>
         Friend ReadOnly Property ValidationSuccessfullNoErrors() As String
             Get
