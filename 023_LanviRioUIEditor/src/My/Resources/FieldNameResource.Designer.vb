@@ -246,7 +246,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to ImageOnly.
+        '''  Looks up a localized string similar to Netherlands.
         '''</summary>
         Friend Shared ReadOnly Property EnumFieldDefinitionEditor_example() As String
             Get
