@@ -79,7 +79,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Field name already present in list field names must be unique.
+        '''  Looks up a localized string similar to Field name already present in the list. Field names must be unique.
         '''</summary>
         Friend ReadOnly Property FieldNameAlreadyPresentInListFieldNamesMustBeUnique() As String
             Get
@@ -124,7 +124,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to New database wizard text.
+        '''  Looks up a localized string similar to New database wizard.
         '''</summary>
         Friend ReadOnly Property NewDatabaseWizardText() As String
             Get
@@ -178,7 +178,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Wizard description.
+        '''  Looks up a localized string similar to Build a new database step by step, starting from the fields you enter.
         '''</summary>
         Friend ReadOnly Property WizardDescription() As String
             Get
