@@ -277,7 +277,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to New folder default name.
+        '''  Looks up a localized string similar to New folder.
         '''</summary>
         Friend ReadOnly Property NewFolderDefaultName() As String
             Get
@@ -286,7 +286,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to New folder title.
+        '''  Looks up a localized string similar to New folder.
         '''</summary>
         Friend ReadOnly Property NewFolderTitle() As String
             Get

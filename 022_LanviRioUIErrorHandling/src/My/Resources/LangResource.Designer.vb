@@ -79,7 +79,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Message error report.
+        '''  Looks up a localized string similar to Message:.
         '''</summary>
         Friend ReadOnly Property MessageErrorReport() As String
             Get
@@ -124,7 +124,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Stacktrace error report.
+        '''  Looks up a localized string similar to Stack trace:.
         '''</summary>
         Friend ReadOnly Property StacktraceErrorReport() As String
             Get

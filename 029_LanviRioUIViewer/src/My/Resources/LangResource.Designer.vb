@@ -420,7 +420,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to New filter default name.
+        '''  Looks up a localized string similar to New filter.
         '''</summary>
         Friend ReadOnly Property NewFilterDefaultName() As String
             Get
