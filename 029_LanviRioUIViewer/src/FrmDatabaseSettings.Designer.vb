@@ -106,7 +106,7 @@ Partial Class FrmDatabaseSettings
         'TlpGeneral
         '
         resources.ApplyResources(Me.TlpGeneral, "TlpGeneral")
-        Me.TlpGeneral.Controls.Add(Me.TxtInfoId, 0, 3)
+        Me.TlpGeneral.Controls.Add(Me.TxtInfoId, 1, 3)
         Me.TlpGeneral.Controls.Add(Me.LblInfoId, 0, 3)
         Me.TlpGeneral.Controls.Add(Me.LblMessageInfoFromManifest, 1, 7)
         Me.TlpGeneral.Controls.Add(Me.LblMessageInfoChangedRequireReload, 1, 6)

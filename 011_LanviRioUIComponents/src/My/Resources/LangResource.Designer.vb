@@ -79,7 +79,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Central database multi user.
+        '''  Looks up a localized string similar to Central database (several users).
         '''</summary>
         Friend ReadOnly Property CentralDatabaseMultiUser() As String
             Get
@@ -97,7 +97,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Create a centralized database on a network based Microsoft SQL server the database is stored on the network server the Microsoft SQL server must already be running and network accessable this database type is used in a multi user environment where multiple computers can access the database.
+        '''  Looks up a localized string similar to Create a central database on a Microsoft SQL Server in the network. The database is stored on the server, which must already be running and be reachable over the network. This database type is used where several computers use the database at the same time.
         '''</summary>
         Friend ReadOnly Property CreateACentralizedDatabaseOnANetworkBasedMicrosoftSQLServerTheDatabaseIsStoredOnTheNetworkServerTheMicrosoftSQLServerMustAlreadyBeRunningAndNetworkAccessableThisDatabaseTypeIsUsedInAMultiUserEnvironmentWhereMultipleComputersCanAccessTheDatabase() As String
             Get
@@ -106,7 +106,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Create a local database stored on this computer the database is a single file that can be moved to other computers via removable devices this database type is used in a single user environment the database technology used is SQLite.
+        '''  Looks up a localized string similar to Create a local database stored on this computer. The database is a single file that can be moved to other computers, for example on a USB stick. This database type is used by a single user. The database technology used is SQLite.
         '''</summary>
         Friend ReadOnly Property CreateALocalDatabaseStoredOnThisComputerTheDatabaseIsASingleFileThatCanBeMovedToOtherComputersViaRemovableDevicesThisDatabaseTypeIsUsedInASingleUserEnvironmentTheDatabaseTechnologyUsedIsSQLite() As String
             Get
@@ -142,7 +142,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Digital siganture subject is not valid.
+        '''  Looks up a localized string similar to Digital signature subject is not valid.
         '''</summary>
         Friend ReadOnly Property DigitalSigantureSubjectIsNotValid() As String
             Get
@@ -241,7 +241,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Local database single user.
+        '''  Looks up a localized string similar to Local database (single user).
         '''</summary>
         Friend ReadOnly Property LocalDatabaseSingleUser() As String
             Get
@@ -367,7 +367,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Search queries root.
+        '''  Looks up a localized string similar to Search queries.
         '''</summary>
         Friend ReadOnly Property SearchQueriesRoot() As String
             Get
@@ -439,7 +439,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Update file is invalid visit our website to download the most recent version.
+        '''  Looks up a localized string similar to The update file is invalid. Visit our website to download the most recent version.
         '''</summary>
         Friend ReadOnly Property UpdateFileIsInvalidVisitOurWebsiteToDownloadTheMostRecentVersion() As String
             Get
