@@ -907,7 +907,7 @@ Namespace LanviRio.Common.Language.My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Tabcontainer.
+        '''  Looks up a localized string similar to Tab container.
         '''</summary>
         Public ReadOnly Property Tabcontainer() As String
             Get

@@ -340,7 +340,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Property action id does reference a valid entity action definition.
+        '''  Looks up a localized string similar to Property action id does not reference a valid entity action definition.
         '''</summary>
         Friend ReadOnly Property PropertyActionIdDoesReferenceAValidEntityActionDefinition() As String
             Get
@@ -367,7 +367,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Property anniversary source field id does reference a valid date field definition.
+        '''  Looks up a localized string similar to Property anniversary source field id does not reference a valid date field definition.
         '''</summary>
         Friend ReadOnly Property PropertyAnniversarySourceFieldIdDoesReferenceAValidDateFieldDefinition() As String
             Get
@@ -385,7 +385,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Property concat string id does reference a valid concat field string.
+        '''  Looks up a localized string similar to Property concat string id does not reference a valid concat field string.
         '''</summary>
         Friend ReadOnly Property PropertyConcatStringIdDoesReferenceAValidConcatFieldString() As String
             Get
@@ -439,7 +439,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Property date time field id does reference a valid date field definition.
+        '''  Looks up a localized string similar to Property date time field id does not reference a valid date field definition.
         '''</summary>
         Friend ReadOnly Property PropertyDateTimeFieldIdDoesReferenceAValidDateFieldDefinition() As String
             Get
@@ -520,7 +520,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Property field category id does reference a valid field category definition.
+        '''  Looks up a localized string similar to Property field category id does not reference a valid field category definition.
         '''</summary>
         Friend ReadOnly Property PropertyFieldCategoryIdDoesReferenceAValidFieldCategoryDefinition() As String
             Get
@@ -619,7 +619,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Property picture field id does reference a valid picture field definition.
+        '''  Looks up a localized string similar to Property picture field id does not reference a valid picture field definition.
         '''</summary>
         Friend ReadOnly Property PropertyPictureFieldIdDoesReferenceAValidPictureFieldDefinition() As String
             Get
@@ -655,7 +655,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Property text field id does reference a valid text field definition.
+        '''  Looks up a localized string similar to Property text field id does not reference a valid text field definition.
         '''</summary>
         Friend ReadOnly Property PropertyTextFieldIdDoesReferenceAValidTextFieldDefinition() As String
             Get
