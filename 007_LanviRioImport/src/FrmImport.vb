@@ -18,7 +18,9 @@ Public Class FrmImport : Inherits FrmDatasetMapping
         TlbMainViewData = New ToolStripButton(My.Resources.LangResource.ViewData) With {.Name = "TlbMainViewData"}
         ' Import stays off until the mapping allows it (ImportAllowedChanged).
         TlbMainImportData = New ToolStripButton(My.Resources.LangResource.ImportData) With {.Name = "TlbMainImportData", .Enabled = False}
-        TlbMain = New ToolStrip(TlbMainViewData, New ToolStripSeparator, TlbMainImportData) With {.Name = "TlbMain"}
+        ' Items added after construction: Mono paints no captions for items given to the ToolStrip constructor.
+        TlbMain = New ToolStrip() With {.Name = "TlbMain"}
+        TlbMain.Items.AddRange({TlbMainViewData, New ToolStripSeparator, TlbMainImportData})
         TlbMain.Font = FontSizePercentageHelper.AdjustFont(TlbMain.Font)
         Controls.Add(TlbMain)
         ' Sent to the back so it docks above the split container.
