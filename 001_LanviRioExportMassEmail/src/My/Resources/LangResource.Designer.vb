@@ -97,7 +97,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Google g mail web application.
+        '''  Looks up a localized string similar to Google Gmail web application.
         '''</summary>
         Friend ReadOnly Property GoogleGMailWebApplication() As String
             Get

@@ -79,7 +79,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Margins are shown blue rectangle indicates physical printable area from printer driver for this paper.
+        '''  Looks up a localized string similar to Margins are shown: the blue rectangle is the area the printer driver can print on this paper.
         '''</summary>
         Friend ReadOnly Property MarginsAreShownBlueRectangleIndicatesPhysicalPrintableAreaFromPrinterDriverForThisPaper() As String
             Get
@@ -88,7 +88,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Margins are shown red rectangle indicates area used for printing can be adjusted by custom margins.
+        '''  Looks up a localized string similar to Margins are shown: the red rectangle is the area used for printing; custom margins adjust it.
         '''</summary>
         Friend ReadOnly Property MarginsAreShownRedRectangleIndicatesAreaUsedForPrintingCanBeAdjustedByCustomMargins() As String
             Get
@@ -124,7 +124,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Print induvidual summary of each entity.
+        '''  Looks up a localized string similar to Print an individual summary of each entity.
         '''</summary>
         Friend ReadOnly Property PrintInduvidualSummaryOfEachEntity() As String
             Get

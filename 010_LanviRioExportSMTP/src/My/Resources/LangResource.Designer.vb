@@ -115,7 +115,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Current date brackets.
+        '''  Looks up a localized string similar to [Current date].
         '''</summary>
         Friend ReadOnly Property CurrentDateBrackets() As String
             Get
@@ -124,7 +124,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Current date time brackets.
+        '''  Looks up a localized string similar to [Current date and time].
         '''</summary>
         Friend ReadOnly Property CurrentDateTimeBrackets() As String
             Get
@@ -133,7 +133,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Current time brackets.
+        '''  Looks up a localized string similar to [Current time].
         '''</summary>
         Friend ReadOnly Property CurrentTimeBrackets() As String
             Get
@@ -160,7 +160,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Enter the e-mail address where the first e-mail will be send to.
+        '''  Looks up a localized string similar to Enter the e-mail address where the first e-mail will be sent to.
         '''</summary>
         Friend ReadOnly Property EnterTheEmailAddressWhereTheFirstEmailWillBeSendTo() As String
             Get

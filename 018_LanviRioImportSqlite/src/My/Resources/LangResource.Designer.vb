@@ -61,7 +61,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Import data from ASQ lite database.
+        '''  Looks up a localized string similar to Import data from a SQLite database.
         '''</summary>
         Friend ReadOnly Property ImportDataFromASQLiteDatabase() As String
             Get

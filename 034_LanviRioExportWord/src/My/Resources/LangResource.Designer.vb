@@ -70,7 +70,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Current date brackets.
+        '''  Looks up a localized string similar to [Current date].
         '''</summary>
         Friend ReadOnly Property CurrentDateBrackets() As String
             Get
@@ -79,7 +79,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Current date time brackets.
+        '''  Looks up a localized string similar to [Current date and time].
         '''</summary>
         Friend ReadOnly Property CurrentDateTimeBrackets() As String
             Get
@@ -88,7 +88,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Current time brackets.
+        '''  Looks up a localized string similar to [Current time].
         '''</summary>
         Friend ReadOnly Property CurrentTimeBrackets() As String
             Get
@@ -187,7 +187,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Successfully saved Word file s.
+        '''  Looks up a localized string similar to Successfully saved the Word file(s).
         '''</summary>
         Friend ReadOnly Property SuccesfullySavedWordFileS() As String
             Get
