@@ -268,7 +268,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to NA.
+        '''  Looks up a localized string similar to Not available.
         '''</summary>
         Friend ReadOnly Property NA() As String
             Get
