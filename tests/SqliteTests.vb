@@ -230,6 +230,44 @@ Public Class SqliteTests
     End Sub
 
     <Fact>
+    Public Sub DeletedTagAndFilterLeaveNoRowsPointingAtThem()
+        ' a tag that a record carries and a filter's condition uses, then the tag and the filter deleted
+        Dim path As String = CreateDatabase($"cascade_{Guid.NewGuid().ToString("N").Substring(0, 8)}.dbx1")
+        Dim manifest As EntityManifest = OpenDatabase(path).Manifest
+        Dim tags As Tag.ITagRepository = Factory.GetTagRepositoryInstance(manifest)
+        Dim vip As New Tag.Tag With {.Name = "VIP"}
+        tags.Save(vip)
+        Dim person As DynamicEntityBase = manifest.GetNewEntity()
+        person.Tags.Add(vip)
+        Factory.GetEntityRepositoryInstance(manifest, manifest.EntityType).Save(person)
+        Dim tree As IFilterTreeNodeRepository = Factory.GetFilterTreeNodeRepositoryInstance(manifest)
+        Dim filters As IEntityFilterRepository = Factory.GetEntityFilterRepositoryInstance(manifest)
+        Dim node As New FilterTreeNode(Domain.Filter.Filter.FilterType.Filter, 0) With {.Name = "VIP"}
+        tree.Save(node)
+        Dim filter As EntityFilter = filters.GetBy(node.Id)
+        Dim tagOperator As New TagContainsOneOperator
+        tagOperator.Tags.Add(vip)
+        filter.ConditionRoot = New ConditionContainer
+        filter.ConditionRoot.Conditions.Add(New Condition With {.EntityProperty = New TagProperty With {.Operator = tagOperator}})
+        filters.Save(filter)
+
+        tags.Delete(vip)
+        tree.Delete(node)
+        Dim counts As New List(Of Long)
+        Using connection As New SQLiteConnection($"Data Source={path}")
+            connection.Open()
+            For Each query In {"tbl_persons_tag_map WHERE tagId=@tag", "tbl_conditions_values WHERE ValueTagId=@tag", "tbl_conditions_containers WHERE Filter_id=@filter", "tbl_filters_view WHERE Filter_id=@filter"}
+                Using command As New SQLiteCommand("SELECT COUNT(*) FROM " & query, connection)
+                    command.Parameters.AddWithValue("@tag", vip.Id)
+                    command.Parameters.AddWithValue("@filter", node.Id)
+                    counts.Add(CLng(command.ExecuteScalar()))
+                End Using
+            Next
+        End Using
+        Assert.Equal("0,0,0,0", String.Join(",", counts))
+    End Sub
+
+    <Fact>
     Public Sub OlderDatabaseMigratesWhenOpened()
         ' a scheme version 9 database: the two tables of version 10 missing, the manifest saying 9
         Dim path As String = CreateDatabase($"old_{Guid.NewGuid().ToString("N").Substring(0, 8)}.dbx1")
