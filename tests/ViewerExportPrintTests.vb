@@ -121,6 +121,50 @@ Public Class ViewerExportPrintTests
     End Sub
 
     ''' <summary>
+    ''' Issue 25: the report designer as Filter &gt; Print &gt; Tabular report &gt; New opens it, on two
+    ''' contacts: Show preview puts the report's page(s) in the Preview box beside the validation list;
+    ''' the print grid takes no room there.
+    ''' </summary>
+    <Fact>
+    Public Sub Issue25_ReportDesignerPreviewShowsPages()
+        ShowMainWithDatabase()
+        AddContactsBySql(2)
+        EntityPanel().RefreshEntities()
+        WaitLoaded(EntityPanel())
+        Dim shown As Drawing.Printing.PrintDocument = Nothing, document As Drawing.Printing.PrintDocument = Nothing
+        Dim pages = 0, previewWidth = -1, roomLeft = 0
+        Answer(Function(f) f.GetType().Name = "FrmReportBrowser",
+               Sub(b)
+                   Answer(Function(f) f.GetType().Name = "FrmReportDesigner",
+                          Sub(d)
+                              Dim preview = Find(Of PrintPreviewControl)(d, "CntPrintPreviewControl")
+                              document = CType(GetField(d, "CntDataGridViewPrint"), Printing.Reporting.DataGridViewPrint).PrintDocumentReport
+                              AddHandler document.PrintPage, Sub() pages += 1
+                              ' The printer and paper are read in the background once the designer is shown.
+                              Dim paper = CType(GetField(d, "TlbMainPreviewPaper"), ToolStripComboBox), until = Date.Now.AddSeconds(20)
+                              While paper.Text = "" AndAlso Date.Now < until
+                                  Pump()
+                                  Threading.Thread.Sleep(50)
+                              End While
+                              CType(GetField(d, "TlbMainPreviewShow"), ToolStripItem).PerformClick()
+                              Pump()
+                              shown = preview.Document
+                              previewWidth = preview.Width
+                              roomLeft = preview.Parent.DisplayRectangle.Width - Find(Of Control)(d, "CntValidationResultList").Width
+                              d.Close()
+                          End Sub)
+                   CType(GetField(b, "TlbMainNew"), ToolStripItem).PerformClick()
+                   b.Close()
+               End Sub)
+        PluginItem("MnuMainFilter", "MnuMainFilterPrint", "ReportPrinting").PerformClick()
+        Pump()
+        AssertNoUnexpectedDialog()
+        Assert.Same(document, shown)
+        Assert.True(pages >= 1, "pages rendered in the preview: " & pages)
+        Assert.Equal(roomLeft, previewWidth)
+    End Sub
+
+    ''' <summary>
     ''' Issue 12 from the Viewer: the five export plug-ins are listed in the Filter and Selection
     ''' menus' export items and the toolbar's export drop-downs; Ctrl+E (plug-in browser) sends the
     ''' stored SMTP preset to every contact of the list (mails read from the sink), Ctrl+Shift+E runs

@@ -118,7 +118,7 @@ Public MustInherit Class BaseEntityToPrintEntityReport
             ' same field object as Report.SortField. For example, field "Name" sorted
             ' Ascending gives "Name ▲", and any other order gives "Name ▼".
             If clnRep.Field Is Report.SortField Then
-                If Report.SortOrder = SortOrder.Ascending Then
+                If Report.SortOrder = ComponentModel.ListSortDirection.Ascending Then
                     sHeaderText &= " ▲"
                 Else
                     sHeaderText &= " ▼"

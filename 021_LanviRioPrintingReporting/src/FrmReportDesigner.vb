@@ -344,11 +344,14 @@ Public Class FrmReportDesigner
         ' The grid must be filled and printer, paper and margins set before its document is handed
         ' to the preview.
         CntPrintPreviewControl.Document = CntDataGridViewPrint.PrintDocumentReport
+        CntPrintPreviewControl.InvalidatePreview()
     End Sub
 
     Private Sub PrintReport(sender As Object, e As EventArgs) Handles TlbMainPrintDialog.Click, TlbMainPrint.Click
         ' Only the dialog button shows the print dialog. From HotKeys the sender is the form, so
         ' Ctrl+P prints without a dialog.
+        ' Mono's preview leaves its own controller on the document it showed; printing must reach the printer.
+        If CntDataGridViewPrint.PrintDocumentReport.PrintController.IsPreview Then CntDataGridViewPrint.PrintDocumentReport.PrintController = New StandardPrintController
         PrintReport(Manifest, Report, Entities, sender Is TlbMainPrintDialog, CntDataGridViewPrint,
                     PrinterPaperSelection.GetSelectedPrinter, PrinterPaperSelection.GetSelectedPaper, TlbMainPreviewShowMargins.Checked)
     End Sub
