@@ -58,8 +58,7 @@ Public Class EntityFormTests
     Public Sub New()
         Directory.CreateDirectory(TempDir)
         ' As the Viewer at start: a data directory with its picture cache (pictures are saved there).
-        Common.Helpers.DataDirectoryHelper.SetOrIgnore(IO.Path.Combine(IO.Path.GetTempPath(), "LanviRioTestsData"))
-        Directory.CreateDirectory(Common.Helpers.DataDirectoryHelper.GetImageCacheDir())
+        TestDataDirectory.SetUp()
         AddHandler Controller.ShowLoadingDialog, Sub(sender, work)
                                                      Using loading As New FrmLoading(work)
                                                          loading.ShowDialog()

@@ -48,7 +48,7 @@ Public Class ExportTests
 
     Public Sub New()
         Directory.CreateDirectory(TempDir)
-        DataDirectoryHelper.SetOrIgnore(Path.Combine(Path.GetTempPath(), "LanviRioTestsData"))
+        TestDataDirectory.SetUp()
         Dim dbPath As String = Path.Combine(TempDir, "people.dbx1")
         AddHandler Controller.ShowLoadingDialog, Sub(sender, work) work.Invoke()
         Controller.CreateDatabase(dbPath, New DAL.SQLite.DatabaseConnection(New DAL.SQLite.DatabaseConnectionInfo(dbPath)), New TestTemplate("People", ManifestXml), Nothing)

@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports LanviRio.Common.Helpers
 Imports Xunit
 
 ''' <summary>
@@ -28,8 +27,7 @@ Public Class FormsTests
 
     <Fact>
     Public Sub EveryFormAndControlOpens()
-        DataDirectoryHelper.SetOrIgnore(Path.Combine(Path.GetTempPath(), "LanviRioTestsData"))
-        Directory.CreateDirectory(DataDirectoryHelper.DataDirectory)
+        TestDataDirectory.SetUp()
 
         Dim dir As String = Path.GetDirectoryName(GetType(FormsTests).Assembly.Location)
         Dim files = Directory.GetFiles(dir, "LanviRio*.dll").

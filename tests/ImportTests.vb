@@ -30,6 +30,7 @@ Public Class ImportTests
 
     Public Sub New()
         Directory.CreateDirectory(TempDir)
+        TestDataDirectory.SetUp()
         AddHandler Controller.ShowLoadingDialog, Sub(sender, work)
                                                      Using loading As New FrmLoading(work)
                                                          loading.ShowDialog()

@@ -19,6 +19,7 @@ Public Class PluginTests
     Public Sub EachFactoryFindsItsPluginsForTheViewersManifest()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "lanvirio_plugins_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
+        TestDataDirectory.SetUp()
         Dim dbPath As String = Path.Combine(dir, "plugins.dbx1")
 
         Dim controller As New DatabaseController()

@@ -67,7 +67,7 @@ Public Class PrintTests
     Private ReadOnly Entities As New List(Of DynamicEntityBase)
 
     Public Sub New()
-        DataDirectoryHelper.SetOrIgnore(Path.Combine(Path.GetTempPath(), "LanviRioTestsData"))
+        TestDataDirectory.SetUp()
         Directory.CreateDirectory(TempDir)
         Dim dbPath As String = Path.Combine(TempDir, "print.dbx1")
         AddHandler Controller.ShowLoadingDialog, Sub(sender As Object, work As Action) work()

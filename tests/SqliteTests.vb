@@ -54,7 +54,7 @@ Public Class SqliteTests
     Public Sub New()
         Directory.CreateDirectory(TempDir)
         ' The data directory is set once per process and stays; only this test's backups are removed.
-        DataDirectoryHelper.SetOrIgnore(Path.Combine(Path.GetTempPath(), "LanviRioTestsData"))
+        TestDataDirectory.SetUp()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -27,6 +27,7 @@ Public Class TemplateTests
 
     Public Sub New()
         Directory.CreateDirectory(TempDir)
+        TestDataDirectory.SetUp()
         ' As the Viewer's FrmMain: the work runs behind the modal loading dialog.
         AddHandler Controller.ShowLoadingDialog, Sub(sender, work)
                                                      Using loading As New FrmLoading(work)

@@ -5,7 +5,6 @@ Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
 Imports LanviRio.Common
-Imports LanviRio.Common.Helpers
 Imports LanviRio.DAL
 Imports LanviRio.Domain.FilterTree
 Imports LanviRio.Domain.Manifest
@@ -29,7 +28,7 @@ Public Class UiComponentsTests
 
     Public Sub New()
         Directory.CreateDirectory(TempDir)
-        DataDirectoryHelper.SetOrIgnore(Path.Combine(Path.GetTempPath(), "LanviRioTestsData"))
+        TestDataDirectory.SetUp()
         ' As the Viewer's FrmMain: the work runs behind the modal loading dialog.
         AddHandler Controller.ShowLoadingDialog, Sub(sender, work)
                                                      Using loading As New FrmLoading(work)
