@@ -480,6 +480,7 @@ Public Class FrmSummaryDesigner
 
             ' Show Document in Preview
             CntPrintPreviewControl.Document = doc
+            CntPrintPreviewControl.InvalidatePreview()
 
         End If
 
