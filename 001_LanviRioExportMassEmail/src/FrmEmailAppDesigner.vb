@@ -111,6 +111,7 @@ Public Class FrmEmailAppDesigner
         ImageScalingHelper.ScaleToolStrip(TlbMain, g)
         ImageScalingHelper.ScaleStatusStrip(StaMain, g)
         ImageScalingHelper.ScaleImageList(ImgImages, ImgImagesScaled, g)
+        g.Dispose()
 
         ' Assigns the backing fields of the read-only auto-properties Manifest and Entities.
         _Manifest = manifest
@@ -151,7 +152,7 @@ Public Class FrmEmailAppDesigner
 #Region " Export operations "
 
     ''' <summary>
-    ''' Also reached through Ctrl+N and from DeleteExport. Cancel leaves the current export
+    ''' Also reached through Ctrl+N. Cancel leaves the current export
     ''' untouched, Yes saves it first, and No discards its changes.
     ''' </summary>
     Private Sub NewExport() Handles TlbMainNew.Click
@@ -224,7 +225,8 @@ Public Class FrmEmailAppDesigner
             Factory.GetExportEmailAppRepositoryInstance(Manifest).Delete(_export)
 
             'create a new export
-            NewExport()
+            _export = New ExportEmailApp(Manifest.EntityDefinition.DisplayNameField)
+            LoadExport()
 
             RaiseEvent ExportDeleted(Me, New EventArgs)
         End If
@@ -356,11 +358,11 @@ Public Class FrmEmailAppDesigner
             NewExport()
         ElseIf (e.ControlOnly And e.KeyCode = Keys.S) Then
             SaveExport()
-        ElseIf (e.ControlOnly And e.KeyCode = Keys.Delete) Then
+        ElseIf (e.ControlOnly And e.KeyCode = Keys.Delete And TlbMainDelete.Enabled) Then
             DeleteExport()
         ElseIf (e.ControlOnly And e.KeyCode = Keys.E) Then
             StartExport()
-        ElseIf (e.KeyCode = Keys.F5) Then
+        ElseIf (e.KeyCode = Keys.F5 And TlbMainRefresh.Enabled) Then
             RefreshExport()
         End If
     End Sub
