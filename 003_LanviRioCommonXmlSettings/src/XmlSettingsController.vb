@@ -236,9 +236,12 @@ Public Class XmlSettingsController
         ' my.computer.file.writealltext... -> Encoding.Unicode not possible
         ' use file io.file.system... -> sometimes in use
         Dim sw = Microsoft.VisualBasic.FileIO.FileSystem.OpenTextFileWriter(Path, False)
-        sw.WriteLine(base64String)
-        sw.Close()
-        sw.Dispose()
+        Try
+          sw.WriteLine(base64String)
+        Finally
+          sw.Close()
+          sw.Dispose()
+        End Try
       Else
         doc.Save(Path)
       End If
