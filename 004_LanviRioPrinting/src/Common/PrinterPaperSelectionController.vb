@@ -127,6 +127,7 @@ Namespace Common
 
             Dim v As New ValidationResult
             v.Rules.Add(New ValidationRuleSucces(LangResource.Printing, LangResource.StartedLoadingDefaultPrinter))
+            RaiseEvent BlockPrintingGUI(Me, New EventArgs)
             'Call in background thread
             Await Task.Run(Sub() FormShownWork())
 
@@ -181,6 +182,7 @@ Namespace Common
                 Else
                     v.Rules.Add(New ValidationRuleFailed(LangResource.Printing, LangResource.NoPaperSizesFoundForDefaultPrinter))
                     PaperCombobox.Enabled = False
+                    paperFound = False
                 End If
 
                 If paperFound Then
