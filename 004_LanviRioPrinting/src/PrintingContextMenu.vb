@@ -93,11 +93,18 @@ Public Class PrintingContextMenu
 
         ' Handlers are detached before Items.Clear so that discarded plug-in items no longer
         ' reference this menu.
+        Dim oldItems As New List(Of ToolStripItem)
         For Each itm As ToolStripItem In Items
             RemoveHandler itm.Click, AddressOf ExportItemClick
+            If itm IsNot mnuBrowse AndAlso itm IsNot mnuSep Then oldItems.Add(itm)
         Next
 
         Items.Clear()
+        For Each itm As ToolStripItem In oldItems
+            Dim noticeFont As Font = If(itm.Tag Is Nothing, itm.Font, Nothing)
+            itm.Dispose()
+            If noticeFont IsNot Nothing Then noticeFont.Dispose()
+        Next
         Items.Add(mnuBrowse)
         Items.Add(mnuSep)
 
