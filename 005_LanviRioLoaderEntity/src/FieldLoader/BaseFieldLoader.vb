@@ -64,10 +64,10 @@ Namespace FieldLoader
             ilg.Emit(Reflection.Emit.OpCodes.Ldarg_1)
             ilg.Emit(Reflection.Emit.OpCodes.Stfld, fbBackingField)
             ilg.Emit(Reflection.Emit.OpCodes.Ldarg_0)
-            ilg.EmitCall(Reflection.Emit.OpCodes.Call, miMarkDirty, Type.EmptyTypes)
+            ilg.EmitCall(Reflection.Emit.OpCodes.Call, miMarkDirty, Nothing)
             ilg.Emit(Reflection.Emit.OpCodes.Ldarg_0)
             ilg.Emit(Reflection.Emit.OpCodes.Ldstr, fieldName)
-            ilg.EmitCall(Reflection.Emit.OpCodes.Call, miOnPropertyChanged, {GetType(String)})
+            ilg.EmitCall(Reflection.Emit.OpCodes.Call, miOnPropertyChanged, Nothing)
             ilg.Emit(Reflection.Emit.OpCodes.Ret)
 
             pbField.SetGetMethod(mbGet)
