@@ -16,10 +16,10 @@ Namespace FieldLoader
             Dim fb As System.Reflection.Emit.FieldBuilder = AddLocalBackingField(Of Boolean)(tb, Field.Name)
             'Set Backing Field To Default Value
             ctor0IL.Emit(Reflection.Emit.OpCodes.Ldarg_0)
-            ' VB's CInt turns True into -1 and False into 0. That int is pushed and narrowed into
+            ' True is mapped to 1 and False to 0. That int is pushed and narrowed into
             ' the Boolean backing field when the constructor runs, so every new record starts with
             ' the configured default.
-            ctor0IL.Emit(Reflection.Emit.OpCodes.Ldc_I4, CInt(Field.DefaultValue))
+            ctor0IL.Emit(Reflection.Emit.OpCodes.Ldc_I4, If(Field.DefaultValue, 1, 0))
             ctor0IL.Emit(Reflection.Emit.OpCodes.Stfld, fb)
             Dim pb As Reflection.Emit.PropertyBuilder = AddProperty(Of Boolean)(tb, fb, Field.Name)
             ' Attribute arguments must be constants, so the category is recorded as its position
