@@ -60,6 +60,7 @@ Public Class FrmSummaryBrowser
         ' copy is the list's SmallImageList.
         ImgListview.Images.Add(My.Resources.BitmapResource.page_white_text_print)
         ImageScalingHelper.ScaleImageList(ImgListview, ImgListviewScaled, graphics)
+        graphics.Dispose()
 
         Dim repository = Factory.GetPrintEntitySummaryRepositoryInstance(manifest)
         summaryOnConstructor = repository.GetAll
