@@ -83,6 +83,7 @@ Public Class FrmSummaryDesigner
         ImageScalingHelper.ScaleStatusStrip(StaMain, graphicsForm)
 
         ImageScalingHelper.ScaleImageList(ImgImages, ImgImagesScaled, graphicsForm)
+        graphicsForm.Dispose()
 
         ' The controller fills and watches the printer and paper combos. It reports back through
         ' the BlockPrintingGUI, ReleasePrintingGUI and ValidationResultAvailable handlers below.
@@ -224,7 +225,7 @@ Public Class FrmSummaryDesigner
         TlbMainRefresh.Enabled = True
 
         ' Set the form's title.
-        Text = String.Format(formTextSource, Summary.Name)
+        Text = FormTitleHelper.FormatTitle(formTextSource, Summary.IsNew, Summary.ToDisplayString(), Summary.Id)
 
         ' Raise event.
         RaiseEvent SummarySaved(Me, New EventArgs)
@@ -260,7 +261,8 @@ Public Class FrmSummaryDesigner
 
             Factory.GetPrintEntitySummaryRepositoryInstance(Manifest).Delete(_summary)
 
-            NewSummary()
+            _summary = New PrintEntitySummary(Manifest)
+            LoadSummary()
 
             RaiseEvent SummaryDeleted(Me, New EventArgs)
 
@@ -600,7 +602,7 @@ Public Class FrmSummaryDesigner
             PrintSummary(sender, e)
         ElseIf e.AltOnly And e.KeyCode = Keys.P Then
             PreviewSummary()
-        ElseIf e.KeyCode = Keys.F5 Then
+        ElseIf e.KeyCode = Keys.F5 AndAlso TlbMainRefresh.Enabled Then
             RefreshSummary()
         End If
 
