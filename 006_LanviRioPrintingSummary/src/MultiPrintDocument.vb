@@ -136,10 +136,16 @@ Public Class MultiPrintDocument
             If Not _args.Cancel Then
                 ' Start the next job
                 _docIndex += 1
-                If _docIndex < _documents.Length Then
-                    e.HasMorePages = True
+                Do While _docIndex < _documents.Length
                     CallMethod(_documents(_docIndex), "OnBeginPrint", _args)
-                End If
+                    If Not _args.Cancel Then
+                        e.HasMorePages = True
+                        Exit Do
+                    End If
+                    ' A document that cancels its own begin-print is skipped.
+                    _args.Cancel = False
+                    _docIndex += 1
+                Loop
             End If
         End If
     End Sub
