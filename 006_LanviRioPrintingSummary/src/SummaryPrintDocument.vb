@@ -287,33 +287,39 @@ Public Class SummaryPrintDocument
                 entityTemplateTitle = val.ToString
             End If
 
-            'Print page x of xx right
-            e.Graphics.DrawString(
-                                String.Format(My.Resources.LangResource.Page0Of1, currPageCount, maxPageCount),
-                                Control.DefaultFont,
-                                Brushes.Black,
-                                rect,
-                                New StringFormat With {.Alignment = StringAlignment.Far, .LineAlignment = StringAlignment.Center}
-                            )
+            Using farFormat As New StringFormat With {.Alignment = StringAlignment.Far, .LineAlignment = StringAlignment.Center},
+                  nearFormat As New StringFormat With {.Alignment = StringAlignment.Near, .LineAlignment = StringAlignment.Center},
+                  centerFormat As New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center},
+                  boldFont As New Drawing.Font(Control.DefaultFont, FontStyle.Bold)
+                'Print page x of xx right
+                e.Graphics.DrawString(
+                                    String.Format(My.Resources.LangResource.Page0Of1, currPageCount, maxPageCount),
+                                    Control.DefaultFont,
+                                    Brushes.Black,
+                                    rect,
+                                    farFormat
+                                )
 
 
-            'Print date time of print top left
-            e.Graphics.DrawString(
-                                dateTimeOfPrintString,
-                                Control.DefaultFont,
-                                Brushes.Black,
-                                rect,
-                                New StringFormat With {.Alignment = StringAlignment.Near, .LineAlignment = StringAlignment.Center}
-                            )
+                'Print date time of print top left
+                e.Graphics.DrawString(
+                                    dateTimeOfPrintString,
+                                    Control.DefaultFont,
+                                    Brushes.Black,
+                                    rect,
+                                    nearFormat
+                                )
 
-            'Print value out of entity template title field
-            e.Graphics.DrawString(
-                    entityTemplateTitle,
-                    New Drawing.Font(Control.DefaultFont, FontStyle.Bold),
-                    Brushes.Black,
-                    rect,
-                    New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
-                )
+                'Print value out of entity template title field
+                e.Graphics.DrawString(
+                        entityTemplateTitle,
+                        boldFont,
+                        Brushes.Black,
+                        rect,
+                        centerFormat
+                    )
+
+            End Using
 
             top = top + ColumnHeadersHeight()
         End If
@@ -366,7 +372,9 @@ Public Class SummaryPrintDocument
 
                     Case GetType(Color)
 
-                        e.Graphics.FillRectangle(New SolidBrush(val), rectVal)
+                        Using cellBrush As New SolidBrush(val)
+                            e.Graphics.FillRectangle(cellBrush, rectVal)
+                        End Using
                         e.Graphics.DrawRectangle(p, rectVal) 'Border
 
                     Case GetType(Bitmap)
@@ -439,7 +447,7 @@ Public Class SummaryPrintDocument
 			If e.PageSettings.Landscape = True Then
 				e.Graphics.DrawRectangle(Pens.Blue, y, x, h, w)
 			Else
-				e.Graphics.DrawRectangle(Pens.Blue, y, x, w, h)
+				e.Graphics.DrawRectangle(Pens.Blue, x, y, w, h)
 			End If
 
 			e.Graphics.DrawRectangle(Pens.Red, e.MarginBounds)
