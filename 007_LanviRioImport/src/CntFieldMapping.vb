@@ -16,6 +16,12 @@ Public Class CntFieldMapping
     ''' </summary>
     Private isLoading As Boolean
 
+    ''' <summary>
+    ''' Raised on every user change of the selection, so that a validation that finishes after a
+    ''' newer change can tell that its result is no longer wanted.
+    ''' </summary>
+    Private validationVersion As Integer
+
     Public Sub New()
         isLoading = True
 
@@ -132,6 +138,9 @@ Public Class CntFieldMapping
     Private Async Sub CmbDatasetField_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CmbDatasetField.SelectedIndexChanged
         If isLoading Then Return
 
+        validationVersion += 1
+        Dim version As Integer = validationVersion
+
         ' Takes off one for the "None" entry: combo index 3 gives column 2, and "None" at index 0
         ' gives -1.
         SelectedColumn = CmbDatasetField.SelectedIndex - 1
@@ -150,11 +159,21 @@ Public Class CntFieldMapping
             ' The validator runs on a thread-pool task so the UI stays responsive. After the
             ' Await, the code runs again on the UI thread's context, where the controls can be
             ' changed.
+            Dim column As Integer = SelectedColumn
+            Dim field As IBaseFieldDefinition = EntityField
             Dim validationTask As New Task(Sub()
-                                               result = validator.Validate(SelectedColumn, EntityField)
+                                               result = validator.Validate(column, field)
                                            End Sub)
             validationTask.Start()
             Await validationTask
+
+            ' A stale result is dropped, but its finish is still reported so the form's busy count
+            ' falls back and the form weighs the current mapping again.
+            If version <> validationVersion Then
+                RaiseEvent ValidationFinished(Me, New EventArgs)
+                RaiseEvent SelectedIndexChanged(Me, New EventArgs)
+                Return
+            End If
 
             ' Rules.Count is read before the primary-key notes below are added, so those notes are
             ' not counted in the shown number.
@@ -173,8 +192,8 @@ Public Class CntFieldMapping
                 result.Rules.Add(New ValidationRuleSucces(LangResource.Import, LangResource.ImportPKMessage3))
             End If
 
-            RaiseEvent ValidationFinished(Me, New EventArgs)
             _ValidationResult = result
+            RaiseEvent ValidationFinished(Me, New EventArgs)
         Else
             ' Choosing "None" resets the display to zero errors and clears the stored result.
             TxtValidateResult.Text = String.Format(LangResource._0RowsWithValidationErrors, 0)
