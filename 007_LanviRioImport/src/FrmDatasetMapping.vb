@@ -44,7 +44,9 @@ Public Class FrmDatasetMapping
         ' De aanroep is vereist voor de Windows Form Designer.
         InitializeComponent()
         ' Voeg eventuele initialisaties na de InitializeComponent() aanroep toe.
-        Common.Helpers.ImageScalingHelper.ScaleStatusStrip(Me.StaMain, Me.CreateGraphics())
+        Using g As Graphics = Me.CreateGraphics()
+            Common.Helpers.ImageScalingHelper.ScaleStatusStrip(Me.StaMain, g)
+        End Using
     End Sub
 
     ''' <summary>
@@ -65,7 +67,9 @@ Public Class FrmDatasetMapping
         ' Voeg eventuele initialisaties na de InitializeComponent() aanroep toe.
         formTextSrc = Text
         tlbMainRecordsSrc = StaMainRecords.Text
-        Common.Helpers.ImageScalingHelper.ScaleStatusStrip(Me.StaMain, Me.CreateGraphics())
+        Using g As Graphics = Me.CreateGraphics()
+            Common.Helpers.ImageScalingHelper.ScaleStatusStrip(Me.StaMain, g)
+        End Using
         ' Manifest and Culture must be set before LoadControls, which reads the entity fields and
         ' the culture's display name and passes the culture to each mapping control.
         _Manifest = manifest
