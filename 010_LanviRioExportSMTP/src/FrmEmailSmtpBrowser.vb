@@ -43,6 +43,7 @@ Public Class FrmEmailSmtpBrowser
         ' ScaleImageList copies it into the scaled list that LstExports shows.
         ImgListview.Images.Add(My.Resources.BitmapResource.emails_stack)
         ImageScalingHelper.ScaleImageList(ImgListview, ImgListviewScaled, graphic)
+        graphic.Dispose()
 
         '' Load exports into list
         Dim exportrepo = Factory.GetExportEmailSmtpRepositoryInstance(manifest)
