@@ -56,6 +56,7 @@ Public Class FrmEmailSmtpDesigner
         Call ImageScalingHelper.ScaleStatusStrip(StaMain, g)
         ' The original images stay in ImgImages, and ImgImagesScaled receives the resized copies.
         Call ImageScalingHelper.ScaleImageList(ImgImages, ImgImagesScaled, g)
+        g.Dispose()
 
         'Define the entity and the export:
         _Manifest = manifest
@@ -223,14 +224,15 @@ Public Class FrmEmailSmtpDesigner
     End Sub
 
     ''' <summary>
-    ''' Deletes after confirmation. NewExport then loads a blank export before ExportDeleted is
+    ''' Deletes after confirmation. A blank export is then loaded before ExportDeleted is
     ''' raised, so listeners see the form already reset.
     ''' </summary>
     Private Sub DeleteExport() Handles TlbMainDelete.Click
         If MessageBox.Show(My.Resources.LangResource.DoYouWantToDeleteThisSMTPEmail, My.Resources.LangResource.Question, MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
             Dim repo = Factory.GetExportEmailSmtpRepositoryInstance(Manifest)
             repo.Delete(_export)
-            NewExport()
+            _export = New ExportEmailSmtp(Manifest.EntityDefinition.DisplayNameField)
+            Call LoadExport()
 
             RaiseEvent ExportDeleted(Me, New EventArgs)
         End If
@@ -422,8 +424,11 @@ Public Class FrmEmailSmtpDesigner
                                                  End Sub
 
         'Perform the export:
-        fieldMergeEx.Export()
-        fieldMergeEx.Dispose()
+        Try
+            fieldMergeEx.Export()
+        Finally
+            fieldMergeEx.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -638,7 +643,8 @@ Public Class FrmEmailSmtpDesigner
 
     ''' <summary>
     ''' Requires a non-blank subject, at least one template path, a sender address and a server
-    ''' address. The recipient fields, the port and the credentials are not checked here.
+    ''' address and a recipient e-mail field. The recipient display-name field, the port and the
+    ''' credentials are not checked here.
     ''' </summary>
     Private Shared Function ValidateInput(export As ExportEmailSmtp) As Boolean
         Dim result As Boolean = True
@@ -658,6 +664,10 @@ Public Class FrmEmailSmtpDesigner
         End If
 
         If String.IsNullOrWhiteSpace(export.SmtpServerAddress) Then
+            result = False
+        End If
+
+        If export.ToEmailAddressField Is Nothing Then
             result = False
         End If
 
