@@ -32,14 +32,16 @@ Public Class FrmAutoUpdate
         'Fill static content
         LblStaticMessage.Text = String.Format(LblStaticMessage.Text, My.Application.Info.Title)
         LblDonateDesc.Text = String.Format(LblDonateDesc.Text, My.Application.Info.Title)
-        ImageScalingHelper.ScaleImageList(ImgChanges, ImgChangesScaled, Me.CreateGraphics())
+        Using g = Me.CreateGraphics()
+            ImageScalingHelper.ScaleImageList(ImgChanges, ImgChangesScaled, g)
+        End Using
 
         AddHandler BtnCancel.Click, Sub(sender, e)
                                         Me.Close()
                                     End Sub
         Dim firstVersion = newReleases(0)
         ' The comparison is case-insensitive, so "Setup.MSI" yields ".msi". A ".exe" URL leaves
-        ' the type Nothing, and DownloadUpdate then throws.
+        ' the type Nothing, and DownloadUpdate then shows an error message.
         If Not String.IsNullOrEmpty(firstVersion.URL) AndAlso firstVersion.URL.ToLowerInvariant().EndsWith(".msi") Then
             setupFileType = ".msi"
         End If
@@ -139,7 +141,8 @@ Public Class FrmAutoUpdate
 
     Private Async Sub DownloadUpdate() Handles BtnDownloadUpdate.Click
         If setupFileType = Nothing Then
-            Throw New InvalidDataException("Update URL is invalid!")
+            MessageBox.Show(LangResource.ErrorDuringDownloadingUpdate & Environment.NewLine & Environment.NewLine & "Update URL is invalid!", LangResource._Error, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
         End If
 
         ' Adding the tick count gives each attempt a new name. FileMode.CreateNew would fail if
@@ -201,7 +204,7 @@ Public Class FrmAutoUpdate
             MessageBox.Show(LangResource.UpdateFileIsInvalidVisitOurWebsiteToDownloadTheMostRecentVersion & Environment.NewLine & Environment.NewLine & LangResource.DigitalSignatureIsSelfSigned, LangResource._Error, MessageBoxButtons.OK, MessageBoxIcon.Error)
             BtnDownloadUpdate.Enabled = True
             Return
-        ElseIf certificate IsNot Nothing AndAlso (Not certificate.Subject.Contains("CN=Zenvevio Torneza") Or Not certificate.Subject.Contains("O=Zenvevio Torneza")) Then
+        ElseIf certificate IsNot Nothing AndAlso (Not certificate.SubjectName.Format(True).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Any(Function(s) s.Trim() = "CN=Zenvevio Torneza") Or Not certificate.SubjectName.Format(True).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Any(Function(s) s.Trim() = "O=Zenvevio Torneza")) Then
             MessageBox.Show(LangResource.UpdateFileIsInvalidVisitOurWebsiteToDownloadTheMostRecentVersion & Environment.NewLine & Environment.NewLine & LangResource.DigitalSigantureSubjectIsNotValid, LangResource._Error, MessageBoxButtons.OK, MessageBoxIcon.Error)
             BtnDownloadUpdate.Enabled = True
             Return
