@@ -44,13 +44,13 @@ Public Class BalloonClickedMessageFilter
     Private previousMsgWasPaint As Boolean
     ''' <summary>
     ''' Always returns False, so no message is consumed. A WM_LBUTTONUP for hWnd raises
-    ''' BalloonClicked unless the message just before it for the same handle was WM_PAINT.
+    ''' BalloonClicked only when the message just before it for the same handle was WM_PAINT.
     ''' </summary>
     Public Function PreFilterMessage(ByRef m As Windows.Forms.Message) As Boolean Implements IMessageFilter.PreFilterMessage
         If m.HWnd = Me.hWnd Then
             'If the previous message we saw with this handle was a PAINT message, and this message is a BUTTON UP message
             'then assume this is a mouse click on the balloon.
-            If Not Me.previousMsgWasPaint AndAlso m.Msg = Win32.WM_LBUTTONUP Then
+            If Me.previousMsgWasPaint AndAlso m.Msg = Win32.WM_LBUTTONUP Then
                 'Raise the event
                 RaiseEvent BalloonClicked(Me, System.EventArgs.Empty)
             End If
