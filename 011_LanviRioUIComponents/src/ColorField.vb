@@ -15,9 +15,10 @@ Public Class ColorField
         Me.InitializeComponent()
 
         'Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
-        Dim graphics As Drawing.Graphics = Me.CreateGraphics
-        Me.BtnColorBrowse.Image = ImageScalingHelper.ScaleImage(Me.BtnColorBrowse.Image, graphics)
-        Me.BtnColorClear.Image = ImageScalingHelper.ScaleImage(Me.BtnColorClear.Image, graphics)
+        Using graphics As Drawing.Graphics = Me.CreateGraphics
+            Me.BtnColorBrowse.Image = ImageScalingHelper.ScaleImage(Me.BtnColorBrowse.Image, graphics)
+            Me.BtnColorClear.Image = ImageScalingHelper.ScaleImage(Me.BtnColorClear.Image, graphics)
+        End Using
     End Sub
 
     Private _Color As Drawing.Color
