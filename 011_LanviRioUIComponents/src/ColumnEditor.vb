@@ -73,7 +73,12 @@ Public Class ColumnEditor
     ''' </summary>
     Private Sub ReloadSelectedList()
         LstSelected.LoadList()
-        LoadSortColumnCombobox()
+        loading = True
+        Try
+            LoadSortColumnCombobox()
+        Finally
+            loading = False
+        End Try
         UpdateUpDownButtonsState()
     End Sub
 
