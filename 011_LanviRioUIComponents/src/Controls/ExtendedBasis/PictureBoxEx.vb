@@ -45,18 +45,17 @@ Public Class PictureBoxEx
                 ' The image is written as a BMP file into memory, and its bytes feed the
                 ' device-independent bitmap built below.
                 .Image.Save(mstream, Drawing.Imaging.ImageFormat.Bmp)
-                ' DoDragDrop returns only when this drag ends, so the second drag below starts
-                ' after it.
-                .DoDragDrop(.Image, DragDropEffects.Copy)
+                ' The image itself is offered alongside the bitmap stream in the single drag below.
 
                 Dim bmpbuf As Byte() = mstream.ToArray
                 ' Skipping the first 14 bytes drops the BMP file header, leaving the bitmap info
                 ' header and pixel data that the DeviceIndependentBitmap format holds.
                 mbstream.Write(bmpbuf, 14, CType(mstream.Length - 14, Integer))
-                mstream.Position = 0
+                mbstream.Position = 0
 
                 Dim da As New DataObject
                 da.SetData("DeviceIndependentBitmap", mbstream)
+                da.SetData(DataFormats.Bitmap, .Image)
                 .DoDragDrop(da, DragDropEffects.Copy)
 
                 mstream.Close()
