@@ -18,6 +18,7 @@ Public Class DatabaseBrowser
     Public Function BrowseOpenDatabase() As String
         Dim dialog As OpenFileDialog
         Dim databaseDir As String
+        Dim fileName As String
 
         dialog = New OpenFileDialog
         databaseDir = Common.Helpers.DataDirectoryHelper.GetDatabasesDir
@@ -36,12 +37,15 @@ Public Class DatabaseBrowser
             .ShowDialog()
         End With
 
+        fileName = dialog.FileName
+        dialog.Dispose()
+
         ' In VB, comparing a String to Nothing with = treats Nothing as an empty string, so a
         ' blank or whitespace-only name returns Nothing.
-        If dialog.FileName.Trim = Nothing Then
+        If fileName.Trim = Nothing Then
             Return Nothing
         Else
-            Return dialog.FileName.Trim
+            Return fileName.Trim
         End If
 
     End Function
