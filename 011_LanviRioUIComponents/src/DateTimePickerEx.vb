@@ -60,16 +60,16 @@ Public Class DateTimePickerEx
             i.cbSize = System.Runtime.InteropServices.Marshal.SizeOf(i)
             SendMessage(Me.Handle, DTM_GETDATETIMEPICKERINFO, IntPtr.Zero, i)
             If (Not Checked) Then
-                Using g As Graphics = Graphics.FromHwndInternal(Handle)
+                Using g As Graphics = Graphics.FromHwndInternal(Handle), b As New SolidBrush(BackColor)
                     If (Not ShowUpDown) Then
                         ' Fills from the check box's right edge to the drop-down button's left
                         ' edge, at the check box's height. For example, rcCheck R=20, T=2, B=18
                         ' and rcButton L=120 give a fill at x=20 that is 100 wide and 16 high.
-                        g.FillRectangle(New SolidBrush(BackColor), i.rcCheck.R, i.rcCheck.T, i.rcButton.L - i.rcCheck.R, i.rcCheck.B - i.rcCheck.T)
+                        g.FillRectangle(b, i.rcCheck.R, i.rcCheck.T, i.rcButton.L - i.rcCheck.R, i.rcCheck.B - i.rcCheck.T)
                     Else
                         ' In up-down mode the right limit is taken as the control width minus 20
                         ' instead of the button position.
-                        g.FillRectangle(New SolidBrush(BackColor), i.rcCheck.R, i.rcCheck.T, Me.Width - 20 - i.rcCheck.R, i.rcCheck.B - i.rcCheck.T)
+                        g.FillRectangle(b, i.rcCheck.R, i.rcCheck.T, Me.Width - 20 - i.rcCheck.R, i.rcCheck.B - i.rcCheck.T)
                     End If
                 End Using
             End If
