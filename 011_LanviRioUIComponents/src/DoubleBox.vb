@@ -118,11 +118,7 @@ Public Class DoubleBox
         End If
 
         If success = True Then
-            Dim oldV As Double = Me.Value
             Me.Value = newValue
-            If Not oldV = Me.Value Then
-                RaiseEvent ValueChanged(Me, New EventArgs())
-            End If
         Else
             ' On failure, the user is warned with the type name and the rejected text, and the box
             ' reverts to the last good value.
