@@ -19,7 +19,9 @@ Public Class EntityFilterList
 		Images.ColorDepth = ColorDepth.Depth32Bit
 		Images.Images.Add(My.Resources.BitmapResource.filter)
 
-		Helpers.ImageScalingHelper.ScaleImageList(Images, ImagesScaled, CreateGraphics)
+		Using g As System.Drawing.Graphics = CreateGraphics()
+			Helpers.ImageScalingHelper.ScaleImageList(Images, ImagesScaled, g)
+		End Using
 		SmallImageList = ImagesScaled
 	End Sub
 
