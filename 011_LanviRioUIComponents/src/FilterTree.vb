@@ -86,11 +86,12 @@ Public Class FilterTree
         CmsFilter.Font = FontSizePercentageHelper.AdjustFont(CmsFilter.Font)
         CmsFilterOpenProperties.Font = FontSizePercentageHelper.AdjustFont(CmsFilterOpenProperties.Font)
 
-        Dim gr As Graphics = CreateGraphics()
-        ' The menu and both image lists are scaled with the same Graphics, so icons in the tree
-        ' and in the menu match the display scaling.
-        ImageScalingHelper.ScaleContextMenuStrip(CmsFilter, gr)
-        ImageScalingHelper.ScaleImageList(ImgFilterMaster, ImgFilterSlave, gr)
+        Using gr As Graphics = CreateGraphics()
+            ' The menu and both image lists are scaled with the same Graphics, so icons in the tree
+            ' and in the menu match the display scaling.
+            ImageScalingHelper.ScaleContextMenuStrip(CmsFilter, gr)
+            ImageScalingHelper.ScaleImageList(ImgFilterMaster, ImgFilterSlave, gr)
+        End Using
 
         ' Captured before any Opening handler overwrites the Text with a formatted value.
         openPropertiesRawText = CmsFilterOpenProperties.Text
