@@ -40,8 +40,10 @@ Public Class FilterTreeDirectoryOnly
 
         ' The scale factor is the screen DPI over 96. For example, at 144 DPI the factor is 1.5,
         ' so a 16x16 icon becomes 24x24.
-        dpiX = CreateGraphics.DpiX / 96
-        dpiY = CreateGraphics.DpiY / 96
+        Using g As Graphics = CreateGraphics()
+            dpiX = g.DpiX / 96
+            dpiY = g.DpiY / 96
+        End Using
         ImgFilterSlave.ImageSize = New Size(ImgFilterSlave.ImageSize.Width * dpiX, ImgFilterSlave.ImageSize.Height * dpiY)
         ' Scaled copies of the master icons are added in the same order. The root uses index 0 and
         ' folders use index 2.
@@ -163,8 +165,11 @@ Public Class FilterTreeDirectoryOnly
     ''' </summary>
     Private Sub TreFilters_BeforeExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs)
         RemoveHandler TreFilters.BeforeExpand, AddressOf TreFilters_BeforeExpand
-        LoadNodeChilds(e.Node)
-        AddHandler TreFilters.BeforeExpand, AddressOf TreFilters_BeforeExpand
+        Try
+            LoadNodeChilds(e.Node)
+        Finally
+            AddHandler TreFilters.BeforeExpand, AddressOf TreFilters_BeforeExpand
+        End Try
     End Sub
     ''' <summary>
     ''' A right-click moves the selection to the node under the pointer, which raises AfterSelect
