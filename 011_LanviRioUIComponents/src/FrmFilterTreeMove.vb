@@ -25,8 +25,9 @@ Public Class FrmFilterTreeMove
         InitializeComponent()
 
         ' The form's Graphics supplies the display metrics used to scale the status strip images.
-        Dim g = CreateGraphics()
-        ImageScalingHelper.ScaleStatusStrip(StaMain, g)
+        Using g = CreateGraphics()
+            ImageScalingHelper.ScaleStatusStrip(StaMain, g)
+        End Using
 
         ' Manifest and MoveFilterNodeId must be set on the tree before LoadFilter calls
         ' ExpandNodeRoot on it.
