@@ -77,6 +77,7 @@ Public Class FrmMssqlConnectionInfo
         Else
             fileName = dlg.FileName
         End If
+        dlg.Dispose()
 
         Return fileName
     End Function
