@@ -40,11 +40,13 @@ Public Class FrmSplashScreen
     End Sub
 
     ''' <summary>
-    ''' The handler is removed before closing, so later ticks of the still-running timer no longer
-    ''' call Close.
+    ''' The handler is removed and the timer stopped and disposed before closing, so no later
+    ''' tick calls Close.
     ''' </summary>
     Private Sub DoClose(sender As Object, e As System.EventArgs)
         RemoveHandler CloseTimer.Tick, AddressOf DoClose
+        CloseTimer.Stop()
+        CloseTimer.Dispose()
         Me.Close()
     End Sub
 End Class
