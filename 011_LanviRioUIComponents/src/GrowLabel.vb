@@ -46,6 +46,8 @@ Public Class GrowLabel
                 ' Passing the width makes MeasureString wrap the text to it and report the height
                 ' of the wrapped text.
                 stringSize = g.MeasureString(Me.Text, tmpFont, MaxWidth, StringFormat.GenericDefault)
+                g.Dispose()
+                tmpFont.Dispose()
 
                 ' Height is the measured height rounded up, plus top and bottom padding, plus 6
                 ' with a border or 3 without. A measured 26.4 with no padding and a border gives
