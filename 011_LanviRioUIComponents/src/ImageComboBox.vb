@@ -17,6 +17,7 @@ Public Class ImageComboBox
 		' rounding.
 		Dim scaleX As Double = g.DpiX / 96.0F * 0.9
 		Dim scaleY As Double = g.DpiY / 96.0F * 0.9
+		g.Dispose()
 		_imageList.ImageSize = New Size(CInt(_imageList.ImageSize.Width * scaleX), CInt(_imageList.ImageSize.Height * scaleY))
 	End Sub
 
@@ -36,27 +37,29 @@ Public Class ImageComboBox
 		Dim bounds As New Rectangle
 		bounds = e.Bounds
 
-		' An index of -1 (no item) gets only the background and focus rectangle.
-		If e.Index <> -1 Then
-			Try
-				' CType throws when the item is not a ComboBoxImageItem, and the Catch then draws
-				' the item's ToString text instead.
-				item = CType(Items(e.Index), ComboBoxImageItem)
-				If item.ImageIndex <> -1 Then
-					ImageList.Draw(e.Graphics, bounds.Left, bounds.Top, item.ImageIndex)
-					' The text is shifted right by the image width so it sits beside the icon.
-					e.Graphics.DrawString(item.Text, e.Font, New SolidBrush(e.ForeColor), bounds.Left + imageSize.Width, bounds.Top)
-				Else
-					e.Graphics.DrawString(item.Text, e.Font, New SolidBrush(e.ForeColor), bounds.Left, bounds.Top)
-				End If
-			Catch ex As Exception
-				If e.Index <> -1 Then
-					e.Graphics.DrawString(Items(e.Index).ToString, e.Font, New SolidBrush(e.ForeColor), bounds.Left, bounds.Top)
-				Else
-					e.Graphics.DrawString(Text, e.Font, New SolidBrush(e.ForeColor), bounds.Left, bounds.Top)
-				End If
-			End Try
-		End If
+		Using textBrush As New SolidBrush(e.ForeColor)
+			' An index of -1 (no item) gets only the background and focus rectangle.
+			If e.Index <> -1 Then
+				Try
+					' CType throws when the item is not a ComboBoxImageItem, and the Catch then draws
+					' the item's ToString text instead.
+					item = CType(Items(e.Index), ComboBoxImageItem)
+					If item.ImageIndex <> -1 Then
+						ImageList.Draw(e.Graphics, bounds.Left, bounds.Top, item.ImageIndex)
+						' The text is shifted right by the image width so it sits beside the icon.
+						e.Graphics.DrawString(item.Text, e.Font, textBrush, bounds.Left + imageSize.Width, bounds.Top)
+					Else
+						e.Graphics.DrawString(item.Text, e.Font, textBrush, bounds.Left, bounds.Top)
+					End If
+				Catch ex As Exception
+					If e.Index <> -1 Then
+						e.Graphics.DrawString(Items(e.Index).ToString, e.Font, textBrush, bounds.Left, bounds.Top)
+					Else
+						e.Graphics.DrawString(Text, e.Font, textBrush, bounds.Left, bounds.Top)
+					End If
+				End Try
+			End If
+		End Using
 
 		MyBase.OnDrawItem(e)
 	End Sub
