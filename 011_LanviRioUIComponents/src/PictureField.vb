@@ -23,6 +23,7 @@ Public Class PictureField
         BtnPictureCopy.Image = Helpers.ImageScalingHelper.ScaleImage(BtnPictureCopy.Image, g)
         BtnPictureDelete.Image = Helpers.ImageScalingHelper.ScaleImage(BtnPictureDelete.Image, g)
         BtnPicturePaste.Image = Helpers.ImageScalingHelper.ScaleImage(BtnPicturePaste.Image, g)
+        g.Dispose()
         PicPicture.TabIndex = 1
     End Sub
 
@@ -188,7 +189,9 @@ Public Class PictureField
                 Dim pData = hClient.GetByteArrayAsync(sString).Result
                 ' The decoded image is copied into a new Bitmap, so the result does not depend on
                 ' the MemoryStream it was read from.
-                p = New Bitmap(Image.FromStream(New MemoryStream(pData)))
+                Using ms As New MemoryStream(pData), img As Image = Image.FromStream(ms)
+                    p = New Bitmap(img)
+                End Using
             Catch ex As Exception
 
             End Try
