@@ -25,27 +25,28 @@ Public Class SqliteDataAccesCreator
         End If
 
 
-        Dim psfd = New SaveFileDialog()
-        With psfd
-            .Title = My.Resources.LangResource.SelectPathForNewDatabase
-            .FileName = FilenameHelper.GetDefaultFileName(path, My.Resources.LangResource.MyDatabaseWithoutSpaces, ".dbx1")
-            .Filter = String.Format("{0}|*{1}", "SQLite", ".dbx1")
-            .InitialDirectory = path
-            ' The overwrite prompt is off, so an existing file is accepted without a warning.
-            .OverwritePrompt = False
-        End With
-        If psfd.ShowDialog() <> DialogResult.OK Then
-            Return Nothing
-        Else
-            ' In VB a comparison with Nothing treats it as an empty string, so a name made only of
-            ' spaces returns Nothing.
-            If psfd.FileName.Trim <> Nothing Then
-                Dim connectionInfo = New DatabaseConnectionInfo(psfd.FileName)
-                Return New DatabaseConnection(connectionInfo)
-            Else
+        Using psfd = New SaveFileDialog()
+            With psfd
+                .Title = My.Resources.LangResource.SelectPathForNewDatabase
+                .FileName = FilenameHelper.GetDefaultFileName(path, My.Resources.LangResource.MyDatabaseWithoutSpaces, ".dbx1")
+                .Filter = String.Format("{0}|*{1}", "SQLite", ".dbx1")
+                .InitialDirectory = path
+                ' The overwrite prompt is off, so an existing file is accepted without a warning.
+                .OverwritePrompt = False
+            End With
+            If psfd.ShowDialog() <> DialogResult.OK Then
                 Return Nothing
+            Else
+                ' In VB a comparison with Nothing treats it as an empty string, so a name made only of
+                ' spaces returns Nothing.
+                If psfd.FileName.Trim <> Nothing Then
+                    Dim connectionInfo = New DatabaseConnectionInfo(psfd.FileName)
+                    Return New DatabaseConnection(connectionInfo)
+                Else
+                    Return Nothing
+                End If
             End If
-        End If
+        End Using
     End Function
 
 End Class
