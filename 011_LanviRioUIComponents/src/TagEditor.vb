@@ -41,7 +41,9 @@ Public Class TagEditor
         If Common.Theme.ThemeHelper.IsDarkMode Then LstAvailableTags.GridLines = False
         If Common.Theme.ThemeHelper.IsDarkMode Then LstSelectedTags.GridLines = False
 
-        BtnAddNewTag.Image = ImageScalingHelper.ScaleImage(BtnAddNewTag.Image, CreateGraphics())
+        Using g = CreateGraphics()
+            BtnAddNewTag.Image = ImageScalingHelper.ScaleImage(BtnAddNewTag.Image, g)
+        End Using
 
         ' Uses the same 259 that BtnAddNewTag_Click passes to Limit when the new name is saved.
         TxtNewTag.MaxLength = 259
