@@ -32,6 +32,7 @@ Public Class TagFilterControl
         ' the current display before any items are loaded.
         Helpers.ImageScalingHelper.ScaleImageList(ImgTags, ImgTagsScaled, grp)
         Helpers.ImageScalingHelper.ScaleToolStrip(TlbMain, grp)
+        grp.Dispose()
 
         ' Each change to the search text reloads the whole list from the repository. The refresh
         ' button runs the same LoadTags.
