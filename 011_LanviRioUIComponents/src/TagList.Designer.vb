@@ -32,6 +32,7 @@ Partial Class TagList
 			ClearList()
 			Tags = Nothing
 			Images.Dispose()
+			ImagesScaled.Dispose()
 		End If
 
 		MyBase.Dispose(disposing)
