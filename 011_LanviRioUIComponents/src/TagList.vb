@@ -18,7 +18,9 @@ Public Class TagList
 		Images.Images.Add(My.Resources.BitmapResource.tag_blue)
 		Images.Images.Add(My.Resources.BitmapResource.tag_blue_new)
 
-		Helpers.ImageScalingHelper.ScaleImageList(Images, ImagesScaled, CreateGraphics)
+		Using g = CreateGraphics()
+			Helpers.ImageScalingHelper.ScaleImageList(Images, ImagesScaled, g)
+		End Using
 		SmallImageList = ImagesScaled
 	End Sub
 
