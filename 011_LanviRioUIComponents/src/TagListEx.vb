@@ -13,6 +13,7 @@ Public Class TagListEx
 
   Private ReadOnly Images As New ImageList
   Private ReadOnly ImagesScaled As New ImageList
+  Private TagIcon As Image
 
   Public Sub New()
     ' Only one row can be selected, and right-clicks do not change the selection.
@@ -37,7 +38,10 @@ Public Class TagListEx
     Images.Images.Add(My.Resources.BitmapResource.tag_blue_new)
 
     ' The scaled images are used directly by the cells rather than through an image-list property.
-    Helpers.ImageScalingHelper.ScaleImageList(Images, ImagesScaled, CreateGraphics)
+    Using g = CreateGraphics()
+      Helpers.ImageScalingHelper.ScaleImageList(Images, ImagesScaled, g)
+    End Using
+    TagIcon = ImagesScaled.Images(0)
 
     clnIcon = New ImageColumn(My.Resources.LangResource.Tags)
     clnIcon.Sortable = False
@@ -81,7 +85,7 @@ Public Class TagListEx
       Row.Editable = False
 
       ' Every cell gets the first scaled icon, tag_blue.
-      Dim cell = New Cell(t.Name, ImagesScaled.Images(0))
+      Dim cell = New Cell(t.Name, TagIcon)
       ' Content width is the measured text plus 20 pixels. A name measuring 80 pixels yields 100.
       cell.ContentWidth = System.Windows.Forms.TextRenderer.MeasureText(cell.Text, cell.Font).Width + 20
 
@@ -109,6 +113,8 @@ Public Class TagListEx
       ClearList()
       Tags = Nothing
       Images.Dispose()
+      ImagesScaled.Dispose()
+      If TagIcon IsNot Nothing Then TagIcon.Dispose()
     End If
 
     MyBase.Dispose(disposing)
