@@ -34,8 +34,10 @@ Public Class ValidationResultList
 
         ' The toolbar buttons use the unscaled ImgImages, while table rows take their icons from
         ' ImgImagesScaled.
-        Common.Helpers.ImageScalingHelper.ScaleImageList(ImgImages, Me.ImgImagesScaled, Me.CreateGraphics)
-        Common.Helpers.ImageScalingHelper.ScaleToolStrip(Me.TlbMain, Me.CreateGraphics)
+        Using GrH As Graphics = Me.CreateGraphics
+            Common.Helpers.ImageScalingHelper.ScaleImageList(ImgImages, Me.ImgImagesScaled, GrH)
+            Common.Helpers.ImageScalingHelper.ScaleToolStrip(Me.TlbMain, GrH)
+        End Using
 
         ' The guard stops UpdateToolbarState's own Checked assignments from re-entering the Show*
         ' setters. Without it, each sync would trigger extra LoadList calls.
@@ -174,10 +176,11 @@ Public Class ValidationResultList
 
                 ' The measured text widths become each cell's ContentWidth, which
                 ' AutoResizeColumnWidths uses to size the columns.
-                Dim GrH As Graphics = Me.CreateGraphics
-                Rw.Cells.Add(New XPTable.Models.Cell(Rule.ModuleLocalized) With {.ContentWidth = CInt(GrH.MeasureString(Rule.ModuleLocalized, Me.LstResults.Font).Width)})
-                Rw.Cells.Add(New XPTable.Models.Cell(Rule.MessageLocalized) With {.ContentWidth = CInt(GrH.MeasureString(Rule.MessageLocalized, Me.LstResults.Font).Width)})
-                Rw.Cells.Add(New XPTable.Models.Cell(Rule.ObjectLocalized) With {.ContentWidth = CInt(GrH.MeasureString(Rule.ObjectLocalized, Me.LstResults.Font).Width)})
+                Using GrH As Graphics = Me.CreateGraphics
+                    Rw.Cells.Add(New XPTable.Models.Cell(Rule.ModuleLocalized) With {.ContentWidth = CInt(GrH.MeasureString(Rule.ModuleLocalized, Me.LstResults.Font).Width)})
+                    Rw.Cells.Add(New XPTable.Models.Cell(Rule.MessageLocalized) With {.ContentWidth = CInt(GrH.MeasureString(Rule.MessageLocalized, Me.LstResults.Font).Width)})
+                    Rw.Cells.Add(New XPTable.Models.Cell(Rule.ObjectLocalized) With {.ContentWidth = CInt(GrH.MeasureString(Rule.ObjectLocalized, Me.LstResults.Font).Width)})
+                End Using
 
                 ' Only failed rules with an inner exception get a fifth cell in the button column.
                 ' All other rows have four cells and so show no button.
