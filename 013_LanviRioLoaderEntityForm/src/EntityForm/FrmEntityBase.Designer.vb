@@ -21,9 +21,9 @@ Partial Class FrmEntityBase
             _entity = Nothing
             _EntityType = Nothing
 
-            actionsContextMenu.Dispose()
-            printContextMenu.Dispose()
-            exportContextMenu.Dispose()
+            If actionsContextMenu IsNot Nothing Then actionsContextMenu.Dispose()
+            If printContextMenu IsNot Nothing Then printContextMenu.Dispose()
+            If exportContextMenu IsNot Nothing Then exportContextMenu.Dispose()
             actionsContextMenu = Nothing
             printContextMenu = Nothing
             exportContextMenu = Nothing
