@@ -95,6 +95,7 @@ Public MustInherit Class FrmEntityBase : Inherits Form
         Dim g As Graphics = Me.CreateGraphics
         ImageScalingHelper.ScaleToolStrip(TlbMain, g)
         ImageScalingHelper.ScaleStatusStrip(StaMain, g)
+        g.Dispose()
 
         ' A null entity fails here with ArgumentNullException, before the IsNew check on the next
         ' statement would dereference it.
@@ -321,10 +322,11 @@ Public MustInherit Class FrmEntityBase : Inherits Form
         ' The Ctrl+Shift combinations are tested before the plain Ctrl ones with the same keys;
         ' KeyPreview is on, so the form sees these keys before the focused control.
         If e.ControlShiftOnly() And e.KeyCode = Keys.S Then
-            SaveEntity(sender, e)
-            ' The close still passes through FormClosing, which prompts again if the entity is
-            ' still dirty.
-            Me.Close()
+            If SaveEntity(sender, e) Then
+                ' The close still passes through FormClosing, which prompts again if the entity is
+                ' still dirty.
+                Me.Close()
+            End If
             Return
         End If
 
@@ -383,7 +385,7 @@ Public MustInherit Class FrmEntityBase : Inherits Form
     ''' </summary>
     Protected Sub NewEntity(ByVal sender As Object, ByVal e As EventArgs, ByVal warnIfDirty As Boolean)
         'Specific implementation that creates a concrete entity type
-        If _entity.IsDirty And Settings.Viewer.Local.KeyValueSettings.Instance.MainForm.ShowDirtyDataConfirmation Then
+        If warnIfDirty And _entity.IsDirty And Settings.Viewer.Local.KeyValueSettings.Instance.MainForm.ShowDirtyDataConfirmation Then
             Dim result As DialogResult = MessageBoxHelper.ShowMessageboxDirtyData(True)
             If result = DialogResult.Cancel Then Return
             If result = DialogResult.Yes Then
@@ -502,6 +504,7 @@ Public MustInherit Class FrmEntityBase : Inherits Form
 #Region "Menu items"
 
     Protected Sub RefreshEntity(ByVal sender As Object, ByVal e As EventArgs)
+        If Entity.IsNew Then Return
         ' Reloads by the identity of the current entity, which drops all unsaved edits in the
         ' form.
         Dim reloadedEntity As DynamicEntityBase = Factory.GetEntityRepositoryInstance(Manifest, EntityType).GetBy(Entity)
