@@ -16,6 +16,14 @@ Public Class TableLayoutPanelExtended : Inherits TableLayoutPanel
     End Sub
 
 
+    Protected Overrides Sub Dispose(disposing As Boolean)
+        If disposing Then
+            pen.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+
     ' Option A: Tijdens het tekenen van elke cel
     Protected Overrides Sub OnCellPaint(e As TableLayoutCellPaintEventArgs)
         ' The base paints first, so the line lands on top; a cell at Y 0 with height 20 gets its
