@@ -54,6 +54,7 @@ Public Class FrmEntityLabelSheetBrowser
         ' The single bitmap sits at index 0 and is copied, scaled, into ImgListviewScaled, the
         ' list's SmallImageList. Every row's ImageIndex of 0 relies on this.
         Helpers.ImageScalingHelper.ScaleImageList(ImgListview, ImgListviewScaled, g)
+        g.Dispose()
 
         ' Vorlagen laden
         Dim rep As IPrintEntityLabelSheetRepository = DAL.Factory.GetPrintEntityLabelsheetRepositoryInstance(manifest)
