@@ -92,6 +92,7 @@ Public Class FrmEntityLabelSheetDesigner
         ' validation step places them on the warning pictureboxes.
         imgErrorScaled = ImageScalingHelper.ScaleImage(My.Resources.BitmapResource._error, gfx)
         imgSuccesScaled = ImageScalingHelper.ScaleImage(My.Resources.BitmapResource.accept_button, gfx)
+        gfx.Dispose()
 
         TlbMain.ApplyNewlines()
 
@@ -256,7 +257,12 @@ Public Class FrmEntityLabelSheetDesigner
         CntPrintPreviewControl.InvalidatePreview()
         ' After the document finishes printing into the preview, Rows is set to its page count;
         ' for example, three pages show as three rows.
-        AddHandler DocLabel.EndPrint, Sub() CntPrintPreviewControl.Rows = DocLabel.PageCount
+        RemoveHandler DocLabel.EndPrint, AddressOf DocLabel_EndPrint
+        AddHandler DocLabel.EndPrint, AddressOf DocLabel_EndPrint
+    End Sub
+
+    Private Sub DocLabel_EndPrint(ByVal sender As Object, ByVal e As PrintEventArgs)
+        CntPrintPreviewControl.Rows = DocLabel.PageCount
     End Sub
 
     ''' <summary>
@@ -523,7 +529,12 @@ Public Class FrmEntityLabelSheetDesigner
         ' CopiesPerLabel must lie within the control's range of 1 to 1000, or NumericUpDown throws
         ' when Value is set.
         NupCopiesPerLabel.Value = EntityLabelSheet.CopiesPerLabel
-        TxtFont.Text = EntityLabelSheet.GetFont.Name
+        ' Font data that cannot be turned into a font leaves the box empty; validation reports it.
+        Try
+            TxtFont.Text = EntityLabelSheet.GetFont.Name
+        Catch ex As Exception
+            TxtFont.Text = Nothing
+        End Try
         ChkPreconfiguredPrinter.Checked = EntityLabelSheet.IsPrinterConfigured
         TxtPrintername.Text = EntityLabelSheet.PrinterName
         TxtPapername.Text = EntityLabelSheet.PaperName
