@@ -45,8 +45,9 @@ Public Class LabelBrowser
         ' The stream comes from the assembly that defines this class; the resource name is also
         ' passed to ReadXML as the source identifier, just as the full file path is for disk
         ' files.
-        Dim s As System.IO.Stream = Me.GetType.Assembly.GetManifestResourceStream(path)
-        doc.Load(s)
+        Using s As System.IO.Stream = Me.GetType.Assembly.GetManifestResourceStream(path)
+            doc.Load(s)
+        End Using
         Return (reader.ReadXML(path, doc)).LabelSheets
     End Function
 
