@@ -15,15 +15,16 @@ Public Class TestContent
     ''' </summary>
     Public Sub Draw(g As Graphics, r As RectangleF) Implements IContent.Draw
         g.FillRectangle(Brushes.WhiteSmoke, r)
-        Dim p As Pen = New Pen(Brushes.Black)
-        p.DashStyle = DashStyle.Dot
+        Using p As Pen = New Pen(Brushes.Black)
+            p.DashStyle = DashStyle.Dot
 
-        g.DrawRectangle(p, r.Left, r.Top, r.Width, r.Height)
-        g.DrawLine(p, r.Left, r.Top, r.Right, r.Bottom)
-        g.DrawLine(p, r.Right, r.Top, r.Left, r.Bottom)
-        ' Vertical midpoint of the area: with Top 10 and Height 40, halftop is 10 + 20 = 30.
-        Dim halftop As Single = r.Height / 2 + r.Top
-        g.DrawLine(p, r.Left, halftop, r.Right, halftop)
+            g.DrawRectangle(p, r.Left, r.Top, r.Width, r.Height)
+            g.DrawLine(p, r.Left, r.Top, r.Right, r.Bottom)
+            g.DrawLine(p, r.Right, r.Top, r.Left, r.Bottom)
+            ' Vertical midpoint of the area: with Top 10 and Height 40, halftop is 10 + 20 = 30.
+            Dim halftop As Single = r.Height / 2 + r.Top
+            g.DrawLine(p, r.Left, halftop, r.Right, halftop)
+        End Using
     End Sub
 End Class
 End Namespace
