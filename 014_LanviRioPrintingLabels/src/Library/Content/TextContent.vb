@@ -57,6 +57,7 @@ Public Class TextContent
             Dim p As Pen = New Pen(Brushes.Black)
             p.DashStyle = DashStyle.Dot
             g.DrawRectangle(p, r.Left, r.Top, r.Width, r.Height)
+            p.Dispose()
         End If
 
         Dim f As Font = Me.Font
@@ -70,6 +71,10 @@ Public Class TextContent
         sf.Alignment = AlignmentH
         sf.LineAlignment = AlignmentV
         g.DrawString(Me.Text, f, Me.Brush, r, sf)
+        sf.Dispose()
+        If SizeToFit Then
+            f.Dispose()
+        End If
     End Sub
 
     ''' <summary>
