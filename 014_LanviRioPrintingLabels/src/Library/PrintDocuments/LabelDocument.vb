@@ -19,6 +19,7 @@ Public Class LabelDocument
     Private lastPage As Integer
 
     Private firstPage As Boolean = True
+    Private insertedBlanks As Integer
     ''' <summary>
     ''' Holds the negated printer hard margins, added to drawing positions when printing for real;
     ''' preview does not update them.
@@ -46,7 +47,6 @@ Public Class LabelDocument
     ''' sheet, builds test content if asked, and resets the paging state.
     ''' </summary>
     Protected Overrides Sub OnBeginPrint(e As PrintEventArgs)
-        MyBase.OnBeginPrint(e)
         MyBase.OnBeginPrint(e)
         If LabelSheet Is Nothing Then
             e.Cancel = True
@@ -132,6 +132,7 @@ Public Class LabelDocument
             For i As Integer = 1 To Me.StartLabelOffset - 1
                 Me.Content.Insert(0, New EmptyContent)
             Next
+            Me.insertedBlanks = Me.StartLabelOffset - 1
         End If
 
         ' On printers, Display means 1/100 inch, so sheet sizes, spacing and zero points are taken
@@ -174,6 +175,14 @@ Public Class LabelDocument
         ' ToPage, so FromPage 2 with ToPage 3 prints two pages.
         e.HasMorePages = If(Me.lastPage = 0, Me.nextLabel < Me.Content.Count, Me.nextPage <= Me.lastPage)
         _PageCount += 1
+    End Sub
+
+    Protected Overrides Sub OnEndPrint(e As PrintEventArgs)
+        MyBase.OnEndPrint(e)
+        For i As Integer = 1 To Me.insertedBlanks
+            Me.Content.RemoveAt(0)
+        Next
+        Me.insertedBlanks = 0
     End Sub
 End Class
 End Namespace
