@@ -135,10 +135,10 @@ Public MustInherit Class BaseEntityToCsv
             Try
                 ' False overwrites rather than appends, and Encoding.UTF8 writes a byte order mark
                 ' at the start of the file.
-                Dim sw As New System.IO.StreamWriter(Path, False, Encoding.UTF8)
-                sw.Write(sb.ToString)
-                sw.Close()
-                sw.Dispose()
+                Using sw As New System.IO.StreamWriter(Path, False, Encoding.UTF8)
+                    sw.Write(sb.ToString)
+                    sw.Close()
+                End Using
             Catch ex As Exception
                 vr.Rules.Add(New Common.ValidationRuleFailed(LangResource.CSV, LangResource.ErrorWhenTryingToSaveCSVFileToDisk, ex))
             End Try
