@@ -43,6 +43,7 @@ Public Class FrmCsvTableBrowser
         ImgListview.Images.Add(My.Resources.BitmapResource.page_white_code)
         ImgListview.Images.Add(My.Resources.BitmapResource.page_white_code_special)
         Common.Helpers.ImageScalingHelper.ScaleImageList(ImgListview, ImgListviewScaled, g)
+        g.Dispose()
 
         ' The list is filled before the form is shown, so the Shown handler can tell whether any
         ' definitions exist.
