@@ -73,6 +73,7 @@ Public Class FrmCsvTableDesigner
         ' ImgImagesScaled is the list view's SmallImageList, so the column icons come from this
         ' scaled copy of ImgImages.
         ImageScalingHelper.ScaleImageList(ImgImages, ImgImagesScaled, g)
+        g.Dispose()
 
         ' Zusätzliche Initialisierungen hinzufügen.
         _Manifest = manifest
@@ -195,8 +196,8 @@ Public Class FrmCsvTableDesigner
 
     End Sub
     ''' <summary>
-    ''' Only a Yes answer proceeds. After the delete, NewExport loads a fresh export before
-    ''' ExportDeleted is raised.
+    ''' Only a Yes answer proceeds. After the delete, a fresh export is loaded without a save prompt
+    ''' before ExportDeleted is raised.
     ''' </summary>
     Private Sub DeleteExport() Handles TlbMainDelete.Click
 
@@ -209,7 +210,8 @@ Public Class FrmCsvTableDesigner
         DAL.Factory.GetExportCsvEntityTableRepositoryInstance(Manifest).Delete(_export)
 
         'Add blank export
-        NewExport()
+        _export = New ExportCsvEntityTable(Me.Manifest.EntityDefinition.DisplayNameField)
+        LoadExport()
         RaiseEvent ExportDeleted(Me, New EventArgs)
 
     End Sub
@@ -489,9 +491,10 @@ Public Class FrmCsvTableDesigner
             SaveExport()
         ElseIf e.ControlOnly And e.KeyCode = Keys.Delete Then
             DeleteExport()
+            e.Handled = True
         ElseIf e.ControlOnly And e.KeyCode = Keys.E Then
             StartExport()
-        ElseIf e.KeyCode = Keys.F5 Then
+        ElseIf e.KeyCode = Keys.F5 AndAlso TlbMainRefresh.Enabled Then
             RefreshExport()
         End If
     End Sub
