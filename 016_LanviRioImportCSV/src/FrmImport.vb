@@ -29,7 +29,9 @@ Public Class FrmImport : Inherits FrmDatasetMapping
         InitializeComponent()
 
         TlbMain.Font = FontSizePercentageHelper.AdjustFont(TlbMain.Font)
-        ImageScalingHelper.ScaleToolStrip(TlbMain, Me.CreateGraphics)
+        Using g As Graphics = Me.CreateGraphics
+            ImageScalingHelper.ScaleToolStrip(TlbMain, g)
+        End Using
 
         _Info = info
         SetFromText(info.Path)
@@ -43,11 +45,11 @@ Public Class FrmImport : Inherits FrmDatasetMapping
     End Property
 
     Private Sub TlbMainBrowseFile_Click(sender As Object, e As EventArgs) Handles TlbMainBrowseFile.Click
-        ' The table is cleared first, so if the converter returns Nothing the form stays empty.
-        ClearDatatable()
+        ' The table is cleared only once the converter returns a new one, so the current data stays otherwise.
         Dim converter As New CsvToDataset(Manifest)
         Dim dt As DataTable = converter.GetDatatableFromCsvFile()
         If dt IsNot Nothing Then
+            ClearDatatable()
             ' Only browsing replaces _Info and Culture with the newly chosen file's settings.
             _Info = converter.Info
             Culture = converter.Info.Culture
