@@ -157,6 +157,11 @@ Public Class DatabaseController
 
         If _State = DatabaseController.DatabaseState.DatabaseOpen Then
             CloseDatabase(False)
+            If _State = DatabaseController.DatabaseState.DatabaseOpen Then
+                _ValidationResult.Rules.Add(New ValidationRuleFailed(LangResource.General, LangResource.Cancelled))
+                _Cancelled = True
+                Return
+            End If
         End If
         _State = DatabaseState.DatabaseOpening
 
@@ -221,6 +226,11 @@ Public Class DatabaseController
 
         If _State = DatabaseState.DatabaseOpen Then
             CloseDatabase(False)
+            If _State = DatabaseState.DatabaseOpen Then
+                _ValidationResult.Rules.Add(New ValidationRuleFailed(LangResource.General, LangResource.Cancelled))
+                _Cancelled = True
+                Return
+            End If
         End If
         _State = DatabaseState.DatabaseOpening
 
@@ -351,22 +361,22 @@ Public Class DatabaseController
         ' a failed backup leaves the database unmigrated. Success becomes True only when both
         ' steps left _ValidationResult valid, and that flag is the answer handed back through
         ' e.
+        e.Success = False
+        RaiseEvent ShowLoadingDialog(Me, Sub()
+                                             If BackupDatabaseBeforeMigration Then
+                                                 Dim backup As New DatabaseBackup(e.ManifestBase)
+                                                 backup.BackupDatabase(_ValidationResult, DataDirectoryHelper.GetMigrationBackupsDir)
+                                             End If
+
+                                             If _ValidationResult.Valid Then
+                                                 Factory.GetMigrationControllerInstance(e.ManifestBase).Migrate(_ValidationResult)
+                                             End If
+
+                                             If _ValidationResult.Valid Then
+                                                 e.Success = True
+                                             End If
+                                         End Sub)
         If e.Success = False Then
-            RaiseEvent ShowLoadingDialog(Me, Sub()
-                                                 If BackupDatabaseBeforeMigration Then
-                                                     Dim backup As New DatabaseBackup(e.ManifestBase)
-                                                     backup.BackupDatabase(_ValidationResult, DataDirectoryHelper.GetMigrationBackupsDir)
-                                                 End If
-
-                                                 If _ValidationResult.Valid Then
-                                                     Factory.GetMigrationControllerInstance(e.ManifestBase).Migrate(_ValidationResult)
-                                                 End If
-
-                                                 If _ValidationResult.Valid Then
-                                                     e.Success = True
-                                                 End If
-                                             End Sub)
-        Else
             _ValidationResult.Rules.Add(New ValidationRuleFailed(LangResource.Migration, LangResource.MigrationFailed))
         End If
     End Sub
