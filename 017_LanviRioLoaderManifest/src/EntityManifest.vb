@@ -193,8 +193,7 @@ Public Class EntityManifest
         ' decides what to do with the collected result.
         If obj.Id = Nothing Then
             validationresult.Rules.Add(New ValidationRuleFailed(LangResource.General, LangResource.PropertyIDIsNotSet))
-        End If
-        If obj.Id = Guid.Empty Then
+        ElseIf obj.Id = Guid.Empty Then
             validationresult.Rules.Add(New ValidationRuleFailed(LangResource.General, LangResource.PropertyIDIsEmpty))
         End If
 
