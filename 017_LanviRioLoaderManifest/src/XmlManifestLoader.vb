@@ -688,6 +688,7 @@ Public Class XmlManifestLoader : Implements IDisposable
         Dim tempField As IBaseFieldDefinition = Nothing
         For Each selectNode As XmlNode In selectNodes
 
+            tempField = Nothing
             Try
                 tempField = ParseXmlField(selectNode, Me.ManifestObjCategories, Me.ManifestObjEnumFieldLists, tempFields, concatNodes)
             Catch ex As Exception
@@ -798,6 +799,7 @@ Public Class XmlManifestLoader : Implements IDisposable
         Dim tempIdsFound As New List(Of Integer)
 
         For Each selectNodeControls As XmlNode In selectNodes
+            tempSummaryControl = Nothing
             Try
                 tempSummaryControl = New SummaryControl(selectNodeControls, Me.ManifestObjCategories, Me.ManifestObjFields)
                 tempSummaryControls.Add(tempSummaryControl)
@@ -853,6 +855,7 @@ Public Class XmlManifestLoader : Implements IDisposable
         Dim tempIdsFound As New List(Of Integer)
         Dim tempField As EntityActionDefinition = Nothing
         For Each selectNode As XmlNode In selectNodes
+            tempField = Nothing
             Try
                 tempField = New EntityActionDefinition(selectNode, Me.ManifestObjFields.Values)
                 Me.ManifestObjEntityActions.Add(tempField)
@@ -901,6 +904,7 @@ Public Class XmlManifestLoader : Implements IDisposable
         Dim tempIdsFound As New List(Of Integer)
 
         For Each selectNodeControls As XmlNode In selectNodes
+            tempToolbarItemDef = Nothing
             Try
                 tempToolbarItemDef = New ToolbarControlDefinition(selectNodeControls, Me.ManifestObjEntityActions)
                 tempToolbarItemDefs.Add(tempToolbarItemDef)
