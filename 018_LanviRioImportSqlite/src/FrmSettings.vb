@@ -58,6 +58,7 @@ Public Class FrmSettings
                 ' An empty database gets a placeholder entry, so the disabled list shows a message
                 ' instead of being blank.
                 CmbTable.Items.Add(LangResource.NoDatabaseTablesFound)
+                CmbTable.SelectedIndex = 0
                 CmbTable.Enabled = False
                 BtnOk.Enabled = False
             End If
