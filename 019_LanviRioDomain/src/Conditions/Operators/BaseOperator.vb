@@ -507,7 +507,7 @@ Namespace Conditions.Operators
                 ' truncation.
                 _value = value_
                 MarkDirty()
-                OnPropertyChanged("value")
+                OnPropertyChanged("Value")
             End Set
         End Property
 
@@ -736,7 +736,7 @@ Namespace Conditions.Operators
     ''' Condition operator for Date values which must fulfill two conditions.
     ''' </summary>
     ''' <remarks></remarks>
-    <DisplayOrder(40), DatabaseID(206)> _
+    <DisplayOrder(41), DatabaseID(206)> _
     <LocOperatorName("NotBetween")> _
     Partial Public Class DateFieldNotBetweenOperator
         Inherits BaseOperator
@@ -864,7 +864,7 @@ Namespace Conditions.Operators
                 MarkDirty()
                 ' Raised after the time has been stripped, so listeners reading Value get the
                 ' midnight value.
-                OnPropertyChanged("value")
+                OnPropertyChanged("Value")
             End Set
         End Property
 
