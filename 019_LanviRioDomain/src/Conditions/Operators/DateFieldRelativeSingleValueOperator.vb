@@ -52,7 +52,7 @@ Namespace Conditions.Operators
                 ' integer is accepted, and 0 means the current date itself.
                 _offset = value
                 MarkDirty()
-                OnPropertyChanged("value")
+                OnPropertyChanged("Offset")
             End Set
         End Property
 
