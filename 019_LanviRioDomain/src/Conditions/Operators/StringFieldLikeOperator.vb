@@ -33,7 +33,7 @@ Namespace Conditions.Operators
                 ' This operator has no case-sensitivity option of its own.
                 _value = value
                 MarkDirty()
-                OnPropertyChanged("value")
+                OnPropertyChanged("Value")
             End Set
         End Property
         ''' <summary>
