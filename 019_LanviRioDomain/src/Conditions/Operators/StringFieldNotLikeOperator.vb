@@ -30,7 +30,7 @@ Namespace Conditions.Operators
                 ' are accepted without checks.
                 _value = value
                 MarkDirty()
-                OnPropertyChanged("value")
+                OnPropertyChanged("Value")
             End Set
         End Property
 
