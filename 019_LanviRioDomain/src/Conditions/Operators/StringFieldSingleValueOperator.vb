@@ -36,7 +36,7 @@ Namespace Conditions.Operators
                 ' is kept as is before the operator is marked dirty.
                 _value = value
                 MarkDirty()
-                OnPropertyChanged("value")
+                OnPropertyChanged("Value")
             End Set
         End Property
 
