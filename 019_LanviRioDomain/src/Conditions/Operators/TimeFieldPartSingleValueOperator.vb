@@ -27,7 +27,7 @@ Public MustInherit Class TimeFieldPartSingleValueOperator
         Set(ByVal value As Integer)
             Me._value = value
             Me.MarkDirty()
-            OnPropertyChanged("value")
+            OnPropertyChanged("Value")
         End Set
     End Property
     ''' <summary>
