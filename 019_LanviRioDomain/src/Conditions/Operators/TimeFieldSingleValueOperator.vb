@@ -31,7 +31,7 @@ Public MustInherit Class TimeFieldSingleValueOperator
         Set(ByVal value As TimeOnly)
             Me._value = value
             Me.MarkDirty()
-            OnPropertyChanged("value")
+            OnPropertyChanged("Value")
         End Set
     End Property
     Private _value As TimeOnly
