@@ -17,8 +17,11 @@ Public Class TagProperty
             Return TagOperator
         End Get
         Set(ByVal value As Operators.IOperator)
-            ValidateOperator()
-            TagOperator = value
+            If value IsNot Nothing AndAlso Not TypeOf value Is ITagOperator Then
+                Throw New InvalidConstraintException( _
+                     String.Format("Invalid operator assigned, type '{0}' only supports '{1}'. Not {2}", "TagProperty", "ITagOperator", value.GetType.Name))
+            End If
+            TagOperator = DirectCast(value, ITagOperator)
         End Set
     End Property
 
