@@ -125,11 +125,13 @@ Public Class EntitiesProvider
         Await Task.Run(Sub()
                            Try
                                Me._Entities = Me.EntitiesAction.Invoke
+                           Catch
+                               ' Not propagated: this Async Sub has no caller that could observe it.
                            Finally
                                ' In a Finally block, so Completed fires and IsCompleted
                                ' becomes True even when the delegate throws; Entities then
-                               ' keeps its previous value and the exception resurfaces at the
-                               ' Await.
+                               ' keeps its previous value and the exception is not passed
+                               ' on to the Await.
                                iprogress.Report(True)
                            End Try
                        End Sub)
