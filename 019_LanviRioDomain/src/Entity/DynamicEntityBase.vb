@@ -365,8 +365,8 @@ Namespace Entity
                     ' collection from calling back into this entity.
                     If Not _tags Is Nothing Then
                         RemoveHandler _tags.MarkedDirty, AddressOf MarkDirty
+                        _tags.Dispose()
                     End If
-                    _tags.Dispose()
                     _tags = Nothing
                 End If
             End If
