@@ -79,7 +79,7 @@ Namespace Entity
         End Function
 
         Public Overrides Function Equals(ByVal Obj As Object) As Boolean
-            Return Equals(CType(Obj, EntityBase))
+            Return Equals(TryCast(Obj, EntityBase))
         End Function
 
         ''' <summary>
