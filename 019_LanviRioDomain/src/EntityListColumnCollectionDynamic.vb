@@ -127,9 +127,8 @@ Public Class EntityListColumnCollectionDynamic
 		Dim Found As Boolean = False
 		If _sortColumn IsNot Nothing Then
 			For Each col In _columnsList
-				' Uses Is (reference identity), unlike the Equals-based check in the
-				' SortColumn setter.
-				If _sortColumn Is col Then
+				' Uses Equals, like the check in the SortColumn setter.
+				If _sortColumn.Equals(col) Then
 					Found = True
 				End If
 			Next
