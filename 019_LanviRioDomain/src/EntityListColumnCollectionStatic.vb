@@ -18,8 +18,7 @@ Public Class EntityListColumnCollectionStatic
     Private Const CONST_MIN_ROWHEIGHT As Integer = 15
 
     ''' <summary>
-    ''' Raised from OnWidthChanged, which both constructors hook to every column in the XML
-    ''' path; the value constructor hooks nothing.
+    ''' Raised from OnWidthChanged, which both constructors hook to every column.
     ''' </summary>
     Public Event ColumnWidthChanged As IEntityListColumnCollection.ColumnWidthChangedEventHandler Implements IEntityListColumnCollection.ColumnWidthChanged
     Private _SortOrder As System.ComponentModel.ListSortDirection
@@ -77,7 +76,7 @@ Public Class EntityListColumnCollectionStatic
         Me._Columns = cols.OrderBy(Function(x) x.Id)
         Me._SortColumn = cols.ElementAt(sortColumnIndex)
         Me._SortOrder = sortOrder
-        Me._SortColumnIndex = sortColumnIndex
+        Me._SortColumnIndex = Me._Columns.ToList().IndexOf(Me._SortColumn)
 
         ' The row height is taken as stored, even when it is below the minimum.
         Me._RowHeight = CInt(Common.Helpers.XmlHelper.GetAttributeValue(nMain, CONST_ROW_HEIGHT))
@@ -102,6 +101,9 @@ Public Class EntityListColumnCollectionStatic
         ' The caller's list is kept in its given order, not reordered by Id as in the XML
         ' constructor.
         Me._Columns = columns
+        For Each col As EntityListColumnInfo In columns
+            AddHandler col.WidthChanged, AddressOf OnWidthChanged
+        Next
         Me._SortColumn = sortColumn
         Me._SortOrder = sortOrder
         Me._SortColumnIndex = columns.IndexOf(sortColumn)
