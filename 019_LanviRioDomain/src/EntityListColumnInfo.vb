@@ -53,7 +53,7 @@ Public Class EntityListColumnInfo
 	End Sub
 
 	Public Overrides Function GetHashCode() As Integer
-		Return MyBase.GetHashCode()
+		Return System.Runtime.CompilerServices.RuntimeHelpers.GetHashCode(Me.Field)
 	End Function
 
 	Public Overloads Function Equals(other As EntityListColumnInfo) As Boolean
@@ -66,7 +66,7 @@ Public Class EntityListColumnInfo
 		Return False
 	End Function
 	Public Overrides Function Equals(Obj As Object) As Boolean
-		Return Equals(CType(Obj, EntityListColumnInfo))
+		Return Equals(TryCast(Obj, EntityListColumnInfo))
 	End Function
 	Public Shared Operator =(lhs As EntityListColumnInfo, rhs As EntityListColumnInfo) As Boolean
 		' Object.Equals handles Nothing on either side before calling the overridden Equals,
