@@ -47,7 +47,7 @@ Namespace FieldDefinition
         End Function
 
         Public Overrides Function Equals(ByVal Obj As Object) As Boolean
-            Return Me.Equals(CType(Obj, EnumFieldItem))
+            Return Me.Equals(TryCast(Obj, IEnumFieldItem))
         End Function
 
         Public Shared Operator =(ByVal lhs As EnumFieldItem, ByVal rhs As EnumFieldItem) As Boolean
