@@ -43,12 +43,14 @@ Namespace FieldDefinition
                 End If
             Next
 
-            _AgeEndFieldId = CType(XmlHelper.GetAttributeValue(n, "AgeEndFieldId", False), Integer)
+            Dim ageEndValue As Object = XmlHelper.GetAttributeValue(n, "AgeEndFieldId", False)
+            _AgeEndFieldId = CType(ageEndValue, Integer)
 
             ' The optional end field is looked up the same way. When nothing matches,
-            ' AgeEndFieldDefinition stays Nothing and Validate skips the end checks.
+            ' AgeEndFieldDefinition stays Nothing and Validate skips the end checks. Without the
+            ' attribute no lookup is made.
             For Each kv As KeyValuePair(Of String, IBaseFieldDefinition) In fields
-                If (kv.Value.Id = AgeEndFieldId AndAlso TypeOf kv.Value Is IAgeFieldSource) Then
+                If (ageEndValue IsNot Nothing AndAlso kv.Value.Id = AgeEndFieldId AndAlso TypeOf kv.Value Is IAgeFieldSource) Then
                     _AgeEndFieldDefinition = CType(kv.Value, IAgeFieldSource)
                     Exit For
                 End If
