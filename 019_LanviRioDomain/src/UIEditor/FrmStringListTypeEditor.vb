@@ -48,7 +48,7 @@ Public Class FrmStringListTypeEditor
 		' 255 characters first go through Limit(255); for example "  a  " becomes "a".
 		Me.List.Clear()
 		For Each line As String In Me.TxtList.Lines
-			If line <> String.Empty Then
+			If line.Trim <> String.Empty Then
 				If line.Length > 255 Then
 					Me.List.Add(line.Limit(255).Trim)
 				Else
