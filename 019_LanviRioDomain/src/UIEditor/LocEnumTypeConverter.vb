@@ -31,7 +31,9 @@ Friend Class LocEnumTypeConverter
 
         ' Enum.GetName finds the member name, for example "B" for value 2 when B = 2; GetField
         ' then gets that member so its attributes can be read.
-        Dim fi As FieldInfo = enumTypeLocal.GetField([Enum].GetName(enumTypeLocal, value))
+        Dim memberName As String = [Enum].GetName(enumTypeLocal, value)
+        If memberName Is Nothing Then Return value.ToString()
+        Dim fi As FieldInfo = enumTypeLocal.GetField(memberName)
         Dim dna As System.ComponentModel.DescriptionAttribute =
             DirectCast(
                 Attribute.GetCustomAttribute(fi, GetType(System.ComponentModel.DescriptionAttribute)),
