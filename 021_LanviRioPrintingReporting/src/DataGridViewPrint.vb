@@ -159,12 +159,12 @@ Public Class DataGridViewPrint
             ' The dialog opens with the document's current settings, so the user starts from what
             ' was last used.
             PrintDialog.PrinterSettings = PrintDocument.PrinterSettings
-            PrintDialog.AllowSomePages = True
+            PrintDialog.AllowSomePages = False
             PrintDialog.UseEXDialog = False
 
             result = PrintDialog.ShowDialog()
             If result = DialogResult.OK Then
-                ' The chosen printer and page range are copied back before printing starts.
+                ' The chosen printer settings are copied back before printing starts.
                 PrintDocument.PrinterSettings = PrintDialog.PrinterSettings
                 isPreview = False
                 If LanviRio.UI.Components.Printing.TryPrint(PrintDocument) Then
@@ -313,7 +313,10 @@ Public Class DataGridViewPrint
             sf.Alignment = StringAlignment.Near
             e.Graphics.DrawString(dateTimeOfPrintString, MyBase.Font, Brushes.Black, hRect, sf)
             sf.Alignment = StringAlignment.Center
-            e.Graphics.DrawString(ReportTitle, New Font(MyBase.Font, FontStyle.Bold), Brushes.Black, hRect, sf)
+            Using boldFont As New Font(MyBase.Font, FontStyle.Bold)
+                e.Graphics.DrawString(ReportTitle, boldFont, Brushes.Black, hRect, sf)
+            End Using
+            sf.Dispose()
 
             'title printed, now move the ypos to the position of where the cells are printed
             yTopCell += MyBase.ColumnHeadersHeight
@@ -380,8 +383,9 @@ Public Class DataGridViewPrint
                     If TypeOf cell Is DataGridViewTextBoxCell Then
                         'print text and value of textboxes
                         If isColorColumn Then
-                            Dim bs As Brush = New SolidBrush(CType(cell.Value, Color))
-                            e.Graphics.FillRectangle(bs, hRect)
+                            Using bs As Brush = New SolidBrush(CType(cell.Value, Color))
+                                e.Graphics.FillRectangle(bs, hRect)
+                            End Using
                             ' The border is redrawn because the fill covered it.
                             e.Graphics.DrawRectangle(Pens.Black, hRect)
                         Else
@@ -469,7 +473,7 @@ Public Class DataGridViewPrint
             If e.PageSettings.Landscape Then
                 e.Graphics.DrawRectangle(Pens.Blue, top, left, width, height)
             Else
-                e.Graphics.DrawRectangle(Pens.Blue, top, left, height, width)
+                e.Graphics.DrawRectangle(Pens.Blue, left, top, height, width)
             End If
             e.Graphics.DrawRectangle(Pens.Red, e.MarginBounds)
         End If
