@@ -43,6 +43,7 @@ Public Class FrmReportBrowser
         ' ImgListviewScaled is the list bound to LstReports.SmallImageList, so it must be built
         ' after both source images have been added.
         Helpers.ImageScalingHelper.ScaleImageList(ImgListview, ImgListviewScaled, graphics)
+        graphics.Dispose()
 
         Dim reports As IEntityCollection(Of PrintEntityReport.PrintEntityReport)
         Dim repository As PrintEntityReport.IPrintEntityReportRepository
