@@ -44,6 +44,7 @@ Public Class FrmReportDesigner
         ' LstColumns uses ImgImagesScaled as its SmallImageList, so ImageIndex 0 in GetNewListItem
         ' refers to this scaled copy of ImgImages.
         LanviRio.Common.Helpers.ImageScalingHelper.ScaleImageList(ImgImages, ImgImagesScaled, g)
+        g.Dispose()
         ' The controller fills and reads these two combos; its block, release and validation
         ' events are handled further down.
         PrinterPaperSelection.PrinterCombobox = TlbMainPreviewPrinter
