@@ -56,9 +56,10 @@ Public Class CntActionArgumentsList
         Me.listviewArgumentDict.Clear()
         Me.TlbMain.Font = FontSizePercentageHelper.AdjustFont(Me.TlbMain.Font)
 
-        Dim g As Graphics = Me.CreateGraphics()
-        ImageScalingHelper.ScaleToolStrip(Me.TlbMain, g)
-        ImageScalingHelper.ScaleImageList(Me.ImgList, Me.ImgListScaled, g)
+        Using g As Graphics = Me.CreateGraphics()
+            ImageScalingHelper.ScaleToolStrip(Me.TlbMain, g)
+            ImageScalingHelper.ScaleImageList(Me.ImgList, Me.ImgListScaled, g)
+        End Using
 
         For Each item In Me.Action.ArgumentListMutable.OrderBy(Function(x) x.Order)
             Me.AddArgumentItemToListview(item)
