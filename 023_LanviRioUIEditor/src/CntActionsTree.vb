@@ -36,6 +36,7 @@ Public Class CntActionsTree
         Dim gr = Me.CreateGraphics()
         Common.Helpers.ImageScalingHelper.ScaleToolStrip(TlbMain, gr)
         Common.Helpers.ImageScalingHelper.ScaleImageList(Me.ImgTreeview, Me.ImgTreeviewScaled, gr)
+        gr.Dispose()
     End Sub
 
     Public Property ManifestMutable As Manifest.ManifestEditor
@@ -288,6 +289,7 @@ Public Class CntActionsTree
                 ' change that follows sees a consistent state. The remaining Order values are not
                 ' renumbered, so gaps may stay.
                 ManifestMutable.EntityDefinition.ActionsMutable.Remove(action)
+                RemoveHandler action.PropertyChanged, AddressOf UpdateNodeName
                 treenodeActionDict.Remove(Me.TreMain.SelectedNode)
                 actionTreenodeDict.Remove(action)
 
