@@ -41,9 +41,10 @@ Public Class CntConcatList
         Me.TlbMain.Font = FontSizePercentageHelper.AdjustFont(Me.TlbMain.Font)
         ' The control's Graphics supplies the display scale for the toolbar icons and for copying
         ' ImgList into ImgListScaled, which the list view uses as its small image list.
-        Dim graphics As Graphics = Me.CreateGraphics()
-        ImageScalingHelper.ScaleToolStrip(Me.TlbMain, graphics)
-        ImageScalingHelper.ScaleImageList(Me.ImgList, Me.ImgListScaled, graphics)
+        Using graphics As Graphics = Me.CreateGraphics()
+            ImageScalingHelper.ScaleToolStrip(Me.TlbMain, graphics)
+            ImageScalingHelper.ScaleImageList(Me.ImgList, Me.ImgListScaled, graphics)
+        End Using
     End Sub
 
     Public Property ManifestEditor As ManifestEditor
