@@ -51,6 +51,7 @@ Public Class CntDefaultColumnsList
         Dim g As System.Drawing.Graphics = Me.CreateGraphics()
         ImageScalingHelper.ScaleToolStrip(Me.TlbMain, g)
         ImageScalingHelper.ScaleImageList(ImgList, ImgListScaled, g)
+        g.Dispose()
 
         ' DropDownList allows only existing entries to be chosen, so every valid selection maps to
         ' a column in comboColumnInfoDict.
@@ -222,7 +223,8 @@ Public Class CntDefaultColumnsList
                 LstMain.Items.Remove(lvItem)
                 listviewColumnInfoDict.Remove(lvItem)
                 ' Check if deleted column was sort column
-                If Not DefaultColumnsEntityTableMutable.ColumnsMutable.Contains(DefaultColumnsEntityTableMutable.SortColumnMutable) Then
+                If DefaultColumnsEntityTableMutable.SortColumnMutable IsNot Nothing AndAlso _
+                        Not DefaultColumnsEntityTableMutable.ColumnsMutable.Contains(DefaultColumnsEntityTableMutable.SortColumnMutable) Then
                     ' A removed sort column falls back to the first column in collection order,
                     ' not in Id order, or to Nothing when no columns remain.
                     DefaultColumnsEntityTableMutable.SortColumnMutable = DefaultColumnsEntityTableMutable.ColumnsMutable.FirstOrDefault
