@@ -75,7 +75,11 @@ Public Class CntDynamicEditor
         ' the end instead of after every row.
         Me.SuspendLayout()
         Me.TlpMain.SuspendLayout()
+        Dim oldControls As Control() = Me.TlpMain.Controls.Cast(Of Control)().ToArray()
         Me.TlpMain.Controls.Clear()
+        For Each oldControl As Control In oldControls
+            oldControl.Dispose()
+        Next
         Me.TlpMain.RowStyles.Clear()
         Me.TxtDescription.Text = String.Empty
         ' With no object, the panel is left empty after the clear above.
