@@ -21,11 +21,12 @@ Public Class CntEnumItems
         End If
 
         TlbMain.Font = FontSizePercentageHelper.AdjustFont(TlbMain.Font)
-        Dim g As Graphics = CreateGraphics()
-        ImageScalingHelper.ScaleToolStrip(TlbMain, g)
-        ' ImgListScaled is the list's SmallImageList, so the image index 0 on each row comes from
-        ' this scaled copy of ImgList.
-        ImageScalingHelper.ScaleImageList(ImgList, ImgListScaled, g)
+        Using g As Graphics = CreateGraphics()
+            ImageScalingHelper.ScaleToolStrip(TlbMain, g)
+            ' ImgListScaled is the list's SmallImageList, so the image index 0 on each row comes from
+            ' this scaled copy of ImgList.
+            ImageScalingHelper.ScaleImageList(ImgList, ImgListScaled, g)
+        End Using
     End Sub
 
     ''' <summary>
