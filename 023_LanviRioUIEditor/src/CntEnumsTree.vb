@@ -34,6 +34,7 @@ Public Class CntEnumsTree
         ' The tree displays ImgTreeviewScaled (set in the designer), so the scaled copy of
         ' ImgTreeview is what the user sees.
         Common.Helpers.ImageScalingHelper.ScaleImageList(ImgTreeview, ImgTreeviewScaled, grfx)
+        grfx.Dispose()
     End Sub
 
     Public Property ManifestMutable As Manifest.ManifestEditor
