@@ -47,6 +47,7 @@ Partial Public Class CntFieldsTree
         Dim g As Drawing.Graphics = Me.CreateGraphics()
         ImageScalingHelper.ScaleToolStrip(Me.TlbMain, g)
         ImageScalingHelper.ScaleImageList(Me.ImgTreeview, Me.ImgTreeviewScaled, g)
+        g.Dispose()
     End Sub
 
 #Region "Properties"
@@ -101,6 +102,9 @@ Partial Public Class CntFieldsTree
         If Not Me.ManifestMutable Is Nothing Then
             ' Redrawing is suspended while every node is created. It resumes at EndUpdate below.
             Me.TreMain.BeginUpdate()
+            ' The objects of the previous load are no longer watched, so a reload does not
+            ' subscribe them a second time.
+            Me.DetachHandlers()
             ' Deleted-id lists restart empty, so ids deleted before a reload may be assigned again
             ' afterwards.
             Me.deletedFieldIds = New List(Of Integer)
@@ -155,19 +159,7 @@ Partial Public Class CntFieldsTree
     ''' empties the tree. Dispose also calls this.
     ''' </summary>
     Public Sub ClearObject()
-        If Me.categoryTreenodeDict IsNot Nothing Then
-            For Each cat As IFieldCategoryDefinitionEditor In Me.categoryTreenodeDict.Keys
-                ' Handlers have to be removed before the dictionaries are cleared, because their
-                ' keys are the only record of which objects were subscribed. Otherwise a later
-                ' rename would call UpdateNodeName on a control with no lookups.
-                RemoveHandler CType(cat, IDirtyBase).PropertyChanged, AddressOf Me.UpdateNodeName
-            Next
-        End If
-        If Me.fieldTreenodeDict IsNot Nothing Then
-            For Each field As IBaseFieldDefinitionEditor In Me.fieldTreenodeDict.Keys
-                RemoveHandler CType(field, IDirtyBase).PropertyChanged, AddressOf Me.UpdateNodeName
-            Next
-        End If
+        Me.DetachHandlers()
 
         If Me.treenodeCategoryDict IsNot Nothing Then
             Me.treenodeCategoryDict.Clear()
@@ -198,6 +190,22 @@ Partial Public Class CntFieldsTree
         Me.ManifestMutable = Nothing
 
         Me.LoadItems()
+    End Sub
+
+    Private Sub DetachHandlers()
+        If Me.categoryTreenodeDict IsNot Nothing Then
+            For Each cat As IFieldCategoryDefinitionEditor In Me.categoryTreenodeDict.Keys
+                ' Handlers have to be removed before the dictionaries are cleared or replaced,
+                ' because their keys are the only record of which objects were subscribed.
+                ' Otherwise a later rename would call UpdateNodeName on a control with no lookups.
+                RemoveHandler CType(cat, IDirtyBase).PropertyChanged, AddressOf Me.UpdateNodeName
+            Next
+        End If
+        If Me.fieldTreenodeDict IsNot Nothing Then
+            For Each field As IBaseFieldDefinitionEditor In Me.fieldTreenodeDict.Keys
+                RemoveHandler CType(field, IDirtyBase).PropertyChanged, AddressOf Me.UpdateNodeName
+            Next
+        End If
     End Sub
 #End Region
 
