@@ -44,6 +44,7 @@ Public Class CntMainFormToolbarItems
         Dim g As Graphics = Me.CreateGraphics()
         LanviRio.Common.Helpers.ImageScalingHelper.ScaleToolStrip(TlbMain, g)
         LanviRio.Common.Helpers.ImageScalingHelper.ScaleImageList(ImgTreeview, ImgTreeviewScaled, g)
+        g.Dispose()
     End Sub
     ''' <summary>
     ''' Manifest whose MainFormToolbarItemsMutable list is shown and changed; LoadItems shows
@@ -111,6 +112,7 @@ Public Class CntMainFormToolbarItems
             Dim g As Graphics = Me.CreateGraphics()
             ' Runs again because the image lists were refilled above.
             LanviRio.Common.Helpers.ImageScalingHelper.ScaleImageList(ImgTreeview, ImgTreeviewScaled, g)
+            g.Dispose()
             'Mark the first treenode as selected
             If toolbarControlTreenodeDict.Any() Then
                 ' Selecting the first root raises AfterSelect, which loads that control into
@@ -468,6 +470,7 @@ Public Class CntMainFormToolbarItems
         ManifestMutable.MainFormToolbarItemsMutable.Add(newToolbarControl)
         'First add the toolbar control to the treeview
         Dim treeNode As TreeNode = AddToolbarControlToTree(newToolbarControl)
+        ScaleNewTreeImage()
         'Add the root node
         TreMain.Nodes.Add(treeNode)
         'Mark the new treenode as selected
@@ -524,6 +527,7 @@ Public Class CntMainFormToolbarItems
                         addToolbarItem.ToolbarControl.ToolbarItemListMutable.Add(addToolbarItem.ToolbarItem)
                         'Add the new toolbar item to the treeview
                         Dim treeNode As TreeNode = AddToolbarItemToTree(addToolbarItem.ToolbarItem, selParentNode)
+                        ScaleNewTreeImage()
                         'Mark the new treenode as selected
                         TreMain.SelectedNode = treeNode
                     End If
@@ -589,9 +593,29 @@ Public Class CntMainFormToolbarItems
         ManifestMutable.MainFormToolbarItemsMutable.Remove(toolbarControl)
         'Update the treenode dictionaries and remove tree node
         Dim treeNode As TreeNode = toolbarControlTreenodeDict(toolbarControl)
+        For Each childNode As TreeNode In treeNode.Nodes
+            If treenodeToolbarItemDict.ContainsKey(childNode) Then
+                Dim childItem As IBaseToolbarItemDefinitionEditor = treenodeToolbarItemDict(childNode)
+                RemoveHandler childItem.PropertyChanged, AddressOf UpdateNodeName
+                treenodeToolbarItemDict.Remove(childNode)
+                toolbarItemTreenodeDict.Remove(childItem)
+            End If
+        Next
+        RemoveHandler toolbarControl.PropertyChanged, AddressOf UpdateNodeName
         treenodeToolbarControlDict.Remove(treeNode)
         toolbarControlTreenodeDict.Remove(toolbarControl)
         treeNode.Remove()
+    End Sub
+
+    ''' <summary>
+    ''' Appends a scaled copy of the image just added to ImgTreeview, so a node added after the load
+    ''' finds its image index in ImgTreeviewScaled too. Only that image is scaled: ScaleImageList
+    ''' would scale the list's ImageSize once more on every call.
+    ''' </summary>
+    Private Sub ScaleNewTreeImage()
+        Using g As Graphics = Me.CreateGraphics()
+            ImgTreeviewScaled.Images.Add(LanviRio.Common.Helpers.ImageScalingHelper.ScaleImage(ImgTreeview.Images(ImgTreeview.Images.Count - 1), g))
+        End Using
     End Sub
 
     ''' <summary>
