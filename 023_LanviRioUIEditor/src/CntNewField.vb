@@ -26,7 +26,9 @@ Public Class CntNewField
         InitializeComponent()
 
         'Fügt Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
-        ClnCheck.CheckSize = CheckBoxRenderer.GetGlyphSize(CreateGraphics, CheckBoxState.UncheckedNormal)
+        Using glyphGraphics = CreateGraphics()
+            ClnCheck.CheckSize = CheckBoxRenderer.GetGlyphSize(glyphGraphics, CheckBoxState.UncheckedNormal)
+        End Using
         ' Sizes the check column to the themed check glyph plus 3 pixels of margin, so the box is
         ' never clipped.
         ClnCheck.Width = ClnCheck.CheckSize.Width + 3
