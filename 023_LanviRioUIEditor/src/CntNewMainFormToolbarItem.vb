@@ -5,10 +5,11 @@ Imports LanviRio.UI.Editor.Attributes
 Public Class CntNewMainFormToolbarItem
     Public Event ToolbarItemChanged(sender As Object, e As EventArgs)
     ''' <summary>
-    ''' Each attribute instance maps to the node built for its type, so the nodes can be sorted by
-    ''' the attribute's Order before they are shown.
+    ''' Pairs each attribute instance with the node built for its type, so the nodes can be sorted
+    ''' by the attribute's Order before they are shown. A list, not a dictionary: attributes compare
+    ''' equal by value, so two types with the same Order would be one key.
     ''' </summary>
-    Private ReadOnly attributeTreeviewDict As New Dictionary(Of NewToolbarItemOrderAttribute, TreeNode)
+    Private ReadOnly attributeTreeviewList As New List(Of KeyValuePair(Of NewToolbarItemOrderAttribute, TreeNode))
     Private _SelectedToolbarItem As IBaseToolbarItemDefinitionEditor
     Public Sub New()
         InitializeComponent()
@@ -34,7 +35,7 @@ Public Class CntNewMainFormToolbarItem
     Private Sub AddFields()
         ' Clear the list and dictionary
         TreMain.Nodes.Clear()
-        attributeTreeviewDict.Clear()
+        attributeTreeviewList.Clear()
 
         TreMain.BeginUpdate()
 
@@ -51,18 +52,19 @@ Public Class CntNewMainFormToolbarItem
             Dim index = ImgTreeview.Images.Count - 1
             Dim treeNode = New TreeNode(toolbarItem.ToDisplayString(), index, index)
             treeNode.Tag = toolbarItem
-            attributeTreeviewDict.Add(attribute, treeNode)
+            attributeTreeviewList.Add(New KeyValuePair(Of NewToolbarItemOrderAttribute, TreeNode)(attribute, treeNode))
         Next
 
 
         ' GetTypes returns types in no set order, so sorting by Order fixes the display order;
         ' OrderBy is stable, so ties keep discovery order.
-        For Each kvp As KeyValuePair(Of NewToolbarItemOrderAttribute, TreeNode) In attributeTreeviewDict.OrderBy(Function(x) x.Key.Order)
+        For Each kvp As KeyValuePair(Of NewToolbarItemOrderAttribute, TreeNode) In attributeTreeviewList.OrderBy(Function(x) x.Key.Order)
             TreMain.Nodes.Add(kvp.Value)
         Next
   
-        Dim graphics = CreateGraphics()
-        ImageScalingHelper.ScaleImageList(ImgTreeview, ImgTreeviewScaled, graphics)
+        Using graphics = CreateGraphics()
+            ImageScalingHelper.ScaleImageList(ImgTreeview, ImgTreeviewScaled, graphics)
+        End Using
 
         TreMain.ExpandAll()
         TreMain.EndUpdate()
