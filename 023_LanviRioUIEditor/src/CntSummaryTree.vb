@@ -27,6 +27,7 @@ Public Class CntSummaryTree
         ' Both image lists go to the helper. TreMain draws its icons from ImgTreeviewScaled, which
         ' the designer assigns, and the node image indices 0 and 1 used below refer to that list.
         Common.Helpers.ImageScalingHelper.ScaleImageList(Me.ImgTreeview, Me.ImgTreeviewScaled, g)
+        g.Dispose()
     End Sub
 #End Region
 
