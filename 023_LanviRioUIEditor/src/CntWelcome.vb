@@ -32,6 +32,7 @@ Public Class CntWelcome
 
         BtnNewDatabase.Image = LanviRio.Common.Helpers.ImageScalingHelper.ScaleImage(BtnNewDatabase.Image, g)
         BtnOpenDatabase.Image = LanviRio.Common.Helpers.ImageScalingHelper.ScaleImage(BtnOpenDatabase.Image, g)
+        g.Dispose()
     End Sub
 
     Private Sub BtnNewDatabase_Click(sender As Object, e As EventArgs) Handles BtnNewDatabase.Click
