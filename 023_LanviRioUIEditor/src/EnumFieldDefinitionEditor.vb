@@ -9,15 +9,17 @@ Public Class EnumFieldDefinitionEditor
 #Region "Databinding"
 
     ''' <summary>
-    ''' Shows the default as a DisplayString, built from the stored key and the shared item
-    ''' list; the setter keeps only the key, and Nothing clears the default.
+    ''' Shows the default as a DisplayString, built from the stored key and the items of the
+    ''' field's list; the setter keeps only the key, and Nothing clears the default.
     ''' </summary>
     Private Property DefaultValueKeyEd As DisplayString
         Get
-            ' A new wrapper is built on each read from s_availableEnumItems, which is Shared
-            ' and only assigned in the EnumListEd setter, so it holds the items of the last
-            ' list set.
-            Return New DisplayString(Item.DefaultValueKey, s_availableEnumItems)
+            ' A new wrapper is built on each read from the items of this editor's own list,
+            ' so it matches the edited field even when no list was set in this editor.
+            If Item.Enum Is Nothing Then
+                Return New DisplayString(Item.DefaultValueKey, New EasyInitializedReadOnlyList(Of KeyValuePair(Of String, String)))
+            End If
+            Return New DisplayString(Item.DefaultValueKey, New EasyInitializedReadOnlyList(Of KeyValuePair(Of String, String))(Item.Enum.Items))
         End Get
         Set(value As DisplayString)
             If value IsNot Nothing Then
@@ -39,22 +41,14 @@ Public Class EnumFieldDefinitionEditor
             If value IsNot Nothing Then
                 Item.SetEnumList(value)
                 Item.DefaultValueKey = If(Item.Enum.Items.Any, Item.Enum.Items.First.Key, Nothing)
-                ' Refreshes the choices that DefaultValueKeyEd offers, so they match the new
-                ' list.
-                s_availableEnumItems = New EasyInitializedReadOnlyList(Of KeyValuePair(Of String, String))(Item.Enum.Items)
             Else
                 ' Clearing the list also empties the choices and the default.
                 Item.SetEnumList(Nothing)
-                s_availableEnumItems = New EasyInitializedReadOnlyList(Of KeyValuePair(Of String, String))
                 Item.DefaultValueKey = Nothing
             End If
         End Set
     End Property
 
 #End Region
-
-    ' A managable GUI clutch ;-) (it would be cleaner to inject the list to the editor
-    ' but that's an overkill for the project requirement)
-    Shared s_availableEnumItems As IEnumerable(Of KeyValuePair(Of String, String))
 
 End Class
