@@ -60,7 +60,7 @@ Public Class EnumFieldItemEditor
     Set(ByVal Value As String)
       _value = Value
       MarkDirty()
-      OnPropertyChanged("value")
+      OnPropertyChanged("Value")
     End Set
   End Property
 
@@ -78,7 +78,7 @@ Public Class EnumFieldItemEditor
   End Function
 
   Public Overloads Overrides Function Equals(ByVal Obj As Object) As Boolean
-    Return Equals(CType(Obj, IEnumFieldItem))
+    Return Equals(TryCast(Obj, IEnumFieldItem))
   End Function
 
   ''' <summary>
