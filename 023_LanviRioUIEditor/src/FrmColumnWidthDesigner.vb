@@ -63,15 +63,16 @@ Public Class FrmColumnWidthDesigner
     End Sub
 
     ''' <summary>
-    ''' Adds 50 rows with one cell per column, taking the columns in the collection's own order, not
-    ''' sorted by Id.
+    ''' Adds 50 rows with one cell per column, taking the columns sorted by Id, the same order as
+    ''' the headers.
     ''' </summary>
     Private Sub LoadDummyData()
+        Dim sortedColumns = Columns.ColumnsMutable.OrderBy(Function(x) x.Id).ToList()
         For i As Integer = 0 To 49
             Dim row As New XPTable.Models.Row
-            For y As Integer = 0 To Columns.ColumnsMutable.Count - 1
+            For y As Integer = 0 To sortedColumns.Count - 1
 
-                row.Cells.Add(New XPTable.Models.Cell(GenerateDummyString(i, Columns.ColumnsMutable(y).Field)))
+                row.Cells.Add(New XPTable.Models.Cell(GenerateDummyString(i, sortedColumns(y).Field)))
             Next
             Me.LstMainTableModel.Rows.Add(row)
         Next
