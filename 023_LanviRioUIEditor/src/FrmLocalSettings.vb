@@ -44,8 +44,9 @@ Public Class FrmLocalSettings
         '****************************************************************************************************************
         '* Skaliert die Statusleisten, die Größenverhältnisse bleiben dabei erhalten
         '****************************************************************************************************************
-        Dim g As Drawing.Graphics = CreateGraphics()
-        ImageScalingHelper.ScaleStatusStrip(StaSettings, g)
+        Using g As Drawing.Graphics = CreateGraphics()
+            ImageScalingHelper.ScaleStatusStrip(StaSettings, g)
+        End Using
 
         '****************************************************************************************************************
         '* Einstellung der Schriftgröße des Formsen
