@@ -154,6 +154,7 @@ Public Class FrmMain
         ' its ImageList, so the node image indices in LoadManifestOrganizer refer to the scaled
         ' list.
         Helpers.ImageScalingHelper.ScaleImageList(Me.ImgTree, Me.ImgTreeScaled, formGraphics)
+        formGraphics.Dispose()
 
         ' set widths
         Dim maxWidth As List(Of Integer) = New List(Of Integer) From {
@@ -668,7 +669,7 @@ Public Class FrmMain
     ''' in CntProperties.
     ''' </summary>
     Private Sub ShowNode(n As TreeNode)
-        If Me.DatabaseState.IsDatabaseOpen Then
+        If Me.DatabaseState.IsDatabaseOpen AndAlso Me.manifestMutable IsNot Nothing Then
             Me.SuspendLayout()
 
             If n Is Me.treOrganizerInfo Then
@@ -1014,7 +1015,9 @@ Public Class FrmMain
         Me.CntValidationResultList.SetMessageColumnWidth(75)
 
         If KeyValueSettings.Instance.MainForm.ShowSplashScreen Then
-            Call New FrmSplashScreen(FrmSplashScreen.AppType.Editor).ShowDialog()
+            Using splash = New FrmSplashScreen(FrmSplashScreen.AppType.Editor)
+                splash.ShowDialog()
+            End Using
         End If
 
         For Each a As Action In delayedActionsToShown
