@@ -33,6 +33,8 @@ Public Class ManifestWriter
     ''' <summary>Returns the manifest XML.</summary>
     Public Function GetManifextXml() As String
 
+        concatFieldStringDict.Clear()
+
         ' Builds the whole manifest in memory, then serializes it. The order of the Append
         ' calls fixes the order of the children under the root: information, enumfieldlists,
         ' entities, then mainformtoolbaritems.
@@ -85,7 +87,7 @@ Public Class ManifestWriter
         For Each editor As EnumFieldListEditor In Manifest.EnumFieldListsMutable.OrderBy(Function(x) x.Id)
 
             Dim enumFieldListElement As XmlElement = xmlDoc.CreateElement("list")
-            enumFieldListElement.SetAttribute("Id".ToLower, editor.Id.ToString)
+            enumFieldListElement.SetAttribute("Id".ToLowerInvariant, editor.Id.ToString)
             enumFieldListElement.SetAttribute("Name".ToLower, editor.Name)
             enumFieldListElement.SetAttribute("DatabaseTable".ToLower, editor.DatabaseTable)
 
@@ -129,7 +131,7 @@ Public Class ManifestWriter
         entityElement.SetAttribute("DatabaseTable".ToLower, Manifest.EntityDefinition.DatabaseTable)
         ' The display name is given by a field id, which refers to one of the field elements
         ' written by AppendEntityFields.
-        entityElement.SetAttribute("DisplayNameFieldId".ToLower, Manifest.EntityDefinition.DisplayNameFieldId.ToString)
+        entityElement.SetAttribute("DisplayNameFieldId".ToLowerInvariant, Manifest.EntityDefinition.DisplayNameFieldId.ToString)
 
         AppendEntityCategories(xmlDoc, entityElement)
         AppendEntityFields(xmlDoc, entityElement)
@@ -153,7 +155,7 @@ Public Class ManifestWriter
         For Each fieldCategory In Manifest.EntityDefinition.Categories.OrderBy(Function(x) x.Id)
 
             Dim categoryElement As XmlElement = xmlDoc.CreateElement("category")
-            categoryElement.SetAttribute("Id".ToLower, fieldCategory.Id)
+            categoryElement.SetAttribute("Id".ToLowerInvariant, fieldCategory.Id)
             categoryElement.SetAttribute("Order".ToLower, fieldCategory.Order)
             categoryElement.SetAttribute("Name".ToLower, fieldCategory.Name)
             categoriesElement.AppendChild(categoryElement)
@@ -450,7 +452,7 @@ Public Class ManifestWriter
     ''' </summary>
     Private Function SetBaseFieldAttributes(xmlDoc As XmlDocument, field As IBaseFieldDefinition, fieldTypeName As String) As XmlElement
 
-        Dim fieldElement As XmlElement = xmlDoc.CreateElement(fieldTypeName.ToLower)
+        Dim fieldElement As XmlElement = xmlDoc.CreateElement(fieldTypeName.ToLowerInvariant)
         fieldElement.SetAttribute("Id".ToLowerInvariant, field.Id.ToString)
         fieldElement.SetAttribute("Name".ToLowerInvariant, field.Name)
         fieldElement.SetAttribute("DatabaseColumn".ToLowerInvariant, field.DatabaseColumn)
