@@ -59,7 +59,7 @@ Public Class SortOrderDynamicEditor
     End Sub
 
     Private Sub SelectedSortOrderValueChanged(ByVal sender As Object, ByVal e As EventArgs)
-        If cmbSortOrderList.SelectedIndex > 0 Then
+        If cmbSortOrderList.SelectedIndex >= 0 Then
             p.SetValue(obj, cmbSortOrderList.SortOrder)
         End If
     End Sub
