@@ -27,7 +27,7 @@ Public Class FrmBaseBrowser
         ' designer resources.
         Me.Font = Common.Helpers.FontSizePercentageHelper.AdjustFont(Me.Font)
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
-        Me.SetStyle(ControlStyles.AllPaintingInWmPaint And ControlStyles.ResizeRedraw And ControlStyles.UserPaint And ControlStyles.DoubleBuffer, True)
+        Me.SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.ResizeRedraw Or ControlStyles.UserPaint Or ControlStyles.DoubleBuffer, True)
 
     End Sub
     ''' <summary>
@@ -95,7 +95,9 @@ Public Class FrmBaseBrowser
         ImgTreeview.Images.Clear()
         ImgTreeview.Images.Add(CategoriesRootImage)
         ImgTreeview.Images.Add(CategoriesNodeImage)
-        Common.Helpers.ImageScalingHelper.ScaleImageList(ImgTreeview, ImgTreeviewScaled, CreateGraphics())
+        Using tg As Graphics = CreateGraphics()
+            Common.Helpers.ImageScalingHelper.ScaleImageList(ImgTreeview, ImgTreeviewScaled, tg)
+        End Using
 
         ' The label text without colons becomes the root caption, so "Categories:" becomes
         ' "Categories".
@@ -144,6 +146,7 @@ Public Class FrmBaseBrowser
             End If
             LstTemplates.Items.Add(newItem)
         Next
+        g.Dispose()
         LstTemplates.Columns(0).AutoResize(ColumnHeaderAutoResizeStyle.ColumnContent)
         RootNode.Expand()
     End Sub
