@@ -23,8 +23,8 @@ Imports Microsoft.VisualBasic.FileIO
 ''' sheet, writes an optional styled and frozen header, sets fixed column widths, writes one
 ''' sorted row per entity while raising ProgressChanged, autofits the remaining columns, and
 ''' then either saves the file or shows Excel to the user. The COM objects sit in protected
-''' fields shared by Export, the helpers and Dispose. Dispose closes and quits Excel only after
-''' a direct save.
+''' fields shared by Export, the helpers and Dispose. Dispose closes and quits Excel unless it
+''' was shown to the user.
 ''' </summary>
 Public MustInherit Class BaseEntityToExcel
     Implements IDisposable
@@ -49,8 +49,8 @@ Public MustInherit Class BaseEntityToExcel
     Protected oFalse As Object = False
 
     ''' <summary>
-    ''' True only when Export took the direct-save path, which tells Dispose to close and quit
-    ''' Excel; otherwise the Excel instance shown to the user keeps running.
+    ''' True from the moment Export starts Excel until it is shown to the user, which tells
+    ''' Dispose to close and quit Excel; once shown, the Excel instance keeps running.
     ''' </summary>
     Private DisposeExcel As Boolean
 
@@ -93,6 +93,7 @@ Public MustInherit Class BaseEntityToExcel
             End If
 
             Me.oExcel = New Microsoft.Office.Interop.Excel.Application()
+            Me.DisposeExcel = True
             Me.oExcelBooks = Me.oExcel.Workbooks
             Me.oExcelBook = Me.oExcelBooks.Add(XlWBATemplate.xlWBATWorksheet)
             Me.oExcelWorksheet = Me.oExcelBook.Worksheets(1)
@@ -313,12 +314,13 @@ Public MustInherit Class BaseEntityToExcel
     Public Sub SetCellPicture(cells As Range, rowNum As Integer, cellNum As Integer, value As Image)
         If value IsNot Nothing Then
             Dim cell As Range = cells.Item(rowNum, cellNum)
+            Dim tempFile As String = Nothing
 
             Try
                 ' AddPicture takes a file path, so the image goes through a temporary file.
                 ' The shape is not linked and is saved with the document, which is why the
                 ' file can be deleted afterwards.
-                Dim tempFile As String = Path.GetTempFileName
+                tempFile = Path.GetTempFileName
                 value.Save(tempFile)
                 If Me.Table.ImageSizeToFitCell Then
                     ' The scale fits the image inside the cell, keeps its aspect ratio and
@@ -336,9 +338,12 @@ Public MustInherit Class BaseEntityToExcel
                     cells.Worksheet.Shapes.AddPicture(tempFile, MsoTriState.msoFalse, MsoTriState.msoCTrue, cell.Left, cell.Top, value.Width, value.Height)
                 End If
 
-                IO.File.Delete(tempFile)
             Catch ex As Exception
                 'do nothing, just don't render picture
+            Finally
+                If tempFile IsNot Nothing Then
+                    IO.File.Delete(tempFile)
+                End If
             End Try
         End If
     End Sub
@@ -353,7 +358,7 @@ Public MustInherit Class BaseEntityToExcel
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
 
-            ' After a direct save: the sheet is released, the workbook is closed without
+            ' Unless Excel was shown to the user: the sheet is released, the workbook is closed without
             ' saving, the workbook and its collection are released, Excel quits, and then the
             ' remaining wrappers are released. When Excel was shown to the user, only the
             ' references below are dropped.
