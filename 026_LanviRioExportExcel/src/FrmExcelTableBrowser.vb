@@ -48,6 +48,7 @@ Public Class FrmExcelTableBrowser
         ' The ListView draws from ImgListviewScaled, so both bitmaps must be added to ImgListview
         ' before this scaling copies them across.
         ImageScalingHelper.ScaleImageList(ImgListview, ImgListviewScaled, ts)
+        ts.Dispose()
         'Load export list
         Dim exportExcelEntityTableRepo As IExportExcelEntityTableRepository = DAL.Factory.GetExportExcelEntityTableRepositoryInstance(manifest)
         Dim exportExcelEntityTables As IEntityCollection(Of ExportExcelEntityTable) = exportExcelEntityTableRepo.GetAll()
