@@ -57,6 +57,7 @@ Public Class FrmExcelTableDesigner
 		' The scaled copy feeds LstColumns.SmallImageList, so ImageIndex 0 in GetNewListItem
 		' refers to the scaled image.
 		ImageScalingHelper.ScaleImageList(ImgImages, ImgImagesScaled, myGraphics)
+		myGraphics.Dispose()
 
 		_Manifest = manifest
 		_Entities = entities
@@ -158,13 +159,14 @@ Public Class FrmExcelTableDesigner
 	End Sub
 
 	''' <summary>
-	''' After deletion the form switches to a new layout through NewExport, and only then is
+	''' After deletion the form switches to a new blank layout, and only then is
 	''' ExportDeleted raised.
 	''' </summary>
 	Private Sub DeleteExport() Handles TlbMainDelete.Click
 		If MessageBox.Show(LangResource.DoYouWantToDeleteThisTable, LangResource.Question, MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
 			Factory.GetExportExcelEntityTableRepositoryInstance(Manifest).Delete(_export)
-			NewExport()
+			_export = New ExportExcelEntityTable(Manifest.EntityDefinition.DisplayNameField)
+			LoadExport()
 			RaiseEvent ExportDeleted(Me, New EventArgs)
 		End If
 	End Sub
@@ -228,8 +230,11 @@ Public Class FrmExcelTableDesigner
 
 		excelEx = Activator.CreateInstance(exportType, manifest, entities, table, Nothing)
 		AddHandler excelEx.ProgressChanged, Sub(sender As Object, e As ComponentModel.ProgressChangedEventArgs) progress.Report(e.ProgressPercentage)
-		excelEx.Export()
-		excelEx.Dispose()
+		Try
+			excelEx.Export()
+		Finally
+			excelEx.Dispose()
+		End Try
 	End Sub
 
 	''' <summary>
@@ -374,7 +379,7 @@ Public Class FrmExcelTableDesigner
 			DeleteExport()
 		ElseIf e.ControlOnly And e.KeyCode = Keys.E Then
 			StartExport()
-		ElseIf e.KeyCode = Keys.F5 Then
+		ElseIf e.KeyCode = Keys.F5 AndAlso Not Export.IsNew Then
 			RefreshExport()
 		End If
 	End Sub
