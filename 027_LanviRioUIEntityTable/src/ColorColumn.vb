@@ -141,6 +141,8 @@ Public Class ColorRenderer
                 p = New Pen(clx, 1)
                 e.Graphics.FillRectangle(b, New Rectangle(x, y, w, h))
                 e.Graphics.DrawRectangle(p, x, y, w, h)
+                p.Dispose()
+                b.Dispose()
 
                 ' Draw the focus rect if required
                 If e.Enabled And e.Focused And _
