@@ -88,8 +88,8 @@ Namespace EntityTable
 
             Me.Sort(ColumnFields.SortColumnIndex, sortOrder)
 
-            ' Remembered so LoadEntities can skip re-sorting while the configured column and order
-            ' are still in effect.
+            ' Remembered so LoadEntities can tell whether the configured column and order are
+            ' still in effect.
             Me.DefaultSortOrder = sortOrder
 
 
@@ -189,18 +189,17 @@ Namespace EntityTable
                 Next
             End If
 
-            ' sort only once
+            ' sort the new rows
             If ColumnModel.Columns.Count > 0 Then
 
                 ' SortingColumn must be a valid index into the column model, because the indexer
                 ' is used without a range check.
                 Dim col As XPTable.Models.Column = ColumnModel.Columns.Item(Me.SortingColumn)
 
-                ' The new rows are re-sorted only when the user has moved away from the configured
-                ' sort, by choosing another column or reversing the order. Otherwise the sort set
-                ' in LoadColumns is left as it is.
+                ' The new rows are sorted by the configured sort while it is still in effect, and
+                ' otherwise by the column and order the user has chosen.
                 If Me.SortingColumn = ColumnFields.SortColumnIndex And col.SortOrder = Me.DefaultSortOrder Then
-                    'dont sort again...
+                    Sort(ColumnFields.SortColumnIndex, Me.DefaultSortOrder)
                 Else
                     Sort(SortingColumn, ColumnModel.Columns.Item(SortingColumn).SortOrder)
                 End If
