@@ -642,11 +642,11 @@ Namespace Conditions
             ' grouped per entity, and the group must hold as many distinct tags as the operator
             ' lists. For example, for tags 3 and 7, an entity linked to 3 only counts 1 and is
             ' dropped, while one linked to 3, 7 and 9 counts 2 and is kept. GROUP BY and COUNT
-            ' name the literal columns entityid and tagid, so the mapping table must have them. A
+            ' use the mapping table's ColumnNameA and ColumnNameB columns from the manifest. A
             ' repeated id raises Tags.Count above the distinct count, and then no entity
             ' qualifies.
             info.StringBuilder.Append(String.Format(
-                "{0} IN (SELECT t.{4} FROM {1} t WHERE t.{5} IN ({2}) GROUP BY t.entityid HAVING COUNT(DISTINCT t.tagid) = {3})",
+                "{0} IN (SELECT t.{4} FROM {1} t WHERE t.{5} IN ({2}) GROUP BY t.{4} HAVING COUNT(DISTINCT t.{5}) = {3})",
                 ColumnNameHelper.GetFullyQualifiedColumnName(EntityTableName, EntityIdFieldName),
                 manyToManyDefinitionData.TableName,
                 sb2.ToString(),
