@@ -569,7 +569,8 @@ Namespace Conditions
                 Return GetSqlCommand_StringFieldSingleValueOperator(op,
                                                                     opInfo)
             ElseIf opTypeName.Equals("StringFieldMultipleValueOperator") Then
-                Return Nothing
+                Return GetSqlCommand_StringFieldMultipleValueOperator(op,
+                                                                      opInfo)
             ElseIf opTypeName.Equals("IntegerFieldSingleValueOperator") Then
                 Return GetSqlCommand_IntegerFieldSingleValueOperator(op,
                                                                      opInfo)
@@ -583,7 +584,6 @@ Namespace Conditions
         Public Function GetSqlCommand_StringFieldSingleValueOperator(op As StringFieldSingleValueOperator, cmdInfo As OperatorToDbInfo) As SQLiteCommand
 
             AddStringValueQuery(cmdInfo, op.Value, 1)
-            AddStringValueQuery(cmdInfo, op.Value, 2)
             cmdInfo.FinalizeQueryCommand()
             Return cmdInfo.Command
 
