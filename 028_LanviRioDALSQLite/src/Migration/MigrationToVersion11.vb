@@ -1,6 +1,7 @@
 Imports System.Data.Common
 Imports System.Data.SQLite
 Imports System.IO
+Imports System.Security
 Imports System.Xml
 Imports LanviRio.Common
 Imports LanviRio.Common.Helpers
@@ -75,10 +76,10 @@ Namespace Migration
                     ' thrown before anything is written.
                     Dim mainformtoolbaritemsElement As XmlNode = xmldocument.SelectSingleNode("/manifest/mainformtoolbaritems")
                     ' Assigning InnerXml replaces all existing toolbar items rather than adding to
-                    ' them. The entity name and the two localized names are inserted into
-                    ' attribute values without escaping, so a name containing a double quote, < or
-                    ' & makes the fragment invalid and InnerXml throws an XmlException.
-                    mainformtoolbaritemsElement.InnerXml = $"{Environment.NewLine}    <mainformtoolbar id=""1"" order=""1"" name=""{entityNameItem.Value}"">
+                    ' them. The entity name is escaped; the two localized names are inserted into
+                    ' attribute values without escaping, so a localized name containing a double
+                    ' quote, < or & makes the fragment invalid and InnerXml throws an XmlException.
+                    mainformtoolbaritemsElement.InnerXml = $"{Environment.NewLine}    <mainformtoolbar id=""1"" order=""1"" name=""{SecurityElement.Escape(entityNameItem.Value)}"">
       <newentitytoolbaritemdefinition id=""1"" order=""1"" />
       <importtoolbaritemdefinition id=""2"" order=""2"" />
       <seperatortoolbaritemdefinition id=""3"" order=""3"" />
