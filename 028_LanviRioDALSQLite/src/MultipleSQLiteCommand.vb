@@ -32,9 +32,12 @@ Public Class MultipleSQLiteCommand
                     MainCommand.Dispose()
                 End If
 
-                ' Only MainCommand, SubCommands and the nested groups are disposed here; each
+                ' Only MainCommand, SubCommands, SubCommandsReturnsId and the nested groups are disposed here; each
                 ' nested group disposes its own commands.
                 For Each subcommand In SubCommands
+                    subcommand.Dispose()
+                Next
+                For Each subcommand In SubCommandsReturnsId
                     subcommand.Dispose()
                 Next
                 For Each subcommand In SubCommandsMultiple
