@@ -122,17 +122,17 @@ Namespace QueryBuilder.EntityColumnExpression
                             ' The result is the difference in years, minus 1 when the end's
                             ' month-day comes before the source's, because SQLite evaluates the <
                             ' comparison to 1 or 0. A source on 08-15 and an end on 03-01
-                            ' thirty-four years later give 34 − 1 = 33. Only the end value gets
-                            ' the 'localtime' modifier.
+                            ' thirty-four years later give 34 − 1 = 33. Without a stored end
+                            ' date, the end is today's local date.
                             sbColumnExp.Append("(strftime('%Y', ")
                             GetEndDateSql(sbColumnExp, tableName, ageFieldDefinition.AgeEndFieldDefinition)
-                            sbColumnExp.Append(",'localtime') - strftime('%Y', ")
+                            sbColumnExp.Append(") - strftime('%Y', ")
                             sbColumnExp.Append(tableName)
                             sbColumnExp.Append("."c)
                             sbColumnExp.Append(ageFieldDefinition.AgeSourceFieldDefinition.DatabaseColumn)
                             sbColumnExp.Append(")) - (strftime('%m-%d', ")
                             GetEndDateSql(sbColumnExp, tableName, ageFieldDefinition.AgeEndFieldDefinition)
-                            sbColumnExp.Append(",'localtime') < strftime('%m-%d', ")
+                            sbColumnExp.Append(") < strftime('%m-%d', ")
                             sbColumnExp.Append(tableName)
                             sbColumnExp.Append("."c)
                             sbColumnExp.Append(ageFieldDefinition.AgeSourceFieldDefinition.DatabaseColumn)
@@ -320,13 +320,13 @@ Namespace QueryBuilder.EntityColumnExpression
         End Function
 
         ''' <summary>
-        ''' Writes the end date for the date-source age: 'now' when no end field is configured,
-        ''' otherwise the end column, with 'now' used when that column is NULL. The caller applies
-        ''' 'localtime' to whichever value is chosen.
+        ''' Writes the end date for the date-source age: today's local date when no end field is
+        ''' configured, otherwise the end column, with today's local date used when that column is
+        ''' NULL. A stored end column is used as it is.
         ''' </summary>
         Private Shared Sub GetEndDateSql(sbColumnExp As StringBuilder, tableName As String, AgeEndFieldDefinition As IAgeFieldSource)
             If AgeEndFieldDefinition Is Nothing Then
-                sbColumnExp.Append("'now'")
+                sbColumnExp.Append("DATE('now','localtime')")
                 Return
             End If
             sbColumnExp.Append("IIF(")
@@ -334,7 +334,7 @@ Namespace QueryBuilder.EntityColumnExpression
             sbColumnExp.Append("."c)
             sbColumnExp.Append(AgeEndFieldDefinition.DatabaseColumn)
             sbColumnExp.Append(" IS NULL,")
-            sbColumnExp.Append("'now',")
+            sbColumnExp.Append("DATE('now','localtime'),")
             sbColumnExp.Append(tableName)
             sbColumnExp.Append("."c)
             sbColumnExp.Append(AgeEndFieldDefinition.DatabaseColumn)
