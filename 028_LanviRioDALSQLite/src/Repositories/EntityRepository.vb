@@ -71,7 +71,7 @@ Public Class EntityRepository
         Else
             ' On a cache miss the loader produces the converter type from the manifest and the
             ' type is stored, so later calls with the same key skip the loader.
-            Dim loader = New ResultToEntityConverterLoader(Manifest, Manifest.EntityType)
+            Dim loader = New ResultToEntityConverterLoader(Manifest, EntityType)
             convertorType = loader.GetResultToEntityConverterType()
             Manifest.DynamicObjectCache.Add(cacheName, convertorType)
         End If
@@ -152,13 +152,16 @@ Public Class EntityRepository
                 sqlCommands.Add(qbUpdate.GetUpdateQuery(ent))
             End If
         Next
-        ExecuteMultipleDynamicEntityQuery(sqlCommands, GetResultToEntityConverter())
-        For Each ent In ents
-            ent.MarkClean()
-        Next
-        For Each cmd In sqlCommands
-            cmd.Dispose()
-        Next
+        Try
+            ExecuteMultipleDynamicEntityQuery(sqlCommands, GetResultToEntityConverter())
+            For Each ent In ents
+                ent.MarkClean()
+            Next
+        Finally
+            For Each cmd In sqlCommands
+                cmd.Dispose()
+            Next
+        End Try
     End Sub
 
     Public Sub Delete(ent As DynamicEntityBase) Implements IEntitySingleIdRepository(Of DynamicEntityBase).Delete
