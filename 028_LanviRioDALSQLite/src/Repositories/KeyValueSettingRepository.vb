@@ -23,7 +23,7 @@ Namespace Repositories
 
         ''' <summary>
         ''' One fixed key serves the whole manifest cache, so every repository sharing a manifest
-        ''' reuses the first map built, whichever container it came from.
+        ''' shares one map, rebuilt for the container given on each Load.
         ''' </summary>
         Public Const CACHE_SQLITE_KEY_PROPERTY_DICT As String = "SQLITE_KeyPropertyInfoDict"
 
@@ -221,9 +221,13 @@ Namespace Repositories
 
             ' Do we have a cache for object+method?
             If Me.Manifest.DynamicObjectCache.ContainsKey(cacheKey) Then
-                ' On a hit ent is ignored, and the entries stay bound to the container objects
-                ' seen when the cache was first built.
+                ' On a hit with ent given, the entries are rebuilt so they bind to the container
+                ' objects of ent.
                 result = DirectCast(Me.Manifest.DynamicObjectCache(cacheKey), Dictionary(Of String, KeyValueInfo))
+                If ent IsNot Nothing Then
+                    result.Clear()
+                    AppendKeyPropertyInfoDict(result, ent, Nothing)
+                End If
 
             Else
                 ' No: create a new dict, fill from object, and cache
