@@ -169,9 +169,9 @@ Namespace Scheme
 
                     'Find enum-field in foreign key info
                     If TypeOf att Is FieldAttribute.EnumFieldAttribute Then
-                        ' A foreign-key failure adds its own failed rule, but it does not change
-                        ' VerifyOk or the result of this method.
-                        FindEntityEnumFieldInFKInfo(tableFKInfo, att) 'we don't analyse the returnvalue, since the verify will indicate all fields that lead to errors (and not stop when the first one is encountered)
+                        ' A foreign-key failure adds its own failed rule and also sets VerifyOk
+                        ' to False, so the result of this method is False.
+                        If Not FindEntityEnumFieldInFKInfo(tableFKInfo, att) Then VerifyOk = False 'the loop does not stop, since the verify will indicate all fields that lead to errors (and not stop when the first one is encountered)
                     End If
                 End If
 
