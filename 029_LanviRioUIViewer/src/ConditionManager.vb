@@ -48,6 +48,7 @@ Public Class ConditionManager
         ' copy, so both lists must keep the same image order.
         ImageScalingHelper.ScaleImageList(ImgConditions, ImgConditionsScaled, g)
         ImageScalingHelper.ScaleToolStrip(TlbMain, g)
+        g.Dispose()
 
         ' This must run before the first LoadConditionContainer, which looks up the container's
         ' operator in the dictionaries filled here.
@@ -263,7 +264,7 @@ Public Class ConditionManager
     Private Sub UpdateToolbar() Handles LstConditions.Click
         Dim isSelected = LstConditions.SelectedItems.Count >= 1
         TlbMainRemove.Enabled = isSelected
-        TlbMainRemoveAll.Enabled = ConditionContainer.Conditions.Any()
+        TlbMainRemoveAll.Enabled = ConditionContainer.Conditions.Any() OrElse ConditionContainer.ConditionContainers.Any()
         TlbMainEdit.Enabled = isSelected
     End Sub
 
