@@ -49,6 +49,9 @@ Public Partial Class EntityListsToolStripMenuItem : Inherits ToolStripMenuItem
         ' Delete previous items from the menu
         For Each item In openLists
             Me.DropDownItems.Remove(item)
+            Dim oldImage As Image = item.Image
+            item.Dispose()
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         Next
         openLists.Clear()
 
