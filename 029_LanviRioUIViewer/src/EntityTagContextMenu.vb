@@ -121,6 +121,7 @@ Public Class EntityTagContextMenu
     Private _entities As IEnumerable(Of DynamicEntityBase)
 
     Private Sub RemoveAllTags() Handles CmsClearAllTags.Click
+        If Entities Is Nothing Then Return
         ' One repository instance is reused for every entity in the loop.
         Dim rep As IEntityRepository = Factory.GetEntityRepositoryInstance(Manifest, Manifest.EntityType)
         For Each ent In Entities
@@ -154,7 +155,7 @@ Public Class EntityTagContextMenu
                 Case DialogResult.OK
                     ' Cancelling, or confirming with no tags chosen, changes nothing and raises no
                     ' event.
-                    If frmAddTags.Tags.Any Then
+                    If frmAddTags.Tags.Any AndAlso Entities IsNot Nothing Then
                         Dim rep As IEntityRepository = Factory.GetEntityRepositoryInstance(Manifest, Manifest.EntityType)
 
                         For Each ent In Entities
