@@ -141,7 +141,7 @@ Public Class FieldConditionEditor
         End If
         ' Only a real field needs an operator instance, since LoadOperatorList has already cleared
         ' the grid for the prompt.
-        If CmbField.SelectedIndex > 0 Then
+        If CmbField.SelectedIndex > 0 AndAlso CmbOperator.SelectedIndex >= 0 Then
             CmbOperator_SelectedIndexChanged()
         End If
     End Sub
