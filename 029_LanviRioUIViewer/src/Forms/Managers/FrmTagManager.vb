@@ -41,6 +41,7 @@ Public Class FrmTagManager
         Me.TagImages.Images.Add(My.Resources.BitmapResource16x16.tag_blue)
         Me.TagImages.Images.Add(My.Resources.BitmapResource16x16.tag_blue_new)
         ImageScalingHelper.ScaleImageList(Me.TagImages, Me.TagImagesScaled, g)
+        g.Dispose()
         Me.LstTags.SmallImageList = Me.TagImagesScaled
 
         Me.RefreshTags()
