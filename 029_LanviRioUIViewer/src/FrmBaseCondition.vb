@@ -21,9 +21,10 @@ Public MustInherit Class FrmBaseCondition
 
         ' Both strips are scaled against this form's Graphics, after InitializeComponent has
         ' created them.
-        Dim gr As Graphics = CreateGraphics()
-        ImageScalingHelper.ScaleToolStrip(TlbMain, gr)
-        ImageScalingHelper.ScaleStatusStrip(StaMain, gr)
+        Using gr As Graphics = CreateGraphics()
+            ImageScalingHelper.ScaleToolStrip(TlbMain, gr)
+            ImageScalingHelper.ScaleStatusStrip(StaMain, gr)
+        End Using
 
         AddHandler TlbMainNew.Click, AddressOf OnButonNewClick
         ' Save only closes the form; the save itself happens in OnSaveCondition, which runs on
