@@ -21,9 +21,10 @@ Public MustInherit Class FrmBaseProperties
         InitializeComponent()
 
         ' Add any initialization stuff after the InitializeComponent() call.
-        Dim g As Graphics = CreateGraphics()
-        ImageScalingHelper.ScaleToolStrip(TlbMain, g)
-        ImageScalingHelper.ScaleStatusStrip(StaMain, g)
+        Using g As Graphics = CreateGraphics()
+            ImageScalingHelper.ScaleToolStrip(TlbMain, g)
+            ImageScalingHelper.ScaleStatusStrip(StaMain, g)
+        End Using
 
         ' Scales each top-level control's font first, then the form's own font.
         AdjustFonts()
@@ -192,10 +193,7 @@ Public MustInherit Class FrmBaseProperties
         ' Ctrl+Shift+N falls through to New. These shortcuts work because the designer sets
         ' KeyPreview.
         If AllowSave AndAlso e.Shift And e.Control And Not e.Alt And e.KeyCode = Keys.S Then
-            OnEntitySave(Me, New EventArgs)
-            ' Close still runs FormClosing, so any changes left dirty after the save are checked
-            ' there again.
-            Me.Close()
+            OnEntitySaveAndClose(Me, New EventArgs)
         ElseIf AllowSave AndAlso Not e.Shift And e.Control And Not e.Alt And e.KeyCode = Keys.S Then
             OnEntitySave(Me, New EventArgs)
         ElseIf AllowClone AndAlso e.Control And Not e.Alt And e.Shift And e.KeyCode = Keys.N Then
@@ -215,11 +213,11 @@ Public MustInherit Class FrmBaseProperties
         TlbMainSave.Visible = AllowSave
         TlbMainSaveClose.Visible = AllowSave
         TlbMainDelete.Visible = AllowDelete
-        TlbMainSep2.Visible = Not TlbMainNew.Visible And Not TlbMainClone.Visible
+        TlbMainSep2.Visible = AllowNew OrElse AllowClone
         TlbMainSep1.Visible = TlbMainDelete.Visible
 
         ' Delete and Refresh are only enabled for records that already exist. This state is set
-        ' only when an Allow property changes, not when Entity is assigned.
+        ' when an Allow property changes and whenever the form's appearance is updated.
         If Entity IsNot Nothing Then
             TlbMainDelete.Enabled = Not Entity.IsNew()
             TlbMainRefresh.Enabled = Not Entity.IsNew()
@@ -234,6 +232,7 @@ Public MustInherit Class FrmBaseProperties
         ' A new record has no stored modification time, so its label is shown disabled.
         StaMainModified.Enabled = Not Entity.IsNew()
         StaMainModified.Text = Entity.Modified.ToString()
+        UpdateToolbarState()
     End Sub
 
     Private Sub DirtyStateChanged() Handles Me.AfterEntityLoaded, _entity.PropertyChanged, _entity.MarkedDirty, _entity.MarkedClean
