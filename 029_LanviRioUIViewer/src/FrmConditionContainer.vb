@@ -87,7 +87,7 @@ Public Class FrmConditionContainer
     End Sub
 
     Private Sub SetDirtyState()
-        ' Nothing in these forms disables the indicator again, so it stays on after New.
+        ' ConditionNew disables the indicator again before the container is replaced.
         Me.StaMainIsDirty.Enabled = True
     End Sub
 
@@ -99,6 +99,7 @@ Public Class FrmConditionContainer
 
             Dim newConditionContainer As New ConditionContainer
 
+            Me.StaMainIsDirty.Enabled = False
             Me.ConditionContainer = newConditionContainer
             Me.LoadConditionContainer()
         End If
