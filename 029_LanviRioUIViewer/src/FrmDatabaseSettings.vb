@@ -17,6 +17,7 @@ Public Class FrmDatabaseSettings
 
 		Dim g As Graphics = CreateGraphics()
         ImageScalingHelper.ScaleStatusStrip(StaSettings, g)
+		g.Dispose()
 		Font = FontSizePercentageHelper.AdjustFont(Font)
 
 		' Must be assigned before LoadSettings runs, because the tab loaders read the manifest
