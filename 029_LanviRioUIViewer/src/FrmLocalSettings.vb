@@ -32,8 +32,9 @@ Partial Public Class FrmLocalSettings
         InitializeComponent()
 
         ' Scaling for status strip elements:
-        Dim g = CreateGraphics()
-        ImageScalingHelper.ScaleStatusStrip(StaSettings, g)
+        Using g = CreateGraphics()
+            ImageScalingHelper.ScaleStatusStrip(StaSettings, g)
+        End Using
 
         ' Apply application font size
         Me.Font = FontSizePercentageHelper.AdjustFont(Me.Font)
