@@ -112,6 +112,7 @@ Partial Public Class FrmMain
         ' display scaling.
         ImageScalingHelper.ScaleMenuStrip(MnuMain, formGraphics)
         ImageScalingHelper.ScaleStatusStrip(StaMain, formGraphics)
+        formGraphics.Dispose()
 
         ' The form starts with an empty toolbar. LoadToolbar fills it only once a database opens,
         ' and closing clears it again.
