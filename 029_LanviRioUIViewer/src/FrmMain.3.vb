@@ -144,6 +144,7 @@ Partial Public Class FrmMain
             Me.TlcMain.Controls.Add(toolbarStrip)
             Me.toolStripList.Add(toolbarStrip)
         Next
+        toolbarGraphics.Dispose()
         ' Finds the largest caption line count. For example, captions "Export" (1 line) and
         ' "Print" + NewLine + "all" (2 lines) give highestCount 2.
         Dim lineCount As Integer = 0
@@ -160,6 +161,7 @@ Partial Public Class FrmMain
         ' and a one-line caption, the loop runs for i = 1 and 2 and adds two line breaks, so all
         ' buttons reserve the same caption height.
         For Each stripItem In toolStripItemList
+            If stripItem.Text Is Nothing Then Continue For
             Dim prevLineCount As Integer = stripItem.Text.Split(Environment.NewLine).Count
             If prevLineCount < highestCount Then
                 For i = prevLineCount To highestCount - 1
