@@ -3,7 +3,7 @@ Imports LanviRio.Domain.Manifest
 Imports LanviRio.Domain.Filter
 
 Public Class FrmSearchConditions
-    Private ReadOnly FormHelp As New FormHelpHelper(Me, FormHelpHelper.ApplicationId.Editor)
+    Private ReadOnly FormHelp As New FormHelpHelper(Me, FormHelpHelper.ApplicationId.Viewer)
 
 #Region "Custom Code"
 
