@@ -21,8 +21,9 @@ Public Class FrmStartupFilters
         Font = FontSizePercentageHelper.AdjustFont(Font)
         InitializeComponent()
 
-        Dim g As Drawing.Graphics = CreateGraphics()
-        ImageScalingHelper.ScaleStatusStrip(StaMain, g)
+        Using g As Drawing.Graphics = CreateGraphics()
+            ImageScalingHelper.ScaleStatusStrip(StaMain, g)
+        End Using
 
         _Manifest = manifest
         Dim repo As IEntityFilterRepository = Factory.GetEntityFilterRepositoryInstance(manifest)
