@@ -25,8 +25,9 @@ Public Class FrmTagAddToEntities
         Font = FontSizePercentageHelper.AdjustFont(Font)
         InitializeComponent()
 
-        Dim g As Drawing.Graphics = CreateGraphics()
-        ImageScalingHelper.ScaleStatusStrip(StaMain, g)
+        Using g As Drawing.Graphics = CreateGraphics()
+            ImageScalingHelper.ScaleStatusStrip(StaMain, g)
+        End Using
 
         _Manifest = manifest
         ' The title from the resources holds a format placeholder, which receives the plural
