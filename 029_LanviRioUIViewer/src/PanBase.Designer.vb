@@ -64,6 +64,7 @@ Partial Class PanBase
             CmsHeader.Items.Clear()
             MyBase.TabPageContextMenuStrip = Nothing
             _TabPageContextMenuStripAddition = Nothing
+            If components IsNot Nothing Then components.Dispose()
         End If
     End Sub
 End Class
