@@ -28,6 +28,7 @@ Public Class PanBase
         ' Scaling runs after InitializeComponent has added the three close items, so items added
         ' later through TabPageContextMenuStripAddition are not scaled by this call.
         ImageScalingHelper.ScaleContextMenuStrip(CmsHeader, g)
+        g.Dispose()
 
         ' PanelPoolManager must be set before any of these items is clicked, because the handlers
         ' call it without a null check; Dispose removes these handlers again.
@@ -43,6 +44,8 @@ Public Class PanBase
 
     Private Property _iconBitmap As System.Drawing.Bitmap
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (hIcon As IntPtr) As Boolean
+
     <Browsable(True)>
     Public Property IconBitmap() As System.Drawing.Bitmap
         Get
@@ -56,7 +59,12 @@ Public Class PanBase
                 MyBase.Icon = Nothing
             Else
                 _iconBitmap = value
-                MyBase.Icon = System.Drawing.Icon.FromHandle(value.GetHicon)
+                Dim hIcon As IntPtr = value.GetHicon
+                Using ico As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+                    MyBase.Icon = CType(ico.Clone(), System.Drawing.Icon)
+                End Using
+                ' user32 is not at hand under Mono on Linux, where GetHicon gives no Windows icon handle.
+                If Environment.OSVersion.Platform <> PlatformID.Unix Then DestroyIcon(hIcon)
             End If
         End Set
     End Property
