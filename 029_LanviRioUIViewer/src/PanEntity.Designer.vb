@@ -7,6 +7,9 @@ Partial Class PanEntity
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         MyBase.Dispose(disposing)
         If disposing Then
+            If components IsNot Nothing Then
+                components.Dispose()
+            End If
             _Manifest = Nothing
             _EntityType = Nothing
             Me._EntityFormManager = Nothing
