@@ -69,7 +69,7 @@ Public Class PanInfo
 
 	Private Sub TxtDoubleClick() Handles TxtAdministrator.DoubleClick, TxtDescription.DoubleClick, TxtName.DoubleClick
 		' Ctrl must be held at the moment of the double-click; a plain double-click does nothing.
-		If Me.Manifest.Info.AllowDatabaseOverwrite And My.Computer.Keyboard.CtrlKeyDown Then
+		If Me.Manifest IsNot Nothing AndAlso Me.Manifest.Info.AllowDatabaseOverwrite And My.Computer.Keyboard.CtrlKeyDown Then
 			RaiseEvent OpenDatabaseSettings(Me, New System.EventArgs)
 		End If
 	End Sub
