@@ -47,6 +47,7 @@ Public Class PanWelcome
         ' above and shared by all three calls.
         BtnDatabaseEditor.Image = ImageScalingHelper.ScaleImage(BtnDatabaseEditor.Image, gg)
         BtnOpenDatabase.Image = ImageScalingHelper.ScaleImage(BtnOpenDatabase.Image, gg)
+        gg.Dispose()
 
     End Sub
 
