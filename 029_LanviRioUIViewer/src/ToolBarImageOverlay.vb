@@ -16,6 +16,8 @@ Public Class ToolBarImageOverlay
         ' Draws into backimage itself with the overlay's top-left corner at 10,10, so the
         ' caller's bitmap is altered and returned, not copied.
         g.DrawImage(bitmap, 10, 10)
+        g.Dispose()
+        bitmap.Dispose()
         Return backimage
 
     End Function
