@@ -184,6 +184,9 @@ Public Class ToolStripEx : Inherits ToolStrip
                 g.DrawLine(bottomPen, bounds.Left + 1, y, bounds.Right - 1, y)
             End If
         End If
+
+        topPen.Dispose()
+        bottomPen.Dispose()
     End Sub
 
 #End Region
@@ -228,8 +231,12 @@ Public Class ToolStripEx : Inherits ToolStrip
         ' Draw Text in gray
         If Me.Width > textSize.Width * 1.1 Then
             ' If it is visible then draw it
-            g.DrawString(Me.FooterText, New Font(SystemFonts.SmallCaptionFont, FontStyle.Bold), New SolidBrush(Color.Gray), New RectangleF(CType(y, Single), CType(x, Single), CType(h, Single), CType(w, Single)), sF)
+            Using footerFont As New Font(SystemFonts.SmallCaptionFont, FontStyle.Bold), footerBrush As New SolidBrush(Color.Gray)
+                g.DrawString(Me.FooterText, footerFont, footerBrush, New RectangleF(CType(y, Single), CType(x, Single), CType(h, Single), CType(w, Single)), sF)
+            End Using
         End If
+
+        sF.Dispose()
     End Sub
 
 #End Region
