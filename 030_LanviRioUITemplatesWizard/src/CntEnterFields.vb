@@ -211,12 +211,12 @@ Public Class CntEnterFields
     End Sub
 
     Private Sub DgvFields_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs) Handles DgvFields.CellValidating
-        ' Compares the value leaving any cell with column 0 of every other non-new row. VB string
+        ' Compares the value leaving a name cell with column 0 of every other non-new row. VB string
         ' equality treats Nothing as empty, so two blank names count as duplicates.
         Dim isUnique As Boolean = True
 
         For Each row As DataGridViewRow In DgvFields.Rows
-            If Not row.IsNewRow And (e.RowIndex <> row.Index) Then
+            If e.ColumnIndex = 0 And Not row.IsNewRow And (e.RowIndex <> row.Index) Then
                 If CType(row.Cells(0).Value, String) = CType(e.FormattedValue, String) Then
                     isUnique = False
                     Exit For
@@ -229,9 +229,9 @@ Public Class CntEnterFields
             e.Cancel = True
         End If
 
-        ' Rejects whitespace-only text such as two spaces; an empty string passes because its
-        ' length is 0. Cancel keeps the cell in edit mode.
-        If isUnique And CStr(e.FormattedValue).Length > 0 And String.IsNullOrWhiteSpace(CStr(e.FormattedValue)) Then
+        ' Rejects empty or whitespace-only names outside the new-entry row. Cancel keeps the cell
+        ' in edit mode.
+        If isUnique And e.ColumnIndex = 0 And Not DgvFields.Rows(e.RowIndex).IsNewRow And String.IsNullOrWhiteSpace(CStr(e.FormattedValue)) Then
             DgvFields.Rows(e.RowIndex).ErrorText = My.Resources.LangResource.FieldNameCannotBeEmpty
             e.Cancel = True
         End If
