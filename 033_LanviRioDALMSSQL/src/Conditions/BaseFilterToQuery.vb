@@ -565,7 +565,7 @@ Public MustInherit Class BaseFilterToQuery
 
         Dim op As StringFieldNotInOperator = prop.Operator
 
-        ' An empty list is handled exactly as in the IN handler.
+        ' An empty list writes 1=1 instead of a NOT IN list, because NOT IN () would not parse.
         If op.Values.Any Then
 
             If op.CaseSensitive Then
@@ -580,8 +580,8 @@ Public MustInherit Class BaseFilterToQuery
 
         Else
 
-            ' An empty NOT IN list also writes 0=1, so this condition matches no rows either.
-            AppendAlwaysFalseExpression(info)
+            ' An empty NOT IN list writes 1=1, so this condition excludes nothing and matches every row.
+            info.StringBuilder.Append("1=1")
 
         End If
 
@@ -891,7 +891,7 @@ Public MustInherit Class BaseFilterToQuery
             Dim m2m = Manifest.EntityDefinition.DatabaseTableTagMapping
 
             ' Build condition SQL
-            info.StringBuilder.Append(String.Format("{0} IN (SELECT t.{4} FROM {1} t WHERE t.{5} IN ({2}) GROUP BY t.entityid HAVING COUNT(DISTINCT t.tagid) = {3})",
+            info.StringBuilder.Append(String.Format("{0} IN (SELECT t.{4} FROM {1} t WHERE t.{5} IN ({2}) GROUP BY t.{4} HAVING COUNT(DISTINCT t.{5}) = {3})",
                                                     Helpers.ColumnNameHelper.GetFullyQualifiedColumnName(EntityTableName, EntityIdFieldName),
                                                     m2m.TableName, valueString.ToString, op.Tags.Count, m2m.ColumnNameA,
                                                     m2m.ColumnNameB))
