@@ -120,9 +120,9 @@ Namespace Conditions
 
       AppendSqlInsert(cmdInfo, DB_VALUE_TYPE_DOUBLE, paramName, indexName)
 
-      ' Bound as SqlDbType.Decimal although the column is ValueDouble, so a Double outside the
-      ' decimal range cannot be sent.
-      cmdInfo.Command.Parameters.Add(paramName, SqlDbType.Decimal).Value = value
+      ' Bound as SqlDbType.Float to match the ValueDouble column, so any finite Double can be
+      ' sent.
+      cmdInfo.Command.Parameters.Add(paramName, SqlDbType.Float).Value = value
       cmdInfo.Command.Parameters.Add(indexName, SqlDbType.Decimal).Value = index
 
       cmdInfo.Increment += 1
