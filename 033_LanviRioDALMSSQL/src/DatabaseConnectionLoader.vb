@@ -117,12 +117,14 @@ Public Class DatabaseConnectionLoader
         End Try
 
         Dim trustServerCertificate As Boolean
-        Try
-            trustServerCertificate = XmlConvert.ToBoolean(Me.DataDictionary("TrustServerCertificate".ToLower))
-        Catch ex As Exception
-            validationResult.Rules.Add(New ValidationRuleFailed(LangResource.MSSQL, LangResource.UnableToParseFieldTrustServerCertificateNotAValidBooleanValue, ex))
-            Return
-        End Try
+        If Me.DataDictionary.ContainsKey("TrustServerCertificate".ToLower) Then
+            Try
+                trustServerCertificate = XmlConvert.ToBoolean(Me.DataDictionary("TrustServerCertificate".ToLower))
+            Catch ex As Exception
+                validationResult.Rules.Add(New ValidationRuleFailed(LangResource.MSSQL, LangResource.UnableToParseFieldTrustServerCertificateNotAValidBooleanValue, ex))
+                Return
+            End Try
+        End If
 
         Dim username As String = Nothing
         If Me.DataDictionary.ContainsKey("Username".ToLower) Then
