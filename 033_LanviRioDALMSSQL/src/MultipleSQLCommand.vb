@@ -65,6 +65,10 @@ Public Class MultipleSQLCommand
                     scmd.Dispose()
                 Next
 
+                For Each scmdReturnsId In SubCommandsReturnsId
+                    scmdReturnsId.Dispose()
+                Next
+
                 For Each scmdMultiple In SubCommandsMultiple
                     scmdMultiple.Dispose()
                 Next
