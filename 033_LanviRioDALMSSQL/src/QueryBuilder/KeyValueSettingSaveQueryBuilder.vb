@@ -116,7 +116,7 @@ Public Class KeyValueSettingSaveQueryBuilder
                 Case GetType(List(Of Integer))
                     'Liste in String umwandeln
                     Dim l As List(Of Integer) = CType(pi.GetValue(ent), List(Of Integer))
-                    Dim s As String = String.Join(",", l.ToArray)
+                    Dim s As String = If(l Is Nothing, Nothing, String.Join(",", l.ToArray))
                     'Query schreiben
                     sb.AppendLine(String.Format("INSERT INTO tbl_keyvalue_settings ([key],ValueString,Modified) VALUES ({0},{1},GETDATE());", keyName, valueName))
                     'Parameter anfügen
