@@ -60,9 +60,9 @@ Public Class XsdElementBuilder
         Dim sb As New System.Text.StringBuilder
         sb.AppendLine(String.Format("<!-- Field: {0}-->", xsdType.Name.ToUpper))
         If RequiresOne Then
-            sb.AppendLine(String.Format("<xs:element name = ""{0}"" maxOccurs=""1"" minOccurs=""1"">", m.Name.ToLower))
+            sb.AppendLine(String.Format("<xs:element name = ""{0}"" maxOccurs=""1"" minOccurs=""1"">", m.Name.ToLowerInvariant))
         Else
-            sb.AppendLine(String.Format("<xs:element name = ""{0}"" maxOccurs=""unbounded"" minOccurs=""0"">", m.Name.ToLower))
+            sb.AppendLine(String.Format("<xs:element name = ""{0}"" maxOccurs=""unbounded"" minOccurs=""0"">", m.Name.ToLowerInvariant))
         End If
 
         ' Some attributes found?
@@ -100,7 +100,7 @@ Public Class XsdElementBuilder
                     Throw New NotImplementedException()
             End Select
 
-            sb.AppendLine(String.Format(" <xs:attribute type=""{0}"" name=""{1}"" use=""{2}""/>", t, attr.Name.ToLower, required))
+            sb.AppendLine(String.Format(" <xs:attribute type=""{0}"" name=""{1}"" use=""{2}""/>", t, attr.Name.ToLowerInvariant, required))
         Next
 
         ' Closing tags
