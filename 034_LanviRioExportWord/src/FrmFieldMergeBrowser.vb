@@ -49,6 +49,7 @@ Public Class FrmFieldMergeBrowser
         ' ImgListview holds only the source bitmap. The scaled copy goes into ImgListviewScaled,
         ' which is the list's SmallImageList, so every row uses image index 0.
         ImageScalingHelper.ScaleImageList(ImgListview, ImgListviewScaled, graphic)
+        graphic.Dispose()
 
         'Get all exports
         Dim repo = DAL.Factory.GetExportWordFieldMergeRepositoryInstance(manifest)

@@ -86,6 +86,7 @@ Partial Public Class FrmFieldMergeDesigner
         ' Fills ImgImagesScaled from ImgImages using the current display metrics; both lists carry
         ' the same single "column_single.png" key.
         Helpers.ImageScalingHelper.ScaleImageList(ImgImages, ImgImagesScaled, graphics)
+        graphics.Dispose()
 
 
         '//Add any initialization after the InitializeComponent() call.
@@ -242,7 +243,7 @@ Partial Public Class FrmFieldMergeDesigner
     End Sub
 
     ''' <summary>
-    ''' After deleting, it goes through NewExport to load a blank export, so the form is already
+    ''' After deleting, a blank export is loaded, so the form is already
     ''' cleared when ExportDeleted is raised.
     ''' </summary>
     Private Sub DeleteExport() Handles TlbMainDelete.Click
@@ -252,7 +253,8 @@ Partial Public Class FrmFieldMergeDesigner
             '//Delete
             DAL.Factory.GetExportWordFieldMergeRepositoryInstance(Me.Manifest).Delete(Me._export)
             '//New object instance
-            NewExport()
+            Me._export = New ExportWordFieldMerge
+            Me.LoadExport()
             RaiseEvent ExportDeleted(Me, New EventArgs())
         End If
 
@@ -385,8 +387,11 @@ Partial Public Class FrmFieldMergeDesigner
 
         '//Add event handler
         AddHandler fieldMergeEx.ProgressChanged, Sub(sender As Object, e As ProgressChangedEventArgs) progress.Report(e.ProgressPercentage)
-        fieldMergeEx.Export()
-        fieldMergeEx.Dispose()
+        Try
+            fieldMergeEx.Export()
+        Finally
+            fieldMergeEx.Dispose()
+        End Try
 
     End Sub
 
@@ -489,11 +494,11 @@ Partial Public Class FrmFieldMergeDesigner
             NewExport()
         ElseIf e.ControlOnly And e.KeyCode = Keys.S Then '//Save
             SaveExport()
-        ElseIf e.ControlOnly And e.KeyCode = Keys.Delete Then '//Delete
+        ElseIf e.ControlOnly And e.KeyCode = Keys.Delete And TlbMainDelete.Enabled Then '//Delete
             DeleteExport()
         ElseIf e.ControlOnly And e.KeyCode = Keys.E Then '//Export
             StartExport()
-        ElseIf e.KeyCode = Keys.F5 Then '//Refresh
+        ElseIf e.KeyCode = Keys.F5 And TlbMainRefresh.Enabled Then '//Refresh
             RefreshExport()
         End If
     End Sub
