@@ -88,7 +88,7 @@ Public MustInherit Class BaseEntityDetailsToClipboard
     'Scrive una cella stringa'
     Public Sub AppendStringCell(ByVal sb As StringBuilder, ByVal value As String)
         sb.Append(TD_BASIC_OPEN)
-        sb.Append(value)
+        sb.Append(Net.WebUtility.HtmlEncode(value))
         sb.Append(TD_BASIC_CLOSE)
     End Sub
     'Scrive una cella di tipo numerico intero'
@@ -171,9 +171,9 @@ Public MustInherit Class BaseEntityDetailsToClipboard
     'Scrive una cella di tipo enum
     Public Sub AppendEnumCell(ByVal sb As StringBuilder, ByVal value As EnumFieldItem)
         sb.Append(TD_BASIC_OPEN)
-        ' A null item gives an empty cell; otherwise the item's Value is written as is.
+        ' A null item gives an empty cell; otherwise the item's Value is written, HTML-encoded.
         If Not value Is Nothing Then
-            sb.Append(value.Value)
+            sb.Append(Net.WebUtility.HtmlEncode(value.Value))
         End If
         sb.Append(TD_BASIC_CLOSE)
     End Sub

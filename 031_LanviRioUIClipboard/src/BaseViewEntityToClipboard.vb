@@ -109,7 +109,7 @@ Public MustInherit Class BaseViewEntityToClipboard : Inherits BaseToClipboard
 
     Public Sub AppendStringCell(ByVal sb As StringBuilder, ByVal value As String)
         sb.Append(Me.TD_BASIC_OPEN)
-        sb.Append(value)
+        sb.Append(Net.WebUtility.HtmlEncode(value))
         sb.Append(Me.TD_BASIC_CLOSE)
     End Sub
 
@@ -182,7 +182,7 @@ Public MustInherit Class BaseViewEntityToClipboard : Inherits BaseToClipboard
     Public Sub AppendEnumCell(ByVal sb As StringBuilder, ByVal value As EnumFieldItem)
         sb.Append(Me.TD_BASIC_OPEN)
         ' A Nothing choice gives an empty cell; otherwise the item's Value is written.
-        If value IsNot Nothing Then sb.Append(value.Value)
+        If value IsNot Nothing Then sb.Append(Net.WebUtility.HtmlEncode(value.Value))
         sb.Append(Me.TD_BASIC_CLOSE)
     End Sub
 
