@@ -356,17 +356,19 @@ Public Class FilterTree
         ' rebuilt.
         RemoveHandler TreFilters.AfterCollapse, AddressOf TreFilters_AfterCollapse
 
-        ' Load child nodes
-        LoadNodeChilds(e.Node)
+        Try
+            ' Load child nodes
+            LoadNodeChilds(e.Node)
+        Finally
+            ' Re-attach the BeforeExpand event handler
+            AddHandler TreFilters.BeforeExpand, AddressOf TreFilters_BeforeExpand
 
-        ' Re-attach the BeforeExpand event handler
-        AddHandler TreFilters.BeforeExpand, AddressOf TreFilters_BeforeExpand
-
-        ' Re-attach the AfterExpand and AfterCollapse event handlers
-        AddHandler TreFilters.AfterExpand, AddressOf TreFilters_AfterExpand
-        ' RemoveHandler of a delegate that was never added does nothing, so the first expansion is
-        ' what turns on expanded-state saving.
-        AddHandler TreFilters.AfterCollapse, AddressOf TreFilters_AfterCollapse
+            ' Re-attach the AfterExpand and AfterCollapse event handlers
+            AddHandler TreFilters.AfterExpand, AddressOf TreFilters_AfterExpand
+            ' RemoveHandler of a delegate that was never added does nothing, so the first expansion is
+            ' what turns on expanded-state saving.
+            AddHandler TreFilters.AfterCollapse, AddressOf TreFilters_AfterCollapse
+        End Try
     End Sub
 #End Region
 
