@@ -19,7 +19,9 @@ Public Class ColumnList
 
 		' The list shows the DPI-scaled copy. Every row uses ImageIndex 0, the single icon added
 		' above.
-		Helpers.ImageScalingHelper.ScaleImageList(Images, ImagesScaled, CreateGraphics)
+		Using g = CreateGraphics()
+			Helpers.ImageScalingHelper.ScaleImageList(Images, ImagesScaled, g)
+		End Using
 		SmallImageList = ImagesScaled
 	End Sub
 
@@ -62,6 +64,15 @@ Public Class ColumnList
 
 	Public Sub ClearList()
 		Items.Clear()
+	End Sub
+
+	Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+		If disposing Then
+			Images.Dispose()
+			ImagesScaled.Dispose()
+		End If
+
+		MyBase.Dispose(disposing)
 	End Sub
 
 End Class
