@@ -32,6 +32,7 @@ Partial Class EntityFilterList
 			ClearList()
 			EntityFilters = Nothing
 			Images.Dispose()
+			ImagesScaled.Dispose()
 		End If
 
 		MyBase.Dispose(disposing)
