@@ -18,8 +18,9 @@ Public Class PathBox
         ' This call is required by the designer.
         InitializeComponent()
 
-        Dim g = CreateGraphics()
-        BtnBrowse.Image = ImageScalingHelper.ScaleImage(BtnBrowse.Image, g)
+        Using g = CreateGraphics()
+            BtnBrowse.Image = ImageScalingHelper.ScaleImage(BtnBrowse.Image, g)
+        End Using
     End Sub
 
 #Region " Members "
@@ -160,11 +161,13 @@ Public Class PathBox
         End With
 
         ' Anything but OK returns Nothing.
-        If Not oDialog.ShowDialog() = DialogResult.OK Then
-            Return Nothing
-        End If
+        Using oDialog
+            If Not oDialog.ShowDialog() = DialogResult.OK Then
+                Return Nothing
+            End If
 
-        Return oDialog.FileName.Trim()
+            Return oDialog.FileName.Trim()
+        End Using
     End Function
 
     Private Function SaveFilePath() As String
@@ -182,11 +185,13 @@ Public Class PathBox
             End If
         End With
 
-        If Not oDialog.ShowDialog() = DialogResult.OK Then
-            Return Nothing
-        End If
+        Using oDialog
+            If Not oDialog.ShowDialog() = DialogResult.OK Then
+                Return Nothing
+            End If
 
-        Return oDialog.FileName.Trim()
+            Return oDialog.FileName.Trim()
+        End Using
     End Function
 
     Private Function BrowseFolderPath() As String
@@ -198,9 +203,11 @@ Public Class PathBox
 
         ' The dialog result is not checked, so SelectedPath is returned as it stands and the blank
         ' check in BtnBrowse_Click decides whether it is used.
-        dialog.ShowDialog()
+        Using dialog
+            dialog.ShowDialog()
 
-        Return dialog.SelectedPath
+            Return dialog.SelectedPath
+        End Using
     End Function
 
     ''' <summary>
