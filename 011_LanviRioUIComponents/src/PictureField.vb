@@ -102,11 +102,13 @@ Public Class PictureField
         sDialog.Multiselect = False
         sDialog.FileName = String.Empty
         sDialog.Filter = Language.My.Resources.LangResource.Images + " (JPG,GIF,PNG,BMP)|*.jpg;*.png;*.bmp;*.gif"
-        If sDialog.ShowDialog <> DialogResult.OK Then
-            Return Nothing
-        Else
-            Return OpenImage(sDialog.FileName)
-        End If
+        Using sDialog
+            If sDialog.ShowDialog <> DialogResult.OK Then
+                Return Nothing
+            Else
+                Return OpenImage(sDialog.FileName)
+            End If
+        End Using
     End Function
 
     ''' <summary>
