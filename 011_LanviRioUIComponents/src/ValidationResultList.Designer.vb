@@ -9,6 +9,7 @@ Partial Class ValidationResultList
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            If disposing AndAlso RowIcons IsNot Nothing Then Array.ForEach(RowIcons, Sub(icon) icon.Dispose())
         Finally
             MyBase.Dispose(disposing)
         End Try

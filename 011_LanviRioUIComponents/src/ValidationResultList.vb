@@ -38,6 +38,7 @@ Public Class ValidationResultList
             Common.Helpers.ImageScalingHelper.ScaleImageList(ImgImages, Me.ImgImagesScaled, GrH)
             Common.Helpers.ImageScalingHelper.ScaleToolStrip(Me.TlbMain, GrH)
         End Using
+        Me.RowIcons = Me.ImgImagesScaled.Images.Cast(Of Image)().ToArray()
 
         ' The guard stops UpdateToolbarState's own Checked assignments from re-entering the Show*
         ' setters. Without it, each sync would trigger extra LoadList calls.
@@ -64,6 +65,11 @@ Public Class ValidationResultList
     Private ReadOnly TextErrors As String
     Private ReadOnly TextWarnings As String
     Private ReadOnly TextMessages As String
+    ''' <summary>
+    ''' One copy of each scaled icon, shared by all rows: every read of ImageList.Images makes a
+    ''' new bitmap.
+    ''' </summary>
+    Private ReadOnly RowIcons As Image()
 
     ''' <summary>
     ''' Maps each row that has a view button to its exception so a button click can find it. It is
@@ -163,15 +169,15 @@ Public Class ValidationResultList
                 Dim Rw As New XPTable.Models.Row
                 Dim Cell As XPTable.Models.Cell = Nothing
                 If TypeOf Rule Is Common.ValidationRuleSucces Then
-                    Cell = New XPTable.Models.Cell(String.Empty, Me.ImgImagesScaled.Images(CONST_IMG_INFO))
+                    Cell = New XPTable.Models.Cell(String.Empty, Me.RowIcons(CONST_IMG_INFO))
                 ElseIf TypeOf Rule Is Common.ValidationRuleWarning Then
-                    Cell = New XPTable.Models.Cell(String.Empty, Me.ImgImagesScaled.Images(CONST_IMG_WARNING))
+                    Cell = New XPTable.Models.Cell(String.Empty, Me.RowIcons(CONST_IMG_WARNING))
                 ElseIf TypeOf Rule Is Common.ValidationRuleFailed Then
-                    Cell = New XPTable.Models.Cell(String.Empty, Me.ImgImagesScaled.Images(CONST_IMG_ERROR))
+                    Cell = New XPTable.Models.Cell(String.Empty, Me.RowIcons(CONST_IMG_ERROR))
                 End If
                 ' Every icon cell takes the width of the info image, so all three icons are
                 ' treated as the same size.
-                Cell.ContentWidth = Me.ImgImagesScaled.Images(CONST_IMG_INFO).Width
+                Cell.ContentWidth = Me.RowIcons(CONST_IMG_INFO).Width
                 Rw.Cells.Add(Cell)
 
                 ' The measured text widths become each cell's ContentWidth, which
