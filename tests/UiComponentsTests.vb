@@ -187,6 +187,33 @@ Public Class UiComponentsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A root expanded before the tree has its database fails to load; once the database is set,
+    ''' expanding it again loads the folders (both trees).
+    ''' </summary>
+    <Fact>
+    Public Sub FilterTreesLoadOnExpandAfterAFailedExpand()
+        Dim manifest = CreateDatabaseThroughTheDialogs(Path.Combine(TempDir, "Expand.dbx1"))
+        Dim nodes = Factory.GetFilterTreeNodeRepositoryInstance(manifest)
+        nodes.Save(New FilterTreeNode(Domain.Filter.Filter.FilterType.Directory, 0) With {.Name = "Family", .ParentId = 0})
+        Dim moved = nodes.GetAll().First(Function(n) n.Type = Domain.Filter.Filter.FilterType.Filter)
+
+        Using form As New Form With {.Width = 400, .Height = 400}
+            Dim folders As New FilterTreeDirectoryOnly With {.MoveFilterNodeId = moved.Id}
+            Dim tree As New FilterTree
+            form.Controls.Add(folders)
+            form.Controls.Add(tree)
+            form.Show()
+            For Each control As Control In {folders, tree}
+                Dim root = Find(Of TreeView)(control, "TreFilters").Nodes(0)
+                Assert.Throws(Of ArgumentException)(Sub() root.Expand())
+                CallByName(control, "Manifest", CallType.Set, manifest)
+                root.Expand()
+                Assert.Contains("Family", root.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+            Next
+        End Using
+    End Sub
+
     Private Class LicenseSetting
         Implements LanviRio.Settings.ILicenseAgreement
         Public Property LicenseAgreementAccepted As Boolean Implements LanviRio.Settings.ILicenseAgreement.LicenseAgreementAccepted
