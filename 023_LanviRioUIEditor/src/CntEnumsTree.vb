@@ -55,6 +55,10 @@ Public Class CntEnumsTree
 
         TreMain.BeginUpdate()
 
+        ' The lists of the previous load are no longer watched, so a reload does not subscribe
+        ' them a second time.
+        DetachHandlers()
+
         ' Each load starts a fresh deleted-id list, so ids deleted under an earlier manifest are
         ' forgotten.
         deletedEnumListIds = New List(Of Integer)
@@ -93,11 +97,7 @@ Public Class CntEnumsTree
     Public Sub ClearObject()
         ' Handlers are detached before the dictionaries are dropped; otherwise the lists would
         ' keep calling UpdateNodeName and its dictionary lookup after the panel is cleared.
-        If enumTreenodeDict IsNot Nothing Then
-            For Each enumList In enumTreenodeDict.Keys
-                RemoveHandler enumList.PropertyChanged, AddressOf UpdateNodeName
-            Next
-        End If
+        DetachHandlers()
 
         If treenodeEnumDict IsNot Nothing Then
             treenodeEnumDict.Clear()
@@ -116,6 +116,14 @@ Public Class CntEnumsTree
 
         ' With ManifestMutable now Nothing, LoadItems only empties the tree.
         LoadItems()
+    End Sub
+
+    Private Sub DetachHandlers()
+        If enumTreenodeDict IsNot Nothing Then
+            For Each enumList In enumTreenodeDict.Keys
+                RemoveHandler enumList.PropertyChanged, AddressOf UpdateNodeName
+            Next
+        End If
     End Sub
 
     Private Function AddEnumToTree(enumList As EnumFieldListEditor) As TreeNode
@@ -191,6 +199,7 @@ Public Class CntEnumsTree
                     ' Removing the node can select another node, which fires AfterSelect and opens
                     ' that list.
                     ManifestMutable.EnumFieldListsMutable.Remove(enumEntry)
+                    RemoveHandler enumEntry.PropertyChanged, AddressOf UpdateNodeName
                     treenodeEnumDict.Remove(TreMain.SelectedNode)
                     enumTreenodeDict.Remove(enumEntry)
                     TreMain.SelectedNode.Remove()
