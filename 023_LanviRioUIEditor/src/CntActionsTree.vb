@@ -74,6 +74,10 @@ Public Class CntActionsTree
 
             Me.TreMain.BeginUpdate()
 
+            ' The actions of the previous load are no longer watched, so a reload does not
+            ' subscribe them a second time.
+            DetachHandlers()
+
             treenodeActionDict = New Dictionary(Of TreeNode, IEntityActionDefinitionEditor)
             actionTreenodeDict = New Dictionary(Of IEntityActionDefinitionEditor, TreeNode)
 
@@ -108,11 +112,7 @@ Public Class CntActionsTree
 
         ' Handlers are removed while the action keys are still reachable, so UpdateNodeName is not
         ' called through maps that no longer exist.
-        If actionTreenodeDict IsNot Nothing Then
-            For Each action In actionTreenodeDict.Keys
-                RemoveHandler action.PropertyChanged, AddressOf UpdateNodeName
-            Next
-        End If
+        DetachHandlers()
 
         If treenodeActionDict IsNot Nothing Then
             treenodeActionDict.Clear()
@@ -129,6 +129,14 @@ Public Class CntActionsTree
         ' With ManifestMutable now Nothing, this only clears the tree.
         Me.LoadItems()
 
+    End Sub
+
+    Private Sub DetachHandlers()
+        If actionTreenodeDict IsNot Nothing Then
+            For Each action In actionTreenodeDict.Keys
+                RemoveHandler action.PropertyChanged, AddressOf UpdateNodeName
+            Next
+        End If
     End Sub
 
     ''' <summary>
