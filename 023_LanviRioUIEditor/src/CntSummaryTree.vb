@@ -90,11 +90,14 @@ Public Class CntSummaryTree
             ' them. Without the pair, the tree would repaint once for every node added.
             TreMain.BeginUpdate()
 
+            ' The objects of the previous load are no longer watched, so a reload does not
+            ' subscribe them a second time.
+            DetachHandlers()
+
             ' Leeren der Mapping-Dictionaries
             treenodeSummaryControlDict = New Dictionary(Of TreeNode, ISummaryControlEditor)
             ' Each load starts with fresh maps, and nodes from an earlier load are no longer
-            ' mapped. ClearObject is the place where the PropertyChanged handlers are detached
-            ' through the old maps.
+            ' mapped.
             summaryControlTreenodeDict = New Dictionary(Of ISummaryControlEditor, TreeNode)
             treenodeSummaryTabDict = New Dictionary(Of TreeNode, IBaseSummaryTabEditor)
             summaryTabTreenodeDict = New Dictionary(Of IBaseSummaryTabEditor, TreeNode)
@@ -147,17 +150,7 @@ Public Class CntSummaryTree
         ' The handlers are detached before the maps are discarded, because the maps are the only
         ' record of which objects had UpdateNodeName attached. The cast to IDirtyBase matches the
         ' one used when the handler was added.
-        If summaryControlTreenodeDict Is Nothing = False Then
-            For Each summarycontrol In summaryControlTreenodeDict.Keys
-                RemoveHandler CType(summarycontrol, IDirtyBase).PropertyChanged, AddressOf UpdateNodeName
-            Next
-        End If
-
-        If summaryTabTreenodeDict Is Nothing = False Then
-            For Each summaryTab In summaryTabTreenodeDict.Keys
-                RemoveHandler CType(summaryTab, IDirtyBase).PropertyChanged, AddressOf UpdateNodeName
-            Next
-        End If
+        DetachHandlers()
 
         ' Each map is cleared and set to Nothing. Code that tests the maps for Nothing then sees
         ' the same state as before the first load.
@@ -186,6 +179,20 @@ Public Class CntSummaryTree
         Me.ManifestMutable = Nothing
 
         Me.LoadItems()
+    End Sub
+
+    Private Sub DetachHandlers()
+        If summaryControlTreenodeDict Is Nothing = False Then
+            For Each summarycontrol In summaryControlTreenodeDict.Keys
+                RemoveHandler CType(summarycontrol, IDirtyBase).PropertyChanged, AddressOf UpdateNodeName
+            Next
+        End If
+
+        If summaryTabTreenodeDict Is Nothing = False Then
+            For Each summaryTab In summaryTabTreenodeDict.Keys
+                RemoveHandler CType(summaryTab, IDirtyBase).PropertyChanged, AddressOf UpdateNodeName
+            Next
+        End If
     End Sub
 
     ''' <summary>
@@ -664,6 +671,7 @@ Public Class CntSummaryTree
 
         ' Anpassen von treetab
         Dim SummaryTabNode As TreeNode = summaryTabTreenodeDict(summaryTab)
+        RemoveHandler CType(summaryTab, IDirtyBase).PropertyChanged, AddressOf UpdateNodeName
         treenodeSummaryTabDict.Remove(SummaryTabNode)
         summaryTabTreenodeDict.Remove(summaryTab)
 
@@ -682,8 +690,15 @@ Public Class CntSummaryTree
         ' Tree aktualisieren
         Dim SummaryControlNode As TreeNode = summaryControlTreenodeDict(summaryControl)
 
-        ' Only the container's own entries leave the two container maps. Removing the node also
-        ' removes its child page nodes from the tree.
+        ' The container and its pages leave the maps and are no longer watched. Removing the node
+        ' also removes its child page nodes from the tree.
+        For Each SummaryTabNode As TreeNode In SummaryControlNode.Nodes
+            Dim summaryTab As IBaseSummaryTabEditor = treenodeSummaryTabDict(SummaryTabNode)
+            RemoveHandler CType(summaryTab, IDirtyBase).PropertyChanged, AddressOf UpdateNodeName
+            treenodeSummaryTabDict.Remove(SummaryTabNode)
+            summaryTabTreenodeDict.Remove(summaryTab)
+        Next
+        RemoveHandler CType(summaryControl, IDirtyBase).PropertyChanged, AddressOf UpdateNodeName
         treenodeSummaryControlDict.Remove(SummaryControlNode)
         summaryControlTreenodeDict.Remove(summaryControl)
         SummaryControlNode.Remove()
