@@ -88,6 +88,9 @@ Public Class CntMainFormToolbarItems
             'Clear
             ImgTreeview.Images.Clear()
             ImgTreeviewScaled.Images.Clear()
+            ' The objects of the previous load are no longer watched, so a reload does not
+            ' subscribe them a second time.
+            DetachHandlers()
             treenodeToolbarControlDict = New Dictionary(Of TreeNode, IToolbarControlDefinitionEditor)()
             toolbarControlTreenodeDict = New Dictionary(Of IToolbarControlDefinitionEditor, TreeNode)()
             treenodeToolbarItemDict = New Dictionary(Of TreeNode, IBaseToolbarItemDefinitionEditor)()
@@ -136,17 +139,7 @@ Public Class CntMainFormToolbarItems
     ''' </summary>
     Public Sub ClearObject()
         'Deregister the event listeners
-        If toolbarControlTreenodeDict IsNot Nothing Then
-            For Each treeNode As IToolbarControlDefinitionEditor In toolbarControlTreenodeDict.Keys
-                RemoveHandler treeNode.PropertyChanged, AddressOf UpdateNodeName
-            Next
-        End If
-
-        If toolbarItemTreenodeDict IsNot Nothing Then
-            For Each treeNode As IBaseToolbarItemDefinitionEditor In toolbarItemTreenodeDict.Keys
-                RemoveHandler treeNode.PropertyChanged, AddressOf UpdateNodeName
-            Next
-        End If
+        DetachHandlers()
 
         'Remove the dictionaries
         If treenodeToolbarControlDict IsNot Nothing Then
@@ -171,6 +164,20 @@ Public Class CntMainFormToolbarItems
 
         ManifestMutable = Nothing
         LoadItems()
+    End Sub
+
+    Private Sub DetachHandlers()
+        If toolbarControlTreenodeDict IsNot Nothing Then
+            For Each treeNode As IToolbarControlDefinitionEditor In toolbarControlTreenodeDict.Keys
+                RemoveHandler treeNode.PropertyChanged, AddressOf UpdateNodeName
+            Next
+        End If
+
+        If toolbarItemTreenodeDict IsNot Nothing Then
+            For Each treeNode As IBaseToolbarItemDefinitionEditor In toolbarItemTreenodeDict.Keys
+                RemoveHandler treeNode.PropertyChanged, AddressOf UpdateNodeName
+            Next
+        End If
     End Sub
     ''' <summary>
     ''' Every control node adds the same resource bitmap again, so image indexes follow creation
@@ -580,6 +587,7 @@ Public Class CntMainFormToolbarItems
         toolbarControl.ToolbarItemListMutable.Remove(toolbarItem)
         'Update the treenode dictionaries and remove tree node
         Dim treeNode As TreeNode = toolbarItemTreenodeDict(toolbarItem)
+        RemoveHandler toolbarItem.PropertyChanged, AddressOf UpdateNodeName
         treenodeToolbarItemDict.Remove(treeNode)
         toolbarItemTreenodeDict.Remove(toolbarItem)
         treeNode.Remove()
