@@ -686,6 +686,7 @@ Partial Public Class CntFieldsTree
 
         'Remove from treeview
         Dim treenode As Windows.Forms.TreeNode = Me.fieldTreenodeDict.Item(field)
+        RemoveHandler CType(field, IDirtyBase).PropertyChanged, AddressOf Me.UpdateNodeName
         Me.treenodeFieldDict.Remove(treenode)
         Me.fieldTreenodeDict.Remove(field)
         treenode.Remove()
@@ -712,6 +713,7 @@ Partial Public Class CntFieldsTree
 
         'Remove from treeview
         Dim treenode As Windows.Forms.TreeNode = Me.categoryTreenodeDict.Item(cat)
+        RemoveHandler CType(cat, IDirtyBase).PropertyChanged, AddressOf Me.UpdateNodeName
         Me.treenodeCategoryDict.Remove(treenode)
         Me.categoryTreenodeDict.Remove(cat)
         treenode.Remove()
