@@ -814,4 +814,43 @@ Public Class EditorTests
         AssertNoUnexpectedDialog()
     End Sub
 
+    ''' <summary>
+    ''' The default columns' sort order row: Ascending, the first entry of its list, picked after
+    ''' Descending, is the order the design keeps.
+    ''' </summary>
+    <Fact>
+    Public Sub SortOrderTakesTheFirstEntryOfItsList()
+        ShowMainWithDatabase()
+        ShowPane("treOrganizerDefaultColumns")
+        Dim order = Row(Of SortOrderCombobox)(Properties, "Sort order")
+        order.SelectedIndex = 1
+        order.SelectedIndex = 0
+        Assert.Equal(ComponentModel.ListSortDirection.Ascending, Design.EntityDefinition.DefaultColumnsEntityTableMutable.SortOrder)
+        AssertNoUnexpectedDialog()
+    End Sub
+
+    ''' <summary>
+    ''' The manifest XML the Editor writes under Turkish regional settings, where a capital I
+    ''' lowercases to a dotless one, is read back elsewhere: its names are the ones the manifest
+    ''' loader knows.
+    ''' </summary>
+    <Fact>
+    Public Sub ManifestWrittenUnderTurkishRegionalSettingsIsRead()
+        ShowMainWithDatabase()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Dim xml As String
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("tr-TR")
+        Try
+            xml = New ManifestWriter(Design).GetManifextXml()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Dim result As New ValidationResult
+        Using loader As New Loader.Manifest.XmlManifestLoader(New DummyDataAccessConnectionInfoEditor(), xml)
+            loader.Validate(result, False)
+        End Using
+        AssertValid(result)
+        AssertNoUnexpectedDialog()
+    End Sub
+
 End Class
