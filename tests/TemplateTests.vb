@@ -325,4 +325,33 @@ INSERT INTO CriteriaValues VALUES (1, 'Jansen');
         Assert.Equal(genre.DefaultValue.Value, CType(entity.GetType().GetProperty("Genre").GetValue(entity), Domain.FieldDefinition.EnumFieldItem).Value)
     End Sub
 
+    ''' <summary>
+    ''' The wizard's fields grid checks the names only: a type cell is left freely even when another
+    ''' field is called like that type, and a name cleared to nothing is refused (the cell stays).
+    ''' </summary>
+    <Fact>
+    Public Sub WizardFieldsGridChecksTheNames()
+        Dim types = LanviRio.UI.Editor.CntNewField.GetFieldTypes()
+        Dim dateType = types(GetType(LanviRio.UI.Editor.FieldDefinition.DateFieldDefinitionEditor)).LocalizedFieldName
+        Dim textType = types(GetType(LanviRio.UI.Editor.FieldDefinition.StringFieldDefinitionEditor)).LocalizedFieldName
+        Using form As New Form, fields As New CntEnterFields
+            form.Controls.Add(fields)
+            form.Show()
+            Dim grid = CType(fields.Controls.Find("DgvFields", True).Single(), DataGridView)
+            grid.Rows.Add(dateType, textType)
+            grid.Rows.Add("Born", dateType)
+            grid.CurrentCell = grid(1, 1)
+            grid.BeginEdit(True)
+            grid.CurrentCell = grid(0, 0)
+            Assert.Equal(0, grid.CurrentCell.RowIndex)
+
+            grid.CurrentCell = grid(0, 1)
+            grid.BeginEdit(True)
+            grid.EditingControl.Text = String.Empty
+            grid.CurrentCell = grid(1, 1)
+            Assert.Equal(0, grid.CurrentCell.ColumnIndex)
+            Assert.Equal("Born", CStr(grid(0, 1).Value))
+        End Using
+    End Sub
+
 End Class
