@@ -81,6 +81,7 @@ Public Class PanEntity
         Common.Helpers.ImageScalingHelper.ScaleContextMenuStrip(Me.CmsEntityMultiple, g)
         Common.Helpers.ImageScalingHelper.ScaleContextMenuStrip(Me.CmsEntityHeader, g)
         Common.Helpers.ImageScalingHelper.ScaleStatusStrip(Me.StaMain, g)
+        g.Dispose()
 
         ' These are the backing fields of the ReadOnly auto-properties below; RefreshFilter later
         ' replaces _Filter the same way.
