@@ -110,6 +110,7 @@ Public Class FrmFieldCondition
         Dim conFieldProperty As New FieldProperty
         newCondition.EntityProperty = conFieldProperty
 
+        Me.StaMainIsDirty.Enabled = False
         Me.Condition = newCondition
     End Sub
 

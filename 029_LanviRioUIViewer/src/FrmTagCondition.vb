@@ -175,7 +175,7 @@ Partial Public Class FrmTagCondition
     End Sub
 
     ''' <summary>
-    ''' Dirty state is shown only by enabling StaMainIsDirty; this class never disables it again.
+    ''' Dirty state is shown only by enabling StaMainIsDirty; ConditionNew disables it again.
     ''' </summary>
     Private Sub SetDirtyState()
         'Set StaMainIsDirty status to True
@@ -206,6 +206,7 @@ Partial Public Class FrmTagCondition
         'Assign the tagProperty to the condition
         newCondition.EntityProperty = newTagProperty
         'Set the condition
+        Me.StaMainIsDirty.Enabled = False
         Me.Condition = newCondition
     End Sub
 
