@@ -12,7 +12,7 @@ Public Class FrmSearch
     ''' the default name, and Filter.Name only follows what the user types afterwards.
     ''' </summary>
     Private isLoaded As Boolean = False
-    Private ReadOnly FormHelp As New FormHelpHelper(Me, FormHelpHelper.ApplicationId.Editor)
+    Private ReadOnly FormHelp As New FormHelpHelper(Me, FormHelpHelper.ApplicationId.Viewer)
 
 #Region "Windows Designer"
 
