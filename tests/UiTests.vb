@@ -77,10 +77,10 @@ Public Class UiTests
             table.LoadEntities()
             Application.DoEvents()
 
-            ' Columns Id, Name, Born, Colour, Active. The rows keep the order the query gave; the
-            ' configured sort (Name ascending) shows on the Name header.
+            ' Columns Id, Name, Born, Colour, Active. The rows are sorted by the configured sort
+            ' (Name ascending), which shows on the Name header.
             Assert.Equal(5, table.ColumnModel.Columns.Count)
-            Assert.Equal("Smith,Adams,Brown", Names(table))
+            Assert.Equal("Adams,Brown,Smith", Names(table))
             Assert.Equal(1, table.SortingColumn)
             Assert.Equal(SortOrder.Ascending, table.ColumnModel.Columns(1).SortOrder)
 
