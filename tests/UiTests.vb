@@ -166,6 +166,11 @@ Public Class UiTests
             Dim html As String = ClipboardHtml()
             Assert.Contains(">Name</td><td style='border: 1px solid black; border-collapse: collapse;'>Adams</td>", html)
             Assert.Contains("background-color:rgb(255, 0, 0)", html)
+            ' A value holding & and < is copied as that text.
+            contacts(2).GetType().GetProperty("Name").SetValue(contacts(2), "Brown & <Sons>")
+            summary.LoadSummary(contacts(2))
+            Call New FieldCategoryTabToClipboard().ToClipboard(page.SummaryListview)
+            Assert.Contains(">Brown &amp; &lt;Sons&gt;</td>", ClipboardHtml())
 
             summary.ClearSummary()
             Assert.Null(summary.Entity)
