@@ -225,7 +225,9 @@ Namespace Scheme
                     End If
 
                     ' Check if field is an enumfield then verify FK constraints
-                    If TypeOf att Is EnumFieldAttribute Then FindEntityEnumFieldInFKInfo(tableFKInfos, DirectCast(att, EnumFieldAttribute))
+                    If TypeOf att Is EnumFieldAttribute AndAlso Not FindEntityEnumFieldInFKInfo(tableFKInfos, DirectCast(att, EnumFieldAttribute)) Then
+                        tableStructureMatches = False
+                    End If
 
                 End If
             Next
