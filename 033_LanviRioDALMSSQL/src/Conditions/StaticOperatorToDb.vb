@@ -13,7 +13,7 @@ Namespace Conditions
                 Case "StringFieldSingleValueOperator"
                     Return GetSqlCommand_StringFieldSingleValueOperator(DirectCast(op, StringFieldSingleValueOperator), cmdInfo)
                 Case "StringFieldMultipleValueOperator"
-                    Return Nothing
+                    Return GetSqlCommand_StringFieldMultipleValueOperator(DirectCast(op, StringFieldMultipleValueOperator), cmdInfo)
                 Case "IntegerFieldSingleValueOperator"
                     Return GetSqlCommand_IntegerFieldSingleValueOperator(DirectCast(op, IntegerFieldSingleValueOperator), cmdInfo)
                 Case Else
@@ -24,7 +24,6 @@ Namespace Conditions
 
         Public Function GetSqlCommand_StringFieldSingleValueOperator(op As StringFieldSingleValueOperator, cmdInfo As OperatorToDbInfo) As SqlCommand
             AddStringValueQuery(cmdInfo, op.Value, 1)
-            AddStringValueQuery(cmdInfo, op.Value, 2)
             cmdInfo.FinalizeQueryCommand()
             Return cmdInfo.Command
         End Function
