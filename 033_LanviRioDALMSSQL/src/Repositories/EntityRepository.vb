@@ -81,7 +81,7 @@ Namespace Repositories
             If Manifest.DynamicObjectCache.ContainsKey(key) Then
                 dynamicResultToEntityConverterType = CType(Manifest.DynamicObjectCache.Item(key), Type)
             Else
-                Dim dynamicTypeFactory = New ResultToEntityConverterLoader(Manifest, Manifest.EntityType)
+                Dim dynamicTypeFactory = New ResultToEntityConverterLoader(Manifest, EntityType)
                 dynamicResultToEntityConverterType = dynamicTypeFactory.GetResultToEntityConverterType()
                 Manifest.DynamicObjectCache.Add(key, dynamicResultToEntityConverterType)
             End If
@@ -157,18 +157,20 @@ Namespace Repositories
                 End If
             Next
 
-            ExecuteMultipleDynamicEntityQuery(multiCmdList, GetResultToEntityConverter)
+            Try
+                ExecuteMultipleDynamicEntityQuery(multiCmdList, GetResultToEntityConverter)
 
-            ' Reached only when execution succeeds, so on failure every entity keeps its pending
-            ' state; ents is enumerated a second time, so it must yield the same objects again, as
-            ' a list or array does.
-            For Each ent In ents
-                ent.MarkClean()
-            Next
-
-            For Each cmd In multiCmdList
-                cmd.Dispose()
-            Next
+                ' Reached only when execution succeeds, so on failure every entity keeps its pending
+                ' state; ents is enumerated a second time, so it must yield the same objects again, as
+                ' a list or array does.
+                For Each ent In ents
+                    ent.MarkClean()
+                Next
+            Finally
+                For Each cmd In multiCmdList
+                    cmd.Dispose()
+                Next
+            End Try
         End Sub
 
         Public Sub Delete(ent As DynamicEntityBase) Implements IEntityRepository.Delete
