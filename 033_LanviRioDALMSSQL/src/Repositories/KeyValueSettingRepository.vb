@@ -15,8 +15,8 @@ Public Class KeyValueSettingRepository
 
     ''' <summary>
     ''' Key under which the property map is stored in Manifest.DynamicObjectCache. That cache
-    ''' belongs to the manifest, so every repository sharing the manifest reuses the map that was
-    ''' built first.
+    ''' belongs to the manifest, so every repository sharing the manifest shares one map, rebuilt
+    ''' for the container given on each Load.
     ''' </summary>
     Public Const CACHE_MSSQL_KEY_PROPERTY_DICT = "MSSQL_KeyPropertyInfoDict"
 
@@ -128,14 +128,18 @@ Public Class KeyValueSettingRepository
 
     ''' <summary>
     ''' Returns the cached map when it exists; otherwise it builds the map from ent, caches it and
-    ''' returns it. With no cache and ent Nothing it throws. Once the map is cached, ent is ignored,
-    ''' so the entries keep pointing at the objects reached on the first build.
+    ''' returns it. With no cache and ent Nothing it throws. A cached map is rebuilt from ent when
+    ''' ent is given, so its entries point at the objects of that container.
     ''' </summary>
     Private Function GetKeyPropertyInfoDict(ent As IKeyValueContainer) As Dictionary(Of String, KeyValueInfo)
         Dim keyPropertyInfoDict As New Dictionary(Of String, KeyValueInfo)
         Dim dictKey = CACHE_MSSQL_KEY_PROPERTY_DICT
         If Manifest.DynamicObjectCache.ContainsKey(dictKey) Then
             keyPropertyInfoDict = Manifest.DynamicObjectCache(dictKey)
+            If ent IsNot Nothing Then
+                keyPropertyInfoDict.Clear()
+                AppendKeyPropertyInfoDict(keyPropertyInfoDict, ent, Nothing)
+            End If
         Else
             If ent Is Nothing Then
                 Throw New NullReferenceException("Cache was requested while cache was not generated yet (ent = nothing)")
