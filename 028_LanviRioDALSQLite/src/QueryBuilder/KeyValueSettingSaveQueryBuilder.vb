@@ -79,7 +79,7 @@ Public Class KeyValueSettingSaveQueryBuilder
                 ' list of 3, 7 and 12 is saved as "3,7,12".
                 Case GetType(List(Of Integer))
                     Dim iEnt As List(Of Integer) = CType(prop.GetValue(ent), List(Of Integer))
-                    Dim strRawEnt As String = String.Join(",", iEnt.ToArray)
+                    Dim strRawEnt As String = If(iEnt Is Nothing, Nothing, String.Join(",", iEnt.ToArray))
                     sb.AppendLine(String.Format("INSERT INTO tbl_keyvalue_settings (key,ValueString,Modified) VALUES ({0},{1},STRFTIME('%Y-%m-%d %H:%M:%f', 'NOW'));", strParamKeyName, strParamValueName))
                     cmd.Parameters.Add(strParamKeyName, DbType.String).Value = strKeyName
                     cmd.Parameters.Add(strParamValueName, DbType.String).Value = strRawEnt
