@@ -61,7 +61,7 @@ Namespace ResultToEntityConverter
         End Function
 
         Public Overrides Function ToDisplayString() As String
-            Return Voornaam.ToString
+            Return If(Voornaam, String.Empty)
         End Function
 
         Public Overrides Sub DisposeProperties()
