@@ -140,6 +140,44 @@ Public Class ImportTests
     End Sub
 
     <Fact>
+    Public Sub ColumnLeftBeforeItsCheckEndsNeitherCountsNorBlocksTheImport()
+        Dim otherPath As String = Path.Combine(TempDir, "other.dbx1")
+        Using connection As New SQLiteConnection("Data Source=" & otherPath)
+            connection.Open()
+            Using command = connection.CreateCommand()
+                command.CommandText = "CREATE TABLE people (first TEXT, last TEXT, born TEXT);" &
+                                      "INSERT INTO people VALUES ('Dora', 'Dijk', 'not a date');"
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+
+        ' The user picks the bad date column and at once goes back to None, before its check ends.
+        Dim deadline As Date = Nothing
+        Dim result = RunImport("SqliteImport",
+            New Dictionary(Of String, Func(Of Form, Boolean)) From {
+                {"LanviRio.Import.Sqlite.FrmSettings", Function(frm)
+                                                           Late(frm, "TxtPath").Path = otherPath
+                                                           Click(frm, Late(frm, "BtnOk"))
+                                                           Return True
+                                                       End Function},
+                {"LanviRio.Import.FrmImport", Function(frm)
+                                                  If deadline = Nothing Then
+                                                      Map(frm, FIRSTNAME, "first")
+                                                      Map(frm, LASTNAME, "last")
+                                                      Map(frm, DATEOFBIRTH, "born")
+                                                      Map(frm, DATEOFBIRTH, Nothing)
+                                                      deadline = Now.AddSeconds(10)
+                                                      Return False
+                                                  End If
+                                                  If Now > deadline Then Throw New TimeoutException("import stayed disabled")
+                                                  Return ClickWhenEnabled(frm, "TlbMain", "TlbMainImportData")
+                                              End Function}})
+
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Equal({"Dora Dijk"}, ImportedNames())
+    End Sub
+
+    <Fact>
     Public Sub Appro7ImportBringsTheContactsOfAnAddressBook()
         Dim aggPath As String = MakeAppro7AddressBook()
 
