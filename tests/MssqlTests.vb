@@ -99,6 +99,19 @@ Public Class MssqlTests
         Assert.Null(loader.DatabaseConnection)
     End Sub
 
+    <Fact>
+    Public Sub Dbx2FileWithoutTrustServerCertificateIsRead()
+        ' Written before the file had a trust-server-certificate item.
+        Dim file As String = Path.Combine(TempDir, "Old.dbx2")
+        IO.File.WriteAllText(file, "<LanviRioDBX2 id=""1""><datasource>localhost</datasource><initialCatalog>Shop</initialCatalog><integratedSecurity>1</integratedSecurity></LanviRioDBX2>")
+
+        Dim loader As IDatabaseConnectionLoader = LanviRio.DAL.Factory.GetDatabaseConnectionLoaderInstance(file)
+        Dim read As New ValidationResult
+        loader.TryGetDatabaseConnection(read)
+        Assert.True(read.Valid, String.Join("; ", read.Rules.Select(Function(r) r.MessageLocalized)))
+        Assert.Equal("Data Source=localhost;Initial Catalog=Shop;Integrated Security=True;Trust Server Certificate=False", loader.DatabaseConnection.ConnectionString)
+    End Sub
+
     Private Const EntityXml As String =
         "<entity name=""Contact"" nameplural=""Contacts"" databasetable=""tbl_contacts"" displaynamefieldid=""3"">" &
         "<category id=""1"" name=""General"" order=""1""/>" &
