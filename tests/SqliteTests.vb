@@ -297,4 +297,28 @@ Public Class SqliteTests
         Assert.Equal(1, New DatabaseBackup(migrated).BackupCount(DataDirectoryHelper.GetMigrationBackupsDir()))
     End Sub
 
+    <Fact>
+    Public Sub VersionTenDatabaseWithAnAmpersandInItsEntityNameMigrates()
+        ' version 11 names the first new toolbar after the entity
+        Dim path As String = CreateDatabase($"amp_{Guid.NewGuid().ToString("N").Substring(0, 8)}.dbx1")
+        Using connection As New SQLiteConnection(New DAL.SQLite.DatabaseConnection(New DAL.SQLite.DatabaseConnectionInfo(path)).ConnectionString)
+            connection.Open()
+            Dim manifest As String
+            Using command As New SQLiteCommand("SELECT Manifest FROM tbl_manifest", connection)
+                manifest = CStr(command.ExecuteScalar()).Replace("schemeversion=""11""", "schemeversion=""10""").Replace("name=""Person""", "name=""Person &amp; Co""")
+            End Using
+            Using command As New SQLiteCommand("UPDATE tbl_manifest SET Manifest=@manifest, Checksum=@checksum;", connection)
+                command.Parameters.AddWithValue("@manifest", manifest)
+                command.Parameters.AddWithValue("@checksum", ChecksumHelper.GetHash(manifest))
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+        SQLiteConnection.ClearAllPools()
+
+        Dim migrated As EntityManifest = OpenDatabase(path).Manifest
+        BackupDirs.Add(New DatabaseBackup(migrated).ComputeDatabaseBackupDirectory(DataDirectoryHelper.GetMigrationBackupsDir()))
+        Assert.Equal(11, migrated.SchemeVersion)
+        Assert.Equal("Person & Co", migrated.MainFormToolbarItems.First().Name)
+    End Sub
+
 End Class
