@@ -48,6 +48,7 @@ Public Class FrmEmailAppBrowser
         ' ImgListviewScaled, the list's SmallImageList.
         ImgListview.Images.Add(My.Resources.BitmapResource.emails_stack)
         ImageScalingHelper.ScaleImageList(ImgListview, ImgListviewScaled, g)
+        g.Dispose()
 
         Dim exports = DAL.Factory.GetExportEmailAppRepositoryInstance(manifest).GetAll
 
