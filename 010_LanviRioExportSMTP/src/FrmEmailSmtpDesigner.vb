@@ -537,14 +537,14 @@ Public Class FrmEmailSmtpDesigner
         ElseIf e.ControlOnly And e.KeyCode = Keys.S Then ''Ctrl + S
             Call SaveExport()
 
-        ElseIf e.ControlOnly And e.KeyCode = Keys.Delete Then ''Ctrl + Del
+        ElseIf e.ControlOnly And e.KeyCode = Keys.Delete And TlbMainDelete.Enabled Then ''Ctrl + Del
             Call DeleteExport()
 
         ElseIf e.ControlOnly And e.KeyCode = Keys.E Then ''Ctrl + E
             ' Ctrl+E starts a full send to all entities, never a test.
             Call Me.StartExport()
 
-        ElseIf e.KeyCode = Keys.F5 Then ''F5
+        ElseIf e.KeyCode = Keys.F5 And TlbMainRefresh.Enabled Then ''F5
             Call RefreshExport()
         End If
     End Sub
