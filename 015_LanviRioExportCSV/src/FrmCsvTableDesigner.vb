@@ -490,7 +490,7 @@ Public Class FrmCsvTableDesigner
         ElseIf e.ControlOnly And e.KeyCode = Keys.S Then
             SaveExport()
         ElseIf e.ControlOnly And e.KeyCode = Keys.Delete Then
-            DeleteExport()
+            If TlbMainDelete.Enabled Then DeleteExport()
             e.Handled = True
         ElseIf e.ControlOnly And e.KeyCode = Keys.E Then
             StartExport()
