@@ -376,7 +376,8 @@ Public Class FrmExcelTableDesigner
 		ElseIf e.ControlOnly And e.KeyCode = Keys.S Then
 			SaveExport()
 		ElseIf e.ControlOnly And e.KeyCode = Keys.Delete Then
-			DeleteExport()
+			If TlbMainDelete.Enabled Then DeleteExport()
+			e.Handled = True
 		ElseIf e.ControlOnly And e.KeyCode = Keys.E Then
 			StartExport()
 		ElseIf e.KeyCode = Keys.F5 AndAlso Not Export.IsNew Then
