@@ -145,6 +145,53 @@ Public Class ExportTests
     End Sub
 
     <Fact>
+    Public Sub CsvDesignerDeletingAnEditedTableStartsABlankOne()
+        Dim repository = Factory.GetExportCsvEntityTableRepositoryInstance(Manifest)
+        Dim table As New ExportCsvEntityTable(Field(3)) With {.Name = "People"}
+        repository.Save(table)
+
+        ' the stored table is edited, then deleted (Yes); any question after that is cancelled
+        Using designer As New Export.CSV.FrmCsvTableDesigner(Manifest, People, table)
+            designer.Show()
+            designer.Export.Name = "People, edited"
+            Dim delete = AllControls(designer).OfType(Of ToolStrip)().SelectMany(Function(s) s.Items.Cast(Of ToolStripItem)()).Single(Function(i) i.Name = "TlbMainDelete")
+            WhileAnswering(Sub() delete.PerformClick(),
+                           Function(form)
+                               Dim answer As Button = If(ButtonWithText(form, "Cancel"), ButtonWithText(form, "Yes"))
+                               answer?.PerformClick()
+                               Return answer IsNot Nothing
+                           End Function)
+            Assert.True(designer.Export.IsNew)
+        End Using
+        Assert.Null(repository.GetBy(table.Id))
+    End Sub
+
+    <Fact>
+    Public Sub CsvDesignerCtrlDeleteAnsweredNoKeepsTheSelectedColumn()
+        Dim table As New ExportCsvEntityTable(Field(3)) With {.Name = "People"}
+        table.Columns.Add(New ExportCsvEntityTableColumn With {.Field = Field(3), .Order = 1})
+        table.Columns.Add(New ExportCsvEntityTableColumn With {.Field = Field(4), .Order = 2})
+        Factory.GetExportCsvEntityTableRepositoryInstance(Manifest).Save(table)
+
+        Using designer As New Export.CSV.FrmCsvTableDesigner(Manifest, People, table)
+            designer.Show()
+            Dim list = AllControls(designer).OfType(Of ListView)().Single(Function(l) l.Name = "LstColumns")
+            list.Items(0).Selected = True
+            ' a key in the list reaches the form first (KeyPreview), then the list unless handled
+            Dim key As New KeyEventArgs(Keys.Control Or Keys.Delete)
+            Dim onKeyDown = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            WhileAnswering(Sub() onKeyDown.Invoke(designer, {key}),
+                           Function(form)
+                               Dim no As Button = ButtonWithText(form, "No")
+                               no?.PerformClick()
+                               Return no IsNot Nothing
+                           End Function)
+            If Not key.Handled Then onKeyDown.Invoke(list, {key})
+            Assert.Equal(2, designer.Export.Columns.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SmtpPluginSendsOneMailPerEntityToTheServer()
         Dim port As Integer = CInt(If(Environment.GetEnvironmentVariable("LANVIRIO_SMTP_PORT"), "2525"))
         Dim sinkDir As String = Environment.GetEnvironmentVariable("LANVIRIO_SMTP_SINK_DIR")
