@@ -31,7 +31,7 @@ Namespace Conditions.Operators
                 ' notification.
                 _value = value
                 MarkDirty()
-                OnPropertyChanged("value")
+                OnPropertyChanged("Value")
             End Set
         End Property
 

@@ -38,7 +38,7 @@ Namespace Conditions.Operators
                 ' are still tracked.
                 _value = value
                 MarkDirty()
-                OnPropertyChanged("value")
+                OnPropertyChanged("Value")
             End Set
         End Property
 
