@@ -8,7 +8,7 @@ Namespace Conditions.Operators
 ''' through the TimeOnly editor and converter. Each setter stores the value, marks the operator
 ''' dirty and then notifies. GetValuesDisplayText prints both limits as long time strings.
 ''' </summary>
-<DisplayOrder(40)> _
+<DisplayOrder(41)> _
 <DatabaseId(1106)> _
 <LocOperatorName("NotBetween")> _
 Public Class TimeFieldNotBetweenOperator
