@@ -84,4 +84,37 @@ Public Class DomainTests
         Assert.Equal(Date.MinValue, ent.GetModifiedDate())
     End Sub
 
+    ''' <summary>
+    ''' A DatabaseClosing handler that keeps the open database (the Editor's "pending changes" No)
+    ''' stops File > New and File > Open: the open manifest and its session stay.
+    ''' </summary>
+    <Fact>
+    Public Sub VetoedCloseKeepsTheOpenDatabase()
+        TestDataDirectory.SetUp()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "LanviRioDomainTests_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        Dim first As String = IO.Path.Combine(dir, "first.dbx1"), second As String = IO.Path.Combine(dir, "second.dbx1")
+        Dim controller As New Loader.Manifest.DatabaseController
+        AddHandler controller.ShowLoadingDialog, Sub(sender, work) work.Invoke()
+        Dim template As UI.Templates.IManifestTemplate = New UI.Templates.ManifestTemplateFactory().GetTemplates(False).First(Function(t) t.GetType().Name = "AddressbookManifestTemplate")
+        controller.CreateDatabase(first, New DAL.SQLite.DatabaseConnection(New DAL.SQLite.DatabaseConnectionInfo(first)), template, Nothing)
+        Assert.True(controller.ValidationResult.Valid)
+        Dim opened As IManifest = controller.Manifest
+        Dim veto As Boolean = True
+        AddHandler controller.DatabaseClosing, Sub(sender, e) e.Cancel = veto
+
+        controller.CreateDatabase(second, New DAL.SQLite.DatabaseConnection(New DAL.SQLite.DatabaseConnectionInfo(second)), template, Nothing)
+        Assert.True(controller.Cancelled)
+        Assert.False(IO.File.Exists(second))
+        controller.OpenDatabase(first)
+        Assert.True(controller.Cancelled)
+        Assert.Same(opened, controller.Manifest)
+
+        veto = False
+        controller.CloseDatabase(True)
+        Data.SQLite.SQLiteConnection.ClearAllPools()
+        GCHelper.CollectAndWaitForPendingFinalizers()
+        IO.Directory.Delete(dir, True)
+    End Sub
+
 End Class
