@@ -62,6 +62,7 @@ Public Class FrmLabelSheetContainerEditor
         LanviRio.Common.Helpers.ImageScalingHelper.ScaleToolStrip(Me.TlbMain, graphics)
         LanviRio.Common.Helpers.ImageScalingHelper.ScaleToolStrip(Me.TlbLabelSheets, graphics)
         LanviRio.Common.Helpers.ImageScalingHelper.ScaleStatusStrip(Me.StaMain, graphics)
+        graphics.Dispose()
 
         'Apply newline placements.
         Me.TlbMain.ApplyNewlines()

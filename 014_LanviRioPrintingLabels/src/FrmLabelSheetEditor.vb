@@ -49,6 +49,7 @@ Public Class FrmLabelSheetEditor
 
         LanviRio.Common.Helpers.ImageScalingHelper.ScaleToolStrip(TlbMain, g)
         LanviRio.Common.Helpers.ImageScalingHelper.ScaleStatusStrip(StaMain, g)
+        g.Dispose()
 
 
         TlbMain.ApplyNewlines()
