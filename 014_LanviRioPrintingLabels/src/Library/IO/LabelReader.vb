@@ -107,6 +107,8 @@ Public Class LabelReader
         Catch ex As XmlException
             Me.ValidationResult.Rules.Add(New ValidationRuleFailed(LangResource.LabelsheetTitle, ex.Message))
         End Try
+        xsdReader.Close()
+        XSDStream.Dispose()
 
         If Me.ValidationResult.Valid = False Then
             RaiseEvent ValidationFailed(Me, New EventArgs)
