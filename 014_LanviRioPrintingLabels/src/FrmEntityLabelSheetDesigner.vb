@@ -199,21 +199,22 @@ Public Class FrmEntityLabelSheetDesigner
             StaMainIsDirty.Enabled = False
             TlbMainDelete.Enabled = True
             TlbMainRefresh.Enabled = True
-            Text = String.Format(formTextSource, EntityLabelSheet.Name)
+            Text = FormTitleHelper.FormatTitle(formTextSource, EntityLabelSheet.IsNew, EntityLabelSheet.ToDisplayString, EntityLabelSheet.Id)
             RaiseEvent EntityLabelSheetSaved(Me, New EventArgs)
             Return True
         End If
     End Function
 
     ''' <summary>
-    ''' Only stored sheets can be deleted. After the repository delete, NewEntityLabelSheet swaps in
-    ''' a blank sheet before EntityLabelSheetDeleted is raised to listeners.
+    ''' Only stored sheets can be deleted. After the repository delete, a blank sheet is swapped in
+    ''' without a dirty prompt before EntityLabelSheetDeleted is raised to listeners.
     ''' </summary>
     Private Sub DeleteEntityLabelSheet(ByVal sender As Object, ByVal e As EventArgs) Handles TlbMainDelete.Click
         If EntityLabelSheet.IsNew = False Then
             If MessageBox.Show(LangResource.DoYouWantToDeleteThisEntityLabelsheet, LangResource.Question, MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
                 DAL.Factory.GetPrintEntityLabelsheetRepositoryInstance(Manifest).Delete(_entityLabelSheet)
-                NewEntityLabelSheet(sender, e)
+                _entityLabelSheet = New PrintEntityLabelSheet(Manifest.EntityDefinition.DisplayNameField)
+                LoadEntityLabelSheet()
                 RaiseEvent EntityLabelSheetDeleted(Me, New EventArgs)
             End If
         End If
@@ -767,12 +768,11 @@ Public Class FrmEntityLabelSheetDesigner
     ' form_keydown
     Private Sub HotKeys(ByVal sender As Object, ByVal e As KeyEventArgs) Handles MyBase.KeyDown
         ' KeyPreview is True, so these keys reach the form before the focused control.
-        ' Ctrl+Shift+S closes whatever the save result; a sheet that is still dirty then goes
-        ' through FormClosing. Ctrl+P prints with the toolbar printer and no offset. F5 reloads
-        ' whatever modifiers are held.
+        ' Ctrl+Shift+S closes only when the save succeeded, like SaveEntityAndClose in the entity
+        ' form. Ctrl+P prints with the toolbar printer and no offset. F5 reloads a stored
+        ' sheet whatever modifiers are held.
         If e.ControlShiftOnly And e.KeyCode = Keys.S Then
-            SaveEntityLabelSheet(sender, e)
-            Close()
+            If SaveEntityLabelSheet(sender, e) Then Close()
             Exit Sub
         End If
         If e.ControlOnly And e.KeyCode = Keys.N Then
@@ -795,7 +795,7 @@ Public Class FrmEntityLabelSheetDesigner
             DeleteEntityLabelSheet(sender, e)
             Exit Sub
         End If
-        If e.KeyCode = Keys.F5 Then
+        If e.KeyCode = Keys.F5 AndAlso TlbMainRefresh.Enabled Then
             RefreshEntityLabelSheet(sender, e)
             Exit Sub
         End If
