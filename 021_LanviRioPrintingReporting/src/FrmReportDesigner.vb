@@ -154,13 +154,12 @@ Public Class FrmReportDesigner
     ' -------------------
 
     Private Sub SaveReport() Handles TlbMainSave.Click
-        ' After saving, the report is no longer new, so Delete and Refresh become available. The
-        ' title here uses Report.Name directly, unlike FormatTitle in LoadReport.
+        ' After saving, the report is no longer new, so Delete and Refresh become available.
         DAL.Factory.GetPrintEntityReportRepositoryInstance(Manifest).Save(_report)
         StaMainIsDirty.Enabled = False
         TlbMainDelete.Enabled = True
         TlbMainRefresh.Enabled = True
-        Text = String.Format(formTextSource, Report.Name)
+        Text = LanviRio.Common.Helpers.FormTitleHelper.FormatTitle(formTextSource, Report.IsNew, Report.ToDisplayString, Report.Id)
         RaiseEvent ReportSaved(Me, New EventArgs)
     End Sub
 
@@ -186,10 +185,11 @@ Public Class FrmReportDesigner
     Private Sub DeleteReport() Handles TlbMainDelete.Click
         Dim result As DialogResult = MessageBox.Show(My.Resources.LangResource.DoYouWantToDeleteThisReport, My.Resources.LangResource.Question, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
         If result = DialogResult.Yes Then
-            ' After deletion, NewReport switches the form to an empty report before ReportDeleted
-            ' is raised.
+            ' After deletion, the form switches to an empty report without a dirty prompt before
+            ' ReportDeleted is raised.
             DAL.Factory.GetPrintEntityReportRepositoryInstance(Manifest).Delete(_report)
-            NewReport()
+            _report = New Domain.PrintEntityReport.PrintEntityReport(Manifest.EntityDefinition.DisplayNameField)
+            LoadReport()
             RaiseEvent ReportDeleted(Me, New EventArgs)
         End If
     End Sub
@@ -386,7 +386,7 @@ Public Class FrmReportDesigner
             PrintReport(sender, e)
         ElseIf e.AltOnly And e.KeyCode = Keys.P Then
             PreviewReport()
-        ElseIf e.KeyCode = Keys.F5 Then
+        ElseIf e.KeyCode = Keys.F5 AndAlso TlbMainRefresh.Enabled Then
             RefreshReport()
         End If
     End Sub
