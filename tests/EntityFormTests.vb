@@ -286,4 +286,36 @@ Public Class EntityFormTests
         Assert.True(clean.IsDisposed)
     End Sub
 
+    <Fact>
+    Public Sub RefreshLeavesANewEntityAndDeleteAsksOnlyToDelete()
+        Settings.Viewer.Local.KeyValueSettings.Instance.MainForm.ShowDirtyDataConfirmation = True
+        Dim form As FrmEntityBase = ShowNewForm()
+        Dim name = CType(EditControls(form)("Name"), TextBox)
+        Dim asked As Integer = 0
+        Using answering As New Timer With {.Interval = 100}
+            AddHandler answering.Tick, Sub()
+                                           Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                           If box Is Nothing Then Return
+                                           asked += 1
+                                           box.Controls.OfType(Of Button)().First(Function(b) b.Text = "Yes" OrElse b.Text = "OK").PerformClick()
+                                       End Sub
+            answering.Start()
+
+            ' F5 on a never-saved entity keeps it as typed, with no message
+            name.Text = "First"
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form, {New KeyEventArgs(Keys.F5)})
+            Pump()
+            Assert.Equal(0, asked)
+            Assert.True(form.Entity.IsNew)
+
+            ' deleting a stored entity with unsaved edits asks only whether to delete
+            Click(form, "TlbMainSave")
+            name.Text = "Second"
+            Click(form, "TlbMainDelete")
+            Assert.Equal(1, asked)
+        End Using
+        Assert.Empty(StoredThings())
+        Assert.False(form.Entity.IsDirty)
+    End Sub
+
 End Class
