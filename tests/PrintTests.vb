@@ -222,4 +222,30 @@ Public Class PrintTests
         Assert.Equal(0, InkIn(pages.Pages(0), labelArea(5)))
     End Sub
 
+    <Fact>
+    Public Sub SummaryDesignerDeletesAnEditedSummaryWithoutSavingItAgain()
+        LanviRio.Settings.Editor.Local.KeyValueSettings.Instance.MainForm.ShowDirtyDataConfirmation = True
+        Dim summary As New PrintEntitySummary(Manifest) With {.Name = "Card", .EntityTitleField = Fields(LastName)}
+        summary.Rows.Add(New PrintEntitySummaryRow With {.Field = Fields(City), .Order = 1, .RowHeight = 30})
+        Dim repository = Factory.GetPrintEntitySummaryRepositoryInstance(Manifest)
+        repository.Save(summary)
+        Dim asked As Integer = 0
+        Using designer As New FrmSummaryDesigner(Manifest, Entities, repository.GetBy(summary.Id)), answering As New Timer With {.Interval = 100}
+            AddHandler answering.Tick, Sub()
+                                           Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                           If box Is Nothing Then Return
+                                           asked += 1
+                                           box.Controls.OfType(Of Button)().First(Function(b) b.Text = "Yes" OrElse b.Text = "OK").PerformClick()
+                                       End Sub
+            designer.Show()
+            designer.Summary.Name = "Renamed"
+            answering.Start()
+            designer.Controls.Find("TlbMain", True).OfType(Of ToolStrip)().First(Function(t) t.Items.ContainsKey("TlbMainDelete")).Items("TlbMainDelete").PerformClick()
+            ' Only the delete question: no save prompt for the summary just deleted.
+            Assert.Equal(1, asked)
+            Assert.True(designer.Summary.IsNew)
+        End Using
+        Assert.Null(repository.GetBy(summary.Id))
+    End Sub
+
 End Class
