@@ -70,7 +70,7 @@ Public Class MultiPrintDocument
         If showDialog Then
             PrintDialog.Document = Me
             PrintDialog.PrinterSettings = Me.PrinterSettings
-            PrintDialog.AllowSomePages = True
+            PrintDialog.AllowSomePages = False
             PrintDialog.UseEXDialog = False
             ShowPrintDialog = PrintDialog.ShowDialog
             If ShowPrintDialog = DialogResult.OK Then

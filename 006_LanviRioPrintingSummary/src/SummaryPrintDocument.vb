@@ -105,7 +105,7 @@ Public Class SummaryPrintDocument
 
             PrintDialog.Document = Me
             PrintDialog.PrinterSettings = PrinterSettings
-            PrintDialog.AllowSomePages = True
+            PrintDialog.AllowSomePages = False
             PrintDialog.UseEXDialog = False
 
             retValue = PrintDialog.ShowDialog() 'Show print dialog
