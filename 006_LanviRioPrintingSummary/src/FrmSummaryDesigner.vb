@@ -597,7 +597,8 @@ Public Class FrmSummaryDesigner
         ElseIf e.ControlOnly And e.KeyCode = Keys.S Then
             SaveSummary()
         ElseIf e.ControlOnly And e.KeyCode = Keys.Delete Then
-            DeleteSummary()
+            If TlbMainDelete.Enabled Then DeleteSummary()
+            e.Handled = True
         ElseIf e.ControlOnly And e.KeyCode = Keys.P Then
             PrintSummary(sender, e)
         ElseIf e.AltOnly And e.KeyCode = Keys.P Then

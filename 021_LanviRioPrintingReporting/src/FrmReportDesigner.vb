@@ -381,7 +381,8 @@ Public Class FrmReportDesigner
         ElseIf e.ControlOnly And e.KeyCode = Keys.S Then
             SaveReport()
         ElseIf e.ControlOnly And e.KeyCode = Keys.Delete Then
-            DeleteReport()
+            If TlbMainDelete.Enabled Then DeleteReport()
+            e.Handled = True
         ElseIf e.ControlOnly And e.KeyCode = Keys.P Then
             PrintReport(sender, e)
         ElseIf e.AltOnly And e.KeyCode = Keys.P Then
