@@ -77,10 +77,10 @@ Public Class UiTests
             table.LoadEntities()
             Application.DoEvents()
 
-            ' Columns Id, Name, Born, Colour, Active. The rows keep the order the query gave; the
-            ' configured sort (Name ascending) shows on the Name header.
+            ' Columns Id, Name, Born, Colour, Active. The rows are sorted by the configured sort
+            ' (Name ascending), which shows on the Name header.
             Assert.Equal(5, table.ColumnModel.Columns.Count)
-            Assert.Equal("Smith,Adams,Brown", Names(table))
+            Assert.Equal("Adams,Brown,Smith", Names(table))
             Assert.Equal(1, table.SortingColumn)
             Assert.Equal(SortOrder.Ascending, table.ColumnModel.Columns(1).SortOrder)
 
@@ -166,6 +166,11 @@ Public Class UiTests
             Dim html As String = ClipboardHtml()
             Assert.Contains(">Name</td><td style='border: 1px solid black; border-collapse: collapse;'>Adams</td>", html)
             Assert.Contains("background-color:rgb(255, 0, 0)", html)
+            ' A value holding & and < is copied as that text.
+            contacts(2).GetType().GetProperty("Name").SetValue(contacts(2), "Brown & <Sons>")
+            summary.LoadSummary(contacts(2))
+            Call New FieldCategoryTabToClipboard().ToClipboard(page.SummaryListview)
+            Assert.Contains(">Brown &amp; &lt;Sons&gt;</td>", ClipboardHtml())
 
             summary.ClearSummary()
             Assert.Null(summary.Entity)

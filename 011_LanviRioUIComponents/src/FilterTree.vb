@@ -86,11 +86,12 @@ Public Class FilterTree
         CmsFilter.Font = FontSizePercentageHelper.AdjustFont(CmsFilter.Font)
         CmsFilterOpenProperties.Font = FontSizePercentageHelper.AdjustFont(CmsFilterOpenProperties.Font)
 
-        Dim gr As Graphics = CreateGraphics()
-        ' The menu and both image lists are scaled with the same Graphics, so icons in the tree
-        ' and in the menu match the display scaling.
-        ImageScalingHelper.ScaleContextMenuStrip(CmsFilter, gr)
-        ImageScalingHelper.ScaleImageList(ImgFilterMaster, ImgFilterSlave, gr)
+        Using gr As Graphics = CreateGraphics()
+            ' The menu and both image lists are scaled with the same Graphics, so icons in the tree
+            ' and in the menu match the display scaling.
+            ImageScalingHelper.ScaleContextMenuStrip(CmsFilter, gr)
+            ImageScalingHelper.ScaleImageList(ImgFilterMaster, ImgFilterSlave, gr)
+        End Using
 
         ' Captured before any Opening handler overwrites the Text with a formatted value.
         openPropertiesRawText = CmsFilterOpenProperties.Text
@@ -355,17 +356,19 @@ Public Class FilterTree
         ' rebuilt.
         RemoveHandler TreFilters.AfterCollapse, AddressOf TreFilters_AfterCollapse
 
-        ' Load child nodes
-        LoadNodeChilds(e.Node)
+        Try
+            ' Load child nodes
+            LoadNodeChilds(e.Node)
+        Finally
+            ' Re-attach the BeforeExpand event handler
+            AddHandler TreFilters.BeforeExpand, AddressOf TreFilters_BeforeExpand
 
-        ' Re-attach the BeforeExpand event handler
-        AddHandler TreFilters.BeforeExpand, AddressOf TreFilters_BeforeExpand
-
-        ' Re-attach the AfterExpand and AfterCollapse event handlers
-        AddHandler TreFilters.AfterExpand, AddressOf TreFilters_AfterExpand
-        ' RemoveHandler of a delegate that was never added does nothing, so the first expansion is
-        ' what turns on expanded-state saving.
-        AddHandler TreFilters.AfterCollapse, AddressOf TreFilters_AfterCollapse
+            ' Re-attach the AfterExpand and AfterCollapse event handlers
+            AddHandler TreFilters.AfterExpand, AddressOf TreFilters_AfterExpand
+            ' RemoveHandler of a delegate that was never added does nothing, so the first expansion is
+            ' what turns on expanded-state saving.
+            AddHandler TreFilters.AfterCollapse, AddressOf TreFilters_AfterCollapse
+        End Try
     End Sub
 #End Region
 

@@ -44,6 +44,7 @@ Public Class CntMainFormToolbarItems
         Dim g As Graphics = Me.CreateGraphics()
         LanviRio.Common.Helpers.ImageScalingHelper.ScaleToolStrip(TlbMain, g)
         LanviRio.Common.Helpers.ImageScalingHelper.ScaleImageList(ImgTreeview, ImgTreeviewScaled, g)
+        g.Dispose()
     End Sub
     ''' <summary>
     ''' Manifest whose MainFormToolbarItemsMutable list is shown and changed; LoadItems shows
@@ -87,6 +88,9 @@ Public Class CntMainFormToolbarItems
             'Clear
             ImgTreeview.Images.Clear()
             ImgTreeviewScaled.Images.Clear()
+            ' The objects of the previous load are no longer watched, so a reload does not
+            ' subscribe them a second time.
+            DetachHandlers()
             treenodeToolbarControlDict = New Dictionary(Of TreeNode, IToolbarControlDefinitionEditor)()
             toolbarControlTreenodeDict = New Dictionary(Of IToolbarControlDefinitionEditor, TreeNode)()
             treenodeToolbarItemDict = New Dictionary(Of TreeNode, IBaseToolbarItemDefinitionEditor)()
@@ -111,6 +115,7 @@ Public Class CntMainFormToolbarItems
             Dim g As Graphics = Me.CreateGraphics()
             ' Runs again because the image lists were refilled above.
             LanviRio.Common.Helpers.ImageScalingHelper.ScaleImageList(ImgTreeview, ImgTreeviewScaled, g)
+            g.Dispose()
             'Mark the first treenode as selected
             If toolbarControlTreenodeDict.Any() Then
                 ' Selecting the first root raises AfterSelect, which loads that control into
@@ -134,17 +139,7 @@ Public Class CntMainFormToolbarItems
     ''' </summary>
     Public Sub ClearObject()
         'Deregister the event listeners
-        If toolbarControlTreenodeDict IsNot Nothing Then
-            For Each treeNode As IToolbarControlDefinitionEditor In toolbarControlTreenodeDict.Keys
-                RemoveHandler treeNode.PropertyChanged, AddressOf UpdateNodeName
-            Next
-        End If
-
-        If toolbarItemTreenodeDict IsNot Nothing Then
-            For Each treeNode As IBaseToolbarItemDefinitionEditor In toolbarItemTreenodeDict.Keys
-                RemoveHandler treeNode.PropertyChanged, AddressOf UpdateNodeName
-            Next
-        End If
+        DetachHandlers()
 
         'Remove the dictionaries
         If treenodeToolbarControlDict IsNot Nothing Then
@@ -169,6 +164,20 @@ Public Class CntMainFormToolbarItems
 
         ManifestMutable = Nothing
         LoadItems()
+    End Sub
+
+    Private Sub DetachHandlers()
+        If toolbarControlTreenodeDict IsNot Nothing Then
+            For Each treeNode As IToolbarControlDefinitionEditor In toolbarControlTreenodeDict.Keys
+                RemoveHandler treeNode.PropertyChanged, AddressOf UpdateNodeName
+            Next
+        End If
+
+        If toolbarItemTreenodeDict IsNot Nothing Then
+            For Each treeNode As IBaseToolbarItemDefinitionEditor In toolbarItemTreenodeDict.Keys
+                RemoveHandler treeNode.PropertyChanged, AddressOf UpdateNodeName
+            Next
+        End If
     End Sub
     ''' <summary>
     ''' Every control node adds the same resource bitmap again, so image indexes follow creation
@@ -468,6 +477,7 @@ Public Class CntMainFormToolbarItems
         ManifestMutable.MainFormToolbarItemsMutable.Add(newToolbarControl)
         'First add the toolbar control to the treeview
         Dim treeNode As TreeNode = AddToolbarControlToTree(newToolbarControl)
+        ScaleNewTreeImage()
         'Add the root node
         TreMain.Nodes.Add(treeNode)
         'Mark the new treenode as selected
@@ -524,6 +534,7 @@ Public Class CntMainFormToolbarItems
                         addToolbarItem.ToolbarControl.ToolbarItemListMutable.Add(addToolbarItem.ToolbarItem)
                         'Add the new toolbar item to the treeview
                         Dim treeNode As TreeNode = AddToolbarItemToTree(addToolbarItem.ToolbarItem, selParentNode)
+                        ScaleNewTreeImage()
                         'Mark the new treenode as selected
                         TreMain.SelectedNode = treeNode
                     End If
@@ -576,6 +587,7 @@ Public Class CntMainFormToolbarItems
         toolbarControl.ToolbarItemListMutable.Remove(toolbarItem)
         'Update the treenode dictionaries and remove tree node
         Dim treeNode As TreeNode = toolbarItemTreenodeDict(toolbarItem)
+        RemoveHandler toolbarItem.PropertyChanged, AddressOf UpdateNodeName
         treenodeToolbarItemDict.Remove(treeNode)
         toolbarItemTreenodeDict.Remove(toolbarItem)
         treeNode.Remove()
@@ -589,9 +601,29 @@ Public Class CntMainFormToolbarItems
         ManifestMutable.MainFormToolbarItemsMutable.Remove(toolbarControl)
         'Update the treenode dictionaries and remove tree node
         Dim treeNode As TreeNode = toolbarControlTreenodeDict(toolbarControl)
+        For Each childNode As TreeNode In treeNode.Nodes
+            If treenodeToolbarItemDict.ContainsKey(childNode) Then
+                Dim childItem As IBaseToolbarItemDefinitionEditor = treenodeToolbarItemDict(childNode)
+                RemoveHandler childItem.PropertyChanged, AddressOf UpdateNodeName
+                treenodeToolbarItemDict.Remove(childNode)
+                toolbarItemTreenodeDict.Remove(childItem)
+            End If
+        Next
+        RemoveHandler toolbarControl.PropertyChanged, AddressOf UpdateNodeName
         treenodeToolbarControlDict.Remove(treeNode)
         toolbarControlTreenodeDict.Remove(toolbarControl)
         treeNode.Remove()
+    End Sub
+
+    ''' <summary>
+    ''' Appends a scaled copy of the image just added to ImgTreeview, so a node added after the load
+    ''' finds its image index in ImgTreeviewScaled too. Only that image is scaled: ScaleImageList
+    ''' would scale the list's ImageSize once more on every call.
+    ''' </summary>
+    Private Sub ScaleNewTreeImage()
+        Using g As Graphics = Me.CreateGraphics()
+            ImgTreeviewScaled.Images.Add(LanviRio.Common.Helpers.ImageScalingHelper.ScaleImage(ImgTreeview.Images(ImgTreeview.Images.Count - 1), g))
+        End Using
     End Sub
 
     ''' <summary>
