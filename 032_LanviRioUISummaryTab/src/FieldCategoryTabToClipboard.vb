@@ -52,7 +52,7 @@ Public Class FieldCategoryTabToClipboard
                     strXMLBuilder.Append("</td>")
                 Else
                     strXMLBuilder.Append("<td style='border: 1px solid black; border-collapse: collapse;'>")
-                    strXMLBuilder.Append(EncodeHtmlText(c.Text))
+                    strXMLBuilder.Append(Net.WebUtility.HtmlEncode(c.Text))
                     strXMLBuilder.Append("</td>")
                 End If
             Next
@@ -62,12 +62,5 @@ Public Class FieldCategoryTabToClipboard
         strXMLBuilder.Append("</tbody></table><!--EndFragment-->")
 
         Return MyBase.GetClipboardHtmlFormat((strXMLBuilder.ToString))
-    End Function
-
-    Private Shared Function EncodeHtmlText(ByVal text As String) As String
-        If text Is Nothing Then
-            Return Nothing
-        End If
-        Return text.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;")
     End Function
 End Class
