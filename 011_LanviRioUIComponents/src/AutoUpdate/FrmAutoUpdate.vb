@@ -198,13 +198,14 @@ Public Class FrmAutoUpdate
             Return
         End If
 
+        Dim subjectParts = certificate.SubjectName.Format(True).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(s) s.Trim())
         ' When the subject and issuer names are byte-for-byte identical, the certificate is
         ' treated as self-signed and rejected.
         If certificate.SubjectName.RawData.SequenceEqual(certificate.IssuerName.RawData) Then
             MessageBox.Show(LangResource.UpdateFileIsInvalidVisitOurWebsiteToDownloadTheMostRecentVersion & Environment.NewLine & Environment.NewLine & LangResource.DigitalSignatureIsSelfSigned, LangResource._Error, MessageBoxButtons.OK, MessageBoxIcon.Error)
             BtnDownloadUpdate.Enabled = True
             Return
-        ElseIf certificate IsNot Nothing AndAlso (Not certificate.SubjectName.Format(True).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Any(Function(s) s.Trim() = "CN=Zenvevio Torneza") Or Not certificate.SubjectName.Format(True).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Any(Function(s) s.Trim() = "O=Zenvevio Torneza")) Then
+        ElseIf certificate IsNot Nothing AndAlso (Not subjectParts.Contains("CN=Zenvevio Torneza") Or Not subjectParts.Contains("O=Zenvevio Torneza")) Then
             MessageBox.Show(LangResource.UpdateFileIsInvalidVisitOurWebsiteToDownloadTheMostRecentVersion & Environment.NewLine & Environment.NewLine & LangResource.DigitalSigantureSubjectIsNotValid, LangResource._Error, MessageBoxButtons.OK, MessageBoxIcon.Error)
             BtnDownloadUpdate.Enabled = True
             Return
