@@ -17,7 +17,7 @@ Public Class CntFieldMapping
     Private isLoading As Boolean
 
     ''' <summary>
-    ''' Raised on every user change of the selection, so that a validation that finishes after a
+    ''' Increased on every user change of the selection, so that a validation that finishes after a
     ''' newer change can tell that its result is no longer wanted.
     ''' </summary>
     Private validationVersion As Integer
