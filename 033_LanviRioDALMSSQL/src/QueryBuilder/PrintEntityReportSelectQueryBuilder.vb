@@ -18,7 +18,7 @@ Public Class PrintEntityReportSelectQueryBuilder
     ''' A report with three columns yields three rows, each carrying ColumnCount 3. A report with no
     ''' columns still yields a single row, with ColumnCount 0 and null clns values.
     ''' </summary>
-    Private Const BASE_SELECT_SQL As String = "SELECT tbl_print_entity_report.Id,Name,Description,Title,Landscape,ColumnsSizeToFit,AllowImageUpscaling,RowHeight,tbl_print_entity_report.SortOrder,tbl_print_entity_report.SortField,CustomMargins,CustomMarginsTop,CustomMarginsLeft,CustomMarginsRight,CustomMarginsBottom,tbl_print_entity_report.Modified,(SELECT COUNT(*) FROM tbl_print_entity_report_columns c WHERE tbl_print_entity_report.id=c.ReportId) AS ColumnCount,clns.Id,clns.FieldId,clns.CustomHeaderText,clns.Width,clns.[Order],clns.Modified FROM tbl_print_entity_report"
+    Private Const BASE_SELECT_SQL As String = "SELECT tbl_print_entity_report.Id,Name,Description,Title,Landscape,ColumnsSizeToFit,AllowImageUpscaling,RowHeight,tbl_print_entity_report.SortOrder,tbl_print_entity_report.SortField,CustomMargins,CustomMarginsTop,CustomMarginsLeft,CustomMarginsRight,CustomMarginsBottom,tbl_print_entity_report.Modified,(SELECT COUNT(*) FROM tbl_print_entity_report_columns c WHERE tbl_print_entity_report.id=c.ReportId) AS ColumnCount,clns.Id,clns.FieldId,clns.CustomHeaderText,clns.Width,clns.[Order],clns.Modified,tbl_print_entity_report.DynamicColumns FROM tbl_print_entity_report"
 
     Private Const BASE_JOIN_ENTITY_SQL As String = "LEFT JOIN tbl_print_entity_report_columns AS clns ON tbl_print_entity_report.Id = clns.ReportId"
 

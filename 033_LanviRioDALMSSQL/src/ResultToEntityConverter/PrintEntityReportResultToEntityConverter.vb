@@ -53,6 +53,7 @@ Namespace ResultToEntityConverter
             obj.CustomMarginRight = MyBase.GetInteger(dr, 13 + Me.Offset)
             obj.CustomMarginBottom = MyBase.GetInteger(dr, 14 + Me.Offset)
             If fieldFound = False Then Throw New Data.NoNullAllowedException("Sort Field ID was not found in manifest")
+            obj.DynamicColumns = MyBase.GetBoolean(dr, 23 + Me.Offset)
             obj.Modified = MyBase.GetDate(dr, 15 + Me.Offset)
 
             ' Ordinal 16 holds the number of column rows for this report. A count of 0 adds no
