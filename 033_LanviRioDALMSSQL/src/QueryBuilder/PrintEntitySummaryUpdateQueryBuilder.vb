@@ -48,7 +48,7 @@ Public Class PrintEntitySummaryUpdateQueryBuilder
         sqlCommand.Parameters.Add("@CustomMarginsLeft", SqlDbType.Int).Value = ent.CustomMarginLeft
         sqlCommand.Parameters.Add("@CustomMarginsRight", SqlDbType.Int).Value = ent.CustomMarginRight
         sqlCommand.Parameters.Add("@CustomMarginsBottom", SqlDbType.Int).Value = ent.CustomMarginBottom
-        sqlCommand.Parameters.Add("@IsPrinterConfigured", SqlDbType.NVarChar).Value = False
+        sqlCommand.Parameters.Add("@IsPrinterConfigured", SqlDbType.Bit).Value = False
         ' Every save clears PrinterName and PaperName to NULL, regardless of what the entity
         ' holds.
         sqlCommand.Parameters.Add("@PrinterName", SqlDbType.NVarChar).Value = DBNull.Value
