@@ -266,7 +266,9 @@ Public MustInherit Class BaseRepository
                 cmd.Connection = cnn
                 cmd.ExecuteNonQuery()
             Catch ex As Exception
-                tr.Rollback()
+                If tr.Connection IsNot Nothing Then
+                    tr.Rollback()
+                End If
                 Throw New Exception(ex.Message & Environment.NewLine & "CommandText:" & Environment.NewLine & cmd.CommandText, ex)
             End Try
         End If
