@@ -182,7 +182,9 @@ Public Class EntityFilterRepository
             Dim cmds = qb.GetConditionsUpdateQueries(cc)
             ' Each condition command runs in the same transaction as the container.
             For Each databaseCommand In cmds
-                id = SqliteExecuteCommandMultipleReturnId(cnn, tr, databaseCommand)
+                Using databaseCommand
+                    id = SqliteExecuteCommandMultipleReturnId(cnn, tr, databaseCommand)
+                End Using
             Next
 
             For Each subCC In cc.ConditionContainers
