@@ -37,7 +37,7 @@ Public MustInherit Class BaseResultToEntityConverter(Of T)
 
     Function GetChar(dr As SqlDataReader, offset As Integer) As Char
         ' NULL gives Chr(0) here, and False in GetBoolean below.
-        Return If(dr.IsDBNull(offset), Nothing, dr.GetChar(offset))
+        Return If(dr.IsDBNull(offset), Nothing, CChar(dr.GetString(offset)))
     End Function
 
     Function GetBoolean(dr As SqlDataReader, offset As Integer) As Boolean
