@@ -51,7 +51,7 @@ Public MustInherit Class BaseEntityToWordFieldMerge
     ''' Only Dispose quits it.
     ''' </summary>
     Protected oWord As New Microsoft.Office.Interop.Word.Application()
-    Protected oWordDoc As New Microsoft.Office.Interop.Word.Document()
+    Protected oWordDoc As Microsoft.Office.Interop.Word.Document
     ''' <summary>
     ''' Passed for optional COM parameters so that Word uses its defaults.
     ''' </summary>
@@ -235,7 +235,7 @@ Public MustInherit Class BaseEntityToWordFieldMerge
         If noFailures Then
             v.Rules.Add(New ValidationRuleSucces(LangResource.FieldMerge, String.Format(LangResource._01SuccesfullyExportedEntityToWordFile, ent.GetId(), ent.ToDisplayString())))
         Else
-            v.Rules.Add(New ValidationRuleSucces(LangResource.FieldMerge, String.Format(LangResource._01FailureExportingEntityToWordFile, ent.GetId(), ent.ToDisplayString())))
+            v.Rules.Add(New ValidationRuleFailed(LangResource.FieldMerge, String.Format(LangResource._01FailureExportingEntityToWordFile, ent.GetId(), ent.ToDisplayString())))
         End If
     End Sub
     ''' <summary>
