@@ -359,8 +359,9 @@ Partial Public Class FrmFieldMergeDesigner
         ' merge.
         If Not fieldMergeEx.ValidationResult.Valid Or My.Computer.Keyboard.ShiftKeyDown Then
             '//Prompt user if something went wrong, but show result regardless if shift key is pressed
-            Dim frm As New UI.Components.FrmValidationResults(fieldMergeEx.ValidationResult, outputDirPath, LangResource.WordFieldMergeExport)
-            frm.ShowDialog()
+            Using frm As New UI.Components.FrmValidationResults(fieldMergeEx.ValidationResult, outputDirPath, LangResource.WordFieldMergeExport)
+                frm.ShowDialog()
+            End Using
 
         End If
 
@@ -429,12 +430,13 @@ Partial Public Class FrmFieldMergeDesigner
     Public Shared Function BrowsePath() As String
 
         '//Browse for target directory
-        Dim browse As New FolderBrowserDialog
-        If browse.ShowDialog <> System.Windows.Forms.DialogResult.OK Then
-            Return Nothing
-        End If
+        Using browse As New FolderBrowserDialog
+            If browse.ShowDialog <> System.Windows.Forms.DialogResult.OK Then
+                Return Nothing
+            End If
 
-        Return browse.SelectedPath
+            Return browse.SelectedPath
+        End Using
     End Function
 
     ''' <summary>
