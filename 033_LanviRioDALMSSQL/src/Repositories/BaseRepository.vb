@@ -75,7 +75,9 @@ Public MustInherit Class BaseRepository
                     Catch ex As Exception
                         ' The rollback runs before the rethrow, so nothing of a failed command is
                         ' kept; the wrapped message adds the command text.
-                        tr.Rollback()
+                        If tr.Connection IsNot Nothing Then
+                            tr.Rollback()
+                        End If
                         Throw New Exception(ex.Message & Environment.NewLine & "CommandText:" & Environment.NewLine & cmd.CommandText, ex)
                     End Try
                 End Using
@@ -304,7 +306,9 @@ Public MustInherit Class BaseRepository
                 m.ModifiedDate = Date.SpecifyKind(dr.GetDateTime(1), DateTimeKind.Utc)
             End Using
         Catch ex As Exception
-            tr.Rollback()
+            If tr.Connection IsNot Nothing Then
+                tr.Rollback()
+            End If
             Throw New Exception(ex.Message & Environment.NewLine & "CommandText:" & Environment.NewLine & cmd.CommandText, ex)
         End Try
         Return m
@@ -338,7 +342,9 @@ Public MustInherit Class BaseRepository
                 End If
             End Using
         Catch ex As Exception
-            tr.Rollback()
+            If tr.Connection IsNot Nothing Then
+                tr.Rollback()
+            End If
             Throw New Exception(ex.Message & Environment.NewLine & "CommandText:" & Environment.NewLine & cmd.CommandText, ex)
         End Try
         Return m
