@@ -212,7 +212,9 @@ Namespace Repositories
 
                 lst = qb.GetConditionsUpdateQueries(cc)
                 For Each mCmd As MultipleSQLiteCommand In lst
-                    SqliteExecuteCommandMultipleReturnId(cnn, tr, mCmd)
+                    Using mCmd
+                        SqliteExecuteCommandMultipleReturnId(cnn, tr, mCmd)
+                    End Using
                 Next mCmd
 
                 ' Recursion depth equals the nesting depth of the condition tree.
