@@ -2,6 +2,7 @@ Imports System.IO
 Imports ClosedXML.Excel
 Imports DocumentFormat.OpenXml.Packaging
 Imports DocumentFormat.OpenXml.Wordprocessing
+Imports LanviRio.Common
 Imports LanviRio.Domain.Entity
 Imports LanviRio.Domain.ExportExcel
 Imports LanviRio.UI.Viewer
@@ -135,6 +136,21 @@ Public Class OfficeExportTests
         Assert.Equal("Dear Bert, born " & New Date(1975, 12, 24).ToShortDateString() & ".Met at the fair", bert.Body)
         Assert.Equal(0, bert.Pictures)
         Assert.All(letters, Sub(l) Assert.Equal("", l.Codes))
+
+        ' PDF output fails on the stand-in, so every record is reported as failed; the browser
+        ' stays open after a failed export.
+        merge = New WordMerge With {.Name = "Pdf letter", .TemplatePath = templatePath, .SaveAsType = WordMerge.SaveAsTypeEnum.Pdf, .UseTempPath = True}
+        DAL.Factory.GetExportWordFieldMergeRepositoryInstance(Controller.Manifest).Save(merge)
+        Dim results As UI.Components.FrmValidationResults = Nothing
+        Answer(Of UI.Components.FrmValidationResults)(Sub(f)
+                                                          results = f
+                                                          f.Close()
+                                                          System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Single(Function(b) b.GetType().Name = "FrmFieldMergeBrowser").Close()
+                                                      End Sub)
+        ExportFilter("FieldMergeExport", "FrmFieldMergeBrowser", "Pdf letter")
+        AssertNoUnexpectedDialog()
+        Assert.Equal(Contacts().Count * 2, results.ValidationResult.Rules.OfType(Of ValidationRuleFailed)().Count())
+        Assert.Empty(results.ValidationResult.Rules.OfType(Of ValidationRuleSucces)())
     End Sub
 
     ''' <summary>
