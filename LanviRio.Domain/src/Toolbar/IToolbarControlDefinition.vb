@@ -1,32 +1,44 @@
 Imports LanviRio.Common
-Imports LanviRio.Domain.EntityAction
 
 Namespace Toolbar
-	''' <summary>
-	''' Toolbar item definitions. A base holds id, order, custom name, tooltip and a validation
-	''' hook. Three kinds build on it: an export on the filter through a named plugin preset, an
-	''' export on the selection the same way, and an entity action run on the selection.
-	''' </summary>
-	Public Interface IBaseToolbarItemDefinition
-		ReadOnly Property Id As Integer
-		ReadOnly Property Order As Integer
-		ReadOnly Property CustomName As String
-		ReadOnly Property CustomToolTip As String
 
-		Sub Validate(validationresult As ValidationResult)
-	End Interface
+    ''' <summary>
+    ''' Defines the toolbar menu reprenting a certain business-task on the application mainscreen.
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public Interface IToolbarControlDefinition
 
-	Public Interface IExportFilterDirectToolbarItemDefinition : Inherits IBaseToolbarItemDefinition
-		ReadOnly Property PluginName As String
-		ReadOnly Property PresetId As Integer
-	End Interface
+        ''' <summary>
+        ''' Gets the unique identifier for this definition.
+        ''' </summary>
+        ''' <value>The id.</value>
+        ReadOnly Property Id() As Integer
 
-	Public Interface IExportSelectionDirectToolbarItemDefinition : Inherits IBaseToolbarItemDefinition
-		ReadOnly Property PluginName As String
-		ReadOnly Property PresetId As Integer
-	End Interface
+        ''' <summary>
+        ''' Gets the order within the toolbarStrip.
+        ''' </summary>
+        ''' <value>The order.</value>
+        ReadOnly Property Order() As Integer
 
-	Public Interface IActionSelectionDirectToolbarItemDefinition : Inherits IBaseToolbarItemDefinition
-		ReadOnly Property Action As IEntityActionDefinition
-	End Interface
+        ''' <summary>
+        ''' Gets the key for the name which is used to present this item.
+        ''' </summary>
+        ''' <value>The name.</value>
+        ReadOnly Property Name() As String
+
+        ''' <summary>
+        ''' Gets the list of the child toolbar items.
+        ''' </summary>
+        ''' <value>The toolbar item list.</value>
+        ReadOnly Property ToolbarItemList() As IEnumerable(Of Toolbar.IBaseToolbarItemDefinition)
+
+        ''' <summary>
+        ''' Validates the toolbarControlDefinition by checking if all required properties are set.
+        ''' </summary>
+        ''' <param name="validationResult">The validationResult which is filled when errors occours</param>
+        ''' <remarks></remarks>
+        Sub Validate(ByVal validationResult As ValidationResult)
+
+    End Interface
+
 End Namespace
