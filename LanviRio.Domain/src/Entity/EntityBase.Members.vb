@@ -2,7 +2,7 @@ Namespace Entity
     ''' <summary>
     ''' Identity members every entity supplies: StaticEntityBase keeps id and modified date in
     ''' fields, the DAL test entities override them, and the types emitted by the entity loader
-    ''' (005) get them from their Id and Modified field loaders.
+    ''' (LanviRio.Loader.Entity) get them from their Id and Modified field loaders.
     ''' </summary>
     Partial Public MustInherit Class EntityBase
 
