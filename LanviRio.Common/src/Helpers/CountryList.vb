@@ -3,7 +3,7 @@ Imports System.Globalization
 Namespace Helpers
 
     ''' <summary>
-    ''' The predefined countries (002's CountryListPredifined resource, one entry per lower-case
+    ''' The predefined countries (LanviRio.Common.Language's CountryListPredifined resource, one entry per lower-case
     ''' ISO code) with their names in the current UI language; codes with no translation for that
     ''' language keep the neutral (English) name.
     ''' </summary>
