@@ -34,8 +34,8 @@ Namespace EntityAction
         Public Sub New(ByVal n As XmlNode, ByVal fields As IEnumerable(Of IBaseFieldDefinition))
             _Id = CType(XmlHelper.GetAttributeValue(n, "Id"), Integer)
             _Order = CType(XmlHelper.GetAttributeValue(n, "Order"), Integer)
-            _Name = CType(XmlHelper.GetAttributeValue(n, "Name"), String)
-            _Filename = CType(XmlHelper.GetSubElementValue(n, "Filename", False), String)
+            _Name = XmlHelper.GetAttributeValue(n, "Name")
+            _Filename = XmlHelper.GetSubElementValue(n, "Filename", False)
             _AskConfirmation = CType(XmlHelper.GetAttributeValue(n, "AskConfirmation"), Boolean)
             ' The list uses the concrete element type so it can be sorted by Order before it is
             ' exposed through the interface type.

@@ -89,7 +89,7 @@ Namespace FieldDefinition
         Public Shared Overloads Sub Validate(obj As IDoubleFieldDefinition, validationResult As ValidationResult)
             BaseFieldDefinition.Validate(obj, validationResult)
 
-            If obj.Min > DirectCast(obj, IDoubleFieldDefinition).Max Then
+            If obj.Min > obj.Max Then
                 validationResult.Rules.Add(New ValidationRuleFailed(LangResource.General, LangResource.PropertyMinMustBeSmallerOrEqualThanMax, BaseFieldDefinition.FormatObjectMessage(obj)))
             End If
 

@@ -31,7 +31,7 @@ Namespace FieldDefinition
         ''' Reads the three attributes and chains to the first constructor.
         ''' </summary>
         Public Sub New(ByVal n As XmlNode, ByVal items As IEnumerable(Of EnumFieldItem))
-            Me.New(CType(XmlHelper.GetAttributeValue(n, "Id"), Integer), CType(XmlHelper.GetAttributeValue(n, "Name"), String), CType(XmlHelper.GetAttributeValue(n, "DatabaseTable"), String), items)
+            Me.New(CType(XmlHelper.GetAttributeValue(n, "Id"), Integer), XmlHelper.GetAttributeValue(n, "Name"), XmlHelper.GetAttributeValue(n, "DatabaseTable"), items)
         End Sub
 
         Private ReadOnly _Id As Integer

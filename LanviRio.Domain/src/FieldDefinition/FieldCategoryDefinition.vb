@@ -21,7 +21,7 @@ Namespace FieldDefinition
 
         Public Sub New(ByVal n As XmlNode)
             _Id = CType(XmlHelper.GetAttributeValue(n, "Id"), Integer)
-            _Name = CType(XmlHelper.GetAttributeValue(n, "Name"), String)
+            _Name = XmlHelper.GetAttributeValue(n, "Name")
             _Order = CType(XmlHelper.GetAttributeValue(n, "Order"), Integer)
         End Sub
 

@@ -188,12 +188,12 @@ Namespace FieldDefinition
         ''' </summary>
         Public Sub New(ByVal n As XmlNode, ByVal cats As Dictionary(Of Integer, IFieldCategoryDefinition))
             _Id = CType(XmlHelper.GetAttributeValue(n, "Id"), Integer)
-            _Name = CType(XmlHelper.GetAttributeValue(n, "Name"), String)
-            _DatabaseColumn = CType(XmlHelper.GetAttributeValue(n, "DatabaseColumn"), String)
+            _Name = XmlHelper.GetAttributeValue(n, "Name")
+            _DatabaseColumn = XmlHelper.GetAttributeValue(n, "DatabaseColumn")
             _Order = CType(XmlHelper.GetAttributeValue(n, "Order"), Integer)
             _Category = cats.Item(CType(XmlHelper.GetAttributeValue(n, CONST_CATEGORY_ID), Integer))
             _DefaultColumnWidth = CType(XmlHelper.GetAttributeValue(n, "DefaultColumnWidth"), Integer)
-            _EntityListHeaderText = CType(XmlHelper.GetAttributeValue(n, "EntityListHeaderText", False), String)
+            _EntityListHeaderText = XmlHelper.GetAttributeValue(n, "EntityListHeaderText", False)
         End Sub
 
         ''' <summary>
