@@ -23,12 +23,11 @@ Namespace Conditions.Factories
         ' A field property with no field has no operator type, so no operators are offered.
         Return New List(Of Type)
       Else
-        Dim q3 = From typ In System.Reflection.Assembly.GetAssembly(GetType(IProperty)).GetTypes
+        Dim operatorTypes = From typ In System.Reflection.Assembly.GetAssembly(GetType(IProperty)).GetTypes
                  Where opType.IsAssignableFrom(typ) And Not (typ.IsAbstract)
                  Select typ
-        Dim q4 = From typ In q3
+        Return From typ In operatorTypes
                  Order By OrderByDisplayOrderAttribute(typ)
-        Return q4
       End If
     End Function
 
