@@ -100,8 +100,7 @@ Public Class FormHelpHelper
         ' Form "CustomerEdit" with appendix "_Detail", Editor and de-DE gives app=2,
         ' form=customeredit_detail and lang=de. UrlEncode escapes spaces and reserved
         ' characters in the name.
-        Dim url As String = String.Format(CONST_URL, CInt(AppId), HttpUtility.UrlEncode(formName.ToLower & FormAppendix.ToLower), langId)
-        Return url
+        Return String.Format(CONST_URL, CInt(AppId), HttpUtility.UrlEncode(formName.ToLower & FormAppendix.ToLower), langId)
     End Function
 
 End Class

@@ -44,8 +44,7 @@ Namespace Helpers
             Dim scaleY As Single = g.DpiY / 96
             ' Returns a new stretched Bitmap and leaves img untouched; the caller owns the result
             ' and must dispose it.
-            Dim newImg As New Bitmap(img, CInt(img.Width * scaleX), CInt(img.Height * scaleY))
-            Return newImg
+            Return New Bitmap(img, CInt(img.Width * scaleX), CInt(img.Height * scaleY))
         End Function
 
         Public Shared Sub ScaleImageList(imgMaster As ImageList, imgSlave As ImageList, g As System.Drawing.Graphics)

@@ -16,8 +16,7 @@ Namespace Helpers
             ' Nothing is cached: every call defines a new assembly, so types emitted through
             ' different calls live in separate assemblies.
             Dim asmBuilder = Emit.AssemblyBuilder.DefineDynamicAssembly(aName, Emit.AssemblyBuilderAccess.Run)
-            Dim _ModuleBuilder = asmBuilder.DefineDynamicModule("tmpModule") 'For .Net Core, name never match the List<Type>.Find(match) if child
-            Return _ModuleBuilder
+            Return asmBuilder.DefineDynamicModule("tmpModule") 'For .Net Core, name never match the List<Type>.Find(match) if child
 
         End Function
 

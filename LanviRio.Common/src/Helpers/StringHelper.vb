@@ -32,8 +32,7 @@ Namespace Helpers
         Public Shared Function CleanStringDatatableColumnName(value As String) As String
             ' Keeps only ASCII letters, digits and spaces, so "Unit-Price (€)" becomes "UnitPrice
             ' ".
-            Dim validValue As String = System.Text.RegularExpressions.Regex.Replace(value, "[^A-Za-z0-9 ]", String.Empty)
-            Return validValue
+            Return System.Text.RegularExpressions.Regex.Replace(value, "[^A-Za-z0-9 ]", String.Empty)
         End Function
 
     End Class

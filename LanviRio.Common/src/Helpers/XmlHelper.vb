@@ -30,8 +30,7 @@ Namespace Helpers
         End Function
 
         Public Shared Function ContainsAttribute(node As XmlNode, attName As String) As Boolean
-            Dim contained As Boolean = Not node.Attributes.GetNamedItem(attName.ToLowerInvariant()) Is Nothing
-            Return contained
+            Return Not node.Attributes.GetNamedItem(attName.ToLowerInvariant()) Is Nothing
         End Function
 
         Public Shared Function GetSubElementValue(node As XmlNode, elName As String) As String
