@@ -353,8 +353,7 @@ Public Class XmlSettingsController
   End Function
 
   Private Function GetNewSettingsElementList(doc As XmlDocument) As XmlElement
-    Dim xmlItem As XmlElement = doc.CreateElement(String.Empty, "listitem", String.Empty)
-    Return xmlItem
+    Return doc.CreateElement(String.Empty, "listitem", String.Empty)
   End Function
 
   ''' <summary>
