@@ -314,8 +314,8 @@ Public Class XmlSettingsController
 
         Case GetType(List(Of Integer))
           Dim xmlNewElement As XmlElement = GetNewSettingsElement(doc, keyName, GetType(List(Of Integer)))
-          Dim strList As List(Of Integer) = CType(propInfo.GetValue(ent), List(Of Integer))
-          For Each intItem As Integer In strList
+          Dim intList As List(Of Integer) = CType(propInfo.GetValue(ent), List(Of Integer))
+          For Each intItem As Integer In intList
             Dim xmlNewElementList As XmlElement = GetNewSettingsElementList(doc)
             Dim text As String = XmlConvert.ToString(intItem)
             xmlNewElementList.AppendChild(doc.CreateTextNode(text))
