@@ -12,8 +12,8 @@ Imports Xunit
 ''' The Editor (023) as a user works it: the program's own start-up steps (command line with a
 ''' private -datadir, data directory, settings file that holds the accepted licence), then FrmMain,
 ''' its menu items, keys and toolbar buttons and the lists and property rows of its panes, with
-''' every dialog they open answered as a user would. One test per job of the Editor's issue; each
-''' works on a copy of a database that job 1 made through File &gt; New.
+''' every dialog they open answered as a user would. One test per task a user does in the Editor; each
+''' works on a copy of a database made once through File &gt; New.
 ''' </summary>
 Public Class EditorTests
     Inherits UiTestBase
@@ -107,7 +107,7 @@ Public Class EditorTests
     End Property
 
     ''' <summary>
-    ''' A copy of the database job 1 made (made once, through File &gt; New), opened as File &gt;
+    ''' A copy of the database made once through File &gt; New, opened as File &gt;
     ''' Open does.
     ''' </summary>
     Private Function ShowMainWithDatabase() As FrmMain
@@ -263,11 +263,11 @@ Public Class EditorTests
 #End Region
 
     ''' <summary>
-    ''' Job 1: File &gt; New makes a database from a template (the blank one here, a named one in the
-    ''' databases the other jobs copy), Ctrl+N asks the same; DatabaseController creates and opens it.
+    ''' File &gt; New makes a database from a template (the blank one here, a named one in the
+    ''' databases the other tests copy), Ctrl+N asks the same; DatabaseController creates and opens it.
     ''' </summary>
     <Fact>
-    Public Sub Job01_NewDatabaseFromATemplate()
+    Public Sub NewDatabaseFromATemplate()
         ShowMain()
         Dim path = IO.Path.Combine(TempDir, "Blank.dbx1")
         NewDatabaseThroughFileNew(path, "Blank")
@@ -302,11 +302,11 @@ Public Class EditorTests
     End Sub
 
     ''' <summary>
-    ''' Job 2: open (File &gt; Open's path), reload (F5), close with the unsaved-changes prompt: No
+    ''' Open (File &gt; Open's path), reload (F5), close with the unsaved-changes prompt: No
     ''' keeps the database open, Yes closes it.
     ''' </summary>
     <Fact>
-    Public Sub Job02_OpenReloadClose()
+    Public Sub OpenReloadClose()
         ShowMainWithDatabase()
         Dim before = Design
         Design.Info.Name = "Changed"
@@ -338,12 +338,12 @@ Public Class EditorTests
     End Sub
 
     ''' <summary>
-    ''' Job 3: Validate (toolbar) checks the design alone; Save validates, backs the database up
+    ''' Validate (toolbar) checks the design alone; Save validates, backs the database up
     ''' into the editor backups folder, changes the database, copies the manifest info into it
     ''' (AllowDatabaseOverwrite) and reloads; a design that does not validate is not saved.
     ''' </summary>
     <Fact>
-    Public Sub Job03_ValidateAndSave()
+    Public Sub ValidateAndSave()
         ShowMainWithDatabase()
         Dim results = Part(Of ValidationResultList)(main, "CntValidationResultList")
         Item(main, "TlbManifestValidate").PerformClick()
@@ -382,11 +382,11 @@ Public Class EditorTests
     End Sub
 
     ''' <summary>
-    ''' Job 4: the manifest information and the entity definition (name, plural, table, display
+    ''' The manifest information and the entity definition (name, plural, table, display
     ''' field) edited in the property rows (CntDynamicEditor), then saved.
     ''' </summary>
     <Fact>
-    Public Sub Job04_EditManifestInfoAndEntityDefinition()
+    Public Sub EditManifestInfoAndEntityDefinition()
         ShowMainWithDatabase()
         ShowPane("treOrganizerInfo")
         Row(Of TextBox)(Properties, "Name").Text = "My contacts"
@@ -414,12 +414,12 @@ Public Class EditorTests
     End Sub
 
     ''' <summary>
-    ''' Job 5: enumerations - add one and fill its items (one by one and in bulk), add the country
+    ''' Enumerations: add one and fill its items (one by one and in bulk), add the country
     ''' list, delete an unused one; saved, the database has the list's table. Deleting a list that
     ''' fields use clears it from those fields (reference check).
     ''' </summary>
     <Fact>
-    Public Sub Job05_Enumerations()
+    Public Sub EditEnumerations()
         ShowMainWithDatabase()
         ShowPane("treOrganizerEnums")
         Dim enums = Part(Of CntEnumsTree)(main, "CntEnumsTree")
@@ -476,13 +476,13 @@ Public Class EditorTests
     End Sub
 
     ''' <summary>
-    ''' Job 6: fields - a new category with a field of each type the new-field list offers, their
+    ''' Fields: a new category with a field of each type the new-field list offers, their
     ''' properties edited (a concatenation made of parts), moved and deleted (a system field is
     ''' refused; deleting a field drops the parts that use it); saved, the database has a column for
     ''' each new field.
     ''' </summary>
     <Fact>
-    Public Sub Job06_Fields()
+    Public Sub EditFields()
         ShowMainWithDatabase()
         ShowPane("treOrganizerFields")
         Dim fields = Part(Of CntFieldsTree)(main, "CntFieldsTree")
@@ -592,11 +592,11 @@ Public Class EditorTests
     End Sub
 
     ''' <summary>
-    ''' Job 7: default columns - add, edit, move, sort column, delete, and a width set in the
+    ''' Default columns: add, edit, move, sort column, delete, and a width set in the
     ''' column width designer (FrmColumnWidthDesigner); saved.
     ''' </summary>
     <Fact>
-    Public Sub Job07_DefaultColumns()
+    Public Sub EditDefaultColumns()
         ShowMainWithDatabase()
         ShowPane("treOrganizerDefaultColumns")
         Dim table = Design.EntityDefinition.DefaultColumnsEntityTableMutable
@@ -661,10 +661,10 @@ Public Class EditorTests
     End Sub
 
     ''' <summary>
-    ''' Job 8: an entity action with its arguments (a field and a static text), moved; saved.
+    ''' An entity action with its arguments (a field and a static text), moved; saved.
     ''' </summary>
     <Fact>
-    Public Sub Job08_EntityActions()
+    Public Sub EditEntityActions()
         ShowMainWithDatabase()
         ShowPane("treOrganizerActions")
         Dim actions = Part(Of CntActionsTree)(main, "CntActionsTree")
@@ -707,12 +707,12 @@ Public Class EditorTests
     End Sub
 
     ''' <summary>
-    ''' Job 9: a summary tab control with a tab of each of the four kinds, and a main-form toolbar
+    ''' A summary tab control with a tab of each of the four kinds, and a main-form toolbar
     ''' with items picked from the new-item list (all 21 kinds offered), one of them an export on the
     ''' filter whose plug-in comes from the list of export plug-ins; saved.
     ''' </summary>
     <Fact>
-    Public Sub Job09_SummaryAndToolbars()
+    Public Sub EditSummaryAndToolbars()
         ShowMainWithDatabase()
         ShowPane("treOrganizerSummary")
         Dim summary = Part(Of CntSummaryTree)(main, "CntSummaryTree")
@@ -774,11 +774,11 @@ Public Class EditorTests
     End Sub
 
     ''' <summary>
-    ''' Job 10: the local settings dialog (FrmLocalSettings) stores what is changed in it; Help
+    ''' The local settings dialog (FrmLocalSettings) stores what is changed in it; Help
     ''' shows About; the Debug menu shows only with -debug, as in the Viewer.
     ''' </summary>
     <Fact>
-    Public Sub Job10_LocalSettingsHelpDebug()
+    Public Sub LocalSettingsHelpDebug()
         ShowMain()
         Dim before = LocalSettings().MainForm.ShowDirtyDataConfirmation
         Answer(Of FrmLocalSettings)(Sub(f)

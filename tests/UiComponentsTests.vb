@@ -14,11 +14,11 @@ Imports LanviRio.UI.Components.AutoUpdate
 Imports Xunit
 
 ''' <summary>
-''' The shared dialogs (011) as both programs use them, answered as a user would: the new-database
-''' dialogs hand DatabaseController the template, the name and the file (job 1); the filter tree
-''' adds a filter and the move dialog offers only folders (job 7); the licence agreement is asked
+''' The shared dialogs (LanviRio.UI.Components) as both programs use them, answered as a user would: the new-database
+''' dialogs hand DatabaseController the template, the name and the file; the filter tree
+''' adds a filter and the move dialog offers only folders; the licence agreement is asked
 ''' until it is accepted; the update check reads the version information at its configured
-''' address and offers only newer releases (job 14).
+''' address and offers only newer releases.
 ''' </summary>
 Public Class UiComponentsTests
     Implements IDisposable

@@ -4,7 +4,7 @@ Imports LanviRio.UI.Viewer
 Imports Xunit
 
 ''' <summary>
-''' The Viewer's job 9 (print, export, entity actions) and issue 12's export plug-ins as a user
+''' The Viewer's printing, export plug-ins and entity actions as a user
 ''' reaches them from FrmMain: the Filter and Selection menus, the keys, the toolbar and the entity
 ''' list's context menu, with the plug-ins' browsers and dialogs answered as a user would.
 ''' </summary>
@@ -65,13 +65,13 @@ Public Class ViewerExportPrintTests
     End Sub
 
     ''' <summary>
-    ''' Job 9 print: the Filter and Selection menus' print items and Ctrl+P / Ctrl+Shift+P (through
+    ''' Printing: the Filter and Selection menus' print items and Ctrl+P / Ctrl+Shift+P (through
     ''' the plug-in browser) reach the report, summary and label plug-ins, whose browsers print a
     ''' stored preset through the print dialog to the default (cups-pdf) printer; the toolbar's
     ''' print drop-downs list the three plug-ins.
     ''' </summary>
     <Fact>
-    Public Sub Job09_Print()
+    Public Sub PrintFromMenusKeysAndToolbar()
         ' Without a printer Mono's print dialog would not close on OK.
         Assert.True(New Drawing.Printing.PrinterSettings().IsValid, "no printer is installed (.ci/test adds a cups-pdf queue)")
         ShowMainWithDatabase()
@@ -121,12 +121,12 @@ Public Class ViewerExportPrintTests
     End Sub
 
     ''' <summary>
-    ''' Issue 25: the report designer as Filter &gt; Print &gt; Tabular report &gt; New opens it, on two
+    ''' The report designer as Filter &gt; Print &gt; Tabular report &gt; New opens it, on two
     ''' contacts: Show preview puts the report's page(s) in the Preview box beside the validation list;
     ''' the print grid takes no room there.
     ''' </summary>
     <Fact>
-    Public Sub Issue25_ReportDesignerPreviewShowsPages()
+    Public Sub ReportDesignerPreviewShowsPages()
         ShowMainWithDatabase()
         AddContactsBySql(2)
         EntityPanel().RefreshEntities()
@@ -165,13 +165,13 @@ Public Class ViewerExportPrintTests
     End Sub
 
     ''' <summary>
-    ''' Issue 12 from the Viewer: the five export plug-ins are listed in the Filter and Selection
+    ''' The five export plug-ins are listed in the Filter and Selection
     ''' menus' export items and the toolbar's export drop-downs; Ctrl+E (plug-in browser) sends the
     ''' stored SMTP preset to every contact of the list (mails read from the sink), Ctrl+Shift+E runs
     ''' the stored mail-app preset for two selected contacts (the mailto: link reaches xdg-open).
     ''' </summary>
     <Fact>
-    Public Sub Issue12_ExportPlugins()
+    Public Sub ExportPluginsFromMenusAndKeys()
         ShowMainWithDatabase()
         Dim rows = AddContacts()
         Dim expected = {"CsvExport", "ExcelExport", "FieldMergeExport", "MassMailExport", "SmtpExport"}
@@ -232,13 +232,13 @@ Public Class ViewerExportPrintTests
     End Sub
 
     ''' <summary>
-    ''' Job 9 entity actions: a database whose manifest has an action (a script with the last name
+    ''' Entity actions: a database whose manifest has an action (a script with the last name
     ''' and a text as its argument, confirmation asked); the entity context menu's action runs it
     ''' for the selected contact, the Selection menu's action and the toolbar's direct action button for
     ''' two selected contacts.
     ''' </summary>
     <Fact>
-    Public Sub Job09_EntityActions()
+    Public Sub RunEntityActions()
         ShowMainWithDatabase()
         Dim path = Controller.Manifest.DatabaseConnection.Path
         Dim script = IO.Path.Combine(TempDir, "action.sh")

@@ -6,7 +6,7 @@ Imports LanviRio.UI.Viewer
 Imports Xunit
 
 ''' <summary>
-''' The Viewer's Tools, Help and Debug menus (jobs 13 and 14 of its issue), worked from FrmMain as a
+''' The Viewer's Tools, Help and Debug menus, worked from FrmMain as a
 ''' user works them. Outside programs are stand-ins the test puts in place: xdg-open on PATH records
 ''' what it is asked to open; a local HTTP server (python3, its own process) serves the version file
 ''' and takes the posted feedback.
@@ -61,12 +61,12 @@ Public Class ViewerHelpTests
     End Sub
 
     ''' <summary>
-    ''' Job 13: Tools &gt; Create desktop shortcut writes a .desktop launcher for the open database;
+    ''' Tools &gt; Create desktop shortcut writes a .desktop launcher for the open database;
     ''' the Help menu opens the data, database and program folders; File &gt; Open Editor starts the
     ''' Editor in this process on the database, and after it closes the Viewer opens it again.
     ''' </summary>
     <Fact>
-    Public Sub Job13_ShortcutFoldersAndEditor()
+    Public Sub ShortcutFoldersAndEditor()
         ShowMainWithDatabase()
         Dim database = Controller.Manifest.DatabaseConnection.Path
         Dim desktop = Path.Combine(TempDir, "Desktop")
@@ -135,12 +135,12 @@ Public Class ViewerHelpTests
     End Sub
 
     ''' <summary>
-    ''' Job 13: Help &gt; Send feedback posts the form to the address in ErrorReportUrl (without one
+    ''' Help &gt; Send feedback posts the form to the address in ErrorReportUrl (without one
     ''' the user is told that nothing was sent); with -debug the Debug menu shows, opens the debug
     ''' pane and marks the program as updated, so that the next start shows the notice once.
     ''' </summary>
     <Fact>
-    Public Sub Job13_FeedbackDebugMenuAndUpdatedNotice()
+    Public Sub FeedbackDebugMenuAndUpdatedNotice()
         Dim parameters = GetField(application, "_CommandLineParameters")
         SetField(application, "_CommandLineParameters", New CommandlineParser({"-datadir", DataDirectoryHelper.DataDirectory, "-debug"}).Parse())
         Dim root = Path.Combine(TempDir, "www")
@@ -200,13 +200,13 @@ Public Class ViewerHelpTests
     End Sub
 
     ''' <summary>
-    ''' Job 14: Help &gt; Check for updates against the version file at VersionInformationUrl: no
+    ''' Help &gt; Check for updates against the version file at VersionInformationUrl: no
     ''' address, only older versions, then a newer one, which the update dialog offers; its
     ''' installer is downloaded and refused as it is not signed. With the check at start set, a new
     ''' main window checks in the background and shows the balloon on its status bar.
     ''' </summary>
     <Fact>
-    Public Sub Job14_CheckForUpdates()
+    Public Sub CheckForUpdates()
         ShowMainWithDatabase()
         Dim root = Path.Combine(TempDir, "www")
         Directory.CreateDirectory(root)

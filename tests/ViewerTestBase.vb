@@ -8,7 +8,7 @@ Imports LanviRio.UI.Viewer
 Imports Xunit
 
 ''' <summary>
-''' The Viewer (029) started as the program starts it (command line with a private -datadir, data
+''' The Viewer (LanviRio.UI.Viewer) started as the program starts it (command line with a private -datadir, data
 ''' directory, settings file that holds the accepted licence), then FrmMain, with the helpers that
 ''' work its menu items, keys and toolbar buttons and answer every dialog they open as a user would.
 ''' A watchdog fails a test whose dialog nobody answers.
@@ -92,7 +92,7 @@ Public MustInherit Class ViewerTestBase
     End Property
 
     ''' <summary>
-    ''' A copy of the database job 1 made (made once, through File &gt; New), opened as File &gt;
+    ''' A copy of the database made once through File &gt; New, opened as File &gt;
     ''' Open does.
     ''' </summary>
     Protected Function ShowMainWithDatabase() As FrmMain

@@ -8,17 +8,17 @@ Imports LanviRio.UI.Viewer
 Imports Xunit
 
 ''' <summary>
-''' The Viewer (029) as a user works it: the program's own start-up steps (command line with a
+''' The Viewer (LanviRio.UI.Viewer) as a user works it: the program's own start-up steps (command line with a
 ''' private -datadir, data directory, settings file that holds the accepted licence), then FrmMain,
 ''' its menu items, keys and toolbar buttons, with every dialog they open answered as a user would.
-''' One test per job of the Viewer's issue; each works on a copy of a database that job 1 made.
+''' One test per task a user does in the Viewer; each works on a copy of a database made through File &gt; New.
 ''' </summary>
 Public Class ViewerTests
     Inherits ViewerTestBase
 
-    ''' <summary>Job 1: File &gt; New makes a database from a template and opens it.</summary>
+    ''' <summary>File &gt; New makes a database from a template and opens it.</summary>
     <Fact>
-    Public Sub Job01_NewDatabaseFromATemplate()
+    Public Sub NewDatabaseFromATemplate()
         ShowMain()
         Dim path = IO.Path.Combine(TempDir, "New.dbx1")
         NewDatabaseThroughFileNew(path)
@@ -34,11 +34,11 @@ Public Class ViewerTests
     End Sub
 
     ''' <summary>
-    ''' Job 2: open from the command line (-o), close, open from the recent list, exit with its
+    ''' Open from the command line (-o), close, open from the recent list, exit with its
     ''' confirmation; the layout and the recent path are saved in the settings file.
     ''' </summary>
     <Fact>
-    Public Sub Job02_OpenRecentCloseExit()
+    Public Sub OpenRecentCloseExit()
         ShowMainWithDatabase()
         Dim path = Controller.Manifest.DatabaseConnection.Path
         Menu("MnuMainFileClose").PerformClick()
@@ -87,11 +87,11 @@ Public Class ViewerTests
     End Sub
 
     ''' <summary>
-    ''' Job 3: a backup is made on open (database setting), by File &gt; Backups &gt; Make, the
+    ''' A backup is made on open (database setting), by File &gt; Backups &gt; Make, the
     ''' backups folder opens, and more than 100 backups bring the warning.
     ''' </summary>
     <Fact>
-    Public Sub Job03_Backups()
+    Public Sub MakeBackups()
         ShowMainWithDatabase()
         Dim backup As New Loader.Manifest.DatabaseBackup(Controller.Manifest)
         Dim root = DataDirectoryHelper.GetViewerBackupsDir()
@@ -120,11 +120,11 @@ Public Class ViewerTests
     End Sub
 
     ''' <summary>
-    ''' Job 4: a filter of the filter pane opens its list with the counts in the status bar;
+    ''' A filter of the filter pane opens its list with the counts in the status bar;
     ''' select all and reverse selection; more than MaximumEntitiesView results show the notice.
     ''' </summary>
     <Fact>
-    Public Sub Job04_BrowseEntities()
+    Public Sub BrowseEntities()
         ShowMainWithDatabase()
         AddContactsBySql(4)
         Dim panel = EntityPanel()
@@ -155,11 +155,11 @@ Public Class ViewerTests
     End Sub
 
     ''' <summary>
-    ''' Job 5: new contact by Ctrl+N, the menu and the toolbar; edit by double-click and the
+    ''' New contact by Ctrl+N, the menu and the toolbar; edit by double-click and the
     ''' context menu; delete by Ctrl+Delete and the toolbar, through FrmDeleteEntities.
     ''' </summary>
     <Fact>
-    Public Sub Job05_NewEditDeleteEntities()
+    Public Sub NewEditDeleteEntities()
         ShowMainWithDatabase()
         Dim panel = EntityPanel()
         Dim before = Contacts().Count
@@ -235,12 +235,12 @@ Public Class ViewerTests
     End Sub
 
     ''' <summary>
-    ''' Job 6: Ctrl+F opens FrmSearch; its ConditionManager gets a field condition, a tag
+    ''' Ctrl+F opens FrmSearch; its ConditionManager gets a field condition, a tag
     ''' condition and an AND container of two field conditions, joined by OR; Ctrl+Shift+F opens
     ''' FrmQuickSearch over the text and date fields.
     ''' </summary>
     <Fact>
-    Public Sub Job06_SearchAndQuickSearch()
+    Public Sub SearchAndQuickSearch()
         ShowMainWithDatabase()
         AddPeople()
         Dim opened = Panels.Panels.Count()
@@ -333,12 +333,12 @@ Public Class ViewerTests
     End Sub
 
     ''' <summary>
-    ''' Job 7: the filter pane adds a folder and a filter, renames and deletes; filter properties
+    ''' The filter pane adds a folder and a filter, renames and deletes; filter properties
     ''' (general, conditions, columns), folder properties, edit columns, show conditions, F5,
     ''' startup filters, and a column width that is kept.
     ''' </summary>
     <Fact>
-    Public Sub Job07_Filters()
+    Public Sub EditFilters()
         ShowMainWithDatabase()
         AddPeople()
         Dim filters = CType(GetField(main, "docFilters"), PanFilters)
@@ -477,11 +477,11 @@ Public Class ViewerTests
     End Sub
 
     ''' <summary>
-    ''' Job 13 (part): Tools opens the app settings and the database settings, Help opens About;
+    ''' Tools opens the app settings and the database settings, Help opens About;
     ''' the Debug menu stays hidden without -debug.
     ''' </summary>
     <Fact>
-    Public Sub Job13_SettingsAndAbout()
+    Public Sub SettingsAndAbout()
         ShowMainWithDatabase()
         Assert.False(Menu("MnuMainDebug").Visible)
         Dim seen As New List(Of String)

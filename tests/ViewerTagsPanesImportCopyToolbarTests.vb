@@ -8,12 +8,12 @@ Imports LanviRio.UI.Viewer
 Imports Xunit
 
 ''' <summary>
-''' The Viewer (029) as a user works it: the program's own start-up steps (command line with a
+''' The Viewer (LanviRio.UI.Viewer) as a user works it: the program's own start-up steps (command line with a
 ''' private -datadir, data directory, settings file that holds the accepted licence), then FrmMain,
 ''' its menu items, keys and toolbar buttons, with every dialog they open answered as a user would.
-''' One test per job of the Viewer's issue; each works on a copy of a database that job 1 made.
+''' One test per task a user does in the Viewer; each works on a copy of a database made through File &gt; New.
 ''' </summary>
-Public Class ViewerJobsTests
+Public Class ViewerTagsPanesImportCopyToolbarTests
     Inherits ViewerTestBase
 
     Private Function TagCount(tag As String) As Long
@@ -27,12 +27,12 @@ Public Class ViewerJobsTests
     End Function
 
     ''' <summary>
-    ''' Job 8: a tag in the tags pane opens its list; the tag manager (Database menu) adds,
+    ''' A tag in the tags pane opens its list; the tag manager (Database menu) adds,
     ''' renames and deletes tags; the entity menu adds a tag to the selected rows, removes it from
     ''' them and clears all their tags.
     ''' </summary>
     <Fact>
-    Public Sub Job08_Tags()
+    Public Sub ManageTags()
         ShowMainWithDatabase()
         AddPeople()
         Dim allName = EntityPanel().Text
@@ -119,12 +119,12 @@ Public Class ViewerJobsTests
     End Sub
 
     ''' <summary>
-    ''' Job 12: a selected contact shows in the summary pane; the View menu hides and shows the
+    ''' A selected contact shows in the summary pane; the View menu hides and shows the
     ''' summary pane and switches the navigation pane between docked and auto-hide; the open
     ''' documents menu lists the lists and the info pane, shows one and closes the others.
     ''' </summary>
     <Fact>
-    Public Sub Job12_PanesAndOpenDocuments()
+    Public Sub PanesAndOpenDocuments()
         ShowMainWithDatabase()
         AddPeople()
         Dim panel = EntityPanel()
@@ -183,12 +183,12 @@ Public Class ViewerJobsTests
     End Sub
 
     ''' <summary>
-    ''' Job 10: Database &gt; Import opens 007's plug-in browser with the import plug-ins found
+    ''' Database &gt; Import opens LanviRio.Import's plug-in browser with the import plug-ins found
     ''' beside the program; the CSV import is chosen and its settings dialog cancelled; the open
     ''' list and the tags pane are refreshed afterwards (contacts and a tag added meanwhile show up).
     ''' </summary>
     <Fact>
-    Public Sub Job10_Import()
+    Public Sub ImportFromDatabaseMenu()
         ShowMainWithDatabase()
         Dim panel = EntityPanel()
         Dim before = ListOf(panel).TableModel.Rows.Count
@@ -220,12 +220,12 @@ Public Class ViewerJobsTests
     End Function
 
     ''' <summary>
-    ''' Job 9: Ctrl+C copies the view of the selected contacts, Ctrl+Shift+C the details of one,
+    ''' Ctrl+C copies the view of the selected contacts, Ctrl+Shift+C the details of one,
     ''' the Selection menu's clipboard item copies the view; the Selection menu's export runs the
     ''' CSV export with a stored preset into a file.
     ''' </summary>
     <Fact>
-    Public Sub Job09_CopyAndExport()
+    Public Sub CopyAndExport()
         ShowMainWithDatabase()
         AddPeople()
         Dim panel = EntityPanel()
@@ -285,12 +285,12 @@ Public Class ViewerJobsTests
     End Sub
 
     ''' <summary>
-    ''' Job 11: opening the database builds one ToolStripEx per toolbar definition of the manifest
+    ''' Opening the database builds one ToolStripEx per toolbar definition of the manifest
     ''' (its name as footer, one button per item); a direct plug-in button finds its plug-in by
     ''' type name; the tag manager button of the toolbar opens the tag manager.
     ''' </summary>
     <Fact>
-    Public Sub Job11_ManifestToolbar()
+    Public Sub ManifestToolbar()
         ShowMainWithDatabase()
         Dim definitions = Controller.Manifest.MainFormToolbarItems.OrderByDescending(Function(x) x.Order).ToList()
         Dim strips = CType(GetField(main, "toolStripList"), List(Of ToolStrip))
@@ -321,6 +321,5 @@ Public Class ViewerJobsTests
         AssertNoUnexpectedDialog()
     End Sub
 
-    'JOBS
 
 End Class
