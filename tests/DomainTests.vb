@@ -14,7 +14,7 @@ Imports Xunit
 
 ''' <summary>
 ''' Builds the record type of a small manifest with one field of every type, the way the manifest
-''' loader (017) and EntityManifest.GetNewEntity do, and sets and reads every field through the
+''' loader (LanviRio.Loader.Manifest) and EntityManifest.GetNewEntity do, and sets and reads every field through the
 ''' properties the importer and the action loader find with EntityPropertiesHelper.
 ''' </summary>
 Public Class DomainTests

@@ -9,7 +9,7 @@ Imports LanviRio.UI.Editor.Manifest
 Imports Xunit
 
 ''' <summary>
-''' The Editor (023) as a user works it: the program's own start-up steps (command line with a
+''' The Editor (LanviRio.UI.Editor) as a user works it: the program's own start-up steps (command line with a
 ''' private -datadir, data directory, settings file that holds the accepted licence), then FrmMain,
 ''' its menu items, keys and toolbar buttons and the lists and property rows of its panes, with
 ''' every dialog they open answered as a user would. One test per task a user does in the Editor; each

@@ -11,7 +11,7 @@ Imports LanviRio.UI.Templates
 Imports Xunit
 
 ''' <summary>
-''' The entity form (013) as the Viewer opens it: a database made by DatabaseController (017) from a
+''' The entity form (LanviRio.Loader.EntityForm) as the Viewer opens it: a database made by DatabaseController (LanviRio.Loader.Manifest) from a
 ''' manifest with every field type, then EntityManifest.GetNewEntityForm, shown under Xvfb and used
 ''' through its controls and toolbar: one tab per category plus Tags with a control per field type,
 ''' Save writing the entity, and the dirty marker and the save-changes prompt on closing.

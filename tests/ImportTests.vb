@@ -11,8 +11,8 @@ Imports LanviRio.UI.Templates
 Imports Xunit
 
 ''' <summary>
-''' The import plug-ins (016 CSV, 018 SQLite, 009 APPro7) as the Viewer runs them from
-''' Database > Import: 007's ImportPluginsDialog lists the plug-ins, the user picks one, fills its
+''' The import plug-ins (LanviRio.Import.CSV, LanviRio.Import.Sqlite, LanviRio.Import.APPro7) as the Viewer runs them from
+''' Database > Import: LanviRio.Import's ImportPluginsDialog lists the plug-ins, the user picks one, fills its
 ''' settings dialog, maps the file's columns to fields in the mapping form and starts the import;
 ''' the entities are then in the open database. The dialogs are worked by a timer on the UI thread,
 ''' as a user would click them, each on a file the test makes.

@@ -22,7 +22,7 @@ Imports Microsoft.Data.SqlClient
 Imports Xunit
 
 ''' <summary>
-''' The SQL Server engine (033) as the programs join it through LanviRio.DAL.Factory, without a
+''' The SQL Server engine (LanviRio.DAL.MSSQL) as the programs join it through LanviRio.DAL.Factory, without a
 ''' server: a .dbx2 file written by Dbx2FileCreator is opened again by the engine's connection
 ''' loader, the SQL its entity and filter query builders produce for a small manifest is checked
 ''' as text and parameters, and its creator's refusal of an existing file and its embedded DDL are
@@ -126,7 +126,7 @@ Public Class MssqlTests
 
     ''' <summary>
     ''' A small manifest on a .dbx2 connection: the entity definition made from the XML with the
-    ''' domain's constructors and the record type emitted by the entity loader (005), the parts of
+    ''' domain's constructors and the record type emitted by the entity loader (LanviRio.Loader.Entity), the parts of
     ''' EntityManifest the query builders read.
     ''' </summary>
     Private Function NewManifest() As IManifest

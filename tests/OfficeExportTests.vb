@@ -10,7 +10,7 @@ Imports Xunit
 Imports WordMerge = LanviRio.Domain.ExportWordFieldMerge.ExportWordFieldMerge
 
 ''' <summary>
-''' The Excel (026) and Word field-merge (034) export plug-ins on the Office stand-in
+''' The Excel (LanviRio.Export.Excel) and Word field-merge (LanviRio.Export.Word) export plug-ins on the Office stand-in
 ''' (stubs/Office), run from the Viewer's Filter &gt; Export menu on contacts of the open database:
 ''' the plug-in's browser runs a stored preset. The workbook Excel is left showing and the letters
 ''' Word writes are read back with ClosedXML and DocumentFormat.OpenXml.

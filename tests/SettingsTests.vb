@@ -18,7 +18,7 @@ Imports Xunit
 
 ''' <summary>
 ''' The Viewer's local settings as its start-up joins them (My.Application.LoadLocalSettings): the
-''' settingsViewer.xml in the data directory is read into KeyValueSettings.Instance through 003's
+''' settingsViewer.xml in the data directory is read into KeyValueSettings.Instance through LanviRio.Common.XmlSettings'
 ''' XmlSettingsController, and written back by the same controller when the main form closes.
 ''' Each database keeps its own settings (Settings.Viewer.Database) in tbl_keyvalue_settings: the
 ''' Viewer saves them through the DAL's key/value repository when it closes the database, and the

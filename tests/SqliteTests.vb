@@ -18,7 +18,7 @@ Imports LanviRio.UI.Templates
 Imports Xunit
 
 ''' <summary>
-''' The SQLite engine (028) as the Viewer joins it: DatabaseController (017) creates a .dbx1 file
+''' The SQLite engine (LanviRio.DAL.SQLite) as the Viewer joins it: DatabaseController (LanviRio.Loader.Manifest) creates a .dbx1 file
 ''' from a manifest and opens it again (file, checksum, schema and database checks), the records,
 ''' tags and filters are kept through LanviRio.DAL.Factory as the Viewer's forms do, the file is
 ''' backed up, and an older database is migrated when it is opened.

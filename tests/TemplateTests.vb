@@ -13,9 +13,9 @@ Imports LanviRio.UI.Templates.Wizard
 Imports Xunit
 
 ''' <summary>
-''' The new-database templates (020, 025, 030) as the Viewer uses them: the new-database dialog's list
-''' (011 TemplateList over ManifestTemplateFactory), then for each template DatabaseController
-''' (017) creates a real .dbx1 file from its manifest behind the loading dialog, the template's
+''' The new-database templates (LanviRio.UI.Templates.Simple, LanviRio.UI.Templates.APPro7, LanviRio.UI.Templates.Wizard) as the Viewer uses them: the new-database dialog's list
+''' (LanviRio.UI.Components' TemplateList over ManifestTemplateFactory), then for each template DatabaseController
+''' (LanviRio.Loader.Manifest) creates a real .dbx1 file from its manifest behind the loading dialog, the template's
 ''' PostDatabaseCreation adds its filters, presets and sample data, and the database is opened
 ''' again with its fields, startup filter and entities.
 ''' </summary>

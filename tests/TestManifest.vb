@@ -15,7 +15,7 @@ Imports LanviRio.UI.Templates
 ''' A manifest made in memory from one entity's XML (its category, an optional enum list, the field
 ''' elements, optional default columns and summary controls), for the tests that need the domain's
 ''' entity definition without a manifest file. The definitions are the domain's own, made from the
-''' XML; the entity type and its creator are emitted by 005's loaders as EntityManifest does.
+''' XML; the entity type and its creator are emitted by LanviRio.Loader.Entity's loaders as EntityManifest does.
 ''' </summary>
 Public Class TestManifest
     Implements IManifest

@@ -18,8 +18,8 @@ Imports Xunit
 
 ''' <summary>
 ''' The shared UI parts as the Viewer uses them, on entities of a small manifest: the entity list
-''' (027) loads, sorts on a header click, selects and reports a column width; the clipboard (031)
-''' copies the view and the details as HTML with the values; the summary (032) built from the
+''' (LanviRio.UI.EntityTable) loads, sorts on a header click, selects and reports a column width; the clipboard (LanviRio.UI.Clipboard)
+''' copies the view and the details as HTML with the values; the summary (LanviRio.UI.SummaryTab) built from the
 ''' manifest's summary controls shows an entity, copies its page and clears.
 ''' </summary>
 Public Class UiTests
