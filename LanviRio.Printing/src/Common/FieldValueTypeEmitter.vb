@@ -8,7 +8,7 @@ Imports LanviRio.Domain.Manifest
 
 Namespace Common
     ''' <summary>
-    ''' Emits, for the summary (006) and label (014) printers, a subclass of a base type whose
+    ''' Emits, for the summary (LanviRio.Printing.Summary) and label (LanviRio.Printing.Labels) printers, a subclass of a base type whose
     ''' GetFieldValue(ent, fieldId) is IL: one test per field id that returns FormatX(ent.Property),
     ''' and Nothing for other ids. Its constructor passes its parameters to the base constructor.
     ''' </summary>
