@@ -38,7 +38,7 @@ Public Class PrintingContextMenu
         printFactory = New PrintFactory(manifest)
 
         ' The handler is attached here, not in AddDropDownItems, which only detaches
-        ' ExportItemClick, so Browse keeps working after each rebuild.
+        ' PrintItemClick, so Browse keeps working after each rebuild.
         mnuBrowse = New ToolStripMenuItem(My.Resources.LangResource.Browse, My.Resources.BitmapResource.application_view_icons, AddressOf OnBrowseClick)
 
     End Sub
@@ -95,7 +95,7 @@ Public Class PrintingContextMenu
         ' reference this menu.
         Dim oldItems As New List(Of ToolStripItem)
         For Each itm As ToolStripItem In Items
-            RemoveHandler itm.Click, AddressOf ExportItemClick
+            RemoveHandler itm.Click, AddressOf PrintItemClick
             If itm IsNot mnuBrowse AndAlso itm IsNot mnuSep Then oldItems.Add(itm)
         Next
 
@@ -113,11 +113,11 @@ Public Class PrintingContextMenu
 
         For Each cp As IPrintDynamicEntities In plugins
             ' Each plug-in becomes one item whose Tag holds the plug-in itself;
-            ' ExportItemClick reads it back from there.
+            ' PrintItemClick reads it back from there.
             Dim mnu As New ToolStripMenuItem(cp.Name, cp.Image)
             mnu.Tag = cp
             mnu.ToolTipText = cp.Description
-            AddHandler mnu.Click, AddressOf ExportItemClick
+            AddHandler mnu.Click, AddressOf PrintItemClick
             Items.Add(mnu)
         Next
 
@@ -132,7 +132,7 @@ Public Class PrintingContextMenu
     End Sub
 
 
-    Private Sub ExportItemClick(sender As Object, e As EventArgs)
+    Private Sub PrintItemClick(sender As Object, e As EventArgs)
         ' The provider wraps both the fixed list and the delegate, and it is disposed as soon
         ' as the plug-in's Print returns.
         Using ep As New EntitiesProvider(Entities, EntitiesAction)
