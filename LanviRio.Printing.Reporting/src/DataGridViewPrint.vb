@@ -466,14 +466,14 @@ Public Class DataGridViewPrint
             End If
             Dim top As Integer = CInt(Math.Floor(printableAreaCache.Top))
             Dim left As Integer = CInt(Math.Floor(printableAreaCache.Left))
-            Dim height As Integer = CInt(Math.Floor(printableAreaCache.Width)) - 1
-            Dim width As Integer = CInt(Math.Floor(printableAreaCache.Height)) - 1
+            Dim width As Integer = CInt(Math.Floor(printableAreaCache.Width)) - 1
+            Dim height As Integer = CInt(Math.Floor(printableAreaCache.Height)) - 1
             ' Portrait draws PrintableArea with its own width and height, and landscape exchanges
             ' them. The -1 keeps the right and bottom edges one unit inside.
             If e.PageSettings.Landscape Then
-                e.Graphics.DrawRectangle(Pens.Blue, top, left, width, height)
+                e.Graphics.DrawRectangle(Pens.Blue, top, left, height, width)
             Else
-                e.Graphics.DrawRectangle(Pens.Blue, left, top, height, width)
+                e.Graphics.DrawRectangle(Pens.Blue, left, top, width, height)
             End If
             e.Graphics.DrawRectangle(Pens.Red, e.MarginBounds)
         End If
