@@ -470,7 +470,7 @@ Public Class SummaryPrintDocument
 	Private Function GetPageCount(e As PrintPageEventArgs) As Integer
 
 		Dim top As Integer = e.MarginBounds.Top
-		Dim printedRows As Integer = 1
+		Dim pageCount As Integer = 1
 		Dim newPageTmp As Boolean = True
 		Dim rowHeight As Integer
 
@@ -491,7 +491,7 @@ Public Class SummaryPrintDocument
 
 			If top > e.MarginBounds.Bottom Then
 
-				printedRows += 1
+				pageCount += 1
 				newPageTmp = True
 
 				top = e.MarginBounds.Top + (rowHeight)
@@ -500,7 +500,7 @@ Public Class SummaryPrintDocument
 
 		Next
 
-		Return printedRows
+		Return pageCount
 
     End Function
 
