@@ -296,12 +296,12 @@ Public Class DataGridViewPrint
         If newpage Then
             row = MyBase.Rows(mRow)
             xStartCell = e.MarginBounds.Left
-            ' GetRowWith returns the x coordinate where the last fitting column ends, not a width,
+            ' GetRowRight returns the x coordinate where the last fitting column ends, not a width,
             ' so subtracting the left margin gives the band width.
-            Dim clnWidth As Integer = GetRowWith(e, row, ColumnsSizeToFit, clnSizeToFitFactor)
+            Dim rowRight As Integer = GetRowRight(e, row, ColumnsSizeToFit, clnSizeToFitFactor)
 
             'Print the header containing title, date and pagecount
-            hRect = New Rectangle(xStartCell, yTopCell, clnWidth - xStartCell, MyBase.ColumnHeadersHeight)
+            hRect = New Rectangle(xStartCell, yTopCell, rowRight - xStartCell, MyBase.ColumnHeadersHeight)
             ' The title band spans from the left margin to the end of the printed columns, so it
             ' lines up with the header row below it.
             e.Graphics.FillRectangle(Brushes.LightGray, hRect)
@@ -550,8 +550,8 @@ Public Class DataGridViewPrint
     ''' size-to-fit every visible column counts; for example, left 100, factor 1.5 and columns of
     ''' 300 and 300 give 100 + 450 + 450 = 1000.
     ''' </summary>
-    Private Function GetRowWith(ByVal e As PrintPageEventArgs, ByVal row As DataGridViewRow, ByVal clnSizeToFit As Boolean, ByVal clnSizeToFitFactor As Double) As Integer
-        Dim maxRowWidth As Integer
+    Private Function GetRowRight(ByVal e As PrintPageEventArgs, ByVal row As DataGridViewRow, ByVal clnSizeToFit As Boolean, ByVal clnSizeToFitFactor As Double) As Integer
+        Dim rowRight As Integer
         Dim yTopCell As Integer = e.MarginBounds.Top
         Dim xStartCell As Integer = e.MarginBounds.Left
         Dim hRect As Rectangle
@@ -560,16 +560,16 @@ Public Class DataGridViewPrint
             If cell.Visible Then
                 hRect = New Rectangle(xStartCell, yTopCell, cell.Size.Width * clnSizeToFitFactor, MyBase.ColumnHeadersHeight)
                 If Not clnSizeToFit And xStartCell + hRect.Width > e.MarginBounds.Right Then
-                    maxRowWidth = xStartCell
+                    rowRight = xStartCell
                     Exit For
                 Else
                     xStartCell += hRect.Width
                 End If
             End If
         Next
-        maxRowWidth = xStartCell
+        rowRight = xStartCell
 
-        Return maxRowWidth
+        Return rowRight
     End Function
 
     ''' <summary>
