@@ -118,7 +118,7 @@ Public Class LabelReader
             ' module load; a document with version="2", for example, is rejected and both numbers
             ' appear in the message.
             Dim VersionOfDocument As Integer = CInt(xmlDocument.SelectSingleNode("/LanviRioLabelsheets").Attributes("version").InnerText)
-            Dim VersionOfApplication As Integer = 1
+            Dim VersionOfApplication As Integer = LabelWriter.LANVIRIO_LABEL_VERSION
             If VersionOfDocument <> VersionOfApplication Then
                 Me.ValidationResult.Rules.Add(New ValidationRuleFailed(LangResource.LabelsheetTitle, String.Format(LangResource.VersionOfLabelsheetDocument0DoesNotMatchVersionOfApplication1, VersionOfDocument, VersionOfApplication)))
                 RaiseEvent ValidationFailed(Me, New EventArgs)
