@@ -72,13 +72,12 @@ Namespace Conditions
             Dim cacheKey As String = String.Format(StaticDbToProperty.CACHE_MSSQL_DB_TO_OPERATOR)
             ' Try to get from cache.
             Dim cachedResult As BaseDbToOperator
-            ' The cache is cast to Dictionary(Of String, Object), so it must be that concrete
-            ' type; with the check-then-add, the converter is only built on the first call for a
+            ' With the check-then-add, the converter is only built on the first call for a
             ' manifest.
-            If CType(Me.Manifest.DynamicObjectCache, Dictionary(Of String, Object)).ContainsKey(cacheKey) Then
+            If Me.Manifest.DynamicObjectCache.ContainsKey(cacheKey) Then
                 ' We assume that it was done right, means that we never add
                 ' an other typeof to a cachkey.
-                cachedResult = CType(CType(Me.Manifest.DynamicObjectCache, Dictionary(Of String, Object)).Item(cacheKey), BaseDbToOperator)
+                cachedResult = CType(Me.Manifest.DynamicObjectCache.Item(cacheKey), BaseDbToOperator)
             Else
                 ' Build it!
                 Dim filterLoader As New DbToOperatorLoader(Me.Manifest)
@@ -86,7 +85,7 @@ Namespace Conditions
                 ' Activator.CreateInstance needs it to have a public parameterless constructor.
                 cachedResult = CType(Activator.CreateInstance(filterLoader.GetOperatorToDbType), BaseDbToOperator)
                 ' Add to cache.
-                CType(Me.Manifest.DynamicObjectCache, Dictionary(Of String, Object)).Add(cacheKey, cachedResult)
+                Me.Manifest.DynamicObjectCache.Add(cacheKey, cachedResult)
             End If
             ' Return 
             Return cachedResult
