@@ -91,8 +91,7 @@ Public Class EntityTableAlterQueryBuilder
         ' commands earlier in the list.
         xPreAlterQueries.Add(GetUpdateManifestTextQuery(modifiedManifest))
 
-        Dim xCommands As New AlterEntityTableSqlCommands(xValidateQuery, xPreAlterQueries, xHelperQueries, xPostAlterQueries)
-        Return xCommands
+        Return New AlterEntityTableSqlCommands(xValidateQuery, xPreAlterQueries, xHelperQueries, xPostAlterQueries)
     End Function
 
     ''' <summary>

@@ -106,8 +106,7 @@ Public Class EntityUpdateQueryBuilder
         Dim SelQueryBuilder As New EntitySelectQueryBuilder(Manifest, EntityType)
         Dim SelectClause As String = SelQueryBuilder.GetSelectQueryWhereIdText("@id")
 
-        Dim sql As String = $"UPDATE {EntityTableName} SET {FieldsStringBuilder.ToString} WHERE {IdClause} = @id;{SelectClause};"
-		Return sql
+        Return $"UPDATE {EntityTableName} SET {FieldsStringBuilder.ToString} WHERE {IdClause} = @id;{SelectClause};"
 	End Function
 
 	

@@ -9,8 +9,7 @@ Namespace ResultToEntityConverter
     ''' </summary>
     Public Class FieldIdIntegrityResultToEntityConverter : Inherits ResultToEntityConverter.BaseResultToEntityConverter(Of IntegrityCheckId)
         Public Overrides Function ConvertToEntityBase(dr As Microsoft.Data.SqlClient.SqlDataReader) As IntegrityCheckId
-            Dim returnval As New IntegrityCheckId(MyBase.GetInteger(dr, 0), MyBase.GetInteger(dr, 1))
-            Return returnval
+            Return New IntegrityCheckId(MyBase.GetInteger(dr, 0), MyBase.GetInteger(dr, 1))
         End Function
 
         Public Overrides Function ConvertToEntityBase(dr As Microsoft.Data.SqlClient.SqlDataReader, ent As IntegrityCheckId) As IntegrityCheckId
