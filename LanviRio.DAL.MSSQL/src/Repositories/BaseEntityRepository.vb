@@ -100,7 +100,7 @@ Namespace Repositories
             Using cnn As New Microsoft.Data.SqlClient.SqlConnection(Manifest.DatabaseConnection.ConnectionString)
                 cnn.Open()
                 Using tr As Microsoft.Data.SqlClient.SqlTransaction = cnn.BeginTransaction
-                    _id = SqliteExecuteCommandMultipleReturnId(cnn, tr, databaseCommands)
+                    _id = ExecuteCommandMultipleReturnId(cnn, tr, databaseCommands)
                     databaseCommands.MainEntity.SetId(_id.Id)
                     databaseCommands.MainEntity.SetModifiedDate(_id.ModifiedDate)
                     Try
@@ -124,7 +124,7 @@ Namespace Repositories
                 cnn.Open()
                 Using tr As Microsoft.Data.SqlClient.SqlTransaction = cnn.BeginTransaction
                     For Each databaseCommands As MultipleSQLCommand In databaseCommandsList
-                        _id = SqliteExecuteCommandMultipleReturnId(cnn, tr, databaseCommands)
+                        _id = ExecuteCommandMultipleReturnId(cnn, tr, databaseCommands)
                         databaseCommands.MainEntity.SetId(_id.Id)
                         databaseCommands.MainEntity.SetModifiedDate(_id.ModifiedDate)
                     Next
@@ -140,14 +140,14 @@ Namespace Repositories
 
         ''' <summary>
         ''' Passes the converter on, so the main command's result is handled by
-        ''' SqliteExecuteCommandRefreshDynamicEntity and no SetId or SetModifiedDate is done here.
+        ''' ExecuteCommandRefreshDynamicEntity and no SetId or SetModifiedDate is done here.
         ''' </summary>
         Protected Sub ExecuteMultipleDynamicEntityQuery(databaseCommands As MultipleSQLCommand, converter As EntityResultToEntityConverter)
             Using cnn As New Microsoft.Data.SqlClient.SqlConnection(Manifest.DatabaseConnection.ConnectionString)
                 cnn.ConnectionString = Manifest.DatabaseConnection.ConnectionString
                 cnn.Open()
                 Using tr As Microsoft.Data.SqlClient.SqlTransaction = cnn.BeginTransaction
-                    SqliteExecuteCommandMultipleReturnId(cnn, tr, databaseCommands, converter)
+                    ExecuteCommandMultipleReturnId(cnn, tr, databaseCommands, converter)
                     Try
                         tr.Commit()
                     Catch ex As Exception
@@ -168,7 +168,7 @@ Namespace Repositories
                 cnn.Open()
                 Using tr As Microsoft.Data.SqlClient.SqlTransaction = cnn.BeginTransaction
                     For Each databaseCommands As MultipleSQLCommand In databaseCommandsList
-                        SqliteExecuteCommandMultipleReturnId(cnn, tr, databaseCommands, converter)
+                        ExecuteCommandMultipleReturnId(cnn, tr, databaseCommands, converter)
                     Next
                     Try
                         tr.Commit()
@@ -180,8 +180,8 @@ Namespace Repositories
             End Using
         End Sub
 
-        Friend Function SqliteExecuteCommandMultipleReturnId(cnn As Microsoft.Data.SqlClient.SqlConnection, tr As Microsoft.Data.SqlClient.SqlTransaction, databaseCommands As MultipleSQLCommand) As DatabaseId
-            Return SqliteExecuteCommandMultipleReturnId(cnn, tr, databaseCommands, Nothing)
+        Friend Function ExecuteCommandMultipleReturnId(cnn As Microsoft.Data.SqlClient.SqlConnection, tr As Microsoft.Data.SqlClient.SqlTransaction, databaseCommands As MultipleSQLCommand) As DatabaseId
+            Return ExecuteCommandMultipleReturnId(cnn, tr, databaseCommands, Nothing)
         End Function
 
         ''' <summary>
@@ -191,7 +191,7 @@ Namespace Repositories
         ''' connection and transaction. When MainCommand is Nothing, _id stays the freshly
         ''' constructed DatabaseId.
         ''' </summary>
-        Friend Function SqliteExecuteCommandMultipleReturnId(cnn As Microsoft.Data.SqlClient.SqlConnection, tr As Microsoft.Data.SqlClient.SqlTransaction, databaseCommands As MultipleSQLCommand, converter As EntityResultToEntityConverter) As DatabaseId
+        Friend Function ExecuteCommandMultipleReturnId(cnn As Microsoft.Data.SqlClient.SqlConnection, tr As Microsoft.Data.SqlClient.SqlTransaction, databaseCommands As MultipleSQLCommand, converter As EntityResultToEntityConverter) As DatabaseId
             Dim _id As New DatabaseId
 
             If converter Is Nothing Then
@@ -200,7 +200,7 @@ Namespace Repositories
                 ' sub-command below.
                 Using cmd As Microsoft.Data.SqlClient.SqlCommand = databaseCommands.MainCommand
                     If cmd IsNot Nothing Then
-                        _id = SqliteExecuteCommandReturnsId(cnn, tr, cmd)
+                        _id = ExecuteCommandReturnsId(cnn, tr, cmd)
                     End If
                 End Using
 
@@ -208,7 +208,7 @@ Namespace Repositories
 
                 Using cmd As Microsoft.Data.SqlClient.SqlCommand = databaseCommands.MainCommand
                     If cmd IsNot Nothing Then
-                        _id = SqliteExecuteCommandRefreshDynamicEntity(cnn, tr, cmd, databaseCommands.MainEntity, converter)
+                        _id = ExecuteCommandRefreshDynamicEntity(cnn, tr, cmd, databaseCommands.MainEntity, converter)
                     End If
                 End Using
 
@@ -216,13 +216,13 @@ Namespace Repositories
 
             For Each cmd As Microsoft.Data.SqlClient.SqlCommand In databaseCommands.SubCommands
                 Using cmd
-                    SqliteExecuteCommand(cnn, tr, cmd)
+                    ExecuteCommand(cnn, tr, cmd)
                 End Using
             Next
 
             For Each cmd In databaseCommands.SubCommandsReturnsId
                 Using cmd
-                    SqliteExecuteCommandReturnsId(cnn, tr, cmd)
+                    ExecuteCommandReturnsId(cnn, tr, cmd)
                 End Using
             Next
 
@@ -232,7 +232,7 @@ Namespace Repositories
                 For Each cmd As Microsoft.Data.SqlClient.SqlCommand In cmdf.Invoke(_id.Id)
                     Using cmd
                         If cmd IsNot Nothing Then
-                            SqliteExecuteCommand(cnn, tr, cmd)
+                            ExecuteCommand(cnn, tr, cmd)
                         End If
                     End Using
                 Next
@@ -242,7 +242,7 @@ Namespace Repositories
                 For Each cmd As Microsoft.Data.SqlClient.SqlCommand In cmdf.Invoke(_id.Id)
                     Using cmd
                         If cmd IsNot Nothing Then
-                            SqliteExecuteCommandReturnsId(cnn, tr, cmd)
+                            ExecuteCommandReturnsId(cnn, tr, cmd)
                         End If
                     End Using
                 Next
@@ -252,7 +252,7 @@ Namespace Repositories
             For Each subMultipleCmd As MultipleSQLCommand In databaseCommands.SubCommandsMultiple
                 ' Recursion uses the converter-less overload, and the nested call's DatabaseId is
                 ' not used here.
-                SqliteExecuteCommandMultipleReturnId(cnn, tr, subMultipleCmd)
+                ExecuteCommandMultipleReturnId(cnn, tr, subMultipleCmd)
             Next
 
             Return _id

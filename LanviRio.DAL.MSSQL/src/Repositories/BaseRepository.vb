@@ -8,7 +8,7 @@ Namespace Repositories
 ''' Runs SQL Server commands for derived repositories, and each call opens its own connection from
 ''' the manifest's connection string and closes it before returning. Reads go through a reader
 ''' callback, a single scalar or a first-column list. Writes run inside one transaction, and a call
-''' commits only if none of its commands threw. The Sqlite-prefixed helpers take a connection and
+''' commits only if none of its commands threw. The ExecuteCommand helpers take a connection and
 ''' transaction that are already open, so a caller can chain several commands into one commit,
 ''' including commands that return a new id and modified date. Failures are rethrown as a plain
 ''' Exception whose message adds the command text or the commit stage.
@@ -95,7 +95,7 @@ Public MustInherit Class BaseRepository
             Using tr = cnn.BeginTransaction
                 ' Runs outside the Try, so a failing command is rolled back and wrapped inside the
                 ' helper, and the commit is never reached.
-                SqliteExecuteCommandMultiple(cnn, tr, databaseCommands)
+                ExecuteCommandMultiple(cnn, tr, databaseCommands)
                 Try
                     tr.Commit()
                 Catch ex As Exception
@@ -116,7 +116,7 @@ Public MustInherit Class BaseRepository
             Using tr = cnn.BeginTransaction
                 ' A failing command stops the loop and rolls back the commands already run, so the
                 ' list is all or nothing.
-                SqliteExecuteCommandList(cnn, tr, databaseCommands)
+                ExecuteCommandList(cnn, tr, databaseCommands)
                 Try
                     tr.Commit()
                 Catch ex As Exception
@@ -177,7 +177,7 @@ Public MustInherit Class BaseRepository
         Using cnn As New SqlConnection(Manifest.DatabaseConnection.ConnectionString)
             cnn.Open()
             Using tr = cnn.BeginTransaction
-                SqliteExecuteCommandList(cnn, tr, cmds.InTransaction)
+                ExecuteCommandList(cnn, tr, cmds.InTransaction)
                 Try
                     tr.Commit()
                 Catch ex As Exception
@@ -214,17 +214,17 @@ Public MustInherit Class BaseRepository
     ''' Runs the main command if one is set, then each sub-command in order, all on the given
     ''' transaction.
     ''' </summary>
-    Protected Sub SqliteExecuteCommandMultiple(cnn As SqlConnection, tr As SqlTransaction, databaseCommands As MultipleSQLCommand)
+    Protected Sub ExecuteCommandMultiple(cnn As SqlConnection, tr As SqlTransaction, databaseCommands As MultipleSQLCommand)
         Using cmd As SqlCommand = databaseCommands.MainCommand
             If Not (cmd Is Nothing) Then
-                SqliteExecuteCommand(cnn, tr, cmd)
+                ExecuteCommand(cnn, tr, cmd)
             End If
         End Using
 
         ' Each sub-command is disposed right after it runs.
         For Each cm As SqlCommand In databaseCommands.SubCommands
             Using cmd As SqlCommand = cm
-                SqliteExecuteCommand(cnn, tr, cmd)
+                ExecuteCommand(cnn, tr, cmd)
             End Using
         Next
 
@@ -245,10 +245,10 @@ Public MustInherit Class BaseRepository
     ''' Runs each command in sequence on the shared connection and transaction, and does not dispose
     ''' them.
     ''' </summary>
-    Protected Sub SqliteExecuteCommandList(cnn As SqlConnection, tr As SqlTransaction, cmds As IEnumerable(Of SqlCommand))
+    Protected Sub ExecuteCommandList(cnn As SqlConnection, tr As SqlTransaction, cmds As IEnumerable(Of SqlCommand))
 
         For Each cmd As SqlCommand In cmds
-            SqliteExecuteCommand(cnn, tr, cmd)
+            ExecuteCommand(cnn, tr, cmd)
         Next
 
     End Sub
@@ -258,7 +258,7 @@ Public MustInherit Class BaseRepository
     ''' Executes one command in the shared transaction, and on failure rolls back before rethrowing
     ''' with the command text.
     ''' </summary>
-    Protected Sub SqliteExecuteCommand(cnn As SqlConnection, tr As SqlTransaction, cmd As SqlCommand)
+    Protected Sub ExecuteCommand(cnn As SqlConnection, tr As SqlTransaction, cmd As SqlCommand)
 
         ' Commands whose text is empty are skipped; in VB a Nothing string also compares equal to
         ' String.Empty, so those are skipped too.
@@ -289,7 +289,7 @@ Public MustInherit Class BaseRepository
     ''' Expects the command to return a row whose column 0 is an Int32 id and whose column 1 is a
     ''' datetime.
     ''' </summary>
-    Protected Function SqliteExecuteCommandReturnsId(cnn As SqlConnection, tr As SqlTransaction, cmd As SqlCommand) As DatabaseId
+    Protected Function ExecuteCommandReturnsId(cnn As SqlConnection, tr As SqlTransaction, cmd As SqlCommand) As DatabaseId
 
         Dim m As New DatabaseId
 
@@ -318,7 +318,7 @@ Public MustInherit Class BaseRepository
     ''' Runs a command that returns the refreshed row of the entity and loads that row into the
     ''' existing entity object.
     ''' </summary>
-    Protected Function SqliteExecuteCommandRefreshDynamicEntity(cnn As SqlConnection, tr As SqlTransaction, cmd As SqlCommand,
+    Protected Function ExecuteCommandRefreshDynamicEntity(cnn As SqlConnection, tr As SqlTransaction, cmd As SqlCommand,
                                                                 ent As Domain.Entity.EntityBase, converter As ResultToEntityConverter.EntityResultToEntityConverter) As DatabaseId
 
         Dim m As New DatabaseId

@@ -156,7 +156,7 @@ Public Class EntityFilterRepository
             Using databaseCommand As MultipleSQLCommand = filterQb.GetEntityFilterUpdateQuery(ent)
                 ' The modified date that the database returns is copied onto the entity so that it
                 ' matches the stored row.
-                Dim id = SqliteExecuteCommandMultipleReturnId(cnn, tr, databaseCommand)
+                Dim id = ExecuteCommandMultipleReturnId(cnn, tr, databaseCommand)
                 ent.Modified = id.ModifiedDate
             End Using
 
@@ -172,7 +172,7 @@ Public Class EntityFilterRepository
             Dim id As DatabaseId
 
             Using databaseCommand As MultipleSQLCommand = qb.GetConditionContainerUpdateQuery(ent, cc, ccParent)
-                id = SqliteExecuteCommandMultipleReturnId(cnn, tr, databaseCommand)
+                id = ExecuteCommandMultipleReturnId(cnn, tr, databaseCommand)
                 ' The container gets its database id before its conditions and children are built
                 ' from it.
                 cc.Id = id.Id
@@ -183,7 +183,7 @@ Public Class EntityFilterRepository
             ' Each condition command runs in the same transaction as the container.
             For Each databaseCommand In cmds
                 Using databaseCommand
-                    id = SqliteExecuteCommandMultipleReturnId(cnn, tr, databaseCommand)
+                    id = ExecuteCommandMultipleReturnId(cnn, tr, databaseCommand)
                 End Using
             Next
 
