@@ -73,7 +73,7 @@ Public Class EntityFilterResultToEntityConverter
 
             Dim rowItem As ConditionContainer = New ConditionContainer
 
-            Dim conditionId = GetInteger(dr, 8)
+            Dim containerId = GetInteger(dr, 8)
 
             Dim condOp = GetInteger(dr, 10)
 
@@ -99,7 +99,7 @@ Public Class EntityFilterResultToEntityConverter
             End If
 
             ' Dictionary.Add throws ArgumentException if a container id repeats.
-            containerDictionary.Add(conditionId, rowItem)
+            containerDictionary.Add(containerId, rowItem)
 
             ' The condition loop moves the reader over this container's condition rows and leaves
             ' it on the last one, so the next container starts on the following row: e.g. A with 2
@@ -166,13 +166,13 @@ Public Class EntityFilterResultToEntityConverter
             ' throws.
             Dim colId = dr.GetInt32(0)
             Dim fieldId = dr.GetInt32(2)
-            Dim colIndex = dr.GetInt32(3)
+            Dim width = dr.GetInt32(3)
             Dim resultBase As Domain.FieldDefinition.IBaseFieldDefinition = Nothing
             ' An unknown field id still adds a column, with Nothing as its field definition.
             If Manifest.EntityDefinition.FieldIdDict.ContainsKey(fieldId) Then
                 resultBase = Manifest.EntityDefinition.FieldIdDict(fieldId)
             End If
-            Dim newColumnItem = New EntityListColumnInfo(colId, resultBase, colIndex)
+            Dim newColumnItem = New EntityListColumnInfo(colId, resultBase, width)
 
             newColumnCollection.ColumnsList.Add(newColumnItem)
 
