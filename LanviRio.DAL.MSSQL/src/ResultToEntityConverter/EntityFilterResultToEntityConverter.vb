@@ -48,7 +48,7 @@ Public Class EntityFilterResultToEntityConverter
 
     Private Sub FillFilter(dr As SqlDataReader, row As EntityFilter)
         ' Rejects the row before anything is read if column 3 is not 2000.
-        If GetInteger(dr, 3) <> 2000 Then
+        If GetInteger(dr, 3) <> Domain.Filter.Filter.FilterType.Filter Then
             Throw New ArgumentOutOfRangeException("Database did not return correct type")
         End If
         row.Id = GetInteger(dr, 0)

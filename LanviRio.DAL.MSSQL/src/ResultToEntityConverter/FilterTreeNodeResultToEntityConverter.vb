@@ -15,9 +15,9 @@ Namespace ResultToEntityConverter
             ' The stored type number is mapped explicitly: 1000 becomes Directory and 2000 becomes
             ' Filter. Any other value throws NotImplementedException before a node is created.
             Select Case FilterTypeInt
-                Case 1000
+                Case Domain.Filter.Filter.FilterType.Directory
                     FilterTypeEnum = Domain.Filter.Filter.FilterType.Directory
-                Case 2000
+                Case Domain.Filter.Filter.FilterType.Filter
                     FilterTypeEnum = Domain.Filter.Filter.FilterType.Filter
                 Case Else : Throw New NotImplementedException("Filter type not implemented")
             End Select
