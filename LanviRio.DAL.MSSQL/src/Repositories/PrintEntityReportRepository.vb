@@ -79,13 +79,13 @@ Public Class PrintEntityReportRepository
     ''' </summary>
     Public Sub Save(ent As PrintEntityReport) Implements IPrintEntityReportRepository.Save
         If ent.IsNew Then
-            Dim has As New PrintEntityReportInsertQueryBuilder(Manifest)
-            Using cmd As MultipleSQLCommand = has.GetInsertQuery(ent)
+            Dim b As New PrintEntityReportInsertQueryBuilder(Manifest)
+            Using cmd As MultipleSQLCommand = b.GetInsertQuery(ent)
                 ExecuteMultipleEntityQuery(cmd)
             End Using
         Else
-            Dim has As New PrintEntityReportUpdateQueryBuilder(Manifest)
-            Using cmd As MultipleSQLCommand = has.GetUpdateQuery(ent)
+            Dim b As New PrintEntityReportUpdateQueryBuilder(Manifest)
+            Using cmd As MultipleSQLCommand = b.GetUpdateQuery(ent)
                 ExecuteMultipleEntityQuery(cmd)
             End Using
         End If

@@ -92,13 +92,13 @@ Public Class TagRepository
     ''' </summary>
     Public Sub Save(ent As Tag) Implements ITagRepository.Save
         If ent.IsNew Then
-            Dim has As New TagInsertQueryBuilder(Manifest)
-            Using cmd As MultipleSQLCommand = has.GetInsertQuery(ent)
+            Dim b As New TagInsertQueryBuilder(Manifest)
+            Using cmd As MultipleSQLCommand = b.GetInsertQuery(ent)
                 ExecuteMultipleEntityQuery(cmd)
             End Using
         Else
-            Dim has As New TagUpdateQueryBuilder(Manifest)
-            Using cmd As MultipleSQLCommand = has.GetUpdateQuery(ent)
+            Dim b As New TagUpdateQueryBuilder(Manifest)
+            Using cmd As MultipleSQLCommand = b.GetUpdateQuery(ent)
                 ExecuteMultipleEntityQuery(cmd)
             End Using
         End If
