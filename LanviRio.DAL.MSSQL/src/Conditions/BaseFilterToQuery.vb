@@ -127,9 +127,7 @@ Public MustInherit Class BaseFilterToQuery
             ' The column goes into the text as a qualified name rather than a parameter, because
             ' SQL Server does not accept parameters as identifiers. For an ascending sort the
             ' result reads " ORDER BY <qualified column> ASC ".
-            Dim e As String = String.Format(" ORDER BY {0} {1} ", f, o)
-
-            m.Append(e)
+            m.Append(String.Format(" ORDER BY {0} {1} ", f, o))
 
         End If
 
