@@ -199,19 +199,19 @@ Public Class FrmExcelTableDesigner
 
 		' Filled by ExportWork through its ByRef parameter inside the lambda that FrmLoading runs;
 		' the empty-input case has already returned above.
-		Dim excelMable As BaseEntityToExcel = Nothing
+		Dim excelEx As BaseEntityToExcel = Nothing
 		Dim prog = New Progress(Of Double)
-		Dim wrk As New FrmLoading(Sub() ExportWork(excelMable, prog, manifest, entities, export), prog)
+		Dim wrk As New FrmLoading(Sub() ExportWork(excelEx, prog, manifest, entities, export), prog)
 		wrk.ShowDialog()
 		wrk.Dispose()
 		' Holding Shift shows the results dialog even for a valid export.
-		If Not excelMable.ValidationResult.Valid Or My.Computer.Keyboard.ShiftKeyDown Then
-			Using dlg = New FrmValidationResults(excelMable.ValidationResult, LangResource.NA, LangResource.ExcelExport)
+		If Not excelEx.ValidationResult.Valid Or My.Computer.Keyboard.ShiftKeyDown Then
+			Using dlg = New FrmValidationResults(excelEx.ValidationResult, LangResource.NA, LangResource.ExcelExport)
 				dlg.ShowDialog()
 			End Using
 		End If
 
-		If excelMable.ValidationResult.Valid Then Return True
+		If excelEx.ValidationResult.Valid Then Return True
 		Return False
 	End Function
 
