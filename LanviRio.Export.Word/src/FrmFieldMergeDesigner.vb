@@ -228,17 +228,17 @@ Partial Public Class FrmFieldMergeDesigner
     ''' </summary>
     Private Sub RefreshExport() Handles TlbMainRefresh.Click
         '//Load data from db for the current export id
-        Dim abc As ExportWordFieldMerge = DAL.Factory.GetExportWordFieldMergeRepositoryInstance(Me.Manifest).GetBy(Me._export.Id)
+        Dim reloadedExport As ExportWordFieldMerge = DAL.Factory.GetExportWordFieldMergeRepositoryInstance(Me.Manifest).GetBy(Me._export.Id)
 
-        If abc Is Nothing Then
+        If reloadedExport Is Nothing Then
             MessageBox.Show(LangResource.TheWordFieldMergeIsNoLongerPresentInTheDatabase, LangResource._Error, MessageBoxButtons.OK, MessageBoxIcon.Error)
             ' The record has gone from the store, so the form falls back to a blank new export and
             ' does not keep showing stale data.
-            abc = New ExportWordFieldMerge
+            reloadedExport = New ExportWordFieldMerge
         End If
 
         '//Update originally cached item
-        Me._export = abc
+        Me._export = reloadedExport
         LoadExport()
     End Sub
 
