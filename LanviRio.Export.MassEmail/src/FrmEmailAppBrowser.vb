@@ -140,11 +140,11 @@ Public Class FrmEmailAppBrowser
     ''' </summary>
     Private Sub LoadExports(ByVal emailApps As IEnumerable(Of ExportEmailApp))
 
-        ' selId records whether exportId holds a captured Id.
-        Dim selId As Boolean
+        ' selected records whether exportId holds a captured Id.
+        Dim selected As Boolean
         Dim exportId As Integer
         If LstExports.SelectedItems.Count = 1 Then
-            selId = True
+            selected = True
             exportId = DirectCast(LstExports.SelectedItems(0).Tag, ExportEmailApp).Id
         End If
 
@@ -180,7 +180,7 @@ Public Class FrmEmailAppBrowser
 
         AutoResizeColumns(LstExports)
 
-        If selId Then
+        If selected Then
             If addedDict.ContainsKey(exportId) Then
                 addedDict(exportId).Selected = True
                 Return
