@@ -20,7 +20,7 @@ Public Class CntDynamicEditor
         ' Column 0 gets a fixed width of a fifth of the control's width at construction. With the
         ' designer width of 1071 this is CInt(214.2) = 214 pixels. The shown code sets this width
         ' only here.
-        CType(Me.TlpMain.ColumnStyles.Item(0), TableLayoutStyle).SizeType = SizeType.Absolute
+        Me.TlpMain.ColumnStyles.Item(0).SizeType = SizeType.Absolute
         Me.TlpMain.ColumnStyles(0).Width = l
 
     End Sub

@@ -551,7 +551,7 @@ Public Class CntMainFormToolbarItems
         If TreMain.SelectedNode IsNot Nothing Then
             If treenodeToolbarControlDict.ContainsKey(TreMain.SelectedNode) Then
                 Dim deletedToolbarControl As IToolbarControlDefinitionEditor = treenodeToolbarControlDict(TreMain.SelectedNode)
-                If MessageBox.Show(String.Format(My.Resources.LangResource.DoYouWantToDeleteCategory0AllUnderlyingFieldsWillBeDeletedAsWellThisActionCannotBeUndone, CStr(deletedToolbarControl.Name)), _
+                If MessageBox.Show(String.Format(My.Resources.LangResource.DoYouWantToDeleteCategory0AllUnderlyingFieldsWillBeDeletedAsWellThisActionCannotBeUndone, deletedToolbarControl.Name), _
                     My.Resources.LangResource.Message, MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
                     DeleteToolbarControl(deletedToolbarControl)
                 End If

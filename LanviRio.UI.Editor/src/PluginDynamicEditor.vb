@@ -79,7 +79,7 @@ Public Class PluginDynamicEditor
     Private Sub TextChanged(sender As Object, e As EventArgs)
         ' The whole item text is stored, padding and type name included. Because the style is
         ' DropDown, typed text that matches no item is stored as it is.
-        p.SetValue(obj, CType(cmb.Text, String))
+        p.SetValue(obj, cmb.Text)
     End Sub
 
     Private Function MaxNameLength(plugins As IEnumerable(Of IPlugin)) As Integer
