@@ -68,8 +68,7 @@ Public Class CntNewField
             If attribute IsNot Nothing Then fieldTypes.Add(type, attribute)
         Next
 
-        Dim result = fieldTypes.OrderBy(Function(x) x.Value.Order).ToDictionary(Function(x) x.Key, Function(x) x.Value)
-        Return result
+        Return fieldTypes.OrderBy(Function(x) x.Value.Order).ToDictionary(Function(x) x.Key, Function(x) x.Value)
 
     End Function
 
