@@ -470,7 +470,7 @@ Public Class XmlManifestLoader : Implements IDisposable
     ''' </summary>
     Private Sub SchemeVersionApplicationMatch(ByVal validationResult As ValidationResult)
 
-        Dim applicationSchemeVersion As Integer = 11
+        Dim applicationSchemeVersion As Integer = EntityManifestBase.CONST_SCHEME_VERSION_APPLICATION
 
         If applicationSchemeVersion = Me.SchemeVersion Then
             validationResult.Rules.Add(New ValidationRuleSucces(LangResource.General,
