@@ -54,8 +54,8 @@ Namespace Manifest
 		Public Sub New()
 			MyBase.New
 	        Me.Id = System.Guid.NewGuid
-	        Me.SchemeVersionRequiredByApp = 11
-	        Me.SchemeVersion = 11
+	        Me.SchemeVersionRequiredByApp = Loader.Manifest.EntityManifestBase.CONST_SCHEME_VERSION_APPLICATION
+	        Me.SchemeVersion = Loader.Manifest.EntityManifestBase.CONST_SCHEME_VERSION_APPLICATION
 
 	        Me._info = New ManifestInfoEditor(id:=me.Id)
             Me._dataAccess = New DummyDataAccessConnectionInfoEditor
