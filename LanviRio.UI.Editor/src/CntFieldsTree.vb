@@ -198,12 +198,12 @@ Partial Public Class CntFieldsTree
                 ' Handlers have to be removed before the dictionaries are cleared or replaced,
                 ' because their keys are the only record of which objects were subscribed.
                 ' Otherwise a later rename would call UpdateNodeName on a control with no lookups.
-                RemoveHandler CType(cat, IDirtyBase).PropertyChanged, AddressOf Me.UpdateNodeName
+                RemoveHandler cat.PropertyChanged, AddressOf Me.UpdateNodeName
             Next
         End If
         If Me.fieldTreenodeDict IsNot Nothing Then
             For Each field As IBaseFieldDefinitionEditor In Me.fieldTreenodeDict.Keys
-                RemoveHandler CType(field, IDirtyBase).PropertyChanged, AddressOf Me.UpdateNodeName
+                RemoveHandler field.PropertyChanged, AddressOf Me.UpdateNodeName
             Next
         End If
     End Sub
@@ -218,7 +218,7 @@ Partial Public Class CntFieldsTree
     Private Function AddCategoryToTree(ByVal cat As IFieldCategoryDefinitionEditor) As Windows.Forms.TreeNode
         Dim treenode As New Windows.Forms.TreeNode(cat.Name, 0, 0)
 
-        AddHandler CType(cat, IDirtyBase).PropertyChanged, AddressOf Me.UpdateNodeName
+        AddHandler cat.PropertyChanged, AddressOf Me.UpdateNodeName
         Me.categoryTreenodeDict.Add(cat, treenode)
         Me.treenodeCategoryDict.Add(treenode, cat)
 
@@ -235,7 +235,7 @@ Partial Public Class CntFieldsTree
         If field.IsSystem Then imageIndex = 2
         Dim treenode As New Windows.Forms.TreeNode(field.Name, imageIndex, imageIndex)
 
-        AddHandler CType(field, IDirtyBase).PropertyChanged, AddressOf Me.UpdateNodeName
+        AddHandler field.PropertyChanged, AddressOf Me.UpdateNodeName
         Me.categoryTreenodeDict.Item(field.CategoryMutable).Nodes.Add(treenode)
         Me.treenodeFieldDict.Add(treenode, field)
         Me.fieldTreenodeDict.Add(field, treenode)
@@ -686,7 +686,7 @@ Partial Public Class CntFieldsTree
 
         'Remove from treeview
         Dim treenode As Windows.Forms.TreeNode = Me.fieldTreenodeDict.Item(field)
-        RemoveHandler CType(field, IDirtyBase).PropertyChanged, AddressOf Me.UpdateNodeName
+        RemoveHandler field.PropertyChanged, AddressOf Me.UpdateNodeName
         Me.treenodeFieldDict.Remove(treenode)
         Me.fieldTreenodeDict.Remove(field)
         treenode.Remove()
@@ -713,7 +713,7 @@ Partial Public Class CntFieldsTree
 
         'Remove from treeview
         Dim treenode As Windows.Forms.TreeNode = Me.categoryTreenodeDict.Item(cat)
-        RemoveHandler CType(cat, IDirtyBase).PropertyChanged, AddressOf Me.UpdateNodeName
+        RemoveHandler cat.PropertyChanged, AddressOf Me.UpdateNodeName
         Me.treenodeCategoryDict.Remove(treenode)
         Me.categoryTreenodeDict.Remove(cat)
         treenode.Remove()

@@ -184,13 +184,13 @@ Public Class CntSummaryTree
     Private Sub DetachHandlers()
         If summaryControlTreenodeDict Is Nothing = False Then
             For Each summarycontrol In summaryControlTreenodeDict.Keys
-                RemoveHandler CType(summarycontrol, IDirtyBase).PropertyChanged, AddressOf UpdateNodeName
+                RemoveHandler summarycontrol.PropertyChanged, AddressOf UpdateNodeName
             Next
         End If
 
         If summaryTabTreenodeDict Is Nothing = False Then
             For Each summaryTab In summaryTabTreenodeDict.Keys
-                RemoveHandler CType(summaryTab, IDirtyBase).PropertyChanged, AddressOf UpdateNodeName
+                RemoveHandler summaryTab.PropertyChanged, AddressOf UpdateNodeName
             Next
         End If
     End Sub
@@ -206,7 +206,7 @@ Public Class CntSummaryTree
         Dim node As New TreeNode(Common.Language.My.Resources.LangResource.Tabcontainer, 0, 0)
 
         ' From here on, any property change on the container calls UpdateNodeName.
-        AddHandler CType(summaryControl, IDirtyBase).PropertyChanged, AddressOf UpdateNodeName
+        AddHandler summaryControl.PropertyChanged, AddressOf UpdateNodeName
 
         ' neue tree item eintragen
         Me.summaryControlTreenodeDict.Add(summaryControl, node)
@@ -230,7 +230,7 @@ Public Class CntSummaryTree
         ' refreshes it whenever the page raises PropertyChanged.
         Dim childNode As New TreeNode(summaryTab.ToDisplayString, 1, 1)
 
-        AddHandler CType(summaryTab, IDirtyBase).PropertyChanged, AddressOf UpdateNodeName
+        AddHandler summaryTab.PropertyChanged, AddressOf UpdateNodeName
 
         ' Unlike a container node, a page node is attached to its parent at once, so callers never
         ' add it to the tree themselves.
@@ -671,7 +671,7 @@ Public Class CntSummaryTree
 
         ' Anpassen von treetab
         Dim SummaryTabNode As TreeNode = summaryTabTreenodeDict(summaryTab)
-        RemoveHandler CType(summaryTab, IDirtyBase).PropertyChanged, AddressOf UpdateNodeName
+        RemoveHandler summaryTab.PropertyChanged, AddressOf UpdateNodeName
         treenodeSummaryTabDict.Remove(SummaryTabNode)
         summaryTabTreenodeDict.Remove(summaryTab)
 
@@ -694,11 +694,11 @@ Public Class CntSummaryTree
         ' also removes its child page nodes from the tree.
         For Each SummaryTabNode As TreeNode In SummaryControlNode.Nodes
             Dim summaryTab As IBaseSummaryTabEditor = treenodeSummaryTabDict(SummaryTabNode)
-            RemoveHandler CType(summaryTab, IDirtyBase).PropertyChanged, AddressOf UpdateNodeName
+            RemoveHandler summaryTab.PropertyChanged, AddressOf UpdateNodeName
             treenodeSummaryTabDict.Remove(SummaryTabNode)
             summaryTabTreenodeDict.Remove(summaryTab)
         Next
-        RemoveHandler CType(summaryControl, IDirtyBase).PropertyChanged, AddressOf UpdateNodeName
+        RemoveHandler summaryControl.PropertyChanged, AddressOf UpdateNodeName
         treenodeSummaryControlDict.Remove(SummaryControlNode)
         summaryControlTreenodeDict.Remove(summaryControl)
         SummaryControlNode.Remove()
