@@ -526,7 +526,7 @@ Public Class ManifestWriter
                 ' The cast to Object lets GetType return the exact runtime class. Case
                 ' compares types for equality, so any class other than the two listed, even a
                 ' derived one, throws NotImplementedException and aborts the whole write.
-                Select Case CType(actionElement, Object).GetType
+                Select Case actionElement.GetType
 
                     Case GetType(StaticActionElementEditor)
 
@@ -587,7 +587,7 @@ Public Class ManifestWriter
                 ' Uses the same exact-type dispatch as the action arguments. Static text
                 ' becomes statictext with its text as element content. A field reference
                 ' becomes fieldtext carrying id, prefix and postfix. Any other type throws.
-                Select Case CType(concatFieldStringElementEditor, Object).GetType()
+                Select Case concatFieldStringElementEditor.GetType()
 
                     Case GetType(ConcatFieldString.ConcatFieldStringStaticEditor)
 
@@ -645,7 +645,7 @@ Public Class ManifestWriter
                 ' plus the id of what it shows: a category, a picture field or a text field. A
                 ' tags tab has no such reference. Element names are lowercased, for example
                 ' "fieldcategorysummarytab". Other types throw NotImplementedException.
-                Select Case CType(summaryTab, Object).GetType
+                Select Case summaryTab.GetType
 
                     Case GetType(FieldCategorySummaryTabEditor)
 
@@ -720,7 +720,7 @@ Public Class ManifestWriter
                 ' every "editor" removed. ActionSelectionDirectToolbarItemDefinitionEditor
                 ' becomes actionselectiondirecttoolbaritemdefinition, so renaming an item
                 ' class changes the XML.
-                Dim toolbarItemElement As XmlElement = xmlDoc.CreateElement(CType(toolbarItem, Object).GetType.Name.ToLowerInvariant.Replace("editor", ""))
+                Dim toolbarItemElement As XmlElement = xmlDoc.CreateElement(toolbarItem.GetType.Name.ToLowerInvariant.Replace("editor", ""))
                 toolbarItemElement.SetAttribute("Id".ToLowerInvariant, toolbarItem.Id.ToString)
                 toolbarItemElement.SetAttribute("Order".ToLowerInvariant, toolbarItem.Order.ToString)
 
@@ -732,7 +732,7 @@ Public Class ManifestWriter
                 ' Adds the type-specific attributes. There is no Case Else here, so an item of
                 ' an unlisted type is still written, with only id, order and any custom name
                 ' and tooltip.
-                Select Case CType(toolbarItem, Object).GetType
+                Select Case toolbarItem.GetType
 
                     Case GetType(ActionSelectionDirectToolbarItemDefinitionEditor)
 

@@ -24,7 +24,7 @@ Namespace Summary
 			' tabs get catDict, picture and text tabs get fieldDict, and tags tabs get neither.
 			' Any other tab type throws, naming that type.
 			For Each tab As IBaseSummaryTab In ref.SummaryTabList
-				Select Case DirectCast(tab, Object).GetType()
+				Select Case tab.GetType()
 					Case GetType(FieldCategorySummaryTab)
 						Me.SummaryTabListMutable.Add(New FieldCategorySummaryTabEditor(DirectCast(tab, IFieldCategorySummaryTab), catDict))
 					Case GetType(PictureFieldSummaryTab)
@@ -34,7 +34,7 @@ Namespace Summary
 					Case GetType(TextFieldSummaryTab)
 						Me.SummaryTabListMutable.Add(New TextFieldSummaryTabEditor(DirectCast(tab, ITextFieldSummaryTab), fieldDict))
 					Case Else
-						Throw New SelectCaseNotImplementedException(String.Format("SummaryTab type not implemented '{0}'", DirectCast(tab, Object).GetType().Name))
+						Throw New SelectCaseNotImplementedException(String.Format("SummaryTab type not implemented '{0}'", tab.GetType().Name))
 				End Select
 			Next
 		End Sub
