@@ -18,8 +18,8 @@ Imports LanviRio.Domain.Tag
 
 ''' <summary>
 ''' Hands out the data access objects of the database engine a connection belongs to. The engine is
-''' chosen by the connection's file extension: ".dbx2" is the MSSQL engine (033), every other
-''' extension the SQLite engine (028), whose loaders report a wrong extension as a failed rule.
+''' chosen by the connection's file extension: ".dbx2" is the MSSQL engine (LanviRio.DAL.MSSQL), every other
+''' extension the SQLite engine (LanviRio.DAL.SQLite), whose loaders report a wrong extension as a failed rule.
 ''' </summary>
 Public NotInheritable Class Factory
 
