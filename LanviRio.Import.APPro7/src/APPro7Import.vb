@@ -6,7 +6,7 @@ Imports LanviRio.UI.Components
 ''' <summary>
 ''' Entry point of the APPro7 import, shown under a name, description, category and image taken
 ''' from the resources. Import asks for the address book file and the kind of data, checks that the
-''' file is an APPro7 database, reads the rows through 028's ImportAppro7Controller while FrmLoading
+''' file is an APPro7 database, reads the rows through LanviRio.DAL.SQLite's ImportAppro7Controller while FrmLoading
 ''' is shown and hands the table to the mapping form; a file that fails the check or can't be read
 ''' shows its validation result instead.
 ''' </summary>
