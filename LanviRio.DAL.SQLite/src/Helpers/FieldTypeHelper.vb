@@ -65,7 +65,7 @@ Namespace Helpers
         Public Shared Function SwitchFieldDatatypePostfix(manifest As IManifest, att As BaseFieldAttribute) As String
             Dim result As String = Nothing
 
-            Select Case CType(att, Object).GetType()
+            Select Case att.GetType()
                 Case GetType(IdFieldAttribute)
                     ' AUTOINCREMENT is accepted by SQLite only on an INTEGER PRIMARY KEY, which
                     ' matches the INTEGER that SwitchFieldDatatype gives id fields. It also keeps

@@ -51,7 +51,7 @@ Namespace ResultToEntityConverter
 
         Public Overrides Function ToDisplayString() As String
             ' Returns the Voornaam value, which no converter here ever sets.
-            Return If(CType(Me, EntityTest).Voornaam, String.Empty)
+            Return If(Me.Voornaam, String.Empty)
         End Function
 
         Public Overrides Sub DisposeProperties()
