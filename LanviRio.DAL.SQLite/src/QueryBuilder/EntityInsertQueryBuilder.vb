@@ -94,8 +94,7 @@ Public Class EntityInsertQueryBuilder
     Dim SelectSql As String = SelQb.GetSelectQueryWhereIdText("(SELECT last_insert_rowid())")
     ' For example, two map entries give "INSERT INTO T (k1,k2) VALUES (s1,s2);SELECT ...;", where
     ' each s is that entry's ParamSql, so column and value order always match.
-    Dim Sql As String = String.Format("INSERT INTO {0} ({1}) VALUES ({2});{3};", TableName, SbFields.ToString(), SbParams.ToString(), SelectSql)
-    Return Sql
+    Return String.Format("INSERT INTO {0} ({1}) VALUES ({2});{3};", TableName, SbFields.ToString(), SbParams.ToString(), SelectSql)
   End Function
 
 End Class

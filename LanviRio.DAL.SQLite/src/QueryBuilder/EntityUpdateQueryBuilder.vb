@@ -86,8 +86,7 @@ Public Class EntityUpdateQueryBuilder
     Dim SelQb As New EntitySelectQueryBuilder(Manifest, EntityType)
     Dim SelectSql As String = SelQb.GetSelectQueryWhereIdText("@id")
     ' The SELECT after the UPDATE returns the row as stored, with its joined lookup values.
-    Dim Sql As String = $"UPDATE {TableName} SET {SbParams.ToString()} WHERE {EntityIdFieldName} = @id;{SelectSql};"
-    Return Sql
+    Return $"UPDATE {TableName} SET {SbParams.ToString()} WHERE {EntityIdFieldName} = @id;{SelectSql};"
   End Function
 
 End Class
