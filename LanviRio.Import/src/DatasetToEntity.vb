@@ -31,8 +31,7 @@ Public Class DatasetToEntity
 	''' or non-numeric text throws InvalidCastException.
 	''' </summary>
 	Private Function GetExistingId(ByVal valueId As Object) As Integer
-		Dim value As Integer = CInt(valueId)
-		Return value
+		Return CInt(valueId)
 	End Function
 
 	''' <summary>
