@@ -66,7 +66,7 @@ Public Class KeyValueSettingSaveQueryBuilder
                 Case GetType(String)
                     sb.AppendLine(String.Format("INSERT INTO tbl_keyvalue_settings (key,ValueString,Modified) VALUES ({0},{1},STRFTIME('%Y-%m-%d %H:%M:%f', 'NOW'));", strParamKeyName, strParamValueName))
                     cmd.Parameters.Add(strParamKeyName, DbType.String).Value = strKeyName
-                    cmd.Parameters.Add(strParamValueName, DbType.String).Value = CStr(prop.GetValue(ent)).Limit(1000)
+                    cmd.Parameters.Add(strParamValueName, DbType.String).Value = CStr(prop.GetValue(ent)).Limit(BaseKeyValuesSettings.VALUE_STRING_MAX_LENGTH)
                 Case GetType(Integer)
                     sb.AppendLine(String.Format("INSERT INTO tbl_keyvalue_settings (key,ValueInteger,Modified) VALUES ({0},{1},STRFTIME('%Y-%m-%d %H:%M:%f', 'NOW'));", strParamKeyName, strParamValueName))
                     cmd.Parameters.Add(strParamKeyName, DbType.String).Value = strKeyName

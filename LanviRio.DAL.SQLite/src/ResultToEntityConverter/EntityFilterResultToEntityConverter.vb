@@ -49,7 +49,7 @@ Namespace ResultToEntityConverter
         Private Sub FillFilter(dr As SQLiteDataReader, row As EntityFilter)
             Dim entityTypeId = GetInteger(dr, 3)
             ' A NULL in column 3 reads as 0 and is rejected as well.
-            If entityTypeId <> 2000 Then
+            If entityTypeId <> Filter.FilterType.Filter Then
                 Throw New ArgumentOutOfRangeException("Database did not return correct type")
             End If
 

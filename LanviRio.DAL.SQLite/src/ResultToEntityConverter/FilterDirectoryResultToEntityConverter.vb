@@ -14,7 +14,7 @@ Namespace ResultToEntityConverter
             ' Only the directory type code 1000 is accepted. Any other type throws before an
             ' entity is built, so the query must return directory rows only.
             Dim tmp As Integer = GetInteger(dr, 3) 'FilterType, should be 1000
-            If tmp <> 1000 Then Throw New ArgumentOutOfRangeException("Database did not return correct type")
+            If tmp <> Filter.FilterType.Directory Then Throw New ArgumentOutOfRangeException("Database did not return correct type")
 
             Dim ent As New FilterDirectory
             ent.Id = GetInteger(dr, 0)

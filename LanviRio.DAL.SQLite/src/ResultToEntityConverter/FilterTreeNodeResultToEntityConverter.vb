@@ -17,9 +17,9 @@ Namespace ResultToEntityConverter
             ' Only codes 1000 and 2000 are mapped. Any other code throws, so a single row of an
             ' unmapped type stops the load.
             Select Case filterTypeTmp
-                Case 1000
+                Case Filter.FilterType.Directory
                     nodeType = Filter.FilterType.Directory
-                Case 2000
+                Case Filter.FilterType.Filter
                     nodeType = Filter.FilterType.Filter
                 Case Else
                     Throw New NotImplementedException("Filter type not implemented")
