@@ -47,7 +47,7 @@ Public Class KeyValueSettingSaveQueryBuilder
             End If
             ' The check runs before any SQL or parameter is added for this property, so one
             ' over-long key aborts the whole build.
-            If strKeyName.Length > 255 Then Throw New Exception("KeyName too long")
+            If strKeyName.Length > BaseKeyValuesSettings.KEY_MAX_LENGTH Then Throw New Exception("KeyName too long")
             ' A nested container also takes a number here but adds no parameters, so numbers can
             ' skip but never repeat. For example, a container takes 2 and its first child gets
             ' @p3.
