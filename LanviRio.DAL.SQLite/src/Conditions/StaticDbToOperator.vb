@@ -27,15 +27,15 @@ Namespace Conditions
         Public Overrides Function GetOperator(ByVal dr As SQLiteDataReader) As IOperator
             Dim opId = dr.GetInt32(10)
             Select Case opId
-                Case 1
+                Case OperatorDatabaseId.ID_STRING_EQUALS
                     Return GetOperator_StringFieldEqualsOperator(dr)
-                Case 3
+                Case OperatorDatabaseId.ID_STRING_NULL
                     Return GetOperator_StringFieldIsNullOperator(dr)
-                Case 5
+                Case OperatorDatabaseId.ID_STRING_IN
                     Return GetOperator_StringFieldInOperator(dr)
-                Case 105
+                Case OperatorDatabaseId.ID_INTEGER_BETWEEN
                     Return GetOperator_IntegerFieldBetweenOperator(dr)
-                Case 301
+                Case OperatorDatabaseId.ID_TAG_CONTAINS_ONE
                     Return GetOperator_TagContainsOneOperator(dr)
                 Case Else
                     AssertNotimplemented(opId)
