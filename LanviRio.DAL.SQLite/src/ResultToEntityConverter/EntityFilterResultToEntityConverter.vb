@@ -1,6 +1,7 @@
 Imports System.Data.SQLite
 
 Imports LanviRio.Common
+Imports LanviRio.DAL.SQLite.QueryBuilder
 Imports LanviRio.Domain.EntityProperty
 Imports LanviRio.Domain.Entity
 Imports System.ComponentModel
@@ -47,23 +48,23 @@ Namespace ResultToEntityConverter
         End Function
 
         Private Sub FillFilter(dr As SQLiteDataReader, row As EntityFilter)
-            Dim entityTypeId = GetInteger(dr, 3)
+            Dim entityTypeId = GetInteger(dr, EntityFilterSelectQueryBuilder.R1_IDX_FILTER_TYPE)
             ' A NULL in column 3 reads as 0 and is rejected as well.
             If entityTypeId <> Filter.FilterType.Filter Then
                 Throw New ArgumentOutOfRangeException("Database did not return correct type")
             End If
 
-            row.Id = GetInteger(dr, 0)
-            row.Name = GetString(dr, 1)
-            row.Description = GetString(dr, 2)
-            row.Modified = GetDate(dr, 6)
+            row.Id = GetInteger(dr, EntityFilterSelectQueryBuilder.R1_IDX_FILTER_ID)
+            row.Name = GetString(dr, EntityFilterSelectQueryBuilder.R1_IDX_FILTER_NAME)
+            row.Description = GetString(dr, EntityFilterSelectQueryBuilder.R1_IDX_FILTER_DESCRIPTION)
+            row.Modified = GetDate(dr, EntityFilterSelectQueryBuilder.R1_IDX_FILTER_MODIFIED)
 
             FillConditionContainer(dr, row)
         End Sub
 
         Private Sub FillConditionContainer(dr As SQLiteDataReader, row As EntityFilter)
             ' With a count of 0 or NULL, ConditionRoot is not set and the reader stays on its row.
-            Dim containerCount = GetInteger(dr, 7)
+            Dim containerCount = GetInteger(dr, EntityFilterSelectQueryBuilder.R1_IDX_CONTAINER_COUNT)
             If containerCount = 0 Then
                 Exit Sub
             End If
@@ -72,8 +73,8 @@ Namespace ResultToEntityConverter
 
             Do While (containerCount > 0)
                 Dim conditionContainer As New ConditionContainer
-                Dim currentLevelId = GetInteger(dr, 8)
-                Dim oprId = GetInteger(dr, 10)
+                Dim currentLevelId = GetInteger(dr, EntityFilterSelectQueryBuilder.R1_IDX_CONTAINER_ID)
+                Dim oprId = GetInteger(dr, EntityFilterSelectQueryBuilder.R1_IDX_CONTAINER_CONDITIONOPERATOR)
 
                 ' Any operator id other than 0 or 1 leaves the container's default operator.
                 If oprId = 0 Then
@@ -84,10 +85,10 @@ Namespace ResultToEntityConverter
 
                 ' A container with a NULL parent becomes the root, and if several have one, the
                 ' last replaces the earlier ones.
-                If dr.IsDBNull(9) Then
+                If dr.IsDBNull(EntityFilterSelectQueryBuilder.R1_IDX_CONTAINER_PARENT_ID) Then
                     row.ConditionRoot = conditionContainer
                 Else
-                    Dim parentLevelId = GetInteger(dr, 9)
+                    Dim parentLevelId = GetInteger(dr, EntityFilterSelectQueryBuilder.R1_IDX_CONTAINER_PARENT_ID)
                     ' A parent must come before its children; a child whose parent has not been
                     ' seen is left out of the tree, but it is still registered and its conditions
                     ' are still read.
@@ -115,8 +116,8 @@ Namespace ResultToEntityConverter
             ' A new reader-to-property mapper is built for each container and given the indexes 12
             ' and 14 for the count and the field id.
             Dim db As New Conditions.StaticDbToProperty(Manifest)
-            db.IndexOfConditionCount = 12
-            db.IndexOfConditionFieldId = 14
+            db.IndexOfConditionCount = EntityFilterSelectQueryBuilder.R1_IDX_CONDITION_COUNT
+            db.IndexOfConditionFieldId = EntityFilterSelectQueryBuilder.R1_IDX_CONDITION_ENTITY_FIELD_ID
             Dim cnt As Integer = db.GetConditionCount(dr)
             Do While cnt > 0
                 Dim co As New Domain.Conditions.Condition
@@ -134,8 +135,8 @@ Namespace ResultToEntityConverter
 
         Private Sub FillViewColumns(dr As SQLiteDataReader, row As EntityFilter)
             ' These must be read before NextResult, which leaves the first result set.
-            Dim orderValue = GetInteger(dr, 4)
-            Dim heightValue = GetInteger(dr, 5)
+            Dim orderValue = GetInteger(dr, EntityFilterSelectQueryBuilder.R1_IDX_FILTER_SORTORDER)
+            Dim heightValue = GetInteger(dr, EntityFilterSelectQueryBuilder.R1_IDX_FILTER_ROWHEIGHT)
             Dim viewColCollection As New EntityListColumnCollectionDynamic
             dr.NextResult()
             ' Any other sort value leaves the collection's default direction.
@@ -151,9 +152,9 @@ Namespace ResultToEntityConverter
             Do While dr.Read
                 ' Second-set columns used: 0 column id, 2 field id, 3 width, 5 sort flag, read
                 ' without NULL checks.
-                Dim columnId As Integer = dr.GetInt32(0)
-                Dim fieldId As Integer = dr.GetInt32(2)
-                Dim width As Integer = dr.GetInt32(3)
+                Dim columnId As Integer = dr.GetInt32(EntityFilterSelectQueryBuilder.R2_IDX_CLN_ID)
+                Dim fieldId As Integer = dr.GetInt32(EntityFilterSelectQueryBuilder.R2_IDX_CLN_FIELD_ID)
+                Dim width As Integer = dr.GetInt32(EntityFilterSelectQueryBuilder.R2_IDX_CLN_WIDTH)
 
                 Dim fieldDefinition As IBaseFieldDefinition = Nothing
                 ' An unknown field id still adds the column, with a Nothing field definition.
@@ -165,7 +166,7 @@ Namespace ResultToEntityConverter
                 viewColCollection.ColumnsList.Add(columnInfo)
 
                 ' Only the first flagged column becomes the sort column.
-                If dr.GetBoolean(5) And Not sortColumnFound Then
+                If dr.GetBoolean(EntityFilterSelectQueryBuilder.R2_IDX_CLN_IS_SORT_COLUMN) And Not sortColumnFound Then
                     viewColCollection.SortColumn = columnInfo
                     sortColumnFound = True
                 End If
