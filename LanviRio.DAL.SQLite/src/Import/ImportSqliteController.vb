@@ -46,12 +46,12 @@ Public Class ImportSqliteController
         command.CommandText = "SELECT name FROM sqlite_master WHERE type ='table' AND name NOT LIKE 'sqlite_%';"
 
         Try
-            Dim appro7DatabaseConnection = New DatabaseConnection(New DatabaseConnectionInfo(_Path))
-            appro7DatabaseConnection.Validate(validationResult)
+            Dim sourceDatabaseConnection = New DatabaseConnection(New DatabaseConnectionInfo(_Path))
+            sourceDatabaseConnection.Validate(validationResult)
 
             If validationResult.Valid Then
                 Using connection As DbConnection = SQLiteFactory.Instance.CreateConnection()
-                    connection.ConnectionString = appro7DatabaseConnection.ConnectionString
+                    connection.ConnectionString = sourceDatabaseConnection.ConnectionString
                     connection.Open()
 
                     Using command
@@ -90,8 +90,8 @@ Public Class ImportSqliteController
         command.CommandText = "SELECT * FROM """ & Replace(table, """", """""") & """"
 
         Try
-            Dim appro7DatabaseConnection = New DatabaseConnection(New DatabaseConnectionInfo(_Path))
-            appro7DatabaseConnection.Validate(validationResult)
+            Dim sourceDatabaseConnection = New DatabaseConnection(New DatabaseConnectionInfo(_Path))
+            sourceDatabaseConnection.Validate(validationResult)
 
             If validationResult.Valid Then
                 Using connection As DbConnection = SQLiteFactory.Instance.CreateConnection()
