@@ -38,7 +38,7 @@ Public Class SqliteImport
     Public Sub Import(manifest As Domain.Manifest.IManifest) Implements Interfaces.IImportDynamicEntities.Import
         Dim importer As New SqliteToDataset(manifest)
 
-        Using dt = importer.GetDatatableFromCsvFile()
+        Using dt = importer.GetDatatableFromSqliteFile()
             ' Nothing means the user cancelled the settings dialog or loading produced no table,
             ' so no import screen opens.
             If dt IsNot Nothing Then

@@ -24,7 +24,7 @@ End Class
 
 Public Class SqliteToDataset
     ''' <summary>
-    ''' True only when the info came from the constructor, which makes GetDatatableFromCsvFile skip
+    ''' True only when the info came from the constructor, which makes GetDatatableFromSqliteFile skip
     ''' the settings dialog.
     ''' </summary>
     Private ReadOnly predefinedInfo As Boolean = False
@@ -42,7 +42,7 @@ Public Class SqliteToDataset
     Public ReadOnly Property Manifest As IManifest
     Public ReadOnly Property Info As SqliteImportInfo
 
-    Public Function GetDatatableFromCsvFile() As DataTable
+    Public Function GetDatatableFromSqliteFile() As DataTable
         Dim result As DialogResult
 
         If predefinedInfo Then
