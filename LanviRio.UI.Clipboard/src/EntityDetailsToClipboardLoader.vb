@@ -100,7 +100,7 @@ Public Class EntityDetailsToClipboardLoader
         Dim appendRowOpen As MethodInfo = GetType(BaseEntityDetailsToClipboard).GetMethod("AppendRowOpen")
         Dim appendStringCell As MethodInfo = GetType(BaseEntityDetailsToClipboard).GetMethod("AppendStringCell")
         Dim appendCell As MethodInfo = GetType(BaseEntityDetailsToClipboard).GetMethod(appendMethodName)
-        Dim appendCellClose As MethodInfo = GetType(BaseEntityDetailsToClipboard).GetMethod("AppendRowClose")
+        Dim appendRowClose As MethodInfo = GetType(BaseEntityDetailsToClipboard).GetMethod("AppendRowClose")
 
         methodIL.Emit(OpCodes.Nop)
         'Write RowOpen
@@ -129,7 +129,7 @@ Public Class EntityDetailsToClipboardLoader
         methodIL.Emit(OpCodes.Nop)
         methodIL.Emit(OpCodes.Ldarg_0)
         methodIL.Emit(OpCodes.Ldarg_1)
-        methodIL.Emit(OpCodes.[Call], appendCellClose)
+        methodIL.Emit(OpCodes.[Call], appendRowClose)
 
     End Sub
     ''' <summary>

@@ -17,8 +17,8 @@ Public Class EntityViewToClipboardCreator
         If manifest.DynamicObjectCache.ContainsKey(key) Then
             clipType = CType(manifest.DynamicObjectCache(key), Type)
         Else
-            Dim eventToClip As New EntityViewToClipboardLoader(manifest, manifest.EntityType, fields)
-            clipType = eventToClip.GetEntityToClipboardType()
+            Dim loader As New EntityViewToClipboardLoader(manifest, manifest.EntityType, fields)
+            clipType = loader.GetEntityToClipboardType()
             manifest.DynamicObjectCache.Add(key, clipType)
         End If
         ' The arguments must match the emitted constructor, which takes IManifest and a sequence
