@@ -54,8 +54,8 @@ Namespace EntityTable
 
             ' The first item of the header context menu, when there is one, is passed to the
             ' header menu as its additional item.
-            If ContextMenuStripColumnHeader IsNot Nothing AndAlso CType(ContextMenuStripColumnHeader, Windows.Forms.ToolStrip).Items.Count > 0 Then
-                HeaderContextMenu.AdditionalMenuItem = CType(CType(ContextMenuStripColumnHeader, Windows.Forms.ToolStrip).Items(0), Windows.Forms.ToolStripMenuItem)
+            If ContextMenuStripColumnHeader IsNot Nothing AndAlso ContextMenuStripColumnHeader.Items.Count > 0 Then
+                HeaderContextMenu.AdditionalMenuItem = CType(ContextMenuStripColumnHeader.Items(0), Windows.Forms.ToolStripMenuItem)
             End If
 
 
@@ -83,7 +83,7 @@ Namespace EntityTable
             ' ListSortDirection Ascending (0) maps to an ascending sort and Descending to a
             ' descending one; any other value leaves the table unsorted.
             Dim sortOrder As Windows.Forms.SortOrder = Windows.Forms.SortOrder.None
-            If ColumnFields.SortOrder = 0 Then sortOrder = Windows.Forms.SortOrder.Ascending
+            If ColumnFields.SortOrder = System.ComponentModel.ListSortDirection.Ascending Then sortOrder = Windows.Forms.SortOrder.Ascending
             If ColumnFields.SortOrder = System.ComponentModel.ListSortDirection.Descending Then sortOrder = Windows.Forms.SortOrder.Descending
 
             Me.Sort(ColumnFields.SortColumnIndex, sortOrder)
@@ -343,9 +343,7 @@ Namespace EntityTable
             methodIL.Emit(OpCodes.Ret)
             rowFillerTypeBuilder.DefineMethodOverride(entityToRowMethod, methodInfo)
 
-            Dim fillerType As Type = rowFillerTypeBuilder.CreateType()
-
-            Return fillerType
+            Return rowFillerTypeBuilder.CreateType()
         End Function
 
         ''' <summary>
