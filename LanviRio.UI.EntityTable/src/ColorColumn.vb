@@ -102,7 +102,7 @@ Public Class ColorRenderer
 
         Dim cell As XPTable.Models.Cell
         Dim curColor As System.Drawing.Color
-        Dim clx As System.Drawing.Color
+        Dim outlineColor As System.Drawing.Color
 
         Dim rect As Rectangle
         Dim b As Brush, p As Pen
@@ -135,10 +135,10 @@ Public Class ColorRenderer
                 w = rect.Width - 1
 
                 ' Draw the color box
-                clx = ControlPaint.Dark(curColor, 0.5F)
+                outlineColor = ControlPaint.Dark(curColor, 0.5F)
                 b = New SolidBrush(curColor)
                 ' The outline color is the fill color darkened by half.
-                p = New Pen(clx, 1)
+                p = New Pen(outlineColor, 1)
                 e.Graphics.FillRectangle(b, New Rectangle(x, y, w, h))
                 e.Graphics.DrawRectangle(p, x, y, w, h)
                 p.Dispose()
