@@ -67,7 +67,7 @@ Public Class TextTabPageLoader
 
         ' Named the same way as tag pages: a tab control field tabSummary with index 0 gives
         ' tabSummaryTab0.
-        Dim tagTabPageField As FieldBuilder = tb.DefineField(
+        Dim textTabPageField As FieldBuilder = tb.DefineField(
             String.Format("{0}Tab{1}", tabControlField.Name, tabPageIdx),
             GetType(TextTabPage),
             Reflection.FieldAttributes.Private)
@@ -82,9 +82,9 @@ Public Class TextTabPageLoader
         ' Ldstr adds the argument above them, Callvirt consumes the control and the string,
         ' and Stfld stores the returned page.
         ctor0IL.Emit(OpCodes.Callvirt, addTextTabPageMethod)
-        ctor0IL.Emit(OpCodes.Stfld, tagTabPageField)
+        ctor0IL.Emit(OpCodes.Stfld, textTabPageField)
 
-        _TabPageField = tagTabPageField
+        _TabPageField = textTabPageField
 
     End Sub
 
