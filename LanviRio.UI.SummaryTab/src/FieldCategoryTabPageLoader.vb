@@ -99,9 +99,7 @@ Public Class FieldCategoryTabPageLoader
             End If
         Next
 
-        Dim locTab As FieldBuilder = TabPageField
-
-        cateRowLoader = New FieldCategoryTabPageRowLoader(methodLoadSummaryIL, locTab)
+        cateRowLoader = New FieldCategoryTabPageRowLoader(methodLoadSummaryIL, TabPageField)
 
         ' Emits one row per property of the chosen category, in ascending attribute Order. Each
         ' row is this.<tab field>.AddXRow(attribute name, record.Property), where AddXRow is

@@ -54,8 +54,7 @@ Public Class TagTabPage
         ' The LINQ query is deferred, so the tags are sorted by Name whenever the list enumerates
         ' them, not on this line. An entity with no tags shows an empty list with no placeholder
         ' text, because NoItemsText is empty.
-        Dim sortedList = From x In LocTags Order By x.Name
-        cntTagSummary.Tags = sortedList
+        cntTagSummary.Tags = From x In LocTags Order By x.Name
         cntTagSummary.LoadList()
     End Sub
 
