@@ -62,7 +62,7 @@ Public Class EntityFormLoader
                             Nothing)
         ' Looked up by name, with non-public members allowed, so the emitted IL can call these
         ' base helpers on the new instance.
-        Dim onNewMenuItemClickMethod As MethodInfo = GetType(FrmEntityBase).GetMethod("AddNewTabPage", BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
+        Dim addNewTabPageMethod As MethodInfo = GetType(FrmEntityBase).GetMethod("AddNewTabPage", BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
         Dim addTableLayoutPanelMethod As MethodInfo = GetType(FrmEntityBase).GetMethod("AddTableLayoutPanel", BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
         Dim loadControlsMethod As MethodInfo = GetType(FrmEntityBase).GetMethod("LoadControls", BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
 
@@ -98,7 +98,7 @@ Public Class EntityFormLoader
         ctorIL.Emit(OpCodes.Nop)
 
         'VYTVARIM NOVE TABULKY PRO KATEGORIE
-        Dim DefaultTabPageOfEntity As Integer = 1
+        Dim tabPageNumber As Integer = 1
         ' Maps each category to its layout-panel field. The field loop and the ResumeLayout
         ' loop use it to reach the same panel that was created here.
         Dim dictinonaryFromCategoryDpFieldToTabLayout As New Dictionary(Of IFieldCategoryDefinition, FieldBuilder)
@@ -106,16 +106,16 @@ Public Class EntityFormLoader
         ' InitPropertyDict adds every category. With three categories the fields are tabPage1
         ' to tabPage3 and tabPage1Layout to tabPage3Layout.
         For Each kvp In sortedChildNodeDict
-            Dim tabPageField As FieldBuilder = typeBuilder.DefineField(String.Format("tabPage{0}", DefaultTabPageOfEntity), GetType(TabPage), FieldAttributes.Private)
-            Dim tableLayoutField As FieldBuilder = typeBuilder.DefineField(String.Format("tabPage{0}Layout", DefaultTabPageOfEntity), GetType(TableLayoutPanel), FieldAttributes.Private)
-            DefaultTabPageOfEntity += 1
+            Dim tabPageField As FieldBuilder = typeBuilder.DefineField(String.Format("tabPage{0}", tabPageNumber), GetType(TabPage), FieldAttributes.Private)
+            Dim tableLayoutField As FieldBuilder = typeBuilder.DefineField(String.Format("tabPage{0}Layout", tabPageNumber), GetType(TableLayoutPanel), FieldAttributes.Private)
+            tabPageNumber += 1
             ' Two copies of this are pushed: the inner one is the instance for AddNewTabPage
             ' with the category name, and the outer one is the target of Stfld that stores the
             ' returned page.
             ctorIL.Emit(OpCodes.Ldarg_0)
             ctorIL.Emit(OpCodes.Ldarg_0)
             ctorIL.Emit(OpCodes.Ldstr, kvp.Key.Name)
-            ctorIL.Emit(OpCodes.Call, onNewMenuItemClickMethod)
+            ctorIL.Emit(OpCodes.Call, addNewTabPageMethod)
             ctorIL.Emit(OpCodes.Stfld, tabPageField)
 
             ' Three copies of this are pushed: for Stfld, as the instance for
@@ -142,9 +142,9 @@ Public Class EntityFormLoader
             For Each pi As PropertyInfo In kvp.Value
                 ' The loader is chosen by the exact runtime type of the property's attribute.
                 ' GetSortedPropertyDict only passes properties with that attribute.
-                ' SwitchGetMethodName either returns a loader or throws, so this check never
+                ' SwitchGetFieldLoader either returns a loader or throws, so this check never
                 ' skips a property.
-                Dim fieldLoader As IEntityFormFieldLoader = SwitchGetMethodName(pi.GetCustomAttribute(Of BaseFieldAttribute)().GetType())
+                Dim fieldLoader As IEntityFormFieldLoader = SwitchGetFieldLoader(pi.GetCustomAttribute(Of BaseFieldAttribute)().GetType())
                 If (fieldLoader IsNot Nothing) Then
                     ' Each loader may define fields on typeBuilder and appends IL both to the
                     ' constructor and to the open LoadControls override, using dpTabLayout as
@@ -201,7 +201,7 @@ Public Class EntityFormLoader
     ''' Returns a new loader instance on every call. The match uses exact type equality, so a
     ''' subclass of a listed attribute falls through to the exception.
     ''' </summary>
-    Public Shared Function SwitchGetMethodName(attType As Type) As IEntityFormFieldLoader
+    Public Shared Function SwitchGetFieldLoader(attType As Type) As IEntityFormFieldLoader
         Dim attributeType As Type = attType
         Dim obj As IEntityFormFieldLoader
         If (attributeType = GetType(IdFieldAttribute)) Then
