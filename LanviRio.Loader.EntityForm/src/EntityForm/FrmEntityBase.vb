@@ -709,7 +709,7 @@ Public MustInherit Class FrmEntityBase : Inherits Form
     ''' Moves only refresh the in-memory Normal bounds; they reach the settings on the next size
     ''' change or on closing.
     ''' </summary>
-    Private Sub FrmMain_LocationChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.LocationChanged
+    Private Sub FrmEntityBase_LocationChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.LocationChanged
         UpdateWindowStateNormalInfo()
     End Sub
 
