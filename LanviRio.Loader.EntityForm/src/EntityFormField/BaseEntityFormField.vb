@@ -42,14 +42,13 @@ Namespace EntityFormField
     End Sub
 
     Protected Function GetNewFieldLabel(name As String) As Windows.Forms.Label
-      Dim lbl = New Windows.Forms.Label With {
+      Return New Windows.Forms.Label With {
           .AutoSize = True,
           .Dock = System.Windows.Forms.DockStyle.Fill,
           .Margin = New System.Windows.Forms.Padding(0, 6, 0, 6),
           .Padding = New System.Windows.Forms.Padding(0, 2, 0, 0),
           .Text = name
         }
-      Return lbl
     End Function
 
 #Region "IDisposable Support"

@@ -80,10 +80,9 @@ Namespace EntityFormField
 
         Private Sub DragDrop(sender As Object, e As DragEventArgs)
             If e.Data.GetDataPresent(DataFormats.StringFormat) Then
-                Dim dr As String = CStr(e.Data.GetData(DataFormats.StringFormat))
                 ' A drop replaces the whole text; with the flag off, TextChanged reports it as a
                 ' user change.
-                txt.Text = dr
+                txt.Text = CStr(e.Data.GetData(DataFormats.StringFormat))
             End If
         End Sub
 

@@ -83,10 +83,9 @@ Namespace EntityFormField
 
         Private Sub DragDrop(sender As Object, e As DragEventArgs)
             If e.Data.GetDataPresent(DataFormats.StringFormat) Then
-                Dim dr As String = CStr(e.Data.GetData(DataFormats.StringFormat))
                 ' A drop replaces the whole text, not the selection; with the flag off the change
                 ' is reported.
-                txt.Text = dr
+                txt.Text = CStr(e.Data.GetData(DataFormats.StringFormat))
             End If
         End Sub
 
