@@ -60,7 +60,7 @@ Public Class ColorField
         End Using
     End Sub
 
-    Private Sub PictureBox1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PicColorPreview.DoubleClick
+    Private Sub PicColorPreview_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PicColorPreview.DoubleClick
         ' Double-clicking the swatch opens the same dialog as the browse button.
         BrowseColor(sender, e)
     End Sub

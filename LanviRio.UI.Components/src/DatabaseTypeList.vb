@@ -76,7 +76,7 @@ Public Class DatabaseTypeList
 #End Region
 
 #Region "Event-Handlers"
-    Private Sub TemplateSelectionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles LstDatabases.SelectionChanged
+    Private Sub DatabaseTypeSelectionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles LstDatabases.SelectionChanged
         If Me.LstDatabases.SelectedItems.Count > 0 Then
             ' Only LoadDatabaseTypes creates rows, and every row it creates has this Tag, so the
             ' cast holds.
@@ -101,7 +101,7 @@ Public Class DatabaseTypeList
     ''' event is raised.
     ''' </summary>
     Private Sub LstDatabases_DoubleClick(sender As Object, e As EventArgs) Handles LstDatabases.DoubleClick
-        Me.TemplateSelectionChanged(sender, e)
+        Me.DatabaseTypeSelectionChanged(sender, e)
 
         If Not Me.SelectedDatabaseType Is Nothing Then
             If Me.LstDatabases.SelectedItems.Count > 0 Then

@@ -133,7 +133,7 @@ Public Class FrmMssqlConnectionInfo
         End If
     End Sub
 
-    Private Sub FrmNewDatabaseAdvanced_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub FrmMssqlConnectionInfo_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         Me.ClampSizeWithinCurrentScreen()
     End Sub
 

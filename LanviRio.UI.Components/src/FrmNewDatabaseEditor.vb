@@ -62,7 +62,7 @@ Public Class FrmNewDatabaseEditor
 		DialogResult = DialogResult.Cancel
 	End Sub
 
-	Private Sub FrmNewDatabaseAdvanced_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+	Private Sub FrmNewDatabaseEditor_Shown(sender As Object, e As EventArgs) Handles Me.Shown
 		' Runs once the form is first displayed, so its final size is known.
 		Me.ClampSizeWithinCurrentScreen()
 	End Sub

@@ -103,7 +103,7 @@ Public Class FrmNewDatabaseViewer
         _CreateDesktopShortcut = ChkCreateDesktopShortcut.Checked
     End Sub
 
-    Private Sub FrmNewDatabaseSimple_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub FrmNewDatabaseViewer_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         ' Done on Shown, once the form is on screen, so its size fits within the current screen.
         Me.ClampSizeWithinCurrentScreen()
     End Sub
