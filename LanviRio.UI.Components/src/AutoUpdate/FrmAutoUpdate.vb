@@ -72,16 +72,16 @@ Public Class FrmAutoUpdate
         For Each version In NewReleases
             ' One group per release, titled with its version string, so each change is listed
             ' under the release it belongs to.
-            Dim item = New ListViewGroup(version.Version.ToString(), HorizontalAlignment.Left)
-            LstChangelog.Groups.Add(item)
+            Dim versionGroup = New ListViewGroup(version.Version.ToString(), HorizontalAlignment.Left)
+            LstChangelog.Groups.Add(versionGroup)
             For Each change In version.Changes
-                Dim auto = New ListViewItem(change.Type.ToString())
-                auto.SubItems.Add(change.Message)
+                Dim changeItem = New ListViewItem(change.Type.ToString())
+                changeItem.SubItems.Add(change.Message)
                 ' The numeric change type is used directly as the image position. For example,
                 ' type 1 picks the second image in ImgChanges, brick_add.
-                auto.ImageIndex = change.Type
-                auto.Group = item
-                LstChangelog.Items.Add(auto)
+                changeItem.ImageIndex = change.Type
+                changeItem.Group = versionGroup
+                LstChangelog.Items.Add(changeItem)
             Next
         Next
         ' Column widths are fitted only after every item has been added, so they match the longest
