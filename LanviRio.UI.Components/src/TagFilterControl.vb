@@ -102,11 +102,9 @@ Public Class TagFilterControl
         If searchActive Then
             LstTags.BackColor = SystemColors.Info
 
-            Dim tList = From t As Tag
+            tagList = From t As Tag
                 In tagList
                 Where t.Name.IndexOf(TxtSearch.Text, StringComparison.OrdinalIgnoreCase) >= 0
-
-            tagList = tList
         Else
             LstTags.BackColor = SystemColors.Window
         End If
@@ -161,8 +159,7 @@ Public Class TagFilterControl
     Private Sub LstTags_SelectedIndexChanged(sender As Object, e As EventArgs) Handles LstTags.SelectedIndexChanged
 
         If LstTags.SelectedItems.Count > 0 Then
-            Dim tag = CType(LstTags.SelectedItems(0).Tag, Tag)
-            TagClicked(tag)
+            TagClicked(CType(LstTags.SelectedItems(0).Tag, Tag))
         End If
 
     End Sub
