@@ -1,5 +1,6 @@
 Imports Microsoft.Data.SqlClient
 Imports LanviRio.DAL.MSSQL.Conditions
+Imports LanviRio.DAL.MSSQL.QueryBuilder
 Imports LanviRio.Domain
 Imports LanviRio.Domain.Conditions
 Imports LanviRio.Domain.Filter
@@ -48,13 +49,13 @@ Public Class EntityFilterResultToEntityConverter
 
     Private Sub FillFilter(dr As SqlDataReader, row As EntityFilter)
         ' Rejects the row before anything is read if column 3 is not 2000.
-        If GetInteger(dr, 3) <> Domain.Filter.Filter.FilterType.Filter Then
+        If GetInteger(dr, EntityFilterSelectQueryBuilder.R1_IDX_FILTER_TYPE) <> Domain.Filter.Filter.FilterType.Filter Then
             Throw New ArgumentOutOfRangeException("Database did not return correct type")
         End If
-        row.Id = GetInteger(dr, 0)
-        row.Name = GetString(dr, 1)
-        row.Description = GetString(dr, 2)
-        row.Modified = GetDate(dr, 6)
+        row.Id = GetInteger(dr, EntityFilterSelectQueryBuilder.R1_IDX_FILTER_ID)
+        row.Name = GetString(dr, EntityFilterSelectQueryBuilder.R1_IDX_FILTER_NAME)
+        row.Description = GetString(dr, EntityFilterSelectQueryBuilder.R1_IDX_FILTER_DESCRIPTION)
+        row.Modified = GetDate(dr, EntityFilterSelectQueryBuilder.R1_IDX_FILTER_MODIFIED)
 
         FillConditionContainer(dr, row)
     End Sub
@@ -62,7 +63,7 @@ Public Class EntityFilterResultToEntityConverter
     Private Sub FillConditionContainer(dr As SqlDataReader, row As EntityFilter)
         ' Column 7 is the number of containers, and each container takes at least its own row; a
         ' count of 0 leaves ConditionRoot unset.
-        Dim totalRows = GetInteger(dr, 7)
+        Dim totalRows = GetInteger(dr, EntityFilterSelectQueryBuilder.R1_IDX_CONTAINER_COUNT)
 
         If totalRows = 0 Then Return
         ' Maps container ids to their objects so later rows can attach to a parent; a parent must
@@ -73,9 +74,9 @@ Public Class EntityFilterResultToEntityConverter
 
             Dim rowItem As ConditionContainer = New ConditionContainer
 
-            Dim containerId = GetInteger(dr, 8)
+            Dim containerId = GetInteger(dr, EntityFilterSelectQueryBuilder.R1_IDX_CONTAINER_ID)
 
-            Dim condOp = GetInteger(dr, 10)
+            Dim condOp = GetInteger(dr, EntityFilterSelectQueryBuilder.R1_IDX_CONTAINER_CONDITIONOPERATOR)
 
             ' Operator values other than And or Or leave the container's default operator.
             If condOp = ConditionContainer.ConditionsOperatorEnum.And Then
@@ -86,11 +87,11 @@ Public Class EntityFilterResultToEntityConverter
 
             ' A NULL parent column marks the root; if several rows have no parent, the last one
             ' becomes ConditionRoot.
-            If dr.IsDBNull(9) Then
+            If dr.IsDBNull(EntityFilterSelectQueryBuilder.R1_IDX_CONTAINER_PARENT_ID) Then
                 row.ConditionRoot = rowItem
             Else
 
-                Dim parentContainerId = GetInteger(dr, 9)
+                Dim parentContainerId = GetInteger(dr, EntityFilterSelectQueryBuilder.R1_IDX_CONTAINER_PARENT_ID)
 
                 If containerDictionary.ContainsKey(parentContainerId) Then
                     containerDictionary(parentContainerId).ConditionContainers.Add(rowItem)
@@ -119,8 +120,8 @@ Public Class EntityFilterResultToEntityConverter
         Dim conditionConverter = New StaticDbToProperty(Manifest)
         ' The condition count is read from column 12 and the condition's field id from column 14
         ' of each row.
-        conditionConverter.IndexOfConditionCount = 12
-        conditionConverter.IndexOfConditionFieldId = 14
+        conditionConverter.IndexOfConditionCount = EntityFilterSelectQueryBuilder.R1_IDX_CONDITION_COUNT
+        conditionConverter.IndexOfConditionFieldId = EntityFilterSelectQueryBuilder.R1_IDX_CONDITION_ENTITY_FIELD_ID
 
         Dim conditionCount As Integer = conditionConverter.GetConditionCount(dr)
 
@@ -144,8 +145,8 @@ Public Class EntityFilterResultToEntityConverter
     Private Sub FillViewColumns(dr As SqlDataReader, row As EntityFilter)
         ' Sort order and row height are read from the current first-set row before NextResult,
         ' after which those columns are no longer available.
-        Dim sortOrder = GetInteger(dr, 4)
-        Dim rowHeight = GetInteger(dr, 5)
+        Dim sortOrder = GetInteger(dr, EntityFilterSelectQueryBuilder.R1_IDX_FILTER_SORTORDER)
+        Dim rowHeight = GetInteger(dr, EntityFilterSelectQueryBuilder.R1_IDX_FILTER_ROWHEIGHT)
 
         Dim newColumnCollection = New EntityListColumnCollectionDynamic
         dr.NextResult()
@@ -164,9 +165,9 @@ Public Class EntityFilterResultToEntityConverter
         While dr.Read
             ' GetInt32 and GetBoolean here have no NULL check, so a NULL in column 0, 2, 3 or 5
             ' throws.
-            Dim colId = dr.GetInt32(0)
-            Dim fieldId = dr.GetInt32(2)
-            Dim width = dr.GetInt32(3)
+            Dim colId = dr.GetInt32(EntityFilterSelectQueryBuilder.R2_IDX_CLN_ID)
+            Dim fieldId = dr.GetInt32(EntityFilterSelectQueryBuilder.R2_IDX_CLN_FIELD_ID)
+            Dim width = dr.GetInt32(EntityFilterSelectQueryBuilder.R2_IDX_CLN_WIDTH)
             Dim resultBase As Domain.FieldDefinition.IBaseFieldDefinition = Nothing
             ' An unknown field id still adds a column, with Nothing as its field definition.
             If Manifest.EntityDefinition.FieldIdDict.ContainsKey(fieldId) Then
@@ -178,7 +179,7 @@ Public Class EntityFilterResultToEntityConverter
 
             ' Only the first column flagged in column 5 becomes the sort column; later flags are
             ' ignored.
-            If dr.GetBoolean(5) And Not hasSortableColumn Then
+            If dr.GetBoolean(EntityFilterSelectQueryBuilder.R2_IDX_CLN_IS_SORT_COLUMN) And Not hasSortableColumn Then
                 newColumnCollection.SortColumn = newColumnItem
                 hasSortableColumn = True
             End If
