@@ -563,11 +563,11 @@ Partial Public Class FrmMain
             ' database's entity names in lower case. For example, an entity named "Contact" fills
             ' the placeholder with "contact". With no database open, the generic entity word is
             ' used for both items.
-            MnuMainDatabaseNewEntity.Text = String.Format(LangResource.MenuNew0, CStr(Manifest.EntityDefinition.Name.ToLower()))
-            MnuMainDatabaseImportEntities.Text = String.Format(LangResource.MenuImport0, CStr(Manifest.EntityDefinition.NamePlural.ToLower()))
+            MnuMainDatabaseNewEntity.Text = String.Format(LangResource.MenuNew0, Manifest.EntityDefinition.Name.ToLower())
+            MnuMainDatabaseImportEntities.Text = String.Format(LangResource.MenuImport0, Manifest.EntityDefinition.NamePlural.ToLower())
         Else
-            MnuMainDatabaseNewEntity.Text = String.Format(LangResource.MenuNew0, CStr(LangResource.Entity.ToLower()))
-            MnuMainDatabaseImportEntities.Text = String.Format(LangResource.MenuImport0, CStr(LangResource.Entity.ToLower()))
+            MnuMainDatabaseNewEntity.Text = String.Format(LangResource.MenuNew0, LangResource.Entity.ToLower())
+            MnuMainDatabaseImportEntities.Text = String.Format(LangResource.MenuImport0, LangResource.Entity.ToLower())
         End If
     End Sub
 

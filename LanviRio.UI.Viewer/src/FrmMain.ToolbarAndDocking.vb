@@ -195,7 +195,7 @@ Partial Public Class FrmMain
     ''' type full name equals name, ignoring case; returns Nothing when none matches.
     ''' </summary>
     Private Function TryGetExportPlugin(name As String) As IExportDynamicEntities
-        For Each item In DirectCast(New ExportFactory(Me.Manifest), PluginFactory(Of IExportDynamicEntities)).GetPlugins
+        For Each item In New ExportFactory(Me.Manifest).GetPlugins
             If item.GetType.FullName.ToLower = name.ToLower Then Return item
         Next
         Return Nothing
@@ -206,7 +206,7 @@ Partial Public Class FrmMain
     ''' Nothing when no plugin matches.
     ''' </summary>
     Private Function TryGetPrintPlugin(name As String) As IPrintDynamicEntities
-        For Each item In DirectCast(New PrintFactory(Me.Manifest), PluginFactory(Of IPrintDynamicEntities)).GetPlugins
+        For Each item In New PrintFactory(Me.Manifest).GetPlugins
             If item.GetType.FullName.ToLower = name.ToLower Then Return item
         Next
         Return Nothing

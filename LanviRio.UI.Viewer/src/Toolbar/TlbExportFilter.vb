@@ -83,8 +83,8 @@ Public Class TlbExportFilterDirect : Inherits ToolStripButton
   ''' </summary>
   Private ReadOnly info As ToolBarInfo
   ''' <summary>
-  ''' Typed as IExportDynamicEntities, but also cast to IPlugin for its name and image. DirectCast
-  ''' throws InvalidCastException in the constructor if the object does not implement IPlugin.
+  ''' Typed as IExportDynamicEntities, which inherits IPlugin; the constructor takes its name and
+  ''' image from there.
   ''' </summary>
   Private ReadOnly plugin As IExportDynamicEntities
   Private ReadOnly documentPanelManager As DocumentPanelManager
@@ -105,11 +105,11 @@ Public Class TlbExportFilterDirect : Inherits ToolStripButton
     info.RequiredControl.SetIsEntityActiveDocumentRequired(Me, True)
 
     ' Initialize properties
-    Me.Text = String.Format(LangResource.ExportFilter01, Environment.NewLine, DirectCast(plugin, IPlugin).Name)
-    Me.ToolTipText = String.Format(LangResource.ExportFilterWith0, DirectCast(plugin, IPlugin).Name)
+    Me.Text = String.Format(LangResource.ExportFilter01, Environment.NewLine, plugin.Name)
+    Me.ToolTipText = String.Format(LangResource.ExportFilterWith0, plugin.Name)
     ' Uses the filter bitmap as the base and overlays the plugin's own image, so filter exports
     ' look different from selection exports, which use asterisk_blue.
-    Me.Image = ToolBarImageOverlay.CreateOverlayImage(BitmapResource32x32.filter, New Bitmap(DirectCast(plugin, IPlugin).Image))
+    Me.Image = ToolBarImageOverlay.CreateOverlayImage(BitmapResource32x32.filter, New Bitmap(plugin.Image))
     Me.TextImageRelation = TextImageRelation.ImageAboveText
     Owner = info.ParentToolStrip
 

@@ -84,8 +84,8 @@ Public Class TlbExportSelectionDirect : Inherits ToolStripButton
   ''' </summary>
   Private ReadOnly info As ToolBarInfo
   ''' <summary>
-  ''' Cast to IPlugin in the constructor for its name and image. DirectCast throws there if the
-  ''' object does not implement IPlugin.
+  ''' Its IPlugin name and image are read in the constructor; IExportDynamicEntities inherits
+  ''' IPlugin.
   ''' </summary>
   Private ReadOnly plugin As IExportDynamicEntities
   Private ReadOnly documentPanelManager As DocumentPanelManager
@@ -107,11 +107,11 @@ Public Class TlbExportSelectionDirect : Inherits ToolStripButton
     info.RequiredControl.SetIsActiveDocumentWithSelectionRequired(Me, True)
 
     ' Initialize properties
-    Me.Text = String.Format(LangResource.ExportSelection01, Environment.NewLine, DirectCast(plugin, IPlugin).Name)
-    Me.ToolTipText = String.Format(LangResource.ExportSelectionWith0, DirectCast(plugin, IPlugin).Name)
+    Me.Text = String.Format(LangResource.ExportSelection01, Environment.NewLine, plugin.Name)
+    Me.ToolTipText = String.Format(LangResource.ExportSelectionWith0, plugin.Name)
     ' Overlays the plugin image on asterisk_blue, the same base image used by the other direct
     ' buttons that act on the selection.
-    Me.Image = ToolBarImageOverlay.CreateOverlayImage(BitmapResource32x32.asterisk_blue, New Bitmap(DirectCast(plugin, IPlugin).Image))
+    Me.Image = ToolBarImageOverlay.CreateOverlayImage(BitmapResource32x32.asterisk_blue, New Bitmap(plugin.Image))
     Me.TextImageRelation = TextImageRelation.ImageAboveText
     Owner = info.ParentToolStrip
 

@@ -81,8 +81,8 @@ Public Class TlbPrintFilterDirect : Inherits ToolStripButton
 
   Private ReadOnly info As ToolBarInfo
   ''' <summary>
-  ''' Also cast to IPlugin in the constructor for its name and image; DirectCast throws there if the
-  ''' plugin does not implement IPlugin.
+  ''' Its IPlugin name and image are read in the constructor; IPrintDynamicEntities inherits
+  ''' IPlugin.
   ''' </summary>
   Private ReadOnly plugin As IPrintDynamicEntities
   Private ReadOnly documentPanelManager As DocumentPanelManager
@@ -102,11 +102,11 @@ Public Class TlbPrintFilterDirect : Inherits ToolStripButton
     info.RequiredControl.SetIsEntityActiveDocumentRequired(Me, True)
 
     ' Initialize properties
-    Me.Text = String.Format(LangResource.PrintFilter01, Environment.NewLine, DirectCast(plugin, IPlugin).Name)
-    Me.ToolTipText = String.Format(LangResource.PrintFilterWith0, DirectCast(plugin, IPlugin).Name)
+    Me.Text = String.Format(LangResource.PrintFilter01, Environment.NewLine, plugin.Name)
+    Me.ToolTipText = String.Format(LangResource.PrintFilterWith0, plugin.Name)
     ' Overlays the plugin image on the filter bitmap, the same base image as the direct filter
     ' export button.
-    Me.Image = ToolBarImageOverlay.CreateOverlayImage(BitmapResource32x32.filter, New Bitmap(DirectCast(plugin, IPlugin).Image))
+    Me.Image = ToolBarImageOverlay.CreateOverlayImage(BitmapResource32x32.filter, New Bitmap(plugin.Image))
     Me.TextImageRelation = TextImageRelation.ImageAboveText
     Owner = info.ParentToolStrip
 

@@ -82,8 +82,8 @@ Public Class TlbPrintSelectionDirect : Inherits ToolStripButton
 
   Private ReadOnly info As ToolBarInfo
   ''' <summary>
-  ''' Cast to IPlugin in the constructor for the name and image; DirectCast throws there if the
-  ''' object does not implement IPlugin.
+  ''' Its IPlugin name and image are read in the constructor; IPrintDynamicEntities inherits
+  ''' IPlugin.
   ''' </summary>
   Private ReadOnly plugin As IPrintDynamicEntities
   Private ReadOnly documentPanelManager As DocumentPanelManager
@@ -105,11 +105,11 @@ Public Class TlbPrintSelectionDirect : Inherits ToolStripButton
     info.RequiredControl.SetIsActiveDocumentWithSelectionRequired(Me, True)
 
     ' Initialize properties
-    Me.Text = String.Format(LangResource.PrintSelection01, Environment.NewLine, DirectCast(plugin, IPlugin).Name)
-    Me.ToolTipText = String.Format(LangResource.PrintSelectionWith0, DirectCast(plugin, IPlugin).Name)
+    Me.Text = String.Format(LangResource.PrintSelection01, Environment.NewLine, plugin.Name)
+    Me.ToolTipText = String.Format(LangResource.PrintSelectionWith0, plugin.Name)
     ' Overlays the plugin image on asterisk_blue, marking it as a selection action like the other
     ' selection direct buttons.
-    Me.Image = ToolBarImageOverlay.CreateOverlayImage(BitmapResource32x32.asterisk_blue, New Bitmap(DirectCast(plugin, IPlugin).Image))
+    Me.Image = ToolBarImageOverlay.CreateOverlayImage(BitmapResource32x32.asterisk_blue, New Bitmap(plugin.Image))
     Me.TextImageRelation = TextImageRelation.ImageAboveText
     Owner = info.ParentToolStrip
 
