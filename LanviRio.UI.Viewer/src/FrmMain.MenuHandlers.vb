@@ -622,7 +622,7 @@ Partial Public Class FrmMain
                 Dim selectedEntities As IEnumerable(Of DynamicEntityBase) = entityPanel.GetSelectedEntities()
                 ' Opening properties is switched off when more than ten records are selected. For
                 ' example, eleven selected records disable the item, while ten leave it as it is.
-                If MnuMainSelectionOpenProperties.Enabled = True And selectedEntities.Count > 10 Then
+                If MnuMainSelectionOpenProperties.Enabled = True And selectedEntities.Count > PanEntity.CONST_MAX_OPEN_ENTITY_PROPERTIES Then
                     MnuMainSelectionOpenProperties.Enabled = False
                 End If
 
