@@ -1,6 +1,6 @@
 Imports LanviRio.UI.ErrorHandling.My.Resources
 Friend Class FrmCreateFeedbackReport
-    ReadOnly FormHelp As New Common.FormHelpHelper(CType(Me, Form), Common.FormHelpHelper.ApplicationId.None)
+    ReadOnly FormHelp As New Common.FormHelpHelper(Me, Common.FormHelpHelper.ApplicationId.None)
 
     Public Sub New()
         ' Font is adjusted before InitializeComponent runs, so the controls created there start
