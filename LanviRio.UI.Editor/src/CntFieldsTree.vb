@@ -1,6 +1,5 @@
 Imports LanviRio.UI.Editor.FieldDefinition
 Imports LanviRio.Domain.FieldDefinition
-Imports LanviRio.Domain.Dirty
 Imports LanviRio.UI.Editor.My.Resources
 Imports LanviRio.UI.Editor.Manifest
 Imports LanviRio.Common.Helpers

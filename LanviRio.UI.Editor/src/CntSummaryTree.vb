@@ -1,6 +1,5 @@
 Imports LanviRio.Domain
 Imports LanviRio.Domain.Summary
-Imports LanviRio.Domain.Dirty
 Imports LanviRio.UI.Editor.Manifest
 Imports LanviRio.UI.Editor.Summary
 
@@ -148,8 +147,7 @@ Public Class CntSummaryTree
     ''' </summary>
     Public Sub ClearObject()
         ' The handlers are detached before the maps are discarded, because the maps are the only
-        ' record of which objects had UpdateNodeName attached. The cast to IDirtyBase matches the
-        ' one used when the handler was added.
+        ' record of which objects had UpdateNodeName attached.
         DetachHandlers()
 
         ' Each map is cleared and set to Nothing. Code that tests the maps for Nothing then sees

@@ -13,7 +13,6 @@ Imports LanviRio.Export
 Imports LanviRio.Loader.Manifest
 Imports LanviRio.Printing.Interfaces
 Imports LanviRio.Printing
-Imports LanviRio.Plugin
 
 Partial Public Class FrmMain
     Inherits System.Windows.Forms.Form

@@ -3,7 +3,6 @@ Imports LanviRio.Domain
 Imports LanviRio.Domain.Entity
 Imports LanviRio.UI.Viewer.Forms.Managers
 Imports LanviRio.Export.Interfaces
-Imports LanviRio.Plugin
 Imports LanviRio.Export
 
 Namespace Toolbar

@@ -4,7 +4,6 @@ Imports LanviRio.Domain.Entity
 Imports LanviRio.UI.Viewer.Forms.Managers
 Imports LanviRio.Common.Extern
 Imports LanviRio.Printing.Interfaces
-Imports LanviRio.Plugin
 Imports LanviRio.Printing
 
 Namespace Toolbar

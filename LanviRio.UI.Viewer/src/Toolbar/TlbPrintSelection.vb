@@ -4,7 +4,6 @@ Imports LanviRio.Domain.Entity
 Imports LanviRio.UI.Viewer.Forms.Managers
 Imports LanviRio.Printing
 Imports LanviRio.Printing.Interfaces
-Imports LanviRio.Plugin
 
 Namespace Toolbar
 #Region "Print Selection"
