@@ -6,8 +6,8 @@ Imports LanviRio.Domain.Manifest
 Namespace ResultToEntityConverter
 ''' <summary>
 ''' Reads a CSV export definition and its columns from a flattened result. The table's own fields
-''' come once from columns Offset+0 to Offset+9 of the current row, and each column entry comes from
-''' Offset+10 to Offset+14 of successive rows.
+''' come once from columns Offset+0 to Offset+9 of the current row, the number of column entries from
+''' Offset+10, and each column entry comes from Offset+11 to Offset+15 of successive rows.
 ''' </summary>
 Public Class ExportCsvEntityTableResultToEntityConverter
     Inherits BaseResultToEntityConverter(Of ExportCsvEntityTable)
@@ -41,17 +41,17 @@ Public Class ExportCsvEntityTableResultToEntityConverter
         row.Modified = GetDate(dr, 9 + Offset)
 
         'Read children :
-        Dim childCount = GetInteger(dr, 11 + Offset)
+        Dim childCount = GetInteger(dr, 10 + Offset)
         ' Reads one column entry per row. The reader advances only while entries remain, so it is
         ' left on the last row consumed: e.g. a count of 3 reads the current row and two more with
         ' two Read calls, and a count of 0 reads none.
         While childCount > 0
             Dim childitem = New ExportCsvEntityTableColumn
-            childitem.Id = GetInteger(dr, 10 + Offset)
-            Dim fieldId = GetInteger(dr, 11 + Offset)
-            childitem.CustomHeaderText = GetString(dr, 12 + Offset)
-            childitem.Order = GetInteger(dr, 13 + Offset)
-            childitem.Modified = GetDate(dr, 14 + Offset)
+            childitem.Id = GetInteger(dr, 11 + Offset)
+            Dim fieldId = GetInteger(dr, 12 + Offset)
+            childitem.CustomHeaderText = GetString(dr, 13 + Offset)
+            childitem.Order = GetInteger(dr, 14 + Offset)
+            childitem.Modified = GetDate(dr, 15 + Offset)
             Dim fieldAdded As Boolean = False
             If Manifest.EntityDefinition.FieldIdDict.ContainsKey(fieldId) Then
                 childitem.Field = Manifest.EntityDefinition.FieldIdDict(fieldId)
