@@ -235,6 +235,24 @@ Public Class MssqlTests
     End Sub
 
     <Fact>
+    Public Sub ConcatFieldKeepsItsWholeText()
+        Dim manifest As New TestManifest(
+            "<entity name=""Event"" nameplural=""Events"" databasetable=""tbl_events"" displaynamefieldid=""2"">" &
+            "<category id=""1"" name=""General"" order=""1""/>" &
+            "<concatfieldstring id=""1""><fieldtext order=""1"" id=""2"" prefix="""" postfix=""""/><fieldtext order=""2"" id=""3"" prefix="""" postfix=""""/></concatfieldstring>" &
+            "<fields>" &
+            "<idfielddefinition id=""1"" name=""Id"" databasecolumn=""id"" order=""1"" categoryid=""1"" defaultcolumnwidth=""50""/>" &
+            "<stringfielddefinition id=""2"" name=""Title"" databasecolumn=""title"" order=""2"" categoryid=""1"" defaultcolumnwidth=""90"" defaulttext="""" maxlenght=""200""/>" &
+            "<timefielddefinition id=""3"" name=""Start"" databasecolumn=""start"" order=""3"" categoryid=""1"" defaultcolumnwidth=""90""/>" &
+            "<concatfielddefinition id=""4"" name=""Label"" databasecolumn=""label"" order=""4"" categoryid=""1"" defaultcolumnwidth=""90"" concatfieldstringid=""1""/>" &
+            "</fields></entity>")
+        Dim sql As String = QueryBuilder.EntityColumnExpression.EntityColumnExpressionBuilder.GetColumnExpression(manifest, manifest.EntityDefinition.FieldIdDict(4), "tbl_events", False).ColumnColumnExpression
+
+        ' A bare VARCHAR would keep only 30 characters of a 200-character title.
+        Assert.EndsWith(" AS NVARCHAR(MAX)))", sql)
+    End Sub
+
+    <Fact>
     Public Sub CreateDatabaseOnAnExistingDbx2PathIsRefusedAndLeavesTheFile()
         Dim manifest = NewManifest()
         Dim before As Byte() = IO.File.ReadAllBytes(manifest.DatabaseConnection.Path)

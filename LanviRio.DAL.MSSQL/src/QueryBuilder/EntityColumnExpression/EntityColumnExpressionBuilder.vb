@@ -103,7 +103,7 @@ Public Class EntityColumnExpressionBuilder
             If orderedConcatFields.Count > 1 Then
                 sbColumnExp.Append(")")
             End If
-            sbColumnExp.Append(" AS VARCHAR))")
+            sbColumnExp.Append(" AS NVARCHAR(MAX)))")
 
             sbAsExpression.Append(" as ")
             sbAsExpression.Append(field.DatabaseColumn)
