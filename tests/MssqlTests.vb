@@ -246,10 +246,20 @@ Public Class MssqlTests
             "<timefielddefinition id=""3"" name=""Start"" databasecolumn=""start"" order=""3"" categoryid=""1"" defaultcolumnwidth=""90""/>" &
             "<concatfielddefinition id=""4"" name=""Label"" databasecolumn=""label"" order=""4"" categoryid=""1"" defaultcolumnwidth=""90"" concatfieldstringid=""1""/>" &
             "</fields></entity>")
-        Dim sql As String = QueryBuilder.EntityColumnExpression.EntityColumnExpressionBuilder.GetColumnExpression(manifest, manifest.EntityDefinition.FieldIdDict(4), "tbl_events", False).ColumnColumnExpression
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Dim sql As String
+        Try
+            sql = QueryBuilder.EntityColumnExpression.EntityColumnExpressionBuilder.GetColumnExpression(manifest, manifest.EntityDefinition.FieldIdDict(4), "tbl_events", False).ColumnColumnExpression
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
 
         ' A bare VARCHAR would keep only 30 characters of a 200-character title.
         Assert.EndsWith(" AS NVARCHAR(MAX)))", sql)
+        ' FORMAT on a time value takes a time-span pattern, which has no AM/PM ("h:mm:ss tt" in en-US);
+        ' with an invalid one FORMAT gives NULL and the time is left out.
+        Assert.Contains("FORMAT(tbl_events.start,'h\:mm\:ss','en-US')", sql)
     End Sub
 
     <Fact>

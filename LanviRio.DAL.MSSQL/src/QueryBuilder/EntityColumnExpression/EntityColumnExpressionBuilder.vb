@@ -263,10 +263,11 @@ Public Class EntityColumnExpressionBuilder
                 'Hh:mm - lk-lk
                 sbColumnExp.Append(",'")
                 ' For a SQL time value, FORMAT treats the value as a time span. Time-span patterns
-                ' need ':' and '.' escaped with a backslash and use h rather than H for hours;
-                ' e.g. "HH:mm:ss" becomes "hh\:mm\:ss". The culture name is passed as FORMAT's
-                ' third argument.
-                sbColumnExp.Append(System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.LongTimePattern.Replace(":", "\:").Replace(".", "\.").Replace("H", "h"))
+                ' have no AM/PM designator, need ':', '.' and ' ' escaped with a backslash and use
+                ' h rather than H for hours (0 to 23); e.g. "HH:mm:ss" becomes "hh\:mm\:ss" and
+                ' "h:mm:ss tt" becomes "h\:mm\:ss". The culture name is passed as FORMAT's third
+                ' argument.
+                sbColumnExp.Append(System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.LongTimePattern.Replace("tt", "").Trim().Replace(":", "\:").Replace(".", "\.").Replace(" ", "\ ").Replace("H", "h"))
                 sbColumnExp.Append("','")
                 sbColumnExp.Append(System.Globalization.CultureInfo.CurrentCulture.Name)
                 sbColumnExp.Append("')")
