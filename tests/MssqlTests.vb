@@ -239,7 +239,7 @@ Public Class MssqlTests
         Dim manifest As New TestManifest(
             "<entity name=""Event"" nameplural=""Events"" databasetable=""tbl_events"" displaynamefieldid=""2"">" &
             "<category id=""1"" name=""General"" order=""1""/>" &
-            "<concatfieldstring id=""1""><fieldtext order=""1"" id=""2"" prefix="""" postfix=""""/><fieldtext order=""2"" id=""3"" prefix="""" postfix=""""/></concatfieldstring>" &
+            "<concatfieldstring id=""1""><fieldtext order=""1"" id=""2"" prefix="""" postfix=""""/><fieldtext order=""2"" id=""3"" prefix="""" postfix=""""/><statictext order=""3"">o'clock</statictext></concatfieldstring>" &
             "<fields>" &
             "<idfielddefinition id=""1"" name=""Id"" databasecolumn=""id"" order=""1"" categoryid=""1"" defaultcolumnwidth=""50""/>" &
             "<stringfielddefinition id=""2"" name=""Title"" databasecolumn=""title"" order=""2"" categoryid=""1"" defaultcolumnwidth=""90"" defaulttext="""" maxlenght=""200""/>" &
@@ -260,6 +260,8 @@ Public Class MssqlTests
         ' FORMAT on a time value takes a time-span pattern, which has no AM/PM ("h:mm:ss tt" in en-US);
         ' with an invalid one FORMAT gives NULL and the time is left out.
         Assert.Contains("FORMAT(tbl_events.start,'h\:mm\:ss','en-US')", sql)
+        ' A quote in static text stays inside its SQL literal.
+        Assert.Contains(" , 'o''clock ')", sql)
     End Sub
 
     <Fact>

@@ -46,11 +46,11 @@ Public Class EntityColumnExpressionBuilder
 
                 If TypeOf item Is ConcatFieldStringStatic Then
                     Dim cfss As ConcatFieldStringStatic = DirectCast(item, ConcatFieldStringStatic)
-                    ' Static text becomes a literal with a trailing space that separates it from
-                    ' the next element. The outer TRIM removes the space left after the last
-                    ' element.
+                    ' Static text becomes a literal, its single quotes doubled, with a trailing
+                    ' space that separates it from the next element. The outer TRIM removes the
+                    ' space left after the last element.
                     sbColumnExp.Append("'"c)
-                    sbColumnExp.Append(cfss.Text)
+                    sbColumnExp.Append(cfss.Text?.Replace("'", "''"))
                     sbColumnExp.Append(" '")
                 End If
 
@@ -82,7 +82,7 @@ Public Class EntityColumnExpressionBuilder
                     sbColumnExp.Append("CONCAT(")
                     If Not String.IsNullOrEmpty(cfsf.Prefix) Then
                         sbColumnExp.Append("'"c)
-                        sbColumnExp.Append(cfsf.Prefix)
+                        sbColumnExp.Append(cfsf.Prefix.Replace("'", "''"))
                         sbColumnExp.Append("' , ")
                     End If
                     sbColumnExp.Append(" (")
@@ -90,7 +90,7 @@ Public Class EntityColumnExpressionBuilder
                     sbColumnExp.Append(") ")
                     If Not String.IsNullOrEmpty(cfsf.Postfix) Then
                         sbColumnExp.Append(" , '")
-                        sbColumnExp.Append(cfsf.Postfix)
+                        sbColumnExp.Append(cfsf.Postfix.Replace("'", "''"))
                         sbColumnExp.Append(" '))")
                     Else
                         sbColumnExp.Append(" , ' '))")
