@@ -21,6 +21,7 @@ Public Class OfficeExportTests
     ' Field ids of the Addressbook template.
     Private Const FIRSTNAME As Integer = 3
     Private Const LASTNAME As Integer = 5
+    Private Const TITLE As Integer = 7
     Private Const DATEOFBIRTH As Integer = 9
     Private Const PHOTO As Integer = 36
     Private Const COMMENT As Integer = 37
@@ -35,13 +36,14 @@ Public Class OfficeExportTests
         Dim manifest = Controller.Manifest
         Dim props = New Domain.FieldDefinition.EntityPropertiesHelper().GetFieldIdEntityPropertyInfoDict(manifest.EntityType)
         Dim repository = DAL.Factory.GetEntityRepositoryInstance(manifest, manifest.EntityType)
-        For Each c In {("Bert", "Jones", New Date(1975, 12, 24), "Met at the fair"),
-                       ("Anna", "Smith", New Date(1980, 2, 3), "Two lines:" & vbCrLf & "call after six")}
+        For Each c In {("Bert", "Jones", New Date(1975, 12, 24), "Met at the fair", "+1"),
+                       ("Anna", "Smith", New Date(1980, 2, 3), "Two lines:" & vbCrLf & "call after six", "-x")}
             Dim ent As DynamicEntityBase = manifest.GetNewEntity()
             props(FIRSTNAME).PropertyInfo.SetValue(ent, c.Item1)
             props(LASTNAME).PropertyInfo.SetValue(ent, c.Item2)
             props(DATEOFBIRTH).PropertyInfo.SetValue(ent, c.Item3)
             props(COMMENT).PropertyInfo.SetValue(ent, c.Item4)
+            props(TITLE).PropertyInfo.SetValue(ent, c.Item5)
             If c.Item1 = "Anna" Then
                 Dim picture As New Bitmap(40, 20)
                 Using g = Graphics.FromImage(picture)
@@ -80,6 +82,7 @@ Public Class OfficeExportTests
         table.Columns.Add(New ExportExcelEntityTableColumn With {.Field = Field(LASTNAME), .Order = 2, .CustomHeaderText = "Surname", .AutoWidth = False, .Width = 30})
         table.Columns.Add(New ExportExcelEntityTableColumn With {.Field = Field(DATEOFBIRTH), .Order = 3, .AutoWidth = True})
         table.Columns.Add(New ExportExcelEntityTableColumn With {.Field = Field(PHOTO), .Order = 4, .AutoWidth = False, .Width = 10})
+        table.Columns.Add(New ExportExcelEntityTableColumn With {.Field = Field(TITLE), .Order = 5, .AutoWidth = True})
         DAL.Factory.GetExportExcelEntityTableRepositoryInstance(Controller.Manifest).Save(table)
 
         ' Excel is left showing the workbook: the stand-in saves it into the temp folder's Excel
@@ -101,6 +104,9 @@ Public Class OfficeExportTests
                 Assert.Equal({"Anna", "Smith", "Bert", "Jones"}, {sheet.Cell(2, 1), sheet.Cell(2, 2), sheet.Cell(3, 1), sheet.Cell(3, 2)}.Select(Function(c) c.GetString()))
                 Dim born = sheet.Cell(2, 3)
                 Assert.Equal(New Date(1980, 2, 3), If(born.DataType = XLDataType.DateTime, born.GetDateTime(), Date.FromOADate(born.GetDouble())))
+                ' Titles that Excel would read as a formula or a number stay literal text.
+                Assert.Equal({"-x", "+1"}, {sheet.Cell(2, 5), sheet.Cell(3, 5)}.Select(Function(c) c.GetString()))
+                Assert.All({sheet.Cell(2, 5), sheet.Cell(3, 5)}, Sub(c) Assert.True(c.Style.IncludeQuotePrefix))
                 ' Anna's photo, in her row's photo cell.
                 Dim picture = Assert.Single(sheet.Pictures)
                 Assert.Equal(2, picture.TopLeftCell.Address.RowNumber)

@@ -239,13 +239,14 @@ Public MustInherit Class BaseEntityToExcel
     Private disposedValue As Boolean
 
     ''' <summary>
-    ''' Text that starts with "=" gets a leading apostrophe, so Excel stores it as literal text
-    ''' instead of evaluating it as a formula, e.g. "=1+1" becomes "'=1+1". For Nothing, the
-    ''' null-conditional test yields Nothing, which If treats as false, so Nothing is returned
-    ''' unchanged.
+    ''' Text that starts with "=", "+", "-" or "@" gets a leading apostrophe, so Excel stores it
+    ''' as literal text instead of evaluating it as a formula, e.g. "=1+1" becomes "'=1+1" and
+    ''' "-x" becomes "'-x". Integers and doubles do not pass through here, so a negative number
+    ''' stays a number. For Nothing, the null-conditional test yields Nothing, which If treats
+    ''' as false, so Nothing is returned unchanged.
     ''' </summary>
     Protected Function EscapeDataOrDefault(str As String) As String
-        If str?.StartsWith("="c) Then
+        If str?.IndexOfAny({"="c, "+"c, "-"c, "@"c}) = 0 Then
             Return "'" & str
         Else
             Return str
@@ -257,13 +258,13 @@ Public MustInherit Class BaseEntityToExcel
     End Sub
 
     Public Sub SetCellInteger(cells As Range, rowNum As Integer, cellNum As Integer, value As Integer)
-        cells.Item(rowNum, cellNum) = EscapeDataOrDefault(value.ToString())
+        cells.Item(rowNum, cellNum) = value.ToString()
     End Sub
 
     Public Sub SetCellDouble(cells As Range, rowNum As Integer, cellNum As Integer, value As Double)
         ' The en-US number format keeps a point as the decimal separator whatever the current
         ' culture is, e.g. 1234.5 is written as "1234.5".
-        cells.Item(rowNum, cellNum) = EscapeDataOrDefault(value.ToString(New CultureInfo("en-US").NumberFormat))
+        cells.Item(rowNum, cellNum) = value.ToString(New CultureInfo("en-US").NumberFormat)
     End Sub
 
     Public Sub SetCellDate(cells As Range, rowNum As Integer, cellNum As Integer, value As Date)
