@@ -154,6 +154,12 @@ Public Class FrmLabelSheetContainerEditor
     End Sub
 
     Private Sub OpenLabelSheetContainer() Handles TlbMainOpen.Click
+        ' The same prompt as New: Cancel, or Yes with a failed save, keeps the current container.
+        If LabelSheetContainer.IsDirty And LanviRio.Settings.Viewer.Local.KeyValueSettings.Instance.MainForm.ShowDirtyDataConfirmation Then
+            Dim result As DialogResult = LanviRio.Common.Helpers.MessageBoxHelper.ShowMessageboxDirtyData(True)
+            If result = DialogResult.Cancel OrElse result = DialogResult.Yes AndAlso SaveLabelSheetContainer() = False Then Exit Sub
+        End If
+
         Dim reader As New LabelReader
         Dim path As String = reader.BrowseOpenLabelSheet()
         OpenLabelSheetContainer(path)
