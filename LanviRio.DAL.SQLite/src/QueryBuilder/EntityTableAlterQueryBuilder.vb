@@ -39,9 +39,9 @@ Public Class EntityTableAlterQueryBuilder : Inherits EntityBaseQueryBuilder
     ' Only commands have been built so far, so throwing here leaves the database untouched.
     If Manifest.EntityDefinition.DatabaseTable <> modifiedManifest.EntityDefinition.DatabaseTable Then Throw New NotImplementedException("Entity table name change is not supported.")
 
-    ' Two pairings are made. The one that includes formula fields drives the data copy, and the
-    ' one without formula fields decides which settings rows survive. Either call throws if the id
-    ' or modified field has no partner.
+    ' Two pairings are made. The first, without formula fields (which have no column), drives the
+    ' data copy; the second, despite its name, includes formula fields, so settings rows of formula
+    ' fields that still exist survive. Either call throws if the id or modified field has no partner.
     Dim portableDatabaseFields = GetPortableDatabaseFields(Manifest, modifiedManifest, False)
     Dim portableDatabaseFieldsWithoutFormulas = GetPortableDatabaseFields(Manifest, modifiedManifest, True)
     ' A new field is a non-formula field of the new definition with no old partner; it is given a
