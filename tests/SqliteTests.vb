@@ -203,6 +203,18 @@ Public Class SqliteTests
         Dim reloadedIn = Assert.IsType(Of StringFieldInOperator)(reloadedYoung.Conditions.Last().EntityProperty.Operator)
         Assert.Equal({"Anna", "Zed"}, reloadedIn.Values.ToArray())
         Assert.Equal("Anna,Bert,Carl", Names(repository.GetBy(reloaded, 100), nameProperty))
+        ' the hand-written operator reader takes the same rows: the tag, the limits on two rows
+        Using connection As New SQLiteConnection($"Data Source={path}"), command = New DAL.SQLite.QueryBuilder.EntityFilterSelectQueryBuilder(manifest).GetSelectByIdQuery(orNode.Id)
+            connection.Open()
+            command.Connection = connection
+            Using dr = command.ExecuteReader()
+                Dim operatorReader As New DAL.SQLite.Conditions.StaticDbToOperator
+                Assert.True(dr.Read())
+                Assert.Equal(vip.Id, Assert.IsType(Of TagContainsOneOperator)(operatorReader.GetOperator(dr)).Tags.Single().Id)
+                Assert.True(dr.Read())
+                Assert.Equal("20;30", Assert.IsType(Of IntegerFieldBetweenOperator)(operatorReader.GetOperator(dr)).GetValuesDisplayText())
+            End Using
+        End Using
 
         ' untag and delete
         people("Bert").Tags.Remove(people("Bert").Tags.Single())

@@ -12,20 +12,20 @@ Imports LanviRio.Domain.Manifest
 Namespace Conditions
 
     ''' <summary>
-    ''' Turns the current reader row into an operator object, choosing the operator kind from the id
-    ''' stored in column 10 and reading its values from the other columns.
+    ''' Turns the current reader row into an operator object, choosing the operator kind from the
+    ''' condition's operator type column and reading its values from the other columns.
     ''' </summary>
     Public Class StaticDbToOperator
         Inherits BaseDbToOperator
 
         ''' <summary>
-        ''' The operator id is always read from column 10, and each supported id maps to one builder
+        ''' The operator id is read by GetOperatorId, and each supported id maps to one builder
         ''' below. For example, id 105 produces an IntegerFieldBetweenOperator, which reads two
         ''' rows. Any other id is passed to AssertNotimplemented, and if that call returns, the
         ''' caller receives Nothing.
         ''' </summary>
         Public Overrides Function GetOperator(ByVal dr As SQLiteDataReader) As IOperator
-            Dim opId = dr.GetInt32(10)
+            Dim opId = GetOperatorId(dr)
             Select Case opId
                 Case OperatorDatabaseId.ID_STRING_EQUALS
                     Return GetOperator_StringFieldEqualsOperator(dr)
