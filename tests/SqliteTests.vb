@@ -203,7 +203,7 @@ Public Class SqliteTests
         Dim reloadedIn = Assert.IsType(Of StringFieldInOperator)(reloadedYoung.Conditions.Last().EntityProperty.Operator)
         Assert.Equal({"Anna", "Zed"}, reloadedIn.Values.ToArray())
         Assert.Equal("Anna,Bert,Carl", Names(repository.GetBy(reloaded, 100), nameProperty))
-        ' the hand-written operator reader takes the same rows: the tag, the limits on two rows
+        ' the hand-written operator reader takes the same rows: the tag, the limits on two rows, the names and the case flag
         Using connection As New SQLiteConnection($"Data Source={path}"), command = New DAL.SQLite.QueryBuilder.EntityFilterSelectQueryBuilder(manifest).GetSelectByIdQuery(orNode.Id)
             connection.Open()
             command.Connection = connection
@@ -213,6 +213,9 @@ Public Class SqliteTests
                 Assert.Equal(vip.Id, Assert.IsType(Of TagContainsOneOperator)(operatorReader.GetOperator(dr)).Tags.Single().Id)
                 Assert.True(dr.Read())
                 Assert.Equal("20;30", Assert.IsType(Of IntegerFieldBetweenOperator)(operatorReader.GetOperator(dr)).GetValuesDisplayText())
+                Assert.True(dr.Read())
+                Assert.Equal({"Anna", "Zed"}, Assert.IsType(Of StringFieldInOperator)(operatorReader.GetOperator(dr)).Values.ToArray())
+                Assert.False(dr.Read())
             End Using
         End Using
 

@@ -45,10 +45,16 @@ Namespace Conditions
 
         Public Function GetOperator_StringFieldEqualsOperator(ByVal dr As SQLiteDataReader) As StringFieldEqualsOperator
             Const IndexOfValue As Integer = 1
+            Const IndexOfCaseSensitive As Integer = 2
 
-            ' The value comes from column 1 of the current row.
+            ' The value and the case flag come from the condition's rows of index 1 and 2, in the
+            ' order they were stored; the reader is left on the condition's last row.
             Dim op As New StringFieldEqualsOperator
-            op.Value = GetStringValue(dr, IndexOfValue)
+            Dim rows As New OperatorValueRows(dr)
+            Do While rows.Read()
+                If rows.ValueIndex = IndexOfValue Then op.Value = GetStringValue(dr, IndexOfValue)
+                If rows.ValueIndex = IndexOfCaseSensitive Then op.CaseSensitive = GetBooleanValue(dr, IndexOfCaseSensitive)
+            Loop
             ' MarkClean is called only after every value has been assigned, so the clean mark
             ' comes after all of the loading assignments.
             op.MarkClean()
@@ -57,9 +63,14 @@ Namespace Conditions
 
         Public Function GetOperator_StringFieldInOperator(ByVal dr As SQLiteDataReader) As StringFieldInOperator
             Const IndexOfValue As Integer = 1
+            Const IndexOfCaseSensitive As Integer = 2
             Dim op As New StringFieldInOperator
-            ' Column 1 supplies the entries added to op.Values.
-            AppendStringListValue(dr, IndexOfValue, op.Values)
+            ' Each row of index 1 supplies one entry of op.Values, the row of index 2 the case flag.
+            Dim rows As New OperatorValueRows(dr)
+            Do While rows.Read()
+                AppendStringListValue(dr, IndexOfValue, op.Values)
+                If rows.ValueIndex = IndexOfCaseSensitive Then op.CaseSensitive = GetBooleanValue(dr, IndexOfCaseSensitive)
+            Loop
             op.MarkClean()
             Return op
         End Function
@@ -91,8 +102,11 @@ Namespace Conditions
         Public Function GetOperator_TagContainsOneOperator(ByVal dr As SQLiteDataReader) As TagContainsOneOperator
             Const TagIdIndex As Integer = 1
             Dim op As New TagContainsOneOperator
-            ' Tag ids are read from column 1 and appended to op.Tags.
-            AppendTagListValue(dr, TagIdIndex, op.Tags)
+            ' Each row of index 1 supplies one tag appended to op.Tags.
+            Dim rows As New OperatorValueRows(dr)
+            Do While rows.Read()
+                AppendTagListValue(dr, TagIdIndex, op.Tags)
+            Loop
             op.MarkClean()
             Return op
         End Function
