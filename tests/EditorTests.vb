@@ -853,4 +853,43 @@ Public Class EditorTests
         AssertNoUnexpectedDialog()
     End Sub
 
+    ''' <summary>
+    ''' Manifest text of an older scheme, handed to the loader together with its database: the
+    ''' handler migrates the database once and the loader goes on with the migrated manifest. A
+    ''' second request is refused, so a loader that asks again fails instead of looping.
+    ''' </summary>
+    <Fact>
+    Public Sub OlderManifestTextIsMigratedOnce()
+        ShowMainWithDatabase()
+        Dim path = IO.Path.Combine(TempDir, "Old.dbx1")
+        File.Copy(madeDatabase, path)
+        Dim connection As New LanviRio.DAL.SQLite.DatabaseConnection(New LanviRio.DAL.SQLite.DatabaseConnectionInfo(path))
+        Dim xml As String
+        Using sql As New SQLiteConnection(connection.ConnectionString)
+            sql.Open()
+            Using command As New SQLiteCommand("SELECT Manifest FROM tbl_manifest", sql)
+                xml = CStr(command.ExecuteScalar()).Replace("schemeversion=""11""", "schemeversion=""10""")
+            End Using
+            Using command As New SQLiteCommand("UPDATE tbl_manifest SET Manifest=@manifest, Checksum=@checksum", sql)
+                command.Parameters.AddWithValue("@manifest", xml)
+                command.Parameters.AddWithValue("@checksum", ChecksumHelper.GetHash(xml))
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim migrations = 0
+        Dim result As New ValidationResult
+        Using loader As New Loader.Manifest.XmlManifestLoader(connection, xml)
+            AddHandler loader.TryManifestVersionUpdate, Sub(sender, e)
+                                                             migrations += 1
+                                                             LanviRio.DAL.Factory.GetMigrationControllerInstance(e.ManifestBase).Migrate(e.ValidationResult)
+                                                             e.Success = e.ValidationResult.Valid AndAlso migrations = 1
+                                                         End Sub
+            loader.Validate(result, False)
+            AssertValid(result)
+            Assert.Equal(11, loader.Manifest.SchemeVersion)
+        End Using
+        Assert.Equal(1, migrations)
+        AssertNoUnexpectedDialog()
+    End Sub
+
 End Class

@@ -50,8 +50,9 @@ Public Class XmlManifestLoader : Implements IDisposable
     Private databaseMigrated As Boolean
     Private _SourceDataAccessConnection As IDatabaseConnection
     ''' <summary>
-    ''' Nothing when the existing-database constructor was used; LoadManifestXmlFromDatabase uses
-    ''' this to choose between reading the database and taking this text.
+    ''' Nothing when the existing-database constructor was used, and after a successful migration;
+    ''' LoadManifestXmlFromDatabase uses this to choose between reading the database and taking
+    ''' this text.
     ''' </summary>
     Private _SourceManifestTextNewDatabase As String
     ''' <summary>
@@ -496,6 +497,9 @@ Public Class XmlManifestLoader : Implements IDisposable
                 ' Signals ExecuteValidationDelegates to end this pass and rerun all steps, so the
                 ' migrated manifest is read again instead of continuing with the old one.
                 Me.databaseMigrated = True
+                ' The handler wrote the migrated manifest into the database; the supplied text is
+                ' still the old one, so the rerun reads the database instead.
+                Me._SourceManifestTextNewDatabase = Nothing
                 validationResult.Rules.Add(New ValidationRuleSucces(LangResource.General,
                                                                    String.Format(LangResource.ManifestSchemeVersionSuccesfullyMigratedToVersion0,
                                                                                  applicationSchemeVersion)))
