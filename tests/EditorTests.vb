@@ -460,6 +460,10 @@ Public Class EditorTests
                 Assert.Equal(3L, CLng(command.ExecuteScalar()))
             End Using
         End Using
+        ' An item of a loaded list edited marks the design changed.
+        Assert.False(IsDirty)
+        Design.EnumFieldListsMutable.Single(Function(x) x.Name = "Colours").ItemsMutable.First().Value = "Crimson"
+        Assert.True(IsDirty)
 
         ' The template's country list is used by its country fields: deleting it clears them.
         ShowPane("treOrganizerEnums")
@@ -703,6 +707,11 @@ Public Class EditorTests
         Assert.Equal("Email", CType(args(0), LanviRio.Domain.EntityAction.IFieldActionElement).Field.Name)
         Assert.Equal("<", CType(args(0), LanviRio.Domain.EntityAction.IFieldActionElement).Prefix)
         Assert.Equal("?subject=Hello", CType(args(1), LanviRio.Domain.EntityAction.IStaticActionElement).Text)
+        ' An argument of a loaded action removed marks the design changed.
+        Dim loaded = CType(Design.EntityDefinition.ActionsMutable.Single(Function(a) a.Name = "Mail to"), LanviRio.UI.Editor.EntityAction.EntityActionDefinitionEditor)
+        Assert.False(IsDirty)
+        loaded.ArgumentListMutable.Remove(loaded.ArgumentListMutable.First())
+        Assert.True(IsDirty)
         AssertNoUnexpectedDialog()
     End Sub
 
