@@ -460,6 +460,10 @@ Public Class EditorTests
                 Assert.Equal(3L, CLng(command.ExecuteScalar()))
             End Using
         End Using
+        ' An item of a loaded list edited marks the design changed.
+        Assert.False(IsDirty)
+        Design.EnumFieldListsMutable.Single(Function(x) x.Name = "Colours").ItemsMutable.First().Value = "Crimson"
+        Assert.True(IsDirty)
 
         ' The template's country list is used by its country fields: deleting it clears them.
         ShowPane("treOrganizerEnums")
@@ -703,6 +707,11 @@ Public Class EditorTests
         Assert.Equal("Email", CType(args(0), LanviRio.Domain.EntityAction.IFieldActionElement).Field.Name)
         Assert.Equal("<", CType(args(0), LanviRio.Domain.EntityAction.IFieldActionElement).Prefix)
         Assert.Equal("?subject=Hello", CType(args(1), LanviRio.Domain.EntityAction.IStaticActionElement).Text)
+        ' An argument of a loaded action removed marks the design changed.
+        Dim loaded = CType(Design.EntityDefinition.ActionsMutable.Single(Function(a) a.Name = "Mail to"), LanviRio.UI.Editor.EntityAction.EntityActionDefinitionEditor)
+        Assert.False(IsDirty)
+        loaded.ArgumentListMutable.Remove(loaded.ArgumentListMutable.First())
+        Assert.True(IsDirty)
         AssertNoUnexpectedDialog()
     End Sub
 
@@ -850,6 +859,45 @@ Public Class EditorTests
             loader.Validate(result, False)
         End Using
         AssertValid(result)
+        AssertNoUnexpectedDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Manifest text of an older scheme, handed to the loader together with its database: the
+    ''' handler migrates the database once and the loader goes on with the migrated manifest. A
+    ''' second request is refused, so a loader that asks again fails instead of looping.
+    ''' </summary>
+    <Fact>
+    Public Sub OlderManifestTextIsMigratedOnce()
+        ShowMainWithDatabase()
+        Dim path = IO.Path.Combine(TempDir, "Old.dbx1")
+        File.Copy(madeDatabase, path)
+        Dim connection As New LanviRio.DAL.SQLite.DatabaseConnection(New LanviRio.DAL.SQLite.DatabaseConnectionInfo(path))
+        Dim xml As String
+        Using sql As New SQLiteConnection(connection.ConnectionString)
+            sql.Open()
+            Using command As New SQLiteCommand("SELECT Manifest FROM tbl_manifest", sql)
+                xml = CStr(command.ExecuteScalar()).Replace("schemeversion=""11""", "schemeversion=""10""")
+            End Using
+            Using command As New SQLiteCommand("UPDATE tbl_manifest SET Manifest=@manifest, Checksum=@checksum", sql)
+                command.Parameters.AddWithValue("@manifest", xml)
+                command.Parameters.AddWithValue("@checksum", ChecksumHelper.GetHash(xml))
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim migrations = 0
+        Dim result As New ValidationResult
+        Using loader As New Loader.Manifest.XmlManifestLoader(connection, xml)
+            AddHandler loader.TryManifestVersionUpdate, Sub(sender, e)
+                                                             migrations += 1
+                                                             LanviRio.DAL.Factory.GetMigrationControllerInstance(e.ManifestBase).Migrate(e.ValidationResult)
+                                                             e.Success = e.ValidationResult.Valid AndAlso migrations = 1
+                                                         End Sub
+            loader.Validate(result, False)
+            AssertValid(result)
+            Assert.Equal(11, loader.Manifest.SchemeVersion)
+        End Using
+        Assert.Equal(1, migrations)
         AssertNoUnexpectedDialog()
     End Sub
 
