@@ -222,6 +222,28 @@ Public Class ViewerExportPrintTests
         AssertNoUnexpectedDialog()
     End Sub
 
+    ''' <summary>
+    ''' Ctrl+E exports the whole filter once its list has loaded, with the contacts beyond the view
+    ''' limit that the list leaves out: the CSV browser gets them all.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportFilterBeyondTheViewLimit()
+        ShowMainWithDatabase()
+        AddContactsBySql(Controller.Manifest.MaximumEntitiesView)
+        Dim panel = EntityPanel()
+        panel.RefreshEntities()
+        WaitLoaded(panel)
+        Dim exported = -1
+        AnswerPluginBrowser("CsvExport")
+        Answer(Of Export.CSV.FrmCsvTableBrowser)(Sub(f)
+                                                    exported = f.Entities.Count()
+                                                    f.Close()
+                                                End Sub)
+        PressKey(Keys.Control Or Keys.E)
+        Assert.Equal(CInt(Scalar("SELECT COUNT(*) FROM tbl_contacts")), exported)
+        AssertNoUnexpectedDialog()
+    End Sub
+
     ''' <summary>An export plug-in's browser: picks the preset and runs it.</summary>
     Private Sub AnswerExportBrowser(browser As String, list As String, preset As String)
         Answer(Function(f) f.GetType().Name = browser,

@@ -14,9 +14,9 @@ Imports LanviRio.Domain.FieldDefinition
 ''' A panel, derived from PanBase, that shows in LstEntities the entities matched by Filter. The
 ''' constructor stores its inputs, prepares the menus and starts LoadEntities. Query results are
 ''' kept in cachedEntities until RefreshEntities or RefreshFilter clears them. Every reader goes
-''' through GetEntitiesFromDatabase, which queries only when that cache is empty. The limit passed
-''' in therefore counts only on the call that fills the cache; later calls with a different limit
-''' get the cached result.
+''' through GetEntitiesFromDatabase, which queries when that cache is empty, or, without caching,
+''' when the cache was cut at a smaller limit than the one asked for; otherwise later calls with a
+''' different limit get the cached result.
 ''' </summary>
 Public Class PanEntity
 	Inherits PanBase
@@ -359,6 +359,10 @@ Public Class PanEntity
 			Me.cachedEntities = entityRep.GetBy(Me.Filter, limit)
 			' This time is what the status bar shows as the load time.
 			Me.cachedEntitiesDateTime = Date.Now
+		ElseIf Me.cachedEntities.Overflow AndAlso Me.cachedEntities.Entities.Count < limit Then
+			' The cache was cut at a smaller limit (the view's): the larger one is queried apart and
+			' the cache is kept for the table.
+			Return Factory.GetEntityRepositoryInstance(Manifest, Manifest.EntityType).GetBy(Me.Filter, limit)
 		End If
 		Return Me.cachedEntities
 	End Function
@@ -395,9 +399,10 @@ Public Class PanEntity
 #Region " Printing and Export"
 
     ''' <summary>
-    ''' Asks for MaximumEntitiesNonView entities. That limit counts only when the cache is empty;
-    ''' then the query runs on the calling thread and its result becomes the cache that later table
-    ''' loads reuse. The columns come from GetDefaultColumns.
+    ''' Asks for MaximumEntitiesNonView entities. When the cache is empty, the query runs on the
+    ''' calling thread and its result becomes the cache that later readers reuse; when the cache was
+    ''' cut at the view limit, the entities up to this limit are queried without caching. The columns
+    ''' come from GetDefaultColumns.
     ''' </summary>
     Public Sub ExportFilterEntities()
         ' For this call, there is no need to toggle the status since the form is modal.
