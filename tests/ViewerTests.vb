@@ -151,6 +151,20 @@ Public Class ViewerTests
         WaitLoaded(panel)
         Assert.True(Status(panel, "StaMainResultTooLarge").Visible)
         Assert.Equal("10005 total, 0 selected", Status(panel, "StaMainTotalSelected").Text)
+
+        ' A load whose query fails (the table renamed by another program) shows the error dialog
+        ' and leaves the list enabled with its status bar back.
+        Scalar("ALTER TABLE tbl_contacts RENAME TO tbl_contacts_gone")
+        Dim errors = 0
+        Answer(Function(f) f.GetType().Name = "FrmError", Sub(f)
+                                                              errors += 1
+                                                              f.Close()
+                                                          End Sub)
+        panel.RefreshEntities()
+        WaitLoaded(panel)
+        Assert.Equal(1, errors)
+        Assert.True(ListOf(panel).Enabled)
+        Assert.True(CType(GetField(panel, "StaMain"), StatusStrip).Visible)
         AssertNoUnexpectedDialog()
     End Sub
 

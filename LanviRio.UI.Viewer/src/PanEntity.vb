@@ -281,8 +281,14 @@ Public Class PanEntity
 
         ' The query runs on a thread-pool thread. There it reads Filter and, on a cache miss,
         ' writes cachedEntities and cachedEntitiesDateTime. On a cache hit it returns the cached
-        ' result without querying.
-        Await Task.Run(Sub() result = Me.GetEntitiesFromDatabase(Me.Manifest.MaximumEntitiesView))
+        ' result without querying. A failed query is shown as an error and loads an empty table, so
+        ' the table is enabled again and the cache stays empty for the next load.
+        Try
+            Await Task.Run(Sub() result = Me.GetEntitiesFromDatabase(Me.Manifest.MaximumEntitiesView))
+        Catch ex As Exception
+            ErrorHandling.ErrorLogging.ShowDialogNonCritical(ex)
+            result = New EntityDataReaderResult(Of DynamicEntityBase)(New EntityCollection(Of DynamicEntityBase), 0, False)
+        End Try
 
         ' The panel can be closed while the query runs; touching its controls after disposal is
         ' skipped.
